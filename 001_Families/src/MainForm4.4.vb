@@ -1,0 +1,615 @@
+#Region " Option Statements "
+
+Option Explicit On
+Option Strict On
+Option Infer Off
+
+#End Region
+
+#Region " MainForm4 "
+
+Partial Public Class MainForm4
+    Inherits System.Windows.Forms.Form
+
+#Region " Private Methods "
+
+    ''' <summary>
+    ''' Runs every time TextBox1 raises KeyDown. Each run rebuilds every AppState table it reaches
+    ''' from the packed file.
+    ''' </summary>
+    Private Sub LoadData() Handles TextBox1.KeyDown
+
+        Dim j As Integer
+        Dim br As System.IO.BinaryReader
+        Dim sr As System.IO.FileStream
+        Dim i As Integer
+        Dim ns As AppState.ContentSnapshot
+        Dim LastPerson As Integer, PersonCount As Integer
+
+        Try
+
+            Try
+
+#Region " Load Data "
+
+                If (Not System.IO.File.Exists(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"))) Then
+                    MsgBox(TextLookup.a("ᒾᓗᓊᓋᓕᓎᒉᓝᓘᒉᓕᓘᓊᓍᒉᓎᓜᓜᓎᓗᓝᓒᓊᓕᒉᓏᓒᓕᓎᓜ"))
+                    End
+                End If
+
+                i = 1
+
+                Try
+
+                    ' The loop continues while AppState.a returns True for section index i. i
+                    ' starts at 1 to match the Case labels below. Sections past 7 are read but
+                    ' match no Case. Any exception in any section leaves this loop and falls
+                    ' through to the alternate-layout parser.
+                    Do While AppState.a(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), i, 0, 0)
+
+                        sr = New System.IO.FileStream(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
+                        br = New System.IO.BinaryReader(sr, System.Text.Encoding.Default)
+
+                        ' Length is in bytes. With a multi-byte Encoding.Default code page,
+                        ' ReadChars just returns fewer characters.
+                        ns.a = New String(br.ReadChars(CInt(br.BaseStream.Length())))
+
+                        ' Close both streams before the next AppState.a call, because that call
+                        ' targets the same output path.
+                        br.Close()
+                        sr.Close()
+
+                        ' If the second extraction returns False, ns.b is set from TextLookup
+                        ' instead of from the file.
+                        If AppState.a(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), i, 0, 1) Then
+
+                            sr = New System.IO.FileStream(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
+                            br = New System.IO.BinaryReader(sr, System.Text.Encoding.Default)
+
+                            ns.b = New String(br.ReadChars(CInt(br.BaseStream.Length())))
+                            br.Close()
+                            sr.Close()
+
+                        Else
+
+                            ns.b = TextLookup.a("")
+
+                        End If
+
+                        Select Case i
+
+                            Case 1
+
+                                Dim myEntity As String()
+                                myEntity = ns.b.Split("#"c)
+
+                                ReDim AppState.afu(myEntity.GetUpperBound(0))
+                                Dim k As Integer = -1
+
+                                ' Each record needs at least 7 ':' fields, and field 0 must
+                                ' convert to Integer. A short or empty record, for example one
+                                ' after a trailing '#', throws and switches to the alternate
+                                ' parser.
+                                For j = 0 To myEntity.GetUpperBound(0)
+
+                                    k += 1
+
+                                    ' Called on each element before any of its fields are written.
+                                    AppState.afu(k).a()
+                                    AppState.afu(k).aia = CInt(myEntity(j).Split(":"c)(0))
+                                    AppState.afu(k).aib(0) = myEntity(j).Split(":"c)(1)
+                                    AppState.afu(k).aib(1) = myEntity(j).Split(":"c)(2)
+                                    AppState.afu(k).aib(2) = myEntity(j).Split(":"c)(3)
+                                    AppState.afu(k).aic = myEntity(j).Split(":"c)(4)
+                                    ' Field 5 is compared case-insensitively.
+                                    If (String.Compare(myEntity(j).Split(":"c)(5), TextLookup.a("ᓢ"), True) = 0) Then
+                                        AppState.afu(k).aid = True
+                                    Else
+                                        AppState.afu(k).aid = False
+                                    End If
+                                    AppState.afu(k).b = myEntity(j).Split(":"c)(6)
+
+                                Next
+
+                                If (k < (j - 1)) Then
+                                    ReDim Preserve AppState.afu(k)
+                                End If
+
+                            Case 2
+
+                                AppState.afx = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+                                For j = 0 To AppState.afx.GetUpperBound(0)
+                                    ' Only entries ending in that character are trimmed. Trim also
+                                    ' removes leading whitespace from those entries.
+                                    If AppState.afx(j).EndsWith(TextLookup.a("ᒉ")) Then
+                                        AppState.afx(j) = AppState.afx(j).Trim()
+                                    End If
+                                Next
+
+                            Case 3
+                                AppState.afz = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+
+                            Case 4
+
+                                Dim i2 As String()
+                                i2 = ns.b.Split("#"c)
+
+                                ReDim AppState.afv(i2.GetUpperBound(0))
+                                For j = 0 To i2.GetUpperBound(0)
+                                    AppState.afv(j).a = CInt(i2(j).Split(":"c)(0))
+                                    AppState.afv(j).aif = i2(j).Split(":"c)(1)
+                                    ' The third field is optional. b is left untouched when a
+                                    ' record has only two fields.
+                                    If (i2(j).Split(":"c).GetUpperBound(0) >= 2) Then
+                                        AppState.afv(j).b = i2(j).Split(":"c)(2)
+                                    End If
+                                Next
+
+                            Case 5
+
+                                AppState.afy = ns.b.Split("#"c)
+
+                            Case 6
+
+                                AppState.aga = ns.b.Split("#"c)
+
+                            Case 7
+
+                                Dim i2 As String()
+                                i2 = ns.b.Split("#"c)
+
+                                ReDim AppState.afw(i2.GetUpperBound(0))
+
+                                ' Fields 0 to 14 are required. Fields 15 and 16 are read only when
+                                ' present.
+                                For j = 0 To i2.GetUpperBound(0)
+                                    AppState.afw(j).aih = CInt(i2(j).Split(":"c)(0))
+                                    AppState.afw(j).aii = i2(j).Split(":"c)(1)
+                                    AppState.afw(j).b = i2(j).Split(":"c)(2)
+                                    AppState.afw(j).c = i2(j).Split(":"c)(3)
+                                    ' Numeric fields 4 to 13 that are not numeric get -1 as a
+                                    ' marker. IsNumeric accepts decimals, and CInt rounds them
+                                    ' half to even: "2.5" becomes 2 and "3.5" becomes 4. A value
+                                    ' outside the Integer range throws OverflowException and
+                                    ' switches to the alternate parser.
+                                    If (IsNumeric(i2(j).Split(":"c)(4))) Then
+                                        AppState.afw(j).aij = CInt(i2(j).Split(":"c)(4))
+                                    Else
+                                        AppState.afw(j).aij = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(5))) Then
+                                        AppState.afw(j).aik = CInt(i2(j).Split(":"c)(5))
+                                    Else
+                                        AppState.afw(j).aik = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(6))) Then
+                                        AppState.afw(j).d = CInt(i2(j).Split(":"c)(6))
+                                    Else
+                                        AppState.afw(j).d = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(7))) Then
+                                        AppState.afw(j).e = CInt(i2(j).Split(":"c)(7))
+                                    Else
+                                        AppState.afw(j).e = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(8))) Then
+                                        AppState.afw(j).f = CInt(i2(j).Split(":"c)(8))
+                                    Else
+                                        AppState.afw(j).f = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(9))) Then
+                                        AppState.afw(j).g = CInt(i2(j).Split(":"c)(9))
+                                    Else
+                                        AppState.afw(j).g = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(10))) Then
+                                        AppState.afw(j).h = CInt(i2(j).Split(":"c)(10))
+                                    Else
+                                        AppState.afw(j).h = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(11))) Then
+                                        AppState.afw(j).i = CInt(i2(j).Split(":"c)(11))
+                                    Else
+                                        AppState.afw(j).i = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(12))) Then
+                                        AppState.afw(j).j = CInt(i2(j).Split(":"c)(12))
+                                    Else
+                                        AppState.afw(j).j = -1
+                                    End If
+                                    If (IsNumeric(i2(j).Split(":"c)(13))) Then
+                                        AppState.afw(j).k = CInt(i2(j).Split(":"c)(13))
+                                    Else
+                                        AppState.afw(j).k = -1
+                                    End If
+                                    AppState.afw(j).ail = i2(j).Split(":"c)(14)
+
+                                    If (i2(j).Split(":"c).GetUpperBound(0) >= 15) Then
+                                        AppState.afw(j).aim = i2(j).Split(":"c)(15)
+                                    End If
+                                    If (i2(j).Split(":"c).GetUpperBound(0) >= 16) Then
+                                        AppState.afw(j).ain = i2(j).Split(":"c)(16)
+                                    End If
+
+                                    ' Each code has a short and a long form that give the same
+                                    ' weight l: 4, 3, 2 or 1. Unknown codes also get 1. l is not
+                                    ' set when ain is empty.
+                                    If (AppState.afw(j).ain.Length > 0) Then
+                                        Select Case AppState.afw(j).ain
+                                            Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
+                                                AppState.afw(j).l = 4
+                                            Case TextLookup.a("ᒯ"), TextLookup.a("ᒯᓛᓎᓚᓞᓎᓗᓝ")
+                                                AppState.afw(j).l = 3
+                                            Case TextLookup.a("ᒲ"), TextLookup.a("ᒲᓗᓏᓛᓎᓚᓞᓎᓗᓝ")
+                                                AppState.afw(j).l = 2
+                                            Case TextLookup.a("ᒼ"), TextLookup.a("ᒼᓖᓊᓕᓕ")
+                                                AppState.afw(j).l = 1
+                                            Case TextLookup.a("ᒽ"), TextLookup.a("ᒽᓒᓗᓢ")
+                                                AppState.afw(j).l = 1
+                                            Case Else
+                                                AppState.afw(j).l = 1
+                                        End Select
+                                    End If
+
+                                Next
+
+                        End Select
+
+                        i += 1
+
+                    Loop
+
+                Catch loadEx As Exception
+
+                    Try
+
+                        ' The arguments -1, -1, -1 ask AppState.a for the alternate extract. It is
+                        ' written to the same output path as the section extracts.
+                        AppState.a(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), -1, -1, -1)
+
+                        sr = New System.IO.FileStream(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
+                        br = New System.IO.BinaryReader(sr, System.Text.Encoding.Default)
+
+                        Dim parts As String()
+                        ' The whole extract is split on '%'. A leading '%' yields an empty first
+                        ' part, which the Trim check below skips.
+                        parts = New String(br.ReadChars(CInt(br.BaseStream.Length()))).Replace(TextLookup.a("ᒻᒮᒶᒮᒭᓂᒉᒷᒪᒶᒮ"), TextLookup.a("ᒎ")).Split("%"c)
+                        br.Close()
+                        sr.Close()
+
+                        For Each part As String In parts
+
+                            If (part.Trim().Length > 0) Then
+
+                                ' The second character of a part is a zero-based section digit.
+                                ' For example, a part whose second character is "3" gives i = 4
+                                ' and is parsed as the Case 4 table. A part shorter than 2
+                                ' characters, or with a non-digit there, throws and ends parsing
+                                ' at that part.
+                                i = CInt(CDbl(part.Substring(1, 1)) + 1)
+                                ' The section body starts at character index 2.
+                                ns.b = part.Substring(2).Replace(TextLookup.a("ᒥᒮᒷᒭᒧ"), TextLookup.a("")).Trim()
+
+                                ' Each Case here parses its table in the same format as the Case
+                                ' of the same number in the first loop. Tables filled by the first
+                                ' pass are replaced only for sections present in this file.
+                                Select Case i
+
+                                    Case 1
+
+                                        Dim myEntity As String()
+                                        myEntity = ns.b.Split("#"c)
+
+                                        ReDim AppState.afu(myEntity.GetUpperBound(0))
+                                        Dim k As Integer = -1
+
+                                        For j = 0 To myEntity.GetUpperBound(0)
+
+                                            k += 1
+
+                                            AppState.afu(k).a()
+                                            AppState.afu(k).aia = CInt(myEntity(j).Split(":"c)(0))
+                                            AppState.afu(k).aib(0) = myEntity(j).Split(":"c)(1)
+                                            AppState.afu(k).aib(1) = myEntity(j).Split(":"c)(2)
+                                            AppState.afu(k).aib(2) = myEntity(j).Split(":"c)(3)
+                                            AppState.afu(k).aic = myEntity(j).Split(":"c)(4)
+                                            If (String.Compare(myEntity(j).Split(":"c)(5), TextLookup.a("ᓢ"), True) = 0) Then
+                                                AppState.afu(k).aid = True
+                                            Else
+                                                AppState.afu(k).aid = False
+                                            End If
+                                            AppState.afu(k).b = myEntity(j).Split(":"c)(6)
+
+                                        Next
+
+                                        If (k < (j - 1)) Then
+                                            ReDim Preserve AppState.afu(k)
+                                        End If
+
+                                    Case 2
+
+                                        AppState.afx = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+                                        For j = 0 To AppState.afx.GetUpperBound(0)
+                                            If AppState.afx(j).EndsWith(TextLookup.a("ᒉ")) Then
+                                                AppState.afx(j) = AppState.afx(j).Trim()
+                                            End If
+                                        Next
+
+                                    Case 3
+                                        AppState.afz = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+
+                                    Case 4
+
+                                        Dim i2 As String()
+                                        i2 = ns.b.Split("#"c)
+
+                                        ReDim AppState.afv(i2.GetUpperBound(0))
+                                        For j = 0 To i2.GetUpperBound(0)
+                                            AppState.afv(j).a = CInt(i2(j).Split(":"c)(0))
+                                            AppState.afv(j).aif = i2(j).Split(":"c)(1)
+                                            If (i2(j).Split(":"c).GetUpperBound(0) >= 2) Then
+                                                AppState.afv(j).b = i2(j).Split(":"c)(2)
+                                            End If
+                                        Next
+
+                                    Case 5
+
+                                        AppState.afy = ns.b.Split("#"c)
+
+                                    Case 6
+
+                                        AppState.aga = ns.b.Split("#"c)
+
+                                    Case 7
+
+                                        Dim i2 As String()
+                                        i2 = ns.b.Split("#"c)
+
+                                        ReDim AppState.afw(i2.GetUpperBound(0))
+
+                                        For j = 0 To i2.GetUpperBound(0)
+                                            AppState.afw(j).aih = CInt(i2(j).Split(":"c)(0))
+                                            AppState.afw(j).aii = i2(j).Split(":"c)(1)
+                                            AppState.afw(j).b = i2(j).Split(":"c)(2)
+                                            AppState.afw(j).c = i2(j).Split(":"c)(3)
+                                            If (IsNumeric(i2(j).Split(":"c)(4))) Then
+                                                AppState.afw(j).aij = CInt(i2(j).Split(":"c)(4))
+                                            Else
+                                                AppState.afw(j).aij = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(5))) Then
+                                                AppState.afw(j).aik = CInt(i2(j).Split(":"c)(5))
+                                            Else
+                                                AppState.afw(j).aik = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(6))) Then
+                                                AppState.afw(j).d = CInt(i2(j).Split(":"c)(6))
+                                            Else
+                                                AppState.afw(j).d = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(7))) Then
+                                                AppState.afw(j).e = CInt(i2(j).Split(":"c)(7))
+                                            Else
+                                                AppState.afw(j).e = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(8))) Then
+                                                AppState.afw(j).f = CInt(i2(j).Split(":"c)(8))
+                                            Else
+                                                AppState.afw(j).f = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(9))) Then
+                                                AppState.afw(j).g = CInt(i2(j).Split(":"c)(9))
+                                            Else
+                                                AppState.afw(j).g = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(10))) Then
+                                                AppState.afw(j).h = CInt(i2(j).Split(":"c)(10))
+                                            Else
+                                                AppState.afw(j).h = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(11))) Then
+                                                AppState.afw(j).i = CInt(i2(j).Split(":"c)(11))
+                                            Else
+                                                AppState.afw(j).i = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(12))) Then
+                                                AppState.afw(j).j = CInt(i2(j).Split(":"c)(12))
+                                            Else
+                                                AppState.afw(j).j = -1
+                                            End If
+                                            If (IsNumeric(i2(j).Split(":"c)(13))) Then
+                                                AppState.afw(j).k = CInt(i2(j).Split(":"c)(13))
+                                            Else
+                                                AppState.afw(j).k = -1
+                                            End If
+                                            AppState.afw(j).ail = i2(j).Split(":"c)(14)
+
+                                            If (i2(j).Split(":"c).GetUpperBound(0) >= 15) Then
+                                                AppState.afw(j).aim = i2(j).Split(":"c)(15)
+                                            End If
+                                            If (i2(j).Split(":"c).GetUpperBound(0) >= 16) Then
+                                                AppState.afw(j).ain = i2(j).Split(":"c)(16)
+                                            End If
+
+                                            If (AppState.afw(j).ain.Length > 0) Then
+                                                Select Case AppState.afw(j).ain
+                                                    Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
+                                                        AppState.afw(j).l = 4
+                                                    Case TextLookup.a("ᒯ"), TextLookup.a("ᒯᓛᓎᓚᓞᓎᓗᓝ")
+                                                        AppState.afw(j).l = 3
+                                                    Case TextLookup.a("ᒲ"), TextLookup.a("ᒲᓗᓏᓛᓎᓚᓞᓎᓗᓝ")
+                                                        AppState.afw(j).l = 2
+                                                    Case TextLookup.a("ᒼ"), TextLookup.a("ᒼᓖᓊᓕᓕ")
+                                                        AppState.afw(j).l = 1
+                                                    Case TextLookup.a("ᒽ"), TextLookup.a("ᒽᓒᓗᓢ")
+                                                        AppState.afw(j).l = 1
+                                                    Case Else
+                                                        AppState.afw(j).l = 1
+                                                End Select
+                                            End If
+
+                                        Next
+
+                                End Select
+
+                            End If
+
+                        Next
+
+                    Catch parseEx As Exception
+
+                        ' Only the message is shown. Setup below then continues with whatever
+                        ' tables were loaded.
+                        MsgBox(parseEx.Message & TextLookup.a("ᒉᓒᓗᒉᒰᓎᓝᒻᓎᓏᓎᓛᓎᓗᓌᓎ"))
+
+                    End Try
+
+                End Try
+
+#End Region
+
+#Region " Set Up Type Indexes "
+
+                ' The type index is built parallel to afu, so it has one entry per afu record, in
+                ' afu's current order.
+                ReDim AppState.afm(AppState.afu.GetUpperBound(0))
+
+                For j = 0 To AppState.afu.GetUpperBound(0)
+                    AppState.afm(j).aip = AppState.afu(j).aib(0)
+                    AppState.afm(j).air = New ArrayList()
+                    ' The code letter is compared in lower case. Each of four letters selects one
+                    ' of the AppState weights, and any other code gets weight 1.0.
+                    Select Case AppState.afu(j).aic.ToLower()
+                        Case TextLookup.a("ᓙ")
+                            AppState.afm(j).aiq = AppState.agj
+                        Case TextLookup.a("ᓊ")
+                            AppState.afm(j).aiq = AppState.agl
+                        Case TextLookup.a("ᓖ")
+                            AppState.afm(j).aiq = AppState.agk
+                        Case TextLookup.a("ᓘ")
+                            AppState.afm(j).aiq = AppState.agm
+                        Case Else
+                            AppState.afm(j).aiq = 1.0F
+                    End Select
+                Next
+
+                ' afn entries all get weight 1.0 and an empty list, with one entry per afv record.
+                ReDim AppState.afn(AppState.afv.GetUpperBound(0))
+                For i = 0 To AppState.afv.GetUpperBound(0)
+                    AppState.afn(i).aip = AppState.afv(i).aif
+                    AppState.afn(i).air = New ArrayList()
+                    AppState.afn(i).aiq = 1.0F
+                Next
+
+                Array.Sort(AppState.afu, New Comparers.RecordItemComparer())
+                Array.Sort(AppState.afv, New Comparers.PairEntryComparer())
+                ' afm and afn were filled in the load order of afu and afv. After these sorts,
+                ' afm(j) and afn(i) no longer line up by index with afu(j) and afv(i).
+                Array.Sort(AppState.afw, New Comparers.ItemRecordComparer())
+                ' Sorting afz here puts equal leading keys next to each other, which the counting
+                ' loop below depends on.
+                Array.Sort(AppState.afz)
+
+                Dim m2 As Integer
+
+                LastPerson = -1
+
+                For j = 0 To AppState.afz.GetUpperBound(0)
+                    ' Keys must be numeric. An empty entry has no key, so CDbl throws and the
+                    ' outer handler reports it.
+                    If (LastPerson <> CDbl(AppState.afz(j).Split(":"c)(0))) Then
+
+                        ' A group's count is stored when the key changes. LastPerson starts at -1,
+                        ' so the first change has nothing to store.
+                        If (LastPerson > -1) Then
+                            ' Only the first afu record with a matching aia gets the count.
+                            ' Records with no entries keep their earlier aie.
+                            For m2 = 0 To AppState.afu.GetUpperBound(0)
+                                If (AppState.afu(m2).aia = LastPerson) Then
+                                    AppState.afu(m2).aie = PersonCount
+                                    Exit For
+                                End If
+                            Next
+                        End If
+
+                        LastPerson = CInt(AppState.afz(j).Split(":"c)(0))
+                        PersonCount = 1
+                    Else
+                        PersonCount += 1
+                    End If
+                Next
+                ' Stores the count for the last group, which no key change follows.
+                For m2 = 0 To AppState.afu.GetUpperBound(0)
+                    If (AppState.afu(m2).aia = LastPerson) Then
+                        AppState.afu(m2).aie = PersonCount
+                        Exit For
+                    End If
+                Next
+
+                LastPerson = -1
+                ' Reset before counting aga, so the afz totals do not carry over.
+                PersonCount = 0
+                ' aga is counted in its loaded order, because it is only sorted after this pass.
+                ' Equal keys must already be next to each other. If a key shows up again later,
+                ' its count restarts and overwrites the earlier count.
+                For j = 0 To AppState.aga.GetUpperBound(0)
+                    If (LastPerson <> CDbl(AppState.aga(j).Split(":"c)(0))) Then
+                        If (LastPerson > -1) Then
+                            For m2 = 0 To AppState.afv.GetUpperBound(0)
+                                If (AppState.afv(m2).a = LastPerson) Then
+                                    AppState.afv(m2).aig = PersonCount
+                                    Exit For
+                                End If
+                            Next
+                        End If
+
+                        LastPerson = CInt(AppState.aga(j).Split(":"c)(0))
+                        PersonCount = 1
+                    Else
+
+                        PersonCount += 1
+                    End If
+
+                Next
+                ' Stores the count for the last aga group.
+                For m2 = 0 To AppState.afv.GetUpperBound(0)
+                    If (AppState.afv(m2).a = LastPerson) Then
+                        AppState.afv(m2).aig = PersonCount
+                        Exit For
+                    End If
+                Next
+
+                ' Repaints the form before the final sorts.
+                Me.Refresh()
+
+                Dim nt As New Comparers.LineComparer
+                ' The LineComparer order is applied only after both counting passes, so the counts
+                ' come from the earlier ordering.
+                Array.Sort(AppState.afz, nt)
+                Array.Sort(AppState.aga, nt)
+
+#End Region
+
+            Catch ex As Exception
+
+                ' Reports failures from either the index setup or the fallback path. The Finally
+                ' block still deletes the extract.
+                MsgBox(ex.Message & TextLookup.a("ᒉᓒᓗᒉᒰᓎᓝᒻᓎᓏᓎᓛᓎᓗᓌᓎ"))
+
+            End Try
+
+        Finally
+
+            ' This runs whether loading succeeded or failed, so the extract never outlives this
+            ' method. File.Delete does nothing if the file is absent.
+            System.IO.File.Delete(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"))
+
+        End Try
+
+    End Sub
+
+#End Region
+
+End Class
+
+#End Region

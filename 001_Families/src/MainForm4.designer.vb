@@ -1,0 +1,56 @@
+Partial Class MainForm4
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuTable_Insert_RowAbove As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Insert_RowBelow As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Delete As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Delete_Table As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Delete_Column As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Delete_Rows As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Split As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Split_Above As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Split_Below As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Select As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Select_Table As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Select_Row As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Select_Cell As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_GridLines As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTable_Properties As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuWindow As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuWindow_Cascade As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuWindow_Tile As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuWindow_ArrangeIcons As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
+    Friend WithEvents MenuItem37 As System.Windows.Forms.MenuItem
+    Friend WithEvents pnlPopUp As System.Windows.Forms.Panel
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents mnuFile_New As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFile_Exit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFile_Open As System.Windows.Forms.MenuItem
+    Friend WithEvents TxRulerBar2 As TXTextControl.RulerBar
+    Friend WithEvents TxRulerBar1 As TXTextControl.RulerBar
+    Friend WithEvents TxButtonBar1 As TXTextControl.ButtonBar
+    Friend WithEvents TextControl1 As TXTextControl.TextControl
+    Friend WithEvents mnuView_Zoom_175 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuView_Zoom_125 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuVision As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSupport As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.MenuItem
+    Friend WithEvents ListView2 As System.Windows.Forms.ListView
+    Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuCopy As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuCut As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPaste As System.Windows.Forms.MenuItem
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
+    Friend WithEvents ImageList3 As System.Windows.Forms.ImageList
+    Friend WithEvents mnuExclude As System.Windows.Forms.MenuItem
+End Class

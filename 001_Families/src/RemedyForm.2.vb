@@ -1,0 +1,520 @@
+Partial Public Class RemedyForm
+    Inherits System.Windows.Forms.Form
+
+    Private Sub HandleKeyShortcuts(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+
+        ' Each Escape press hides only the first visible one of Panel6, Panel2 and PicRemedies.
+        If e.KeyCode = Keys.Escape Then
+
+            'Hides Panel if it is visible
+            If Panel6.Visible = True Then
+                Panel6.Visible = False
+            ElseIf Panel2.Visible = True Then
+                Panel2.Visible = False
+            ElseIf PicRemedies.Visible = True Then
+                PicRemedies.Visible = False
+                Chart1.Focus()
+                Chart1.Select()
+            End If
+
+            'Shows or hides Left Panel
+        ElseIf e.Control And e.KeyCode = Keys.L Then
+
+            If Panel1.Visible Then
+                'Hides Panel
+                Panel1.Visible = False
+            Else
+                'Shows Panel
+                Panel1.Visible = True
+            End If
+
+        ElseIf e.Control And e.KeyCode = Keys.S Then
+
+            ' Only the weighting flag changes. The groups are not rearranged, so the chart is
+            ' rebuilt from the current arrays.
+            UseWeighting = Not UseWeighting
+
+            Chart1.Series.Clear()
+
+            'Create Chart Series
+            ChartRenderer.BuildColumnChart(Chart1, AppState.afm, GroupThreeItems, GroupTwoItems, FirstGroup, UseWeighting)
+
+            Chart1.Refresh()
+
+        End If
+    End Sub
+
+    Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        UseWeighting = AppState.a("Colors", "ShowLabels", True)
+
+        'Retrieve fonts for remedies and organs
+        AppState.a("Fonts", BaseFont)
+        ' If the font can't be applied, the controls not yet set keep their designer fonts, and
+        ' loading goes on.
+        Try
+            Button5.Font = BaseFont
+            ListBox2.Font = BaseFont
+        Catch ex As Exception
+            'do nothing
+        End Try
+
+        Cursor.Current = Cursors.WaitCursor
+
+        ' Lets the form's KeyDown handler see shortcuts while a child control has focus.
+        KeyPreview = True
+
+        'Reads settings
+        NumericUpDown1.Value = AppState.ayw("Settings", "Inst", 1)
+        ' Setting Value outside a control's Minimum..Maximum throws ArgumentOutOfRangeException,
+        ' which would end the load here.
+        NumericUpDown2.Value = AppState.ayw("Settings", "Cons", 1)
+        NumericUpDown3.Value = AppState.ayw("Settings", "Comm", 1)
+        NumericUpDown4.Value = AppState.ayw("Settings", "Patients", 1)
+        NumericUpDown5.Value = AppState.ayw("Settings", "Symptoms", 1)
+        NumericUpDown6.Value = AppState.ayw("Settings", "Store", 0)
+
+        NumericUpDown9.Value = AppState.ayw("Settings", "Instants", 4)
+        NumericUpDown8.Value = AppState.ayw("Settings", "Constants", 2)
+        NumericUpDown7.Value = AppState.ayw("Settings", "Common", 5)
+
+        NumericUpDown10.Value = AppState.ayw("Settings", "FlowerPrices", 10)
+
+        CheckBox1.Checked = AppState.a("Settings", "Sort Store", False)
+
+        ' This must run after the settings above, because it reads NumericUpDown6, NumericUpDown10
+        ' and CheckBox1. It must also run before the loops below, because it redimensions the
+        ' group arrays.
+        ArrangeChartData()
+
+        Dim IntLoop, co, tempint2, sinkint As Integer
+        Dim tempsa As New Comparers.CodeComparer
+
+        'link frequencies to extracts
+
+        Dim BinarySearchResult As Integer 'Stores result from binary search method 
+        ' Sets ais = ahb / aie from the matching vocabulary record, for example 100 / 4 = 25. A
+        ' missing record, or an aie of zero or less, gives 1. Array.BinarySearch needs afu sorted
+        ' in CodeComparer order, or records that exist read as missing.
+        For IntLoop = 0 To FourthGroup.GetUpperBound(0)
+            'Locates Extracts by name in remedy file
+            BinarySearchResult = Array.BinarySearch(AppState.afu, FourthGroup(IntLoop).aip, tempsa)
+            'If Extract Found 
+            If BinarySearchResult > -1 Then
+                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    FourthGroup(IntLoop).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                Else
+                    FourthGroup(IntLoop).ais = 1
+                End If
+            Else 'Extract Not Found
+                FourthGroup(IntLoop).ais = 1
+            End If
+        Next
+        For tempint2 = 0 To GroupThreeItems.GetUpperBound(0)
+            BinarySearchResult = Array.BinarySearch(AppState.afu, GroupThreeItems(tempint2).aip, tempsa)
+            If BinarySearchResult > -1 Then
+                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    GroupThreeItems(tempint2).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                Else
+                    GroupThreeItems(tempint2).ais = 1
+                End If
+            Else
+                GroupThreeItems(tempint2).ais = 1
+            End If
+        Next
+        For sinkint = 0 To GroupTwoItems.GetUpperBound(0)
+            BinarySearchResult = Array.BinarySearch(AppState.afu, GroupTwoItems(sinkint).aip, tempsa)
+            If BinarySearchResult > -1 Then
+                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    GroupTwoItems(sinkint).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                Else
+                    GroupTwoItems(sinkint).ais = 1
+                End If
+            Else
+                GroupTwoItems(sinkint).ais = 1
+            End If
+        Next
+        For co = 0 To FirstGroup.GetUpperBound(0)
+            BinarySearchResult = Array.BinarySearch(AppState.afu, FirstGroup(co).aip, tempsa)
+            If BinarySearchResult > -1 Then
+                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    FirstGroup(co).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                Else
+                    FirstGroup(co).ais = 1
+                End If
+            Else
+                FirstGroup(co).ais = 1
+            End If
+        Next
+
+        WindowState = FormWindowState.Maximized
+
+        'Make Chart
+        ChartRenderer.BuildColumnChart(Chart1, AppState.afm, GroupThreeItems, GroupTwoItems, FirstGroup, UseWeighting)
+        Chart1.Refresh()
+
+        'Add Patient ID if it exists
+        If AppState.agb.Length > 0 Then
+            Text = "Meridians - " & AppState.agb
+        Else
+            Text = "Meridians"
+        End If
+
+        Button1.BringToFront()
+        Button2.BringToFront()
+
+        Cursor.Current = Cursors.Default
+
+        _isLoaded = False
+
+    End Sub
+
+    Private Sub ArrangeChartData()
+        Dim IntLoop As Integer
+        Dim sinkint, sinkint2, BinarySearchResult As Integer
+        Dim sinksingle, tempsingle2 As Single
+        Dim tempint4 As Integer
+        Dim tempoutgotint As Single
+        Dim TempStoreInt1, Tempstoreint3 As Integer
+        Dim TempStoreInt2 As Single
+        Dim tempsinglelong2, tempsinglelong3, tempsinglelong4 As Single
+        Dim tempsinglelong5 As Single
+        Dim tempint5, TotalFrequency, tempint7 As Integer
+
+        TotalFrequency = CInt(AppState.agq + AppState.agr + AppState.ags)
+        If TotalFrequency = 0 Then
+            TotalFrequency = 1
+        End If
+
+        sinkint = -1
+        sinkint2 = -1
+        IntLoop = -1
+
+        Dim VocabRemedyFrameCounter As Integer = -1
+        Dim COunterInteger4 As Integer = -1
+        Dim zvc As String
+
+        ' Each group is sized for every record, because any one type may hold all of them. The
+        ' trims below shrink them afterwards.
+        ReDim GroupThreeItems(AppState.afm.GetUpperBound(0))
+        ReDim GroupTwoItems(AppState.afm.GetUpperBound(0))
+        ReDim FourthGroup(AppState.afm.GetUpperBound(0))
+        ReDim FirstGroup(AppState.afm.GetUpperBound(0))
+
+        Dim TempString As String
+
+        Dim Func As New Comparers.CodeComparer
+
+        Dim GodKnowsWhyVariableName As Boolean
+        Dim GodKnowsWhyVariableName2 As Integer
+
+        If CheckBox9.Checked Then
+
+            For IntLoop = 0 To AppState.afm.GetUpperBound(0)
+
+                'We find the remedy in the vocabulary
+                BinarySearchResult = Array.BinarySearch(AppState.afu, AppState.afm(IntLoop).aip, Func)
+
+                If BinarySearchResult > -1 Then 'If remedy was found make changes 
+
+                    ' When NumericUpDown6 is 0, every found record counts. Otherwise each type's
+                    ' own counter is compared with it, so only the earliest records of that type
+                    ' in afm order are summed.
+                    If NumericUpDown6.Value = 0 Then
+                        GodKnowsWhyVariableName = True
+                    Else
+                        TempString = AppState.afu(BinarySearchResult).aic.ToLower
+                        ' If record falls within one of the categories as below, add it to the total
+
+                        If TempString = CStr("f") Then
+                            sinkint2 += 1
+                            GodKnowsWhyVariableName = sinkint2 <= NumericUpDown6.Value
+                        ElseIf TempString = CStr("w") Then
+                            VocabRemedyFrameCounter += 1
+                            GodKnowsWhyVariableName = VocabRemedyFrameCounter <= NumericUpDown6.Value
+                        ElseIf TempString = CStr("k") Then
+                            COunterInteger4 += 1
+                            GodKnowsWhyVariableName = COunterInteger4 <= NumericUpDown6.Value
+                        ElseIf TempString = CStr("i") Then
+                            sinkint += 1
+                            GodKnowsWhyVariableName = sinkint <= NumericUpDown6.Value
+                        End If
+
+                    End If
+
+
+                    If GodKnowsWhyVariableName Then
+                        tempsinglelong4 += AppState.afu(BinarySearchResult).aie
+                        zvc = AppState.afu(BinarySearchResult).aic.ToLower
+                        If zvc = CStr("f") Then
+                            tempsinglelong5 += AppState.afu(BinarySearchResult).aie
+                        ElseIf zvc = CStr("w") Then
+                            tempsinglelong3 += AppState.afu(BinarySearchResult).aie
+                        ElseIf zvc = CStr("k") Then
+                            TempStoreInt2 += AppState.afu(BinarySearchResult).aie
+                        ElseIf zvc = CStr("i") Then
+                            tempoutgotint += AppState.afu(BinarySearchResult).aie
+                        End If
+                    End If
+                End If
+
+            Next
+
+            ' Turns the total into a per-record level, then divides it by NumericUpDown10. For
+            ' example, a total of 600 over an upper bound of 99, with 10, gives about 0.606.
+            tempsinglelong4 /= AppState.afu.GetUpperBound(0)
+            tempsinglelong4 /= CSng(NumericUpDown10.Value)
+
+            ' The same counters are reused below as write positions into the group arrays, so they
+            ' must go back to -1 before the grouping pass.
+            VocabRemedyFrameCounter = -1
+            sinkint2 = -1
+            sinkint = -1
+            COunterInteger4 = -1
+
+            tempsinglelong5 /= tempsinglelong4
+            tempsinglelong3 /= tempsinglelong4
+            TempStoreInt2 /= tempsinglelong4
+
+            ' With CheckBox1 checked, the sums are also divided by the afm record count when
+            ' NumericUpDown6 is 0, or by NumericUpDown6 otherwise.
+            If CheckBox1.Checked = True Then
+                If NumericUpDown6.Value = 0 Then
+                    tempsinglelong5 /= AppState.afm.GetLength(0)
+                    tempsinglelong3 /= AppState.afm.GetLength(0)
+                    TempStoreInt2 /= AppState.afm.GetLength(0)
+                    tempoutgotint /= AppState.afm.GetLength(0)
+                Else
+                    tempsinglelong5 /= CSng(NumericUpDown6.Value)
+                    tempsinglelong3 /= CSng(NumericUpDown6.Value)
+                    TempStoreInt2 /= CSng(NumericUpDown6.Value)
+                    tempoutgotint /= CSng(NumericUpDown6.Value)
+                End If
+            End If
+
+        End If
+
+        'Frequencies calculated
+        For IntLoop = 0 To AppState.agu.GetUpperBound(0)
+
+            TempString = AppState.agu(IntLoop).aip
+
+            If TempString = CStr("Instant") Then
+                tempsinglelong2 = AppState.agu(IntLoop).aiq
+            ElseIf TempString = CStr("Common") Then
+                tempsingle2 = AppState.agu(IntLoop).aiq
+            ElseIf TempString = CStr("Constant") Then
+                sinksingle = AppState.agu(IntLoop).aiq
+            End If
+        Next
+
+        ' A type whose frequency is zero or not listed gets a factor of 0.
+        If tempsinglelong2 > 0 Then
+            tempsinglelong5 /= tempsinglelong2
+        Else
+            tempsinglelong5 = 0
+        End If
+
+        If sinksingle > 0 Then
+            tempsinglelong3 /= sinksingle
+        Else
+            tempsinglelong3 = 0
+        End If
+
+        If tempsingle2 > 0 Then
+            TempStoreInt2 /= tempsingle2
+        Else
+            TempStoreInt2 = 0
+        End If
+
+        If CheckBox9.Checked Then
+
+            TempStoreInt1 = 1
+
+            ' Finds one shared power of ten that lifts every positive factor to at least 1, so the
+            ' ratios between groups are kept. For example, factors 0.004 and 0.3 give 1000, making
+            ' them 4 and 300. The > 0 test keeps a zero factor from looping forever.
+            Do While (tempsinglelong5 * TempStoreInt1) < 1 And tempsinglelong5 > 0
+                TempStoreInt1 *= 10
+            Loop
+            Do While (TempStoreInt2 * TempStoreInt1) < 1 And TempStoreInt2 > 0
+                TempStoreInt1 *= 10
+            Loop
+            Do While (tempsinglelong3 * TempStoreInt1) < 1 And tempsinglelong3 > 0
+                TempStoreInt1 *= 10
+            Loop
+
+            TempStoreInt2 *= TempStoreInt1
+            tempsinglelong3 *= TempStoreInt1
+            tempsinglelong5 *= TempStoreInt1
+
+        End If
+
+        Tempstoreint3 = 1
+
+        Do While (tempsinglelong5 * Tempstoreint3) < tempoutgotint
+            Tempstoreint3 *= 10
+        Loop
+        Do While (TempStoreInt2 * Tempstoreint3) < tempoutgotint
+            Tempstoreint3 *= 10
+        Loop
+        Do While (tempsinglelong3 * Tempstoreint3) < tempoutgotint
+            Tempstoreint3 *= 10
+        Loop
+
+        If Tempstoreint3 > 0 Then
+            tempoutgotint = CSng(tempoutgotint * (10.0 / Tempstoreint3))
+        End If
+
+        For IntLoop = 0 To AppState.afm.GetUpperBound(0)
+            'Locates Extracts by name in remedy file
+            BinarySearchResult = Array.BinarySearch(AppState.afu, AppState.afm(IntLoop).aip, Func)
+
+            'If Extract Found 
+            If BinarySearchResult > -1 Then
+
+                'Select Case Type of Extract
+                Select Case AppState.afu(BinarySearchResult).aic.ToUpper
+
+                    Case CStr("K")
+
+                        GodKnowsWhyVariableName2 += AppState.afm(IntLoop).air.Count
+
+                        COunterInteger4 += 1
+                        GroupThreeItems(COunterInteger4) = AppState.afm(IntLoop)
+
+                    Case CStr("W")
+
+                        tempint7 += AppState.afm(IntLoop).air.Count
+
+                        VocabRemedyFrameCounter += 1
+                        GroupTwoItems(VocabRemedyFrameCounter) = AppState.afm(IntLoop)
+
+                    Case CStr("I")
+
+                        tempint5 += AppState.afm(IntLoop).air.Count
+
+                        sinkint += 1
+                        FourthGroup(sinkint) = AppState.afm(IntLoop)
+
+                    Case CStr("F")
+                        tempint4 += AppState.afm(IntLoop).air.Count
+
+                        sinkint2 += 1
+                        FirstGroup(sinkint2) = AppState.afm(IntLoop)
+
+                End Select
+                ' The weight goes to the element just stored above, so this relies on the group
+                ' counter having been incremented in the same pass. Records with aie of zero or
+                ' less add nothing.
+                If CheckBox9.Checked Then
+                    If AppState.afu(BinarySearchResult).aie > 0 Then
+                        Select Case AppState.afu(BinarySearchResult).aic.ToLower
+                            Case CStr("f")
+                                FirstGroup(sinkint2).aiq += CSng(AppState.afu(BinarySearchResult).aie / tempsinglelong5)
+                            Case CStr("w")
+                                GroupTwoItems(VocabRemedyFrameCounter).aiq += CSng(AppState.afu(BinarySearchResult).aie / tempsinglelong3)
+                            Case CStr("k")
+                                GroupThreeItems(COunterInteger4).aiq += CSng(AppState.afu(BinarySearchResult).aie / TempStoreInt2)
+                            Case CStr("i")
+                                FourthGroup(sinkint).aiq += CSng(AppState.afu(BinarySearchResult).aie / tempoutgotint)
+                        End Select
+                    End If
+                End If
+            End If
+        Next
+        ' An empty group is trimmed to one default element rather than zero length, so
+        ' GetUpperBound(0) is never -1 in later loops.
+        If COunterInteger4 = -1 Then
+            COunterInteger4 = 0
+        End If
+        ReDim Preserve GroupThreeItems(COunterInteger4)
+        If VocabRemedyFrameCounter = -1 Then
+            VocabRemedyFrameCounter = 0
+        End If
+        ReDim Preserve GroupTwoItems(VocabRemedyFrameCounter)
+        If sinkint = -1 Then
+            sinkint = 0
+        End If
+        ReDim Preserve FourthGroup(sinkint)
+        If sinkint2 = -1 Then
+            sinkint2 = 0
+        End If
+        ReDim Preserve FirstGroup(sinkint2)
+
+        ' Groups are only sorted when the weighting sums were built. Otherwise they stay in afm
+        ' order. AppState.age picks which comparer is used for all four.
+        If CheckBox9.Checked Then
+
+            If AppState.age Then
+
+                Dim TempStorage2 As New RankThenKeyComparer
+                Array.Sort(FourthGroup, TempStorage2)
+                Array.Sort(GroupTwoItems, TempStorage2)
+                Array.Sort(GroupThreeItems, TempStorage2)
+                Array.Sort(FirstGroup, TempStorage2)
+
+            Else
+
+                Dim TempStorage As New ScoreThenKeyComparer
+                Array.Sort(FourthGroup, TempStorage)
+                Array.Sort(GroupTwoItems, TempStorage)
+                Array.Sort(GroupThreeItems, TempStorage)
+                Array.Sort(FirstGroup, TempStorage)
+
+            End If
+
+        End If
+
+        'These variables store default values for pop up window to work out frequencies
+        _axisScaleX = AppState.ayw("Settings", "Instants", 1)
+        _axisScaleY = AppState.ayw("Settings", "Constants", 1)
+        _axisScaleZ = AppState.ayw("Settings", "Common", 1)
+
+        'Sets up organ with greatest frequency
+        If AppState.agw = 0 Then 'Organ with Greatest Number of Remedies
+
+            ' An agw of 0 is replaced with the type whose frequency is strictly largest: 1 for
+            ' Instant, 2 for Constant, 3 for Common. A tie leaves it at 0. An agw that is already
+            ' set maps to _activeAxis as agw - 1.
+            If tempsinglelong2 > sinksingle And tempsinglelong2 > tempsingle2 Then
+                AppState.agw = 1
+                _activeAxis = -1
+            ElseIf sinksingle > tempsinglelong2 And sinksingle > tempsingle2 Then
+                AppState.agw = 2
+                _activeAxis = -1
+            ElseIf tempsingle2 > sinksingle And tempsingle2 > tempsinglelong2 Then
+                AppState.agw = 3
+                _activeAxis = -1
+            Else
+                AppState.agw = 0
+                _activeAxis = -1
+            End If
+
+            'Synchronise Organ Pop Up Menu with main graph
+        ElseIf AppState.agw = 1 Then
+            _activeAxis = 0
+        ElseIf AppState.agw = 2 Then
+            _activeAxis = 1
+        ElseIf AppState.agw = 3 Then
+            _activeAxis = 2
+        Else
+            _activeAxis = -1
+        End If
+
+    End Sub
+
+    'Refresh Chart
+    Private Sub RefreshChart(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Chart1.MouseDown
+        Chart1.Refresh()
+    End Sub
+
+    'Exit Menu if Menu is Trying to Open
+    Private Sub HideFormWhenChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' sender is read late-bound, which needs Option Strict Off.
+        If sender.Visible Then
+            AppState.afl.Hide()
+        End If
+    End Sub
+
+End Class
