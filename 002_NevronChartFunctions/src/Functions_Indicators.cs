@@ -497,7 +497,7 @@ namespace Nevron.Chart.Functions
 				// dividing by zero.
 				if (count <= 1)
 				{
-					Result = 0;
+					Result = 0.0;
 					return;
 				}
 
@@ -702,11 +702,10 @@ namespace Nevron.Chart.Functions
 
 		internal override int GetLookback()
 		{
-			// This takes the longer of the two lookbacks, unlike the min used by the other
-			// multi-input functions.
+			// The shorter of the two lookbacks, so neither input is read past its end.
 			int lookback = GetChild(0).GetLookback();
 			int secondLookback = GetChild(1).GetLookback();
-			if (lookback < secondLookback)
+			if (secondLookback < lookback)
 				lookback = secondLookback;
 
 			return lookback;
@@ -1022,7 +1021,7 @@ namespace Nevron.Chart.Functions
 			base.Initialize();
 			object initialValue = GetChild(2).GetAt(0);
 			if (initialValue == DBNull.Value)
-				IndexValue = 0;
+				IndexValue = 0.0;
 			else
 				IndexValue = (double)initialValue;
 
@@ -1079,7 +1078,7 @@ namespace Nevron.Chart.Functions
 				// begins again from that value.
 				object initialValue = GetChild(2).GetAt(0);
 				if (initialValue == DBNull.Value)
-					IndexValue = 0;
+					IndexValue = 0.0;
 				else
 					IndexValue = (double)initialValue;
 
@@ -1139,7 +1138,7 @@ namespace Nevron.Chart.Functions
 			{
 				object initialValue = GetChild(2).GetAt(0);
 				if (initialValue == DBNull.Value)
-					IndexValue = 0;
+					IndexValue = 0.0;
 				else
 					IndexValue = (double)initialValue;
 
@@ -1196,7 +1195,7 @@ namespace Nevron.Chart.Functions
 			{
 				object initialValue = GetChild(2).GetAt(0);
 				if (initialValue == DBNull.Value)
-					IndexValue = 0;
+					IndexValue = 0.0;
 				else
 					IndexValue = (double)initialValue;
 
@@ -1258,7 +1257,7 @@ namespace Nevron.Chart.Functions
 			{
 				object initialValue = GetChild(2).GetAt(0);
 				if (initialValue == DBNull.Value)
-					IndexValue = 0;
+					IndexValue = 0.0;
 				else
 					IndexValue = (double)initialValue;
 

@@ -1197,6 +1197,13 @@ namespace Nevron.Chart.Functions
 			return -1;
 		}
 		/// <summary>
+		/// Both forms produce a series; the windowed form has three children here, not two.
+		/// </summary>
+		internal override bool HasSeriesInput()
+		{
+			return this.Children.Count == 2 || this.Children.Count == 3;
+		}
+		/// <summary>
 		/// Check the arguments for errors.
 		/// </summary>
 		internal void ValidateArguments(System.Type type)
@@ -1229,9 +1236,10 @@ namespace Nevron.Chart.Functions
 		}
 		internal override NDataSeries GetSeries(int dataCount)
 		{
-			if (this.Children.Count < 2)
+			// The base would read child 1 as the period, so the x values come from the first series.
+			if (this.Children.Count < 3)
 			{
-				return base.GetSeries(dataCount);
+				return GetChild(0).GetSeries(dataCount);
 			}
 
 			// Get the n value.
@@ -1239,7 +1247,7 @@ namespace Nevron.Chart.Functions
 
 			if (value == DBNull.Value)
 			{
-				return base.GetSeries(dataCount);
+				return GetChild(0).GetSeries(dataCount);
 			}
 
 			// This uses the same window-centre placement as WindowedFunctionBase, reading the
