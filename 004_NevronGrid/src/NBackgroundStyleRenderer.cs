@@ -27,7 +27,7 @@ namespace Nevron.Grid
 			NRange all = new NRange(0,0,0,0,true,true);
 
 			// Add a renege to style for the whole grid
-			m_RangeToStyle.Add(new lI1Il1I1I(all,new NColorFillStyle(Color.White),false));
+			m_RangeToStyle.Add(new NRangeStyleEntry(all,new NColorFillStyle(Color.White),false));
 		}
 		#endregion
 
@@ -35,7 +35,7 @@ namespace Nevron.Grid
 
 		public override void Draw(l1lII1lll device)
 		{
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			NFillStyle style;
 			ArrayList arrRects;
 
@@ -49,7 +49,7 @@ namespace Nevron.Grid
 
 			for(int i = 0; i < m_ProcessedRangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_ProcessedRangeToStyle[i];
+				range = (NRangeStyleEntry)m_ProcessedRangeToStyle[i];
 
 				arrRects = range.m_DerivedRectangles;
 				style = (NFillStyle)range.Style;

@@ -39,7 +39,7 @@ namespace Nevron.Grid
 			NRange all = new NRange(0,0,0,0,true,true);
 
 			// Add a renege to style for the whole grid
-			m_RangeToStyle.Add(new lI1Il1I1I(all,new NCellTextControl(),false));
+			m_RangeToStyle.Add(new NRangeStyleEntry(all,new NCellTextControl(),false));
 		}
 
 		#endregion
@@ -50,12 +50,12 @@ namespace Nevron.Grid
 			if(!m_bFireMeasureEvents)
 				return;
 
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			// Notifications go through every range, not only the processed ones, so controls
 			// outside the current region are notified too.
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 
 				((INCellControl)range.Style).BeforeMeasureGrid(device);
 			}
@@ -66,10 +66,10 @@ namespace Nevron.Grid
 			if(!m_bFireMeasureEvents)
 				return;
 
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 
 				((INCellControl)range.Style).AfterMeasureGrid(device);
 
@@ -78,10 +78,10 @@ namespace Nevron.Grid
 
 		public void FireBeforeRenderGrid(l1lII1lll device)
 		{
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 
 				((INCellControl)range.Style).BeforeRenderGrid(device);
 
@@ -90,10 +90,10 @@ namespace Nevron.Grid
 
 		public void FireAfterRenderGrid(l1lII1lll device)
 		{
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 
 				((INCellControl)range.Style).AfterRenderGrid(device);
 
@@ -102,10 +102,10 @@ namespace Nevron.Grid
 
 		public void FireScale(float fScaleX,float fScaleY)
 		{
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 
 				((INCellControl)range.Style).Scale(fScaleX,fScaleY);
 
@@ -123,14 +123,14 @@ namespace Nevron.Grid
 			FireBeforeRenderGrid(device);
 
 			// draw the grid elements
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			INCellControl elem;
 			Rectangle cellRect;
 
 			for(int i = 0; i < m_ProcessedRangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_ProcessedRangeToStyle[i];
+				range = (NRangeStyleEntry)m_ProcessedRangeToStyle[i];
 
 				arrRects = range.m_DerivedRectangles;
 				elem = (INCellControl)range.Style;
@@ -202,14 +202,14 @@ namespace Nevron.Grid
 		public void WriteToHtmlMap(INHtmlMapWriter htmlMapWriter)
 		{
 			// draw the grid elements
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			INCellControl elem;
 			Rectangle cellRect;
 
 			for(int i = 0; i < m_ProcessedRangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_ProcessedRangeToStyle[i];
+				range = (NRangeStyleEntry)m_ProcessedRangeToStyle[i];
 
 				arrRects = range.m_DerivedRectangles;
 				elem = (INCellControl)range.Style;

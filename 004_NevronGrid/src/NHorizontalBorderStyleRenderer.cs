@@ -24,7 +24,7 @@ namespace Nevron.Grid
 			NRange all = new NRange(0,0,0,0,true,true);
 
 			// Add a renege to style for the whole grid
-			m_RangeToStyle.Add(new lI1Il1I1I(all,new NStrokeStyle(1,Color.Gray),false));
+			m_RangeToStyle.Add(new NRangeStyleEntry(all,new NStrokeStyle(1,Color.Gray),false));
 		}
 		#endregion
 
@@ -39,7 +39,7 @@ namespace Nevron.Grid
 			// Add 1 to the width because the Rectangle struct is bottom-right exlucuded
 			// but we made it inclusive to eliminate the +1, -1 everywhere in the code
 
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			NStrokeStyle style;
 			Rectangle rect;
@@ -48,7 +48,7 @@ namespace Nevron.Grid
 
 			for(int i = 0; i < m_ProcessedRangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_ProcessedRangeToStyle[i];
+				range = (NRangeStyleEntry)m_ProcessedRangeToStyle[i];
 				style = (NStrokeStyle)range.Style;
 
 				// Zero-width styles are skipped before the stroke is activated.

@@ -21,7 +21,7 @@ namespace Nevron.Grid
 			NRange all = new NRange(0,0,0,0,true,true);
 
 			// Add a renege to style for the whole grid
-			m_RangeToStyle.Add(new lI1Il1I1I(all,new NStrokeStyle(1,Color.Black),false));
+			m_RangeToStyle.Add(new NRangeStyleEntry(all,new NStrokeStyle(1,Color.Black),false));
 		}
 		#endregion
 
@@ -30,7 +30,7 @@ namespace Nevron.Grid
 		public override void Draw(l1lII1lll device)
 		{
 			// Draw all left vertical grid lines
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			NStrokeStyle style;
 			Rectangle rect;
@@ -41,7 +41,7 @@ namespace Nevron.Grid
 			device.ActivateFillStyle(null);
 			for(int i = 0; i < m_ProcessedRangeToStyle.Count; i++)
 			{
-				range = (lI1Il1I1I)m_ProcessedRangeToStyle[i];
+				range = (NRangeStyleEntry)m_ProcessedRangeToStyle[i];
 				style = (NStrokeStyle)range.Style;
 
 				width = device.m_LengthConverter.ConvertNLengthToLength(ref style.m_Width);

@@ -6,7 +6,7 @@ using System.Drawing;
 namespace Nevron.Grid
 {
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	internal class NOuterRightBorderStyleRenderer : lII1ll11I
+	internal class NOuterRightBorderStyleRenderer : NStyleRenderer
 	{
 		public NOuterRightBorderStyleRenderer(lIlI1II1I grid)
 			: base(grid)
@@ -22,7 +22,7 @@ namespace Nevron.Grid
 		{
 			lIll1l1I lengthConverter = ((lIlI1llll)device).m_LengthConverter;
 			device.ActivateFillStyle(null);
-			float right = base.m_Grid.lIllI1l11;
+			float right = base.m_Grid.m_nCols;
 			for (int i = 0; i < base.m_ProcessedRangeToStyle.Count; i++)
 			{
 				NRangeStyleEntry entry = (NRangeStyleEntry)base.m_ProcessedRangeToStyle[i];
@@ -34,7 +34,7 @@ namespace Nevron.Grid
 				{
 					ArrayList derivedRectangles = entry.m_DerivedRectangles;
 					float right2 = entry.m_OriginalRectangle.Right;
-					// The right edge is capped at the grid's value held in lIllI1l11, so a range
+					// The right edge is capped at the grid's column count, so a range
 					// reaching past it still gets its edge at that limit.
 					if (right < right2)
 					{

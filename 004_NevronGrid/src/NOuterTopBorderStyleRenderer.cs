@@ -6,7 +6,7 @@ using System.Drawing;
 namespace Nevron.Grid
 {
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	internal class NOuterTopBorderStyleRenderer : lII1ll11I
+	internal class NOuterTopBorderStyleRenderer : NStyleRenderer
 	{
 		public NOuterTopBorderStyleRenderer(lIlI1II1I grid)
 			: base(grid)

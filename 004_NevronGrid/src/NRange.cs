@@ -1,5 +1,6 @@
 #region using System;
 using System;
+using System.Collections;
 using System.Drawing;
 using System.ComponentModel;
 
@@ -53,6 +54,14 @@ namespace Nevron.Grid
         public NRange(Rectangle rect)
 		{
 			m_Rect = rect;
+		}
+        /// <summary>
+        /// An open-ended side (infiniteWidth, infiniteHeight) gets the size 32767 in place of the
+        /// given one.
+        /// </summary>
+        public NRange(int row, int col, int width, int height, bool infiniteWidth, bool infiniteHeight)
+		{
+			m_Rect = new Rectangle(col, row, infiniteWidth ? 32767 : width, infiniteHeight ? 32767 : height);
 		}
         #endregion
 
@@ -216,6 +225,46 @@ namespace Nevron.Grid
 		#endregion
 
 		#region Additional
+
+        /// <summary>
+        /// Cuts the right and bottom edges back to maxRight and maxBottom; a rectangle wholly past
+        /// them gets zero width or height.
+        /// </summary>
+        internal static void Clamp(ref Rectangle rect, int maxRight, int maxBottom)
+        {
+            if (rect.Right > maxRight)
+                rect.Width = Math.Max(0, maxRight - rect.Left);
+            if (rect.Bottom > maxBottom)
+                rect.Height = Math.Max(0, maxBottom - rect.Top);
+        }
+
+        /// <summary>
+        /// The parts of rect outside cut: full-width bands above and below it, then the pieces left
+        /// and right of it in the rows between. At most 4 rectangles; rect itself when they do not
+        /// meet.
+        /// </summary>
+        internal static ICollection Substract(Rectangle rect, Rectangle cut)
+        {
+            ArrayList pieces = new ArrayList();
+            if (!rect.IntersectsWith(cut))
+            {
+                pieces.Add(rect);
+                return pieces;
+            }
+            VerticalOverlap vertical = GetVerticalOverlap(ref rect, ref cut);
+            HorizontalOverlap horizontal = GetHorizontalOverlap(ref rect, ref cut);
+            int top = Math.Max(rect.Top, cut.Top);
+            int bottom = Math.Min(rect.Bottom, cut.Bottom);
+            if (vertical == VerticalOverlap.Middle || vertical == VerticalOverlap.Bottom)
+                pieces.Add(new Rectangle(rect.Left, rect.Top, rect.Width, top - rect.Top));
+            if (vertical == VerticalOverlap.Middle || vertical == VerticalOverlap.Top)
+                pieces.Add(new Rectangle(rect.Left, bottom, rect.Width, rect.Bottom - bottom));
+            if (horizontal == HorizontalOverlap.Middle || horizontal == HorizontalOverlap.Right)
+                pieces.Add(new Rectangle(rect.Left, top, cut.Left - rect.Left, bottom - top));
+            if (horizontal == HorizontalOverlap.Middle || horizontal == HorizontalOverlap.Left)
+                pieces.Add(new Rectangle(cut.Right, top, rect.Right - cut.Right, bottom - top));
+            return pieces;
+        }
 
         /// <summary>
         /// Example with A spanning columns 2 to 6: B from 0 to 8 gives Match, 0 to 4 gives Left, 3

@@ -45,9 +45,9 @@ namespace Nevron.Grid
 
 		public NRangeStyleEntry(NRange originalRange, object style, bool masterCell)
 		{
-			this.m_OriginalRectangle = originalRange.l1ll1lIl1I;
+			this.m_OriginalRectangle = originalRange.m_Rect;
 			this.m_DerivedRectangles = new ArrayList();
-			this.m_DerivedRectangles.Add(originalRange.l1ll1lIl1I);
+			this.m_DerivedRectangles.Add(originalRange.m_Rect);
 			this.Style = style;
 			this.MasterCell = masterCell;
 		}

@@ -95,7 +95,7 @@ namespace Nevron.Grid
 
 			int nCols,nRows;
 
-			nCols = m_Grid.lIllI1l11;
+			nCols = m_Grid.m_nCols;
 			nRows = m_Grid.m_nRows;
 
 			// Process all style ranges
@@ -105,7 +105,7 @@ namespace Nevron.Grid
 			{
 				// Ranges are processed in oldest-to-newest order, so newer ranges are drawn later
 				// in the processed list.
-				lI1Il1I1I range = ((lI1Il1I1I)m_RangeToStyle[i]).Process(rcRegion,nCols,nRows);
+				NRangeStyleEntry range = ((NRangeStyleEntry)m_RangeToStyle[i]).Process(rcRegion,nCols,nRows);
 
 				if(range != null)
 					m_ProcessedRangeToStyle.Add(range);
@@ -132,7 +132,7 @@ namespace Nevron.Grid
 			}
 
 			// Add the new range to the end of the collection of ranges
-			m_RangeToStyle.Add(new lI1Il1I1I(range,style,false));
+			m_RangeToStyle.Add(new NRangeStyleEntry(range,style,false));
 		}
 
 		// Returns the style for the specified row and column
@@ -141,11 +141,11 @@ namespace Nevron.Grid
 			// Search the range list in reverse because the
 			// style ranges are arranged in order oldest - newest
 			// and we want the newest ones to be matched first.
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			for(int i = m_RangeToStyle.Count - 1; i >= 0; i--)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 				arrRects = range.m_DerivedRectangles;
 				for(int j = 0; j < arrRects.Count; j++)
 				{
@@ -157,16 +157,16 @@ namespace Nevron.Grid
 		}
 
 		// Returns the m_RangeToStyle object the specified row and column fits in
-		public lI1Il1I1I GetRangeToStyleRowCol(int row,int col)
+		public NRangeStyleEntry GetRangeToStyleRowCol(int row,int col)
 		{
 			// Search the range list in reverse because the
 			// style ranges are arranged in order oldest - newest
 			// and we want the newest ones to be matched first.
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			for(int i = m_RangeToStyle.Count - 1; i >= 0; i--)
 			{
-				range = (lI1Il1I1I)m_RangeToStyle[i];
+				range = (NRangeStyleEntry)m_RangeToStyle[i];
 				arrRects = range.m_DerivedRectangles;
 				for(int j = 0; j < arrRects.Count; j++)
 				{
@@ -181,13 +181,13 @@ namespace Nevron.Grid
 		// collection of rectangles
 		protected static bool IsContained(Rectangle rectangle, ArrayList arrRangeToStyle)
 		{
-			lI1Il1I1I range;
+			NRangeStyleEntry range;
 			ArrayList arrRects;
 			// Returns true only when one single derived rectangle covers the whole rectangle. A
 			// rectangle spread across several pieces counts as not contained.
 			for(int i = arrRangeToStyle.Count - 1; i >= 0; i--)
 			{
-				range = (lI1Il1I1I)arrRangeToStyle[i];
+				range = (NRangeStyleEntry)arrRangeToStyle[i];
 				arrRects = range.m_DerivedRectangles;
 				for(int j = arrRects.Count-1; j >= 0; j--)
 				{
@@ -200,14 +200,14 @@ namespace Nevron.Grid
 
 		protected static void RemoveContainedRanges(Rectangle range,ArrayList arrRangeToStyle)
 		{
-			lI1Il1I1I rangeToStyle;
+			NRangeStyleEntry rangeToStyle;
 			ArrayList arrRects;
 			int nRects,nRanges;
 			nRanges = arrRangeToStyle.Count-1;
 			// Backward iteration keeps indexes valid while RemoveAt shifts the later entries.
 			for(int i = nRanges; i >= 0; i--)
 			{
-				rangeToStyle = (lI1Il1I1I)arrRangeToStyle[i];
+				rangeToStyle = (NRangeStyleEntry)arrRangeToStyle[i];
 
 				arrRects = rangeToStyle.m_DerivedRectangles;
 				// Remove all the rectangles that are
@@ -229,12 +229,12 @@ namespace Nevron.Grid
 
 		protected static void SubstractIntersectedRanges(Rectangle range,ArrayList arrRangeToStyle)
 		{
-			lI1Il1I1I rangeToStyle;
+			NRangeStyleEntry rangeToStyle;
 			ArrayList arrRects;
 			int nRects;
 			for(int i = arrRangeToStyle.Count-1; i >= 0; i--)
 			{
-				rangeToStyle = (lI1Il1I1I)arrRangeToStyle[i];
+				rangeToStyle = (NRangeStyleEntry)arrRangeToStyle[i];
 
 				// All the rectangles that intersect the specified range
 				// should be substracted from it and the result should be 
@@ -269,11 +269,11 @@ namespace Nevron.Grid
 		{
 			NRange range;
 			Rectangle r;
-			lI1Il1I1I rangeToStyle;
-			lI1Il1I1I clampedRangeToStyle;
+			NRangeStyleEntry rangeToStyle;
+			NRangeStyleEntry clampedRangeToStyle;
 
-			ArrayList arrMergeCells = m_Grid.l11II1lll;
-			int nGridCols = m_Grid.lIllI1l11;
+			ArrayList arrMergeCells = m_Grid.m_MergedCellsCollection;
+			int nGridCols = m_Grid.m_nCols;
 			int nGridRows = m_Grid.m_nRows;
 
 			for(int i = 0; i < arrMergeCells.Count; i++)
@@ -305,14 +305,14 @@ namespace Nevron.Grid
 						// region.
 						rangeToStyle = GetRangeToStyleRowCol(masterCell.Y,masterCell.X);
 
-						if(rangeToStyle.Style != null)
+						if(rangeToStyle != null && rangeToStyle.Style != null)
 						{
 							Rectangle originalRect = rangeToStyle.m_OriginalRectangle;
 							NRange.Clamp(ref originalRect,nGridCols,nGridRows);
 
 							// The new entry covers the whole clamped merged rectangle and is
 							// flagged as a master cell, so renderers treat it as one cell.
-							clampedRangeToStyle = new lI1Il1I1I(originalRect,r,rangeToStyle.Style,true);
+							clampedRangeToStyle = new NRangeStyleEntry(originalRect,r,rangeToStyle.Style,true);
 
 							m_ProcessedRangeToStyle.Add(clampedRangeToStyle);
 						}

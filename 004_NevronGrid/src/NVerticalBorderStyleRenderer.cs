@@ -6,7 +6,7 @@ using System.Drawing;
 namespace Nevron.Grid
 {
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	internal class NVerticalBorderStyleRenderer : lII1ll11I
+	internal class NVerticalBorderStyleRenderer : NStyleRenderer
 	{
 		public NVerticalBorderStyleRenderer(lIlI1II1I grid)
 			: base(grid)

@@ -107,14 +107,14 @@ namespace Nevron.Grid
 		public void SetRangeStyle(NRange range, NStyle style)
 		{
             GridStyleAttribute attribute;
-            lII1ll11I styleRangeCollectionWithType;
+            NStyleRenderer styleRangeCollectionWithType;
             int i;
             foreach (object tmpLoopVar0 in style.Keys)
             {
                 attribute = (GridStyleAttribute)tmpLoopVar0;
                 for (i = 0; i < m_arrRangeToStyleCollections.Count; i++)
                 {
-                    styleRangeCollectionWithType = (lII1ll11I)m_arrRangeToStyleCollections[i];
+                    styleRangeCollectionWithType = (NStyleRenderer)m_arrRangeToStyleCollections[i];
                     if (styleRangeCollectionWithType.GridStyleAttribute == attribute)
                     {
                         styleRangeCollectionWithType.AddRangeStyle(range, style[attribute]);
@@ -125,10 +125,10 @@ namespace Nevron.Grid
         public void ClearStyles()
         {
             int i;
-            lII1ll11I styleRangeCollectionWithType;
+            NStyleRenderer styleRangeCollectionWithType;
             for (i = 0; i < m_arrRangeToStyleCollections.Count; i++)
             {
-                styleRangeCollectionWithType = (lII1ll11I)m_arrRangeToStyleCollections[i];
+                styleRangeCollectionWithType = (NStyleRenderer)m_arrRangeToStyleCollections[i];
                 styleRangeCollectionWithType.Clear();
             }
         }
@@ -278,7 +278,7 @@ namespace Nevron.Grid
 					if(cellValue != null)
 					{
 						size = cellControl.Measure(device, cellValue);
-						clippedRegion = GetClippedRegion(mergeRange.l1ll1lIl1I);
+						clippedRegion = GetClippedRegion(mergeRange.m_Rect);
 						rectFromRegion = GetRectFromRegion(clippedRegion);
 
 						// Any shortfall goes entirely to the last column or row of the merged
@@ -323,7 +323,7 @@ namespace Nevron.Grid
 			// back before the final after-measure event.
 			m_RangeToStyleRegistry.m_bEnableRebuild = false;
 
-			m_RangeToStyleRegistry.l11llIlI = false;
+			m_RangeToStyleRegistry.m_bFireMeasureEvents = false;
 
 			if(m_MergeCellsMeasureMode != MergeCellsAutoSize.None)
 			{
@@ -345,7 +345,7 @@ namespace Nevron.Grid
 				MeasureMergeCells(device, arrMergedCellRanges);
 			}
 
-			m_RangeToStyleRegistry.l11llIlI = true;
+			m_RangeToStyleRegistry.m_bFireMeasureEvents = true;
 
 			m_RangeToStyleRegistry.m_bEnableRebuild = true;
 			m_RangeToStyleRegistry.FireAfterMeasureGrid(device);
@@ -679,7 +679,7 @@ namespace Nevron.Grid
 					bMaster = range.IsMasterCell(row, col);
 					if(bMaster)
 					{
-						rcMasterRegion = range.l1ll1lIl1I;
+						rcMasterRegion = range.m_Rect;
 					}
 
 					return true;
@@ -697,7 +697,7 @@ namespace Nevron.Grid
 		{
             if (m_CellColors == null)
             {
-                m_CellColors = new l1lII11(this);
+                m_CellColors = new NBackgroundStyleRenderer(this);
             }
             else
             {
@@ -760,7 +760,7 @@ namespace Nevron.Grid
 
             if (m_RangeToStyleRegistry == null)
             {
-                m_RangeToStyleRegistry = new lIIIlI111(this);
+                m_RangeToStyleRegistry = new NControlStyleRenderer(this);
             }
             else
             {
@@ -783,7 +783,7 @@ namespace Nevron.Grid
             m_arrRangeToStyleCollections.Add(m_FontSizes);
             m_arrRangeToStyleCollections.Add(m_FontNames);
             m_arrRangeToStyleCollections.Add(m_CellAlignment);
-            m_arrRangeToStyleCollections.Add(m_BorderStyles);
+            m_arrRangeToStyleCollections.AddRange(m_BorderStyles.m_Renderers);
             m_arrRangeToStyleCollections.Add(m_CellControls);
             m_arrRangeToStyleCollections.Add(m_RangeToStyleRegistry);
         }  
@@ -865,7 +865,7 @@ namespace Nevron.Grid
 		internal bool m_bScaleGridLines;
 
 		[NonSerialized]
-		internal l1lII11 m_CellColors;
+		internal NBackgroundStyleRenderer m_CellColors;
 		[NonSerialized]
 		internal lI1llI1II m_FontStyles;
 		[NonSerialized]
@@ -879,7 +879,7 @@ namespace Nevron.Grid
 		[NonSerialized]
 		internal lIlIlI11 m_CellControls;
 		[NonSerialized]
-		internal lIIIlI111 m_RangeToStyleRegistry;
+		internal NControlStyleRenderer m_RangeToStyleRegistry;
 		[NonSerialized]
 		internal ArrayList m_arrRangeToStyleCollections;
 

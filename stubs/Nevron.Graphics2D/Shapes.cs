@@ -1,0 +1,60 @@
+// Stands in for the rectangle and line shapes of the outside Nevron.Graphics2D library: they draw
+// with the device's active fill and stroke.
+using System.Drawing;
+
+namespace Nevron.Graphics2D.Shapes
+{
+	public class NRectShape
+	{
+		internal NRectShape(l1lII1lll device)
+		{
+			m_Device = device;
+		}
+
+		/// <summary>
+		/// Fills m_Rect with the active fill, then outlines it with the active stroke.
+		/// </summary>
+		public void Render()
+		{
+			using (Brush brush = l1lII1lll.CreateBrush(m_Device.m_ActiveBrush.m_FillStyle))
+			using (Pen pen = m_Device.CreatePen())
+			{
+				if (brush != null)
+				{
+					m_Device.m_Graphics.FillRectangle(brush, m_Rect);
+				}
+				if (pen != null)
+				{
+					m_Device.m_Graphics.DrawRectangle(pen, m_Rect.X, m_Rect.Y, m_Rect.Width, m_Rect.Height);
+				}
+			}
+		}
+
+		public RectangleF m_Rect;
+		readonly l1lII1lll m_Device;
+	}
+
+	public class NLineShape
+	{
+		internal NLineShape(l1lII1lll device)
+		{
+			m_Device = device;
+		}
+
+		/// <summary>
+		/// Draws the line with the active stroke; nothing without one.
+		/// </summary>
+		public void Render(float x1, float y1, float x2, float y2)
+		{
+			using (Pen pen = m_Device.CreatePen())
+			{
+				if (pen != null)
+				{
+					m_Device.m_Graphics.DrawLine(pen, x1, y1, x2, y2);
+				}
+			}
+		}
+
+		readonly l1lII1lll m_Device;
+	}
+}
