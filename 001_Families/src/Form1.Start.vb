@@ -67,6 +67,7 @@ Partial Public Class Form1
             If aWords.IndexOf(sWord) < 0 Then aWords.Add(sWord)
         Next
         ListBox1.Items.AddRange(aWords.ToArray())
+        LoadMenuItems()
         theToolBarHandler.EnableToolbarButtons()
         TextControl1.Focus()
     End Sub

@@ -63,13 +63,13 @@ Module ModChart
             Array.Sort(aData4, ds)
             Array.Reverse(aData4)
         ElseIf bTotalCount Then
-            Dim SortFamilies As New FamilyTCSort
+            Dim SortFamilies As New clsWdCompare.FamilyTCSorter
             Array.Sort(aData1, SortFamilies)
             Array.Sort(aData2, SortFamilies)
             Array.Sort(aData3, SortFamilies)
             Array.Sort(aData4, SortFamilies)
         Else
-            Dim SortFamilies As New FamilySort
+            Dim SortFamilies As New clsWdCompare.FamilySorter
             Array.Sort(aData1, SortFamilies)
             Array.Sort(aData2, SortFamilies)
             Array.Sort(aData3, SortFamilies)

@@ -23,6 +23,41 @@ Public Class frmKingdomDisplay
         AddHandler Load, AddressOf frmKingAnalysis_Load
     End Sub
 
+    ''' <summary>
+    ''' Puts each family that the analysis matched into its kingdom's list, strongest first, charts
+    ''' the four lists (a kingdom without matches gets an empty chart) and opens at psPosition.
+    ''' </summary>
+    Private Sub frmKingAnalysis_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        If psPosition.Width > 0 Then Me.SetBounds(psPosition.X, psPosition.Y, psPosition.Width, psPosition.Height)
+        alPlant = KingdomFamilies("p")
+        alMineral = KingdomFamilies("m")
+        alAnimal = KingdomFamilies("a")
+        alOther = KingdomFamilies("o")
+        setupChartData(alPlant, chtPlant, "Plants")
+        setupChartData(alMineral, chtMineral, "Minerals")
+        setupChartData(alAnimal, chtAnimal, "Animals")
+        setupChartData(alOther, chtOther, "Other")
+        AddButton(chtPlant, "Plant Kingdom", "Plant")
+        AddButton(chtMineral, "Mineral Kingdom", "Mineral")
+        AddButton(chtAnimal, "Animal Kingdom", "Animal")
+        AddButton(chtOther, "Other", "Other")
+    End Sub
+
+    ''' <summary>The matched families of kingdom sKingdom (p, m, a, o) in descending order, or Nothing.</summary>
+    Private Function KingdomFamilies(ByVal sKingdom As String) As FamilyCtr()
+        Dim al As New ArrayList
+        For Each fc As FamilyCtr In aSFamilyResults
+            If IsNothing(fc.aLinkWord) OrElse fc.aLinkWord.Count = 0 Then Continue For
+            For Each ft As FamilyTable In aSFamily
+                If ft.FamilyName(0) = fc.Word AndAlso ft.Kingdom.ToLower = sKingdom Then al.Add(fc)
+            Next
+        Next
+        If al.Count = 0 Then Return Nothing
+        If bTotalCount Then al.Sort(New clsWdCompare.FamilyTCSorter) Else al.Sort(New clsWdCompare.FamilySorter)
+        al.Reverse()
+        Return CType(al.ToArray(GetType(FamilyCtr)), FamilyCtr())
+    End Function
+
     Private Sub Chart1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chtMineral.MouseDown, chtAnimal.MouseDown, chtOther.MouseDown, chtPlant.MouseDown
         Dim result As HitTestResult
         result = sender.HitTest(e.X, e.Y)
@@ -377,6 +412,7 @@ Public Class frmKingdomDisplay
         fb.Show()
         fb.Refresh()
         Dim fam As New frmFamilies
+        fb.Hide()
         ' Each kingdom factor is its weight times its override, both defaulting to 1. For example,
         ' KingPlant 2 with a Plant override of 0.5 gives nPOR = 1.
         nPOR = GetDefaultSng("Settings", "KingPlant", 1) * GetDefaultSng("Settings", "Plant override", 1)

@@ -389,7 +389,7 @@ Public Class frmMiasms
          myStream.Read(arrData, 0, CInt(myStream.Length))
 
          'Create an image from the byte array:
-         Return Image.FromStream(myStream)
+         Return Image.FromStream(New IO.MemoryStream(arrData))
       Catch ex As Exception
          'Return nothing in case of error:
          Return Nothing

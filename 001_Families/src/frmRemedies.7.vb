@@ -1,6 +1,6 @@
 Imports TXTextControl
 Imports System.Windows.Forms
-Imports clsWdCompare
+Imports Families.clsWdCompare
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports DevComponents.DotNetBar
@@ -149,7 +149,7 @@ Partial Public Class frmRemedies
         aProcess.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
         aProcess.StartInfo.Arguments = "Analysing remedies, miasms and families........"
 
-        aProcess.Start()
+        Try : aProcess.Start() : Catch : End Try
         ' Cleared first because AddRange appends, so without it both variants would pile up in one
         ' list.
         aRemList.Clear()
@@ -182,7 +182,7 @@ Partial Public Class frmRemedies
         If pnlByRemedyFreq.Visible Then
             pnlByRemedyFreq.Refresh()
         End If
-        aProcess.Kill()
+        Try : aProcess.Kill() : Catch : End Try
     End Sub
     Public Sub LoadFLPs()
         Cursor.Current = Cursors.WaitCursor

@@ -7,7 +7,7 @@ Partial Public Class frmRemedies
     ''' <summary>
     ''' -1 means no tile is highlighted. Any other value is the index of the tile to frame.
     ''' </summary>
-    Private nSearch As Integer
+    Private nSearch As Integer = -1
 
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
 

@@ -23,9 +23,9 @@ Partial Public Class frmRemedies
     Friend sMiasm As String
     Private alSFamilyResults() As Module1.FamilyCtr
     Private alSMiasmResults() As Module1.FamilyCtr
-    Private aRemList As ArrayList
-    Private aRemListW As ArrayList
-    Private aRemListWO As ArrayList
+    Private aRemList As New ArrayList
+    Private aRemListW As New ArrayList
+    Private aRemListWO As New ArrayList
 
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents VScrollBar2 As System.Windows.Forms.VScrollBar
@@ -72,7 +72,7 @@ Partial Public Class frmRemedies
         Dim sp As New Process
         sp.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
         sp.StartInfo.Arguments = "Analysing remedies, miasms and families........"
-        sp.Start()
+        Try : sp.Start() : Catch : End Try
         Cursor.Current = Cursors.WaitCursor
         '............................................................................
         NumericUpDown1.Value = GetDefaultSng("Settings", "RPlants", 1)
@@ -477,7 +477,7 @@ Partial Public Class frmRemedies
         ' 70 \ 7 + 5 = 15. Below 100 px the integer division by zero throws.
         vscLRems.Maximum = aRemList.Count \ (pnlLeadingRems.Height \ 50 - 1) + 5
         LoadFLPs()
-        sp.Kill()
+        Try : sp.Kill() : Catch : End Try
         Cursor = Cursors.Default
     End Sub
 End Class

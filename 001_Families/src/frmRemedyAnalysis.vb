@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Public Class frmRemedyAnalysis
 
     ''' <summary>
@@ -7,6 +8,8 @@ Public Class frmRemedyAnalysis
     Private Sub frmRemedyAnalysis_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If IO.File.Exists(sAppPath & "FamsData\Remedies\" & sRemedyName & ".htm") Then
             WebBrowser1.Navigate(New Uri(sAppPath & "FamsData\Remedies\" & sRemedyName & ".htm"))
+            ' Mono's WebBrowser has no engine here and stays blank, so the page is shown as text.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then ShowPageText(sAppPath & "FamsData\Remedies\" & sRemedyName & ".htm")
         End If
 
         Dim s As String = ""
@@ -68,5 +71,19 @@ Public Class frmRemedyAnalysis
 
     End Sub
 
+    ''' <summary>
+    ''' Puts the page's text, without markup, in a read-only box in the browser's place.
+    ''' </summary>
+    Private Sub ShowPageText(ByVal sFile As String)
+        Dim rtb As New RichTextBox
+        Dim s As String = IO.File.ReadAllText(sFile)
+        s = Regex.Replace(s, "<head.*?</head>|\s+", " ", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        s = Regex.Replace(s, "\s*<(br|/p|/h\d|/li|/tr|/div)\b[^>]*>\s*", vbLf, RegexOptions.IgnoreCase)
+        rtb.Text = Net.WebUtility.HtmlDecode(Regex.Replace(s, "<[^>]*>", "")).Trim
+        rtb.ReadOnly = True
+        rtb.Dock = DockStyle.Fill
+        TableLayoutPanel1.Controls.Remove(WebBrowser1)
+        TableLayoutPanel1.Controls.Add(rtb, 0, 0)
+    End Sub
 
 End Class

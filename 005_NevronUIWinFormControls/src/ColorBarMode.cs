@@ -1,7 +1,6 @@
 using System.Windows.Forms;
 using System.Drawing.Drawing2D;
 using System.Security.Permissions;
-using Nevron.Utility.XmlHelpers;
 using Nevron.UI.WinForm.Controls;
 
 namespace Nevron.UI.WinForm.Controls

@@ -120,7 +120,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.OnEnabledChanged (e);
 
 			// update the border
-			if(m_Border.m_bNCPaint)
+			if(m_Border.m_BorderWidth > 0)
 			{	
 				// send a WM_NCPAINT to NControl
 				NUser32.SendMessage(this.Handle, 
@@ -294,7 +294,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.Refresh();
 
 			// send a WM_NCPAINT to NControl
-			if(m_Border.m_bNCPaint)
+			if(m_Border.m_BorderWidth > 0)
 			{	
 				// send a WM_NCPAINT to NControl
 				NUser32.SendMessage(this.Handle, 
@@ -438,7 +438,7 @@ namespace Nevron.UI.WinForm.Controls
 					// the client area excludes the custom border.
 					case NConstants.WM_NCCALCSIZE:
 						// check whether we need to adjust the client rectangle
-						m_Border.SetClientRect(ref m);
+						m_Border.HandleNCCalcSize(ref m);
 
 						// pivot or draw the message depending on whether we have double buffer enabled.
 						base.WndProc(ref m);
@@ -448,10 +448,10 @@ namespace Nevron.UI.WinForm.Controls
 					// either way.
 					case NConstants.WM_NCPAINT:
 						// drawn the border if allowed
-						if(m_Border.m_iBorderWidth > 0)
+						if(m_Border.m_BorderWidth > 0)
 						{
 							// perform actual WM_NCPAINT to draw the border
-							m_Border.OnNCPaint(ref m, m_Renderer, this);
+							m_Border.HandleNCPaint(ref m, m_Renderer, this);
 						}
 						// pivot or draw the message depending on whether we have double buffer enabled.
 						base.WndProc(ref m);

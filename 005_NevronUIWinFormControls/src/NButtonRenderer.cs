@@ -21,11 +21,11 @@ namespace Nevron.UI.WinForm.Controls
 		internal NButtonRenderer(ButtonBase button) : base(button)
 		{
 			// Set the string format flags used when drawing button, check box and radio box texts.
-			m_DefaultFormat.Trimming = StringTrimming.None;
+			m_StringFormat.Trimming = StringTrimming.None;
 			// FitBlackBox lets glyph overhangs extend past the layout rectangle. Clearing NoWrap
 			// makes wrapping the default, and DrawText sets the flag again for each call.
-			m_DefaultFormat.FormatFlags |= StringFormatFlags.FitBlackBox;
-			m_DefaultFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
+			m_StringFormat.FormatFlags |= StringFormatFlags.FitBlackBox;
+			m_StringFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
 		}
 		#endregion
 
@@ -44,7 +44,7 @@ namespace Nevron.UI.WinForm.Controls
 			INControlBorderProvider provider = m_Parent as INControlBorderProvider;
 			// A zero-width border draws nothing. The check also keeps width below from becoming
 			// -1.
-			if(provider == null || provider.Border.m_Width == 0)
+			if(provider == null || provider.Border.m_BorderWidth == 0)
 			{
 				return;
 			}
@@ -56,7 +56,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The outer one-pixel ring belongs to the 3D border. Any extra border width is filled
 			// by one back-color rectangle placed at the innermost ring. For m_Width = 3, it is
 			// drawn inset by 2.
-			int width = border.m_Width - 1;
+			int width = border.m_BorderWidth - 1;
 			
 			if (width > 0)
 			{
@@ -67,9 +67,9 @@ namespace Nevron.UI.WinForm.Controls
 				r.Inflate(width, width);
 			}
 			
-			BorderStyle3D borderStyle = border.m_BorderStyle;
-			// A _default style defers to the style the providing control declares.
-			if(borderStyle == BorderStyle3D._default)
+			BorderStyle3D borderStyle = border.m_Style;
+			// A Default style defers to the style the providing control declares.
+			if(borderStyle == BorderStyle3D.Default)
 			{
 				borderStyle = provider.DefaultBorderStyle;
 			}
@@ -78,8 +78,8 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// An empty border color falls back to the palette color, and the pen keeps the chosen
 			// color for both branches below.
-			this.m_Pen.Color = border.m_Color == Color.Empty ? this.m_Palette.m_ColorTable.m_Color2.Color : border.m_Color;
-			if(border.m_Interactive)
+			this.m_Pen.Color = border.m_BaseColor == Color.Empty ? this.m_Palette.m_ColorTable.m_Border.Color : border.m_BaseColor;
+			if(border.m_InteractiveBorder)
 			{
 				DrawInteractiveBorder(g, borderStyle, r, m_Parent.BackColor, baseColor, this.m_Pen.Color, provider.IsBorderHot);
 			}
@@ -110,22 +110,22 @@ namespace Nevron.UI.WinForm.Controls
 			// the Light3D style, and only when the info enables it. DrawText repeats the same
 			// rule, so image and text move together.
 			bool movePic = false;
-			if( info.m_State == InteractiveState.Pressed )
+			if( info.m_OldState == InteractiveState.Pressed )
 			{
-				if( m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault )
+				if( m_Palette.m_Scheme == ColorScheme.WindowsDefault )
 				{
 					movePic = true;
 				}
 				else
 				{
-					Style3D style = m_Palette.m_ButtonsStyle;
+					Style3D style = m_Palette.m_Style3D;
 					if( style == Style3D.Light3D )
 					{
 						movePic = true;
 					}
 				}
 			}
-			movePic = movePic && info.m_ShowShiftEffect;
+			movePic = movePic && info.TextOffset;
 			
 			if(movePic)
 			{
@@ -152,51 +152,51 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 			
-			// m_DefaultFormat is shared state, so NoWrap is set or cleared on every call rather
+			// m_StringFormat is shared state, so NoWrap is set or cleared on every call rather
 			// than relying on an earlier value.
-			if( info.m_MultyLineText )
+			if( info.m_bWrapText )
 			{
-				m_DefaultFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
+				m_StringFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
 			}
 			else
 			{
-				m_DefaultFormat.FormatFlags |= StringFormatFlags.NoWrap;
+				m_StringFormat.FormatFlags |= StringFormatFlags.NoWrap;
 			}
 			
 			
 			// With highlighting on, a hovered or pressed button uses the highlight text color,
 			// except under WindowsDefault, which keeps the normal text color.
-			bool kieStyle = m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault;
-			switch(info.m_State)
+			bool kieStyle = m_Palette.m_Scheme == ColorScheme.WindowsDefault;
+			switch(info.m_OldState)
 			{
 				case InteractiveState.Hovered :
 				case InteractiveState.Pressed :
 					if(info.HighlightText)
 					{
-						m_Brush.Color = kieStyle ? m_Palette.m_ColorTable.m_Color0.Color : m_Palette.m_ColorTable.m_Color12.Color;
+						m_Brush.Color = kieStyle ? m_Palette.m_ColorTable.m_ControlText.Color : m_Palette.m_ColorTable.m_HighlightText.Color;
 					}
 					else
 					{
-						m_Brush.Color = m_Palette.m_ColorTable.m_Color0.Color;
+						m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 					}
 					break;
 				
 				default:
-					m_Brush.Color = m_Palette.m_ColorTable.m_Color0.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 			}
 
 
 			bool movePic = false;
-			if( info.m_State == InteractiveState.Pressed )
+			if( info.m_OldState == InteractiveState.Pressed )
 			{
-				if( m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault )
+				if( m_Palette.m_Scheme == ColorScheme.WindowsDefault )
 				{
 					movePic = true;
 				}
 				else
 				{
-					Style3D style = m_Palette.m_ButtonsStyle;
+					Style3D style = m_Palette.m_Style3D;
 					if( style == Style3D.Light3D )
 					{
 						movePic = true;
@@ -205,7 +205,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 			Rectangle r = info.GetTextRect();			
-			movePic = movePic && info.m_ShowShiftEffect;
+			movePic = movePic && info.TextOffset;
 			if (movePic)
 			{
 				r.Offset(1, 1);
@@ -214,10 +214,10 @@ namespace Nevron.UI.WinForm.Controls
 			// The disabled color is set last so that it overrides any state color chosen above.
 			if(!m_Parent.Enabled)
 			{
-				m_Brush.Color = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.m_Color0.Color, 0.5f);
+				m_Brush.Color = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.m_ControlText.Color, 0.5f);
 			}
 			
-			g.DrawString(((Control)info.m_Parent).Text, ((Control)info.m_Parent).Font, m_Brush, r, m_DefaultFormat);
+			g.DrawString(((Control)info.m_Parent).Text, ((Control)info.m_Parent).Font, m_Brush, r, m_StringFormat);
 		}
 		#endregion
 		
@@ -235,7 +235,7 @@ namespace Nevron.UI.WinForm.Controls
 				r = info.GetTextRect();
 				// The focus rectangle follows the measured text height rather than the full layout
 				// rectangle when the text is shorter.
-				r.Height = Math.Min(r.Height, info.m_TextSize.Height);
+				r.Height = Math.Min(r.Height, info.m_Dimension.Height);
 			}
 			else
 			{
@@ -253,7 +253,7 @@ namespace Nevron.UI.WinForm.Controls
 			// is not reset here, so it stays in effect on g for the caller.
 			g.SetClip(m_Parent.ClientRectangle);
 			m_Pen.DashStyle = DashStyle.Dot;
-			m_Pen.Color = m_Palette.m_ColorTable.m_Color0.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 			g.DrawRectangle(m_Pen, r);
 			// The pen is shared, so its dash style is put back to Solid for the next user.
 			m_Pen.DashStyle = DashStyle.Solid;
@@ -268,7 +268,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The NButtonRenderInfo instance containing the rendering info required.</param>
 		public virtual void DrawBackground(Graphics g, NButtonBaseInfo info)
 		{
-			if( m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault )
+			if( m_Palette.m_Scheme == ColorScheme.WindowsDefault )
 			{
 				DrawWindowsDefaultBackground(g, info);
 				return;
@@ -278,7 +278,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle r = m_Parent.ClientRectangle;
 			
 			// States without a case here leave the background unpainted.
-			switch(info.m_State)
+			switch(info.m_OldState)
 			{
 				case InteractiveState.Default :
 					FillDefault(g, r, mode);
@@ -315,7 +315,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// The rectangle above is unused on this branch; the WindowsDefault helper reads the
 			// client rectangle itself.
-			if(m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawCheckBackgroundWinDef(g, info, state);
 				return;
@@ -325,7 +325,7 @@ namespace Nevron.UI.WinForm.Controls
 			switch(state)
 			{
 				case CheckState.Checked :
-					switch(info.m_State)
+					switch(info.m_OldState)
 					{
 						case InteractiveState.Default :
 							FillCheck(g, r, LinearGradientMode.Vertical);
@@ -343,11 +343,11 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				
 				case CheckState.Indeterminate :
-					switch(info.m_State)
+					switch(info.m_OldState)
 					{
 						case InteractiveState.Default :
 							// Clear fills the whole graphics surface, not only r.
-							g.Clear(m_Palette.m_ColorTable.m_Color16.LightLight);
+							g.Clear(m_Palette.m_ColorTable.m_Highlight.LightLight);
 							break;
 						
 						case InteractiveState.Hovered :
@@ -364,7 +364,7 @@ namespace Nevron.UI.WinForm.Controls
 			// inside the client area.
 			r.Width -= 1;
 			r.Height -= 1;
-			DrawBorder3D(g, r, BorderStyle3D.Flat, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Color2.Color);
+			DrawBorder3D(g, r, BorderStyle3D.Flat, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 		}
 
 		/// <summary>
@@ -377,7 +377,7 @@ namespace Nevron.UI.WinForm.Controls
 		{	
 			// Without themes, the look comes only from the 3D border style. The indeterminate
 			// state also clears the surface to a lighter control color first.
-			if(!m_Palette.m_ButtonsTheme)
+			if(!m_Palette.m_ThemeEnabled)
 			{
 				Border3DStyle border = Border3DStyle.Adjust;
 				switch(state)
@@ -392,7 +392,7 @@ namespace Nevron.UI.WinForm.Controls
 						break;
 					
 					case CheckState.Unchecked :
-						border = info.m_State == InteractiveState.Pressed ? Border3DStyle.Flat : Border3DStyle.RaisedInner;
+						border = info.m_OldState == InteractiveState.Pressed ? Border3DStyle.Flat : Border3DStyle.RaisedInner;
 						break;
 				}
 				ControlPaint.DrawBorder3D(g, m_Parent.ClientRectangle, border);
@@ -414,7 +414,7 @@ namespace Nevron.UI.WinForm.Controls
 					switch(state)
 					{
 						case CheckState.Checked :
-							switch(info.m_State)
+							switch(info.m_OldState)
 							{
 								case InteractiveState.Default :
 								case InteractiveState.Pressed :
@@ -428,7 +428,7 @@ namespace Nevron.UI.WinForm.Controls
 							break;
 						
 						case CheckState.Indeterminate :
-							switch(info.m_State)
+							switch(info.m_OldState)
 							{
 								case InteractiveState.Default :
 									state2 = 5;
@@ -458,12 +458,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The NButtonRenderInfo instance containing the rendering info required.</param>
 		protected internal virtual void DrawWindowsDefaultBackground(Graphics g, NButtonBaseInfo info)
 		{
-			if(!m_Palette.m_ButtonsTheme)
+			if(!m_Palette.m_ThemeEnabled)
 			{
 				Rectangle r = this.m_Parent.ClientRectangle;
 				// A default button gets the full raised border at rest; hover raises any button.
-				Border3DStyle border = info.m_IsDefault ? Border3DStyle.Raised : Border3DStyle.RaisedInner;
-				switch(info.m_State)
+				Border3DStyle border = info.m_bEnsureDefault ? Border3DStyle.Raised : Border3DStyle.RaisedInner;
+				switch(info.m_OldState)
 				{
 					case InteractiveState.Hovered:
 						border = Border3DStyle.Raised;
@@ -492,10 +492,10 @@ namespace Nevron.UI.WinForm.Controls
 				int state1 = 1;
 				int state2 = 0;
 				
-				switch(info.m_State)
+				switch(info.m_OldState)
 				{
 					case InteractiveState.Default :
-						if(info.m_IsDefault)
+						if(info.m_bEnsureDefault)
 						{
 							state2 = 5;
 						}
@@ -537,25 +537,25 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// The rectangle is read before this return, but only the non-WindowsDefault path uses
 			// it.
-			if(m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				return;
 			}
 			
 			r.Width -= 1;
 			r.Height -= 1;
-			m_Pen.Color = m_Palette.m_ColorTable.m_Color2.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
 
 			BorderStyle3D borderStyle = BorderStyle3D.Flat;
-			if(m_Palette.m_ButtonsStyle == Style3D.Light3D)
+			if(m_Palette.m_Style3D == Style3D.Light3D)
 			{
-				switch(info.m_State)
+				switch(info.m_OldState)
 				{
 					case InteractiveState.Default:
 					case InteractiveState.Hovered:
 						// Under Light3D a default button is drawn sunken and any other button
 						// raised, while a pressed button is flat. Other styles always draw flat.
-						borderStyle = info.m_IsDefault ? BorderStyle3D.Sunken : BorderStyle3D.Raised;
+						borderStyle = info.m_bEnsureDefault ? BorderStyle3D.Sunken : BorderStyle3D.Raised;
 						break;
 				
 					case InteractiveState.Pressed:						
@@ -566,7 +566,7 @@ namespace Nevron.UI.WinForm.Controls
 			DrawBorder3D(g, r, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Pen.Color);
 
 			// Flat3D marks the default button with a second outline one pixel inside.
-			if(info.m_IsDefault && m_Palette.m_ButtonsStyle == Style3D.Flat3D)
+			if(info.m_bEnsureDefault && m_Palette.m_Style3D == Style3D.Flat)
 			{
 				r.Inflate(-1, -1);
 				g.DrawRectangle(m_Pen, r);
@@ -584,14 +584,14 @@ namespace Nevron.UI.WinForm.Controls
 		{		
 			// The background is grayed by 30 and the text by 100 from their palette colors.
 			Color kieColor = m_Palette.m_ColorTable.m_Control.GetGrayed(-30);
-			Color dtColor = m_Palette.m_ColorTable.m_Color0.GetGrayed(-100);
+			Color dtColor = m_Palette.m_ColorTable.m_ControlText.GetGrayed(-100);
 			Rectangle r = m_Parent.ClientRectangle;
 			
 			bool drawBorder = true;
 			
-			if(m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
-				if(m_Palette.m_ButtonsTheme)
+				if(m_Palette.m_ThemeEnabled)
 				{
 					DrawThemeBackground(m_Parent.Handle, "BUTTON", g, 1, 4, r);
 				}
@@ -619,18 +619,18 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Parent.Text.Length > 0)
 			{						
 				// The shared format flags are set here for the same reason as in DrawText.
-				if( info.m_MultyLineText )
+				if( info.m_bWrapText )
 				{
-					m_DefaultFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
+					m_StringFormat.FormatFlags &= ~StringFormatFlags.NoWrap;
 				}
 				else
 				{
-					m_DefaultFormat.FormatFlags |= StringFormatFlags.NoWrap;
+					m_StringFormat.FormatFlags |= StringFormatFlags.NoWrap;
 				}
 				
 				Rectangle textRect = info.GetTextRect();
 				m_Brush.Color = dtColor;
-				g.DrawString(m_Parent.Text, m_Parent.Font, m_Brush, textRect, m_DefaultFormat);
+				g.DrawString(m_Parent.Text, m_Parent.Font, m_Brush, textRect, m_StringFormat);
 			}
 
 			if(!drawBorder)
@@ -650,7 +650,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The instance containing the drawing information.</param>
 		protected internal virtual void DrawCheckGlyph(Graphics g, NButtonBaseInfo info)
 		{
-			if(m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawCheckGlyphWinDef(g, info);
 				return;
@@ -671,27 +671,27 @@ namespace Nevron.UI.WinForm.Controls
 			mr.X += 1;
 			mr.Height -= 1;
 			mr.Inflate(-2, -2);			
-			switch(info.m_State)
+			switch(info.m_OldState)
 			{
 				case InteractiveState.Default :
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color3.Color;
-					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Color1.Color;
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Window.Color;
+					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Border.Color;
 					// At rest, an indeterminate box gets the same light fill that
 					// DrawCheckBackground uses for the indeterminate state.
 					if(info.CheckState == CheckState.Indeterminate)
 					{
-						this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color16.LightLight;
+						this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Highlight.LightLight;
 					}
 					break;			
 				
 				case InteractiveState.Hovered :
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color16.Color;
-					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Color12.Color;
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Highlight.Color;
+					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 			
 				case InteractiveState.Pressed :
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color13.Color;
-					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Color12.Color;
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_PressedLight.Color;
+					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 			}
 			g.FillRectangle(this.m_Brush, r);
@@ -716,10 +716,10 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				NUIRenderer.DrawCheckGlyph(g, mr, m_Pen.Color);
 			}			
-			// Under Light3D the box is sunken; other styles use the Adjust border style.
-			BorderStyle3D borderStyle = m_Palette.m_ButtonsStyle == Style3D.Light3D ? BorderStyle3D.SunkenOuter : BorderStyle3D.Adjust;
+			// Under Light3D the box is sunken; other styles use the Flat border style.
+			BorderStyle3D borderStyle = m_Palette.m_Style3D == Style3D.Light3D ? BorderStyle3D.SunkenOuter : BorderStyle3D.Flat;
 
-			DrawBorder3D(g, r, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Color2.Color);
+			DrawBorder3D(g, r, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 		}
 		
 		/// <summary>
@@ -729,7 +729,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The instance containing the drawing information.</param>
 		protected internal virtual void DrawCheckGlyphDisabled(Graphics g, NButtonBaseInfo info)
 		{
-			Color dtColor = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.m_Color0.Color, 0.5f);
+			Color dtColor = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.m_ControlText.Color, 0.5f);
 			Rectangle r = info.GetCheckRect();
 			Rectangle mr = r;			
 			mr.Width -= 1;
@@ -763,7 +763,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The instance containing the drawing information.</param>
 		protected internal virtual void DrawCheckGlyphWinDef(Graphics g, NButtonBaseInfo info)
 		{
-			if(m_Palette.m_ButtonsTheme)
+			if(m_Palette.m_ThemeEnabled)
 			{
 				info.DrawThemeCheckMark(g);
 			}
@@ -795,7 +795,7 @@ namespace Nevron.UI.WinForm.Controls
 						return;
 				}
 			
-				if(info.m_State == InteractiveState.Pressed)
+				if(info.m_OldState == InteractiveState.Pressed)
 				{
 					kieState |= ButtonState.Pushed;
 				}
@@ -816,7 +816,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The instance containing the drawing information.</param>
 		protected internal virtual void DrawRadioGlyph(Graphics g, NButtonBaseInfo info)
 		{
-			if(m_Palette.m_ButtonsScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawRadioGlyphWinDef(g, info);
 				return;
@@ -841,21 +841,21 @@ namespace Nevron.UI.WinForm.Controls
 			SmoothingMode prevMode = g.SmoothingMode;
 			g.SmoothingMode = SmoothingMode.AntiAlias;
 
-			switch(info.m_State)
+			switch(info.m_OldState)
 			{
 				case InteractiveState.Default :
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color3.Color;
-					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Color1.Color;
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Window.Color;
+					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Border.Color;
 					break;
 			
 				case InteractiveState.Hovered :
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color16.Color;
-					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Color0.Color;
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Highlight.Color;
+					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 			
 				case InteractiveState.Pressed :
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color13.Color;
-					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Color0.Color;
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_PressedLight.Color;
+					this.m_Pen.Color = this.m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 			}
 			g.FillEllipse(m_Brush, r);			
@@ -864,12 +864,12 @@ namespace Nevron.UI.WinForm.Controls
 			bool drawGlyph = info.CheckState == CheckState.Checked;
 			if(drawGlyph)
 			{
-				this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Color0.Color;
+				this.m_Brush.Color = this.m_Palette.m_ColorTable.m_ControlText.Color;
 				g.FillEllipse(m_Brush, cr);
 			}
 			
-			BorderStyle3D borderStyle = m_Palette.m_ButtonsStyle == Style3D.Light3D ? BorderStyle3D.SunkenOuter : BorderStyle3D.Adjust;			
-			DrawEllipseBorder3D(g, r, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Color2.Color);
+			BorderStyle3D borderStyle = m_Palette.m_Style3D == Style3D.Light3D ? BorderStyle3D.SunkenOuter : BorderStyle3D.Flat;			
+			DrawEllipseBorder3D(g, r, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 
 			g.SmoothingMode = prevMode;
 		}
@@ -882,7 +882,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The instance containing the drawing information.</param>
 		protected internal virtual void DrawRadioGlyphWinDef(Graphics g, NButtonBaseInfo info)
 		{
-			if(m_Palette.m_ButtonsTheme)
+			if(m_Palette.m_ThemeEnabled)
 			{
 				info.DrawThemeRadioMark(g);
 			}
@@ -904,7 +904,7 @@ namespace Nevron.UI.WinForm.Controls
 						break;
 				}
 			
-				if(info.m_State == InteractiveState.Pressed)
+				if(info.m_OldState == InteractiveState.Pressed)
 				{
 					kieState |= ButtonState.Pushed;
 				}
@@ -926,8 +926,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">The instance containing the drawing information.</param>
 		protected internal virtual void DrawRadioGlyphDisabled(Graphics g, NButtonBaseInfo info)
 		{			
-			Color bgkColor = ControlPaint.Light(m_Palette.m_ColorTable.m_Color11.LightLight);			
-			Color dtColor = m_Palette.m_ColorTable.m_Color11.Light;
+			Color bgkColor = ControlPaint.Light(m_Palette.m_ColorTable.m_Control.LightLight);			
+			Color dtColor = m_Palette.m_ColorTable.m_Control.Light;
 			
 			m_Brush.Color = bgkColor;
 					
@@ -949,7 +949,7 @@ namespace Nevron.UI.WinForm.Controls
 				g.FillEllipse(m_Brush, cr);
 			}
 			
-			BorderStyle3D borderStyle = m_Palette.m_ButtonsStyle == Style3D.Light3D ? BorderStyle3D.SunkenOuter : BorderStyle3D.Adjust;			
+			BorderStyle3D borderStyle = m_Palette.m_Style3D == Style3D.Light3D ? BorderStyle3D.SunkenOuter : BorderStyle3D.Flat;			
 			DrawEllipseBorder3D(g, r, borderStyle, m_Palette.m_ColorTable.m_Control.Color, dtColor);
 			
 			g.SmoothingMode = prevMode;

@@ -186,14 +186,14 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					lp = NUIManager.m_Palette;
 				}
-				b.Color = lp.m_ColorTable.ControlBackground.Color;
+				b.Color = lp.m_ColorTable.m_Control.Color;
 			e.Graphics.FillRectangle(b, r);
 
 			DrawColorRect(e.Graphics, rr);
 			
 			DrawThumb(e.Graphics, th);
 			Pen p = NUIRenderer.SharedPen;
-			p.Color = lp.m_ColorTable.ControlBorder.Color;
+			p.Color = lp.m_ColorTable.m_ControlBorder.Color;
 			e.Graphics.DrawRectangle(p, r);
 		}
 

@@ -4,7 +4,6 @@ using System.Drawing.Design;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
 
 namespace Nevron.UI.WinForm.Controls
 {

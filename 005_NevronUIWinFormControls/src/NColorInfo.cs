@@ -97,6 +97,15 @@ namespace Nevron.UI.WinForm.Controls
 			return NColorHelper.IncreaseBrightness(Color,level);
 		}
 
+		/// <summary>
+		/// While set, Color is the DefaultColor.
+		/// </summary>
+		public bool IsDefault
+		{
+			get { return m_bUseDefault; }
+			set { m_bUseDefault = value; }
+		}
+
 		public Color DefaultColor;
 		public Color CustomColor;
 		internal bool m_bUseDefault;

@@ -47,6 +47,9 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal NColorInfo m_Window;
 		internal NColorInfo m_WindowText;
+
+		internal NColorInfo m_EditBorder = new NColorInfo ();
+		internal NColorInfo m_BorderLight = new NColorInfo ();
 		#endregion
 
 		#region Constructor

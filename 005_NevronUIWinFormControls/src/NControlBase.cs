@@ -124,7 +124,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				// The new palette takes the inheritance options of the one it replaces, so
 				// replacing the palette leaves PaletteInheritance unchanged.
-				value.m_InheritanceOptions = renderer.m_Palette.m_InheritanceOptions;
+				value.m_Inheritance = renderer.m_Palette.m_Inheritance;
 				renderer.m_Palette = value;
 				Invalidate(true);
 			}
@@ -141,11 +141,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return Palette.m_InheritanceOptions;
+				return Palette.m_Inheritance;
 			}
 			set
 			{
-				Palette.m_InheritanceOptions = value;
+				Palette.m_Inheritance = value;
 			}
 		}
 		/// <summary>

@@ -5,7 +5,6 @@ using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Drawing.Design;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
 
 namespace Nevron.UI.WinForm.Controls 
 {
@@ -161,7 +160,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (NControlHelper.HScroll(parent) && NControlHelper.VScroll(parent))
 			{
-				renderer.DrawSizeBox(ref m, hdcGraphics, borderRect, parent);
+				renderer.FillBackground(ref m, hdcGraphics, borderRect, parent);
 			}
 
 			// adjust the border rectangle to inclide the last pixel line
@@ -194,7 +193,7 @@ namespace Nevron.UI.WinForm.Controls
 			// while baseColor still comes from the BaseColor getter fallbacks.
 			if (m_BaseColor == Color.Empty)
 			{
-				renderer.m_Pen.Color = renderer.m_Palette.m_ColorTable.TrackBorder.Color;
+				renderer.m_Pen.Color = renderer.m_Palette.m_ColorTable.m_ControlBorder.Color;
 			}
 			else
 			{

@@ -54,8 +54,8 @@ namespace Nevron.UI.WinForm.Controls
 			foreach(BorderStyle3D style in Enum.GetValues(typeof(BorderStyle3D)))
 				styleCombo.Items.Add(style);
 	
-			styleCombo.SelectedItem = m_Border.l1111lII;
-			interactiveCheckBox.Checked = m_Border.lII1I11ll;
+			styleCombo.SelectedItem = m_Border.Style;
+			interactiveCheckBox.Checked = m_Border.InteractiveBorder;
 			baseColorButton.Color = m_Border.BaseColor;
 
 			m_nUpdating --;
@@ -70,13 +70,13 @@ namespace Nevron.UI.WinForm.Controls
 			m_nUpdating ++;
 			
 			styleCombo.SelectedItem = BorderStyle3D.Default;
-			m_Border.l1111lII = BorderStyle3D.Default;
+			m_Border.Style = BorderStyle3D.Default;
 	
 			interactiveCheckBox.Checked = false;
-			m_Border.lII1I11ll = false;
+			m_Border.InteractiveBorder = false;
 			// Clears the stored color and then shows BaseColor, which is what the border reports
 			// once that stored color is empty.
-			m_Border.l1lIlIlI1 = Color.Empty;
+			m_Border.BaseColor = Color.Empty;
 			baseColorButton.Color = m_Border.BaseColor;
 
 			m_nUpdating --;
@@ -101,7 +101,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			BorderStyle3D style = (BorderStyle3D)styleCombo.SelectedItem;
-			m_Border.l1111lII = style;	
+			m_Border.Style = style;	
 		}
 		
 		private void OnInteractiveChanged(object sender, System.EventArgs e)
@@ -109,7 +109,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_nUpdating != 0)
 				return;
 
-			m_Border.lII1I11ll = interactiveCheckBox.Checked;
+			m_Border.InteractiveBorder = interactiveCheckBox.Checked;
 		}
 		
 		private void OnBaseColorChanged(object sender, System.EventArgs e)
@@ -117,7 +117,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_nUpdating != 0)
 				return;
 
-			m_Border.l1lIlIlI1 = baseColorButton.Color;
+			m_Border.BaseColor = baseColorButton.Color;
 		}
 		#endregion
 

@@ -91,7 +91,7 @@ namespace Nevron.UI.WinForm.Controls
 			// outline spans pixels 0 to 99 and 0 to 29.
 			r.Width -= 1;
 			r.Height -= 1;
-			m_Pen.Color = this.m_Palette.m_ColorTable.m_Color4.Color;
+			m_Pen.Color = this.m_Palette.m_ColorTable.m_ControlBorder.Color;
 			g.DrawRectangle(m_Pen, r);
 
 			// The second, inner ring is painted in the control's back color, which gives a
@@ -222,7 +222,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Unlike GetScrollbarSeparatorRect, this does not check whether the scrollbars are
 			// visible. The square is placed inside the border at the bottom-right of r, in the
 			// coordinates of r itself.
-			Rectangle sep = new Rectangle(r.Width - border.m_Width - sbWidth, r.Height - border.m_Width - sbHeight, sbWidth, sbHeight);
+			Rectangle sep = new Rectangle(r.Width - border.m_BorderWidth - sbWidth, r.Height - border.m_BorderWidth - sbHeight, sbWidth, sbHeight);
 			
 			m_Brush.Color = bkColor;
 			g.FillRectangle(m_Brush, sep);

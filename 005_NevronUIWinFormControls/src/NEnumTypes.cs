@@ -154,6 +154,7 @@ namespace Nevron.UI.WinForm.Controls
 	}
 	#endregion
 
+#if SECOND_HALF
 	#region Shortcut
 	/// <summary>
 	/// Interface implemented by objects that provide a shortcut.
@@ -174,6 +175,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 	}
 	#endregion
+#endif
 
 	#region Style
 	/// <summary>
@@ -357,6 +359,7 @@ namespace Nevron.UI.WinForm.Controls
 		Pressed
 	}
 
+#if SECOND_HALF
 	/// <summary>
 	/// Interface implemented by objects that belong to a command bars manager.
 	/// </summary>
@@ -370,6 +373,7 @@ namespace Nevron.UI.WinForm.Controls
 			get;
 		}
 	}
+#endif
 
 	/// <summary>
 	/// Interface implemented by objects that provide an image list.
@@ -400,6 +404,7 @@ namespace Nevron.UI.WinForm.Controls
 		void OnPaddingChanged();
 	}
 
+#if SECOND_HALF
 	/// <summary>
 	/// Interface implemented by objects that provide serialization data.
 	/// </summary>
@@ -410,6 +415,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		NSerializationData GetSerializationData();
 	}
+#endif
 
 	/// <summary>
 	/// Interface implemented by objects whose updates can be suspended.

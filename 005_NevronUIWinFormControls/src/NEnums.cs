@@ -217,6 +217,7 @@ namespace Nevron.UI.WinForm.Controls
 	}
 	#endregion 
 
+#if SECOND_HALF
 	#region Command Collection
 	/// <summary>
 	/// Interface implemented by objects that hold a collection of commands.
@@ -233,6 +234,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 	}
 	#endregion
+#endif
 
 	#region Drawing Logic
 	/// <summary>
@@ -292,10 +294,10 @@ namespace Nevron.UI.WinForm.Controls
 	[System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
 	public enum ScrollBarHitTest
 	{
-		FirstButton				= 0,
-		FirstButtonPressed		= 1,
-		SecondButton			= 2,
-		SecondButtonPressed		= 3,
+		TopLeft					= 0,
+		TopLeftPressed			= 1,
+		BottomRight				= 2,
+		BottomRightPressed		= 3,
 		Thumb					= 4,
 		ThumbPressed			= 5,
 		BeforeThumb				= 6,

@@ -227,7 +227,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// The new palette takes over the inheritance setting of the one it replaces, so
 				// assigning a palette never changes how higher level changes apply.
-				value.m_PaletteInheritance = m_Palette.m_PaletteInheritance; // inherit PaletteInheriance value
+				value.m_Inheritance = m_Palette.m_Inheritance; // inherit PaletteInheriance value
 
 				m_Palette = value;
 
@@ -244,11 +244,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Palette.m_PaletteInheritance;
+				return m_Palette.m_Inheritance;
 			}
 			set
 			{  
-				m_Palette.m_PaletteInheritance = value;
+				m_Palette.m_Inheritance = value;
 			}
 		}
 
@@ -332,11 +332,11 @@ namespace Nevron.UI.WinForm.Controls
 			renderRect.Width -= 1;
 			renderRect.Height -= (iVOffset + 1);
 
-			if (m_Palette.m_XPThemeStyle == XPThemeStyle.RenderXPStyle)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				// Themes off on the system: a plain etched border is drawn and the palette style
 				// is not used.
-				if (!m_Palette.m_bIsXPThemeEnabled)
+				if (!m_Palette.m_ThemeEnabled)
 				{
 					ControlPaint.DrawBorder3D(g, renderRect, Border3DStyle.Etched);
 					return;
@@ -351,7 +351,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			Color contentColor = m_Palette.m_ColorTable.m_Control.Color;
-			Color edgeColor = m_Palette.m_ColorTable.m_ControlHighlight.Color;
+			Color edgeColor = m_Palette.m_ColorTable.m_BorderLight.Color;
 
 			// Below here only the palette colors are used; with LineAtTop only a line to the right
 			// of the caption is drawn, with no side or bottom edges.

@@ -110,7 +110,7 @@ namespace Nevron.UI.WinForm.Controls
 			Graphics g = e.Graphics;
             
 			// Pen creation
-			Pen penBorder = new Pen(m_Palette.m_ColorTable.m_ControlHighlight.Color);
+			Pen penBorder = new Pen(m_Palette.m_ColorTable.m_BorderLight.Color);
 			Rectangle rectDraw = this.ClientRectangle;
 
 			// Check what kind of border style we need
@@ -179,7 +179,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Palette.m_PaletteInheritance;
+				return m_Palette.m_Inheritance;
 			}
 			set
 			{

@@ -83,7 +83,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if(palette == null) palette = NUIManager.m_Palette;
 				
-			p.Color = palette.m_ColorTable.SelectedBorderDark.Color;
+			p.Color = palette.m_ColorTable.m_SelectedBorder.Color;
 			e.Graphics.DrawRectangle(p,cr);
 				
 			p.Dispose (); 

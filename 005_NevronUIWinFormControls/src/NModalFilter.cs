@@ -808,13 +808,13 @@ namespace Nevron.UI.WinForm.Controls
 			catch{}
 		}
 
-		internal void AddOpenMenu(NMenuWindow menu)
+		internal void AddOpenMenu(Control menu)
 		{
 			// A menu is recorded at most once, so a single RemoveOpenMenu always drops it.
 			if (!m_OpenMenus.Contains(menu))
 				m_OpenMenus.Add(menu);
 		}
-		internal void RemoveOpenMenu(NMenuWindow menu)
+		internal void RemoveOpenMenu(Control menu)
 		{
 			if (m_OpenMenus.Contains(menu))
 				m_OpenMenus.Remove(menu);

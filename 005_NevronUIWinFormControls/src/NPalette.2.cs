@@ -1,6 +1,5 @@
 using System.ComponentModel;
 using System.Drawing.Design;
-using Nevron.Utility.XmlHelpers;
 using Nevron.UI.WinForm.Controls;
 using System.Security.Permissions;
 

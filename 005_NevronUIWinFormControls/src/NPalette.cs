@@ -98,7 +98,11 @@ namespace Nevron.UI.WinForm.Controls
 		[Browsable(false)]
 		public NPropertyPage PropertyPage
 		{
-			get { return new PaletteEditor( this ); }
+#if SECOND_HALF
+			get { return new NPalettePropertyPage( this ); }
+#else
+			get { return null; }
+#endif
 		}		
 		#endregion
 
@@ -258,6 +262,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>The dialog DialogResult</returns>
 		public DialogResult ShowEditor()
 		{
+#if SECOND_HALF
 			// Get a copy of this palette that the user
 			// will edit, and the current palette will paste
 			// its changes
@@ -265,7 +270,7 @@ namespace Nevron.UI.WinForm.Controls
 			clone.Copy( this );
 
 			//create a new coloreditor control
-			PaletteEditor editor = new PaletteEditor( clone );
+			NPalettePropertyPage editor = new NPalettePropertyPage( clone );
 			editor.Dock = DockStyle.Fill;
 
 			//apply the new skin to the form
@@ -289,6 +294,10 @@ namespace Nevron.UI.WinForm.Controls
 			form.Dispose();
 
 			return result;
+#else
+			// The palette page rests on NColorPicker, which is not yet in the build.
+			return DialogResult.Cancel;
+#endif
 		}
 
 		/// <summary>
@@ -1475,7 +1484,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Properties Serialize helper methods
 		internal bool ShouldSerializeColor( NColorInfo info)
 		{
-			return !info.m_UseDefaultColor;
+			return !info.m_bUseDefault;
 		}
 		#endregion
 

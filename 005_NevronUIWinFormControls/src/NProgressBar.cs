@@ -279,7 +279,7 @@ namespace Nevron.UI.WinForm.Controls
 				value.m_Palette.Copy(m_Renderer.m_Palette); 
 
 				// copy the palette inheritance
-				value.m_Palette.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance; 
+				value.m_Palette.m_Inheritance = m_Renderer.m_Palette.m_Inheritance; 
 
 				// The cast cannot yield null here because of the type test above.
 				m_Renderer = value as NProgressBarRenderer; 
@@ -312,7 +312,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Renderer.m_Palette != null) 
 				{
 					// preserve the properties for compatibility
-					value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance; 
+					value.m_Inheritance = m_Renderer.m_Palette.m_Inheritance; 
 				}
 				
 				m_Renderer.m_Palette = value; 
@@ -339,11 +339,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Renderer.m_Palette.m_PaletteInheritance; 
+				return m_Renderer.m_Palette.m_Inheritance; 
 			}
 			set
 			{
-				m_Renderer.m_Palette.m_PaletteInheritance = value; 
+				m_Renderer.m_Palette.m_Inheritance = value; 
 			}
 		}
 		/// <summary>
@@ -359,11 +359,11 @@ namespace Nevron.UI.WinForm.Controls
 		
 			// reset the alternate items border
 			Color ctrl = m_Renderer.m_Palette.m_ColorTable.m_Control.Color; 
-			Color ctrlLt = m_Renderer.m_Palette.m_ColorTable.ControlLight.Color; 
+			Color ctrlLt = m_Renderer.m_Palette.m_ColorTable.m_ControlLight.Color; 
 
 			Color border = NColorHelper.InterpolateColors(ctrl, ctrlLt, 0.5f);
 
-			m_Renderer.m_Palette.m_ColorTable.AlternateItemsBorder.DefaultColor = border; 
+			m_Renderer.m_Palette.m_ColorTable.m_ControlBorder.DefaultColor = border; 
 
 			// update the border
 			m_Border.Update(); 
@@ -403,9 +403,9 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// The standard style gives Sunken, or None when grayscale. Other styles give
 				// SunkenOuter for Light3D and Flat otherwise.
-				if(m_Renderer.m_Palette.m_Style == Style.Standard)
+				if(m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 				{
-					if(!m_Renderer.m_Palette.m_bGrayScale)
+					if(!m_Renderer.m_Palette.m_ThemeEnabled)
 					{
 						return BorderStyle3D.Sunken; 
 					}
@@ -413,7 +413,7 @@ namespace Nevron.UI.WinForm.Controls
 					return BorderStyle3D.None; 
 				}
 
-				if(m_Renderer.m_Palette.m_OfficeStyle == Style3D.Light3D)
+				if(m_Renderer.m_Palette.m_Style3D == Style3D.Light3D)
 				{
 					return BorderStyle3D.SunkenOuter; 
 				}
@@ -429,7 +429,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				BorderStyle3D border3DStyle = m_Border.m_BorderStyle;
+				BorderStyle3D border3DStyle = m_Border.m_Style;
 				// Default is resolved through DefaultBorderStyle before the color is chosen, and
 				// only Flat uses BaseControlBorder.
 				if(border3DStyle == BorderStyle3D.Default)
@@ -439,7 +439,7 @@ namespace Nevron.UI.WinForm.Controls
 				switch(border3DStyle)
 				{
 					case BorderStyle3D.Flat:
-						return m_Renderer.m_Palette.m_ColorTable.BaseControlBorder.Color;  
+						return m_Renderer.m_Palette.m_ColorTable.m_ControlBorder.Color;  
 
 					default:
 						return m_Renderer.m_Palette.m_ColorTable.m_Control.Color; 

@@ -4,7 +4,6 @@ namespace Nevron.UI.WinForm.Controls
 	using System.Drawing;
 	using System.Drawing.Drawing2D;
 	using System.Windows.Forms;
-	using Nevron.UI.WinForm.Docking;
 
 	/// <summary>
 	/// NProgressBarRenderer provides all necessary methods and properties to draw NProgressBar control.
@@ -56,9 +55,9 @@ namespace Nevron.UI.WinForm.Controls
 			// rely on DrawBackground having run first in the same paint.
 			UpdateRenderInfo(info);
 	
-			bool bUseWinDef = m_Palette.m_Style == Style3D.System && m_Palette.m_bUseOfficeTheme;
+			bool bUseWinDef = m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled;
 
-			Color backColor = m_Palette.m_ColorTable.m_ProgressBack.Color;
+			Color backColor = m_Palette.m_ColorTable.m_Window.Color;
 
 			// draw background
 			g.Clear(backColor); 
@@ -77,7 +76,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The themed path skips the Style switch and the dividers; only the text is drawn on
 			// top.
-			if(m_Palette.m_Style == Style3D.System && m_Palette.m_bUseOfficeTheme)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled)
 			{
 				DrawProgressWinDef(g, info);
 				DrawProgressText(g, info);
@@ -97,7 +96,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			// Dividers go after the fill and before the text, so they cut the bar but never the
 			// text.
-			if(info.m_RenderProperties.m_bDisplayDevider)
+			if(info.m_RenderProperties.m_Segments)
 				DrawProgressSegments(g, info);
 			DrawProgressText(g, info);
 			
@@ -120,7 +119,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">Provides visual information.</param>
 		protected virtual void DrawProgressSegments(Graphics g, NProgressBarRenderInfo info)
 		{
-			int segmentLength = info.m_RenderProperties.m_SegmentLength;
+			int segmentLength = info.m_RenderProperties.m_SegmentStep;
 			// Segment lengths under 4 draw no dividers at all.
 			if(segmentLength < 4)
 				return;
@@ -135,7 +134,7 @@ namespace Nevron.UI.WinForm.Controls
 			int bottom = r.Bottom;
 
 			// Dividers use the background colour, so they show as gaps in the bar.
-			m_Pen.Color = m_Palette.m_ColorTable.m_ProgressBack.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_Window.Color;
 
 
 			switch (info.m_RenderProperties.m_Orientation)
@@ -148,7 +147,7 @@ namespace Nevron.UI.WinForm.Controls
 					while(start <= end)
 					{
 						g.DrawLine(m_Pen, start - 1, top, start - 1, bottom);
-						start += info.m_RenderProperties.m_SegmentLength;
+						start += info.m_RenderProperties.m_SegmentStep;
 					}
 					break;
 
@@ -160,7 +159,7 @@ namespace Nevron.UI.WinForm.Controls
 					while(start >= top)
 					{
 						g.DrawLine(m_Pen, left, start + 1, right, start + 1);
-						start -= info.m_RenderProperties.m_SegmentLength;
+						start -= info.m_RenderProperties.m_SegmentStep;
 					}
 					break;
 
@@ -270,7 +269,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info">Provides visual information.</param>
 		protected virtual void DrawProgressText(Graphics g, NProgressBarRenderInfo info)
 		{
-			if(!info.m_RenderProperties.m_bDisplayText)
+			if(!info.m_RenderProperties.m_ShowText)
 				return;
 
 			// An empty rectangle comes back only when there is no font.
@@ -281,9 +280,9 @@ namespace Nevron.UI.WinForm.Controls
 			// The string format is reused between calls, so the vertical flag is set or cleared
 			// every time.
 			if(info.m_RenderProperties.m_Orientation == Orientation.Vertical)
-				g_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical;
+				m_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical;
 			else
-				g_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+				m_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
 
 			// With no custom text this shows the rounded percentage, for example "42%".
 			string progressText = (info.m_RenderProperties.m_sText.Length == 0)? info.m_nProgress.ToString()+"%" : info.m_RenderProperties.m_sText;
@@ -291,8 +290,8 @@ namespace Nevron.UI.WinForm.Controls
 			// One colour is enough when the text misses the bar, or when the style is Gradient.
 			if(!info.m_ProgressBounds.IntersectsWith(r) || info.m_RenderProperties.m_Style == ProgressBarStyle.Gradient)
 			{
-				m_Brush.Color = m_Palette.m_ColorTable.m_ProgressText.Color;
-				g.DrawString(progressText, info.m_Font, m_Brush, r, g_StringFormat);
+				m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
+				g.DrawString(progressText, info.m_Font, m_Brush, r, m_StringFormat);
 				return;
 			}
 			
@@ -300,7 +299,7 @@ namespace Nevron.UI.WinForm.Controls
 			// colour.
 			g.SetClip(info.m_ProgressBounds);
 			m_Brush.Color = GetTextHighlightColor();
-			g.DrawString(progressText, info.m_Font, m_Brush, r, g_StringFormat);
+			g.DrawString(progressText, info.m_Font, m_Brush, r, m_StringFormat);
 
 			//set reverse clip for text part that is within the progress progress reigon
 			Region devicerRegion = new Region(r);
@@ -313,7 +312,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			//draw text outside progress bounds
 			m_Brush.Color = GetTextColor();
-			g.DrawString(progressText, info.m_Font, m_Brush, r, g_StringFormat);
+			g.DrawString(progressText, info.m_Font, m_Brush, r, m_StringFormat);
 		}
 		#endregion
 		#region Protected Methods
@@ -334,7 +333,7 @@ namespace Nevron.UI.WinForm.Controls
 			blend.Colors = new Color[]
 				{
 					progressBarColor,
-					m_Palette.m_ColorTable.m_ProgressBack.Color,
+					m_Palette.m_ColorTable.m_Window.Color,
 					progressBarColor
 				};
 
@@ -346,7 +345,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>Color that will be used to render the progress part.</returns>
 		protected virtual Color GetProgressColor()
 		{
-			return m_Palette.m_ColorTable.m_ProgressMain.Color;
+			return m_Palette.m_ColorTable.m_ControlDark.Color;
 		}
 		/// <summary>
 		/// Gets the color that will be used to render not highlited part of the progress text.
@@ -354,7 +353,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>Color that will be used to render not highlited part of the progress text.</returns>
 		protected virtual Color GetTextColor()
 		{
-			return m_Palette.m_ColorTable.m_ProgressText.Color;
+			return m_Palette.m_ColorTable.m_ControlText.Color;
 		}
 		/// <summary>
 		/// Gets the color that will be used to render the highlited part of the progress text.
@@ -362,14 +361,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>Color that will be used to render the highlited part of the progress text.</returns>
 		protected virtual Color GetTextHighlightColor()
 		{
-			bool bUseLunaWinDef = m_Palette.m_Style == Style3D.System && m_Palette.m_bUseOfficeTheme;
+			bool bUseLunaWinDef = m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled;
 			if(bUseLunaWinDef)
 			{
 				// In the themed mode the text inside the bar keeps the normal text colour.
-				return m_Palette.m_ColorTable.m_ProgressText.Color;
+				return m_Palette.m_ColorTable.m_ControlText.Color;
 			}
 
-			return m_Palette.m_ColorTable.m_TextHighlight.Color;
+			return m_Palette.m_ColorTable.m_HighlightText.Color;
 		}
 		/// <summary>
 		/// Gets the client rectangle of the progress text.
@@ -383,13 +382,13 @@ namespace Nevron.UI.WinForm.Controls
 				return Rectangle.Empty;
 			
 			if(info.m_RenderProperties.m_Orientation == Orientation.Vertical)
-				g_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical;
+				m_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical;
 			else
-				g_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+				m_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
 
 			string progressText = (info.m_RenderProperties.m_sText.Length == 0)? info.m_nProgress.ToString()+"%" : info.m_RenderProperties.m_sText;
 
-			Size textSize = NUIRenderer.MeasureText (g, progressText, info.m_Font, g_StringFormat);
+			Size textSize = NUIRenderer.MeasureText (g, progressText, info.m_Font, m_StringFormat);
 			// Text is placed against the whole background, so it stays centred however far the bar
 			// has filled.
 			Rectangle progressBounds = info.m_BackgroundBounds;
@@ -437,7 +436,7 @@ namespace Nevron.UI.WinForm.Controls
 			info.m_nProgress = (int)Math.Round(percent * 100.0F);
 
 			RectangleF managedProgressBounds = new RectangleF(ClientRectangle.Location, ClientRectangle.Size);
-			bool bUseLunaWinDef = m_Palette.m_Style == Style3D.System && m_Palette.m_bUseOfficeTheme;
+			bool bUseLunaWinDef = m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled;
 			if(bUseLunaWinDef)
 			{
 				// In the themed mode the bar is inset by 3 pixels on every side.

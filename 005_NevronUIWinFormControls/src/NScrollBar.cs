@@ -46,21 +46,22 @@ namespace Nevron.UI.WinForm.Controls
 			// interval to 50 ms after the first step.
 			this.m_MinThumbHeight = 300;
 
-			this.m_MouseDown      = new Point(0, 0);
+			this.m_MouseDown      = false;
 			this.m_HotTrack       = true;
 
-			this.m_PropState      = NScrollBarNotify.None;
+			this.m_HitState       = ScrollBarHitTest.None;
 
 			this.m_Timer          = new Timer();
 			this.m_Timer.Interval = m_MinThumbHeight;
 			this.m_Timer.Tick     += new EventHandler(OnTimer);
 
 
-			this.firstButton	= new NScrollBarButton(this);
-			this.secondButton	= new NScrollBarButton(this);
+			this.m_TopLeftButton		= new NScrollBarButton(this);
+			this.m_BottomRightButton	= new NScrollBarButton(this);
 
-			this.thumb			= new NScrollBarButton(this);
-			this.thumb.IsThumb  = true;
+			this.m_ThumbButton			= new NScrollBarButton(this);
+			this.m_ThumbButton.m_IsThumb = true;
+			this.RefreshMe();
 		}
 
 		#endregion
@@ -263,12 +264,36 @@ namespace Nevron.UI.WinForm.Controls
 		/// Updates the size of the buttons.
 		/// </summary>
 		protected internal virtual void UpdateButtons()
-		{}		
+		{
+			// The base constructor sets Size before the buttons exist.
+			if (this.m_ThumbButton == null)
+				return;
+
+			Size sz = this.ButtonSize;
+			this.m_TopLeftButton.m_Rect = new Rectangle(Point.Empty, sz);
+			this.m_BottomRightButton.m_Rect = this.IsHorizontal ? new Rectangle(this.Width - sz.Width, 0, sz.Width, sz.Height) : new Rectangle(0, this.Height - sz.Height, sz.Width, sz.Height);
+			this.m_TopLeftButton.m_ArrowRect = this.m_TopLeftButton.m_Rect;
+			this.m_BottomRightButton.m_ArrowRect = this.m_BottomRightButton.m_Rect;
+		}		
 		/// <summary>
 		/// Updates the size and location of the thumb.
 		/// </summary>
 		protected internal virtual void UpdateThumb()
 		{
+			if (this.m_ThumbButton == null)
+				return;
+
+			int size = this.GetThumbPixelSize();
+			int pos = this.GetThumbPixelPosition();
+			this.m_ThumbButton.m_Rect = this.IsHorizontal ? new Rectangle(pos, 0, size, this.Height) : new Rectangle(0, pos, this.Width, size);
+		}
+
+		/// <summary>
+		/// The arrow buttons of a horizontal bar are narrower than the bar; a vertical bar's are as wide as it.
+		/// </summary>
+		internal bool IsHorizontal
+		{
+			get { return this.ButtonSize.Width < this.Width; }
 		}
 		protected internal virtual int GetThumbPixelSize()
 		{
@@ -290,10 +315,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			return -1;
 		}
-		protected internal virtual NScrollBarNotify HitTest(Point pt)
+		protected internal virtual ScrollBarHitTest HitTest(Point pt)
 		{
 
-			return NScrollBarNotify.None;
+			return ScrollBarHitTest.None;
 		}
 	
 		/// <summary>
@@ -331,11 +356,11 @@ namespace Nevron.UI.WinForm.Controls
 		internal void Reset()
 		{
 
-			this.m_PropState = NScrollBarNotify.None;
+			this.m_HitState = ScrollBarHitTest.None;
 
-			this.firstButton.state   = InteractiveState.Default;
-			this.secondButton.state  = InteractiveState.Default;
-			this.thumb.state		 = InteractiveState.Default;
+			this.m_TopLeftButton.m_State     = InteractiveState.Default;
+			this.m_BottomRightButton.m_State = InteractiveState.Default;
+			this.m_ThumbButton.m_State		 = InteractiveState.Default;
 
 			// Clears pressed flags and mouse points after the button states are reset, then
 			// repaints.
@@ -349,12 +374,12 @@ namespace Nevron.UI.WinForm.Controls
 		internal void ClearCapture()
 		{
 
-			this.firstButton.isPressed  = false;
-			this.secondButton.isPressed = false;
-			this.thumb.isPressed		= false;
+			this.m_TopLeftButton.m_Capture     = false;
+			this.m_BottomRightButton.m_Capture = false;
+			this.m_ThumbButton.m_Capture		= false;
 
 			this.m_MousePos = Point.Empty;
-			this.m_MouseDown = Point.Empty;
+			this.m_MouseDown = false;
 			this.m_MouseMove = Point.Empty;
 		}
 	
@@ -368,22 +393,22 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The checks run in a fixed order, so if more than one part is marked pressed the
 			// first button wins, then the second, then the thumb.
-			if(this.firstButton.isPressed)
+			if(this.m_TopLeftButton.m_Capture)
 			{
 
-				return this.firstButton;
+				return this.m_TopLeftButton;
 			}
 
-			if(this.secondButton.isPressed)
+			if(this.m_BottomRightButton.m_Capture)
 			{
 
-				return this.secondButton;
+				return this.m_BottomRightButton;
 			}
 
-			if(this.thumb.isPressed)
+			if(this.m_ThumbButton.m_Capture)
 			{
 
-				return this.thumb;
+				return this.m_ThumbButton;
 			}
 
 			return null;
@@ -418,18 +443,70 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Draw the ScrollBar components
 			// Draw the first button
-			this.m_Renderer.DrawButton(g, this.firstButton);
+			this.m_Renderer.DrawButton(g, this.m_TopLeftButton);
 
 			// Draw the second button
-			this.m_Renderer.DrawButton(g, this.secondButton);
+			this.m_Renderer.DrawButton(g, this.m_BottomRightButton);
 
 			// Draw the thumb
-			this.m_Renderer.DrawButton(g, this.thumb); 
+			this.m_Renderer.DrawButton(g, this.m_ThumbButton); 
 		}
 		protected override void OnPaintBackground(PaintEventArgs e)
 		{
 			this.m_Renderer.DrawParentBackground(e.Graphics);
 		}	
+		/// <summary>
+		/// Presses the part under the mouse: an arrow button or the track moves the value at once and then
+		/// repeats through the timer; the thumb starts a drag.
+		/// </summary>
+		protected override void OnMouseDown(MouseEventArgs e)
+		{
+			base.OnMouseDown(e);
+
+			if(e.Button != MouseButtons.Left)
+				return;
+
+			Point point = new Point(e.X, e.Y);
+
+			this.m_MouseDown = true;
+			this.m_Capture = true;
+			this.m_HitState = this.HitTest(point);
+
+			switch(this.m_HitState)
+			{
+				case ScrollBarHitTest.TopLeftPressed:
+					this.m_TopLeftButton.m_Capture = true;
+					this.Value = this.Value - this.m_SmallChange;
+					break;
+				case ScrollBarHitTest.BottomRightPressed:
+					this.m_BottomRightButton.m_Capture = true;
+					this.Value = this.Value + this.m_SmallChange;
+					break;
+				case ScrollBarHitTest.BeforeThumbPressed:
+					this.Value = this.Value - this.m_LargeChange;
+					break;
+				case ScrollBarHitTest.AfterThumbPressed:
+					this.Value = this.Value + this.m_LargeChange;
+					break;
+				case ScrollBarHitTest.ThumbPressed:
+					// the grab point's offset within the thumb
+					this.m_ThumbButton.m_Capture = true;
+					this.m_ThumbStart = new Point(point.X - this.m_ThumbButton.m_Rect.X, point.Y - this.m_ThumbButton.m_Rect.Y);
+					this.m_LastThumbPoint = point;
+					break;
+			}
+
+			if(this.m_HitState != ScrollBarHitTest.ThumbPressed && this.m_HitState != ScrollBarHitTest.None)
+			{
+				this.m_Timer.Interval = this.m_MinThumbHeight;
+				this.m_Timer.Start();
+			}
+
+			this.m_TopLeftButton.UpdateState();
+			this.m_BottomRightButton.UpdateState();
+			this.m_ThumbButton.UpdateState();
+			this.Invalidate();
+		}
 		protected override void OnMouseUp(MouseEventArgs e)
 		{
 
@@ -447,12 +524,12 @@ namespace Nevron.UI.WinForm.Controls
 			{
 
 				// Raise the HotTrack event
-				this.firstButton.RaiseHotTrackEvent();
-				this.thumb.RaiseHotTrackEvent();
-				this.secondButton.RaiseHotTrackEvent();
+				this.m_TopLeftButton.UpdateState();
+				this.m_ThumbButton.UpdateState();
+				this.m_BottomRightButton.UpdateState();
 			}
 
-			this.m_PropState = NScrollBarNotify.None;
+			this.m_HitState = ScrollBarHitTest.None;
 	
 			// Stop the timer
 			this.m_Timer.Stop();
@@ -467,8 +544,10 @@ namespace Nevron.UI.WinForm.Controls
 			// Save the current mouse position
 			Point	point = new Point(e.X, e.Y);
 				
-			// Hit test
-			this.HitTest(point);
+			// Hit test; while the mouse is captured the pressed part stays the one hit on mouse down
+			this.m_MouseOver = true;
+			if(this.m_Capture == false)
+				this.m_HitState = this.HitTest(point);
 
 			// If the mouse is captured; process the DraggingUp and DraggingDown events
 			if(this.m_Capture == true)
@@ -486,7 +565,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 
 				// Raise the HotTrack event
-				pressed.RaiseHotTrackEvent();
+				pressed.UpdateState();
 
 				// Raise the DraggingUp event if the thumb is pressed
 				if(pressed.IsThumb)
@@ -508,15 +587,17 @@ namespace Nevron.UI.WinForm.Controls
 			}
 	
 			// Raise the HotTrack event
-			this.firstButton.RaiseHotTrackEvent();
-			this.secondButton.RaiseHotTrackEvent();
-			this.thumb.RaiseHotTrackEvent();
+			this.m_TopLeftButton.UpdateState();
+			this.m_BottomRightButton.UpdateState();
+			this.m_ThumbButton.UpdateState();
 				
 		}	
 		protected override void OnMouseLeave(EventArgs e)
 		{
 
 			base.OnMouseLeave (e);
+
+			this.m_MouseOver = false;
 
 			// Stop the timer
 			this.m_Timer.Stop();
@@ -557,16 +638,16 @@ namespace Nevron.UI.WinForm.Controls
 			// Get the mouse position
 			Point pos = this.PointToClient(Control.MousePosition);
 
-			switch(this.m_PropState)
+			switch(this.m_HitState)
 			{
 
-				case NScrollBarNotify.FirstButtonPressed:
+				case ScrollBarHitTest.TopLeftPressed:
 				{	
 
 					// If the mouse is no longer over the pressed button, reset RollNotify.None
-					if(this.firstButton.Rectangle.Contains(pos) == false)
+					if(this.m_TopLeftButton.m_Rect.Contains(pos) == false)
 					{
-						this.firstButton.RaiseHotTrackEvent();
+						this.m_TopLeftButton.UpdateState();
 
 						return;
 					}
@@ -579,13 +660,13 @@ namespace Nevron.UI.WinForm.Controls
 									
 					return;
 				}
-				case NScrollBarNotify.SecondButtonPressed:
+				case ScrollBarHitTest.BottomRightPressed:
 				{
 
 					// If the mouse is no longer over the pressed button, reset RollNotify.None
-					if(this.secondButton.Rectangle.Contains(pos) == false)
+					if(this.m_BottomRightButton.m_Rect.Contains(pos) == false)
 					{
-						this.secondButton.RaiseHotTrackEvent();
+						this.m_BottomRightButton.UpdateState();
 
 						return;
 					}
@@ -596,7 +677,7 @@ namespace Nevron.UI.WinForm.Controls
 						
 					return;
 				}
-				case NScrollBarNotify.BeforeThumbPressed:
+				case ScrollBarHitTest.BeforeThumbPressed:
 				{
 
 					Rectangle track = this.GetThumbTrackRect();
@@ -614,7 +695,7 @@ namespace Nevron.UI.WinForm.Controls
 																	
 					return;
 				}
-				case NScrollBarNotify.AfterThumbPressed:
+				case ScrollBarHitTest.AfterThumbPressed:
 				{
 					Rectangle track = this.GetThumbTrackRect();
 
@@ -916,17 +997,21 @@ namespace Nevron.UI.WinForm.Controls
 		internal int m_Value;
 		internal Point m_MousePos;
 		internal Point m_MouseMove;
-		internal Point m_MouseDown;
+		internal bool m_MouseDown;
+		internal bool m_MouseOver;
+		internal Point m_ThumbStart;
+		internal Point m_LastThumbPoint;
+		internal int m_ThumbSize;
 		internal int m_MinThumbHeight;
 		internal int m_RollPoint;
 		internal bool m_Capture;
 		internal bool m_HotTrack;
-		internal NScrollBarNotify m_PropState;
+		internal ScrollBarHitTest m_HitState;
 		internal System.Windows.Forms.Timer m_Timer;
 
-		internal NScrollBarButton firstButton;
-		internal NScrollBarButton secondButton;
-		internal NScrollBarButton thumb;
+		internal NScrollBarButton m_TopLeftButton;
+		internal NScrollBarButton m_BottomRightButton;
+		internal NScrollBarButton m_ThumbButton;
 
 		#endregion
 		

@@ -27,7 +27,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NScrollBar bar			= m_Parent as NScrollBar;
 
-			bool _useVisualStyles		= m_Palette.Scheme == PaletteScheme.WindowsDefault && m_Palette.UseVisualStyles;
+			bool _useVisualStyles		= m_Palette.Scheme == ColorScheme.WindowsDefault && m_Palette.ThemeEnabled;
 
 			// The theme part depends on orientation, read from the top-left button's direction.
 			int _state, part			= bar.m_TopLeftButton.m_Direction == Direction.Left ? 5 : 7 ;
@@ -104,7 +104,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NScrollBar n			= m_Parent as NScrollBar;
 
-			if (m_Palette.Scheme == PaletteScheme.WindowsDefault)
+			if (m_Palette.Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawButtonWindowsDefault(g, button);
 				return;
@@ -200,7 +200,7 @@ namespace Nevron.UI.WinForm.Controls
 			//
 			// If we have Use Visual Styles = ON in WinXP then use native drawing
 			//
-			if (m_Palette.UseVisualStyles)
+			if (m_Palette.ThemeEnabled)
 			{
 				DrawThemeButton(g, button);
 				return;
@@ -445,7 +445,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				case InteractiveState.Pressed:
 				{
-					return m_Palette.m_ColorTable.m_PressedHighlight.Color;
+					return m_Palette.m_ColorTable.m_PressedLight.Color;
 				}
 				default:
 				{

@@ -81,7 +81,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may assign only a valid NStatusRenderer to a NStatusBar.");
 
 				value.m_Palette.Copy(m_Renderer.m_Palette);
-				value.m_Palette.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
+				value.m_Palette.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
 
 				m_Renderer = (NStatusBarRenderer)value;
 				// The new renderer is pointed back at this bar before the refresh so it draws for
@@ -110,7 +110,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// The incoming palette takes over the current inheritance setting, so replacing
 				// the palette does not change how it follows higher level palette changes.
-				value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
+				value.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
 
 				this.m_Renderer.m_Palette = value;
 
@@ -125,11 +125,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return Palette.m_PaletteInheritance;
+				return Palette.m_Inheritance;
 			}
 			set
 			{
-				Palette.m_PaletteInheritance = value;
+				Palette.m_Inheritance = value;
 			}
 		}
 		#endregion

@@ -221,7 +221,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (statusBar == null)
 				return;
 
-			m_iTextSize = NUIRenderer.MeasureText(g, Text, statusBar.Font, statusBar.m_Renderer.m_bArrowsInScript);
+			m_iTextSize = NUIRenderer.MeasureText(g, Text, statusBar.Font, statusBar.m_Renderer.m_StringFormat);
 		}
 		#endregion
 
@@ -460,7 +460,10 @@ namespace Nevron.UI.WinForm.Controls
 			if (!(panel is NStatusBarPanel))
 				throw new ArgumentException("You may add only NStatusBarPanel panels to a NStatusBar!");
 
-			int ret = base.Add(panel);
+			// Adding goes through Insert, which links the panel to the bar; the base Add does not call it
+			// everywhere (Mono).
+			int ret = Count;
+			Insert(ret, panel);
 
 			return ret;
 		}
@@ -552,7 +555,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public int Add(NStatusBarPanel panel)
 		{
-			return base.Add (panel);
+			return Add((StatusBarPanel)panel);
 		}
 
 		public void AddRange(NStatusBarPanel[] panels)
@@ -563,7 +566,7 @@ namespace Nevron.UI.WinForm.Controls
 		
 		public void Insert(int index, NStatusBarPanel panel)
 		{
-			base.Insert (index, panel);
+			Insert(index, (StatusBarPanel)panel);
 		}
 
 		public new NStatusBarPanel this[int index]

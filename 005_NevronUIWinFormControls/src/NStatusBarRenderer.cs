@@ -30,9 +30,9 @@ namespace Nevron.UI.WinForm.Controls
             
 			Rectangle rectClient = m_Parent.ClientRectangle;
 
-			// With the XP scheme and an available theme the whole client area takes the themed
+			// With the Windows default scheme and themes on, the whole client area takes the themed
 			// status bar background; otherwise it is cleared to the bar's own back color.
-			if(m_Palette.m_Scheme == ColorScheme.WindowsXP && m_Palette.m_bXPThemeAvailable)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled)
 				NUIRenderer.DrawThemeBackground(m_Parent.Handle, "STATUS", g, 4, 1, rectClient);
 			else
 				g.Clear(((NStatusBar)m_Parent).m_BackColor);				
@@ -49,7 +49,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Draw control
 			if(panel.m_Control != null)
 			{
-				if(panel.m_Parent != null && panel.m_Parent.m_bUseSeparators)
+				if(panel.m_Parent != null && panel.m_Parent.m_bSeparators)
 					DrawPanelBorder(g, panel);
 
 				return;
@@ -67,7 +67,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(sb == null)
 				return;
 
-			Rectangle rectPanel = panel.m_DrawRect;
+			Rectangle rectPanel = panel.m_Inner;
 			
 			// Background
 			if(panel.m_BackColor != Color.Empty)
@@ -142,10 +142,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Gripper style
 			GripperStyle gs;
-			// Automatic resolves to the Office2003 look under the XP scheme and to Hatch for every
-			// other scheme.
+			// Automatic resolves to raised dots under the Windows default scheme and to sunken lines
+			// for every other scheme.
 			if(sb.m_GripperStyle == GripperStyle.Automatic)
-				gs = m_Palette.m_Scheme == ColorScheme.WindowsXP ? GripperStyle.Office2003 : GripperStyle.Hatch;
+				gs = m_Palette.m_Scheme == ColorScheme.WindowsDefault ? GripperStyle.DotsRaised : GripperStyle.LinesSunken;
 			else 
 				gs = sb.m_GripperStyle;
 
@@ -155,15 +155,15 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void DrawPanelBorder(Graphics g, NStatusBarPanel panel)
 		{
-			Rectangle rectPanel = panel.m_DrawRect;
+			Rectangle rectPanel = panel.m_Inner;
 			// One pixel is taken off the width so the right edge of the 3D border stays inside the
 			// panel's draw rect.
 			rectPanel.Width -= 1;
 
 			NStatusBar parent = (NStatusBar)m_Parent;
-			if(!parent.m_bUseSeparators)
+			if(!parent.m_bSeparators)
 			{
-				NUIRenderer.DrawBorder3D(g, rectPanel, panel.m_BorderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_ControlDark.Color);
+				NUIRenderer.DrawBorder3D(g, rectPanel, panel.m_b3DBorderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_ControlDark.Color);
 				return;
 			}
 
@@ -245,8 +245,8 @@ namespace Nevron.UI.WinForm.Controls
 				return Rectangle.Empty;
 
 			// Calculate the image rect
-			Rectangle rectPanel = panel.m_DrawRect;
-			Size	  sizeText = panel.m_TextSize;
+			Rectangle rectPanel = panel.m_Inner;
+			Size	  sizeText = panel.m_iTextSize;
 			
 			// Images are laid out as 16x16 whatever their real size. Centering uses text width
 			// plus 16, e.g. a 100 wide panel with 40 wide text puts the image at Left + 22.
@@ -257,7 +257,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			Rectangle rectImage = Rectangle.Empty;
 			
-			int iOffset = panel.m_iIndent;
+			int iOffset = panel.m_2DBorder;
 			
 			switch(panel.Alignment)
 			{
@@ -289,12 +289,12 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual Rectangle GetTextRect(NStatusBarPanel panel)
 		{
 			// Panel rect
-			Rectangle rectPanel = panel.m_DrawRect;
+			Rectangle rectPanel = panel.m_Inner;
             rectPanel.Inflate(-2, 0);
 			Rectangle rectText  = rectPanel;
 			
 			// Text size
-			Size sizeText = panel.m_TextSize;
+			Size sizeText = panel.m_iTextSize;
 
 			// Image rect
 			Rectangle rectImage = GetImageRect(panel);
@@ -303,7 +303,7 @@ namespace Nevron.UI.WinForm.Controls
 			// starts at the image's right and loses the image width plus 6 from its width.
 			int iTextLeftDefault = rectImage == Rectangle.Empty ? rectPanel.Left : rectImage.Right;
 			int iTextPaddingFromImage = rectImage == Rectangle.Empty ? 0 : rectImage.Width + 6;
-			int iOffset = panel.m_iIndent;
+			int iOffset = panel.m_2DBorder;
 
 			switch(panel.Alignment)
 			{

@@ -34,7 +34,9 @@ namespace Nevron.UI.WinForm.Controls
 			// thread.
 			m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
 
+#if SECOND_HALF
 			m_MenuOptions = new NGlobalMenuOptions();
+#endif
 
 			m_Components = new ArrayList();
 
@@ -64,8 +66,10 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// Keyboard messages are sent only to command-bar managers, so the filter is installed
 			// only when one is registered.
+#if SECOND_HALF
 			if (component is NCommandBarsManager)
 				AddFilter();
+#endif
 
 		}
 
@@ -85,10 +89,12 @@ namespace Nevron.UI.WinForm.Controls
 			try
 			{
 				m_Components.Remove(component);
+#if SECOND_HALF
 				ArrayList arr = GetComponents(typeof(NCommandBarsManager));
 				// The filter is removed once the last command-bar manager is gone.
 				if (arr.Count == 0)
 					RemoveFilter();
+#endif
 
 			}
 			catch (Exception ex)
@@ -184,13 +190,13 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					// Windows get one pair of colour-table entries and other controls get a
 					// different pair.
-					topLevelControl.BackColor = palette.m_ColorTable.lIIllII.Color;
-					topLevelControl.ForeColor = palette.m_ColorTable.l1IllllII.Color;
+					topLevelControl.BackColor = palette.m_ColorTable.m_Window.Color;
+					topLevelControl.ForeColor = palette.m_ColorTable.m_WindowText.Color;
 				}
 				else
 				{
 					topLevelControl.BackColor = palette.m_ColorTable.m_Control.Color;
-					topLevelControl.ForeColor = palette.m_ColorTable.lI11llII1.Color;
+					topLevelControl.ForeColor = palette.m_ColorTable.m_ControlText.Color;
 				}
 
 				// Update child controls
@@ -225,13 +231,13 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					if (NControlHelper.IsWindow(topLevelControl))
 					{
-						topLevelControl.BackColor = palette.m_ColorTable.lIIllII.Color;
-						topLevelControl.ForeColor = palette.m_ColorTable.l1IllllII.Color;
+						topLevelControl.BackColor = palette.m_ColorTable.m_Window.Color;
+						topLevelControl.ForeColor = palette.m_ColorTable.m_WindowText.Color;
 					}
 					else
 					{
 						topLevelControl.BackColor = palette.m_ColorTable.m_Control.Color;
-						topLevelControl.ForeColor = palette.m_ColorTable.lI11llII1.Color;
+						topLevelControl.ForeColor = palette.m_ColorTable.m_ControlText.Color;
 					}
 				}
 
@@ -343,15 +349,15 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// This flag is set only while the modal form is shown; once it closes, the second flag
 			// is set.
-			NUIRenderer.l11Ill1lI = true;
+			NUIRenderer.s_bShowingNagScreen = true;
 
-			l1I1I1I1l nagForm = new l1I1I1I1l();
-			nagForm.l11I1IllI.Text = message;
+			NNagScreen nagForm = new NNagScreen();
+			nagForm.m_InformationLabel.Text = message;
 			nagForm.TopMost = true;
 			nagForm.ShowDialog();
 
-			NUIRenderer.l11Ill1lI = false;
-			NUIRenderer.lII1llIII = true;
+			NUIRenderer.s_bShowingNagScreen = false;
+			NUIRenderer.s_bLicenseRequested = true;
 		}
 		#endregion
 
@@ -386,8 +392,8 @@ namespace Nevron.UI.WinForm.Controls
 			// If the control is top-level set back color
 			if (NControlHelper.IsWindow(parent))
 			{
-				parent.BackColor = palette.m_ColorTable.lIIllII.Color;
-				parent.ForeColor = palette.m_ColorTable.l1IllllII.Color;
+				parent.BackColor = palette.m_ColorTable.m_Window.Color;
+				parent.ForeColor = palette.m_ColorTable.m_WindowText.Color;
 			}
 
 			// The recursion stops at leaf controls.
@@ -403,9 +409,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Update colors
 			grid.HelpBackColor = Palette.m_ColorTable.m_Control.Color;
-			grid.HelpForeColor = Palette.m_ColorTable.lI11llII1.Color;
-			grid.ViewBackColor = Palette.m_ColorTable.lIIllII.Color;
-			grid.ViewForeColor = Palette.m_ColorTable.l1IllllII.Color;
+			grid.HelpForeColor = Palette.m_ColorTable.m_ControlText.Color;
+			grid.ViewBackColor = Palette.m_ColorTable.m_Window.Color;
+			grid.ViewForeColor = Palette.m_ColorTable.m_WindowText.Color;
 			grid.LineColor	   = Palette.m_ColorTable.m_Control.Color;
 		}
 		#endregion
@@ -591,6 +597,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		#endregion
 
+#if SECOND_HALF
 		#region public static NGlobalMenuOptions MenuOptions {get; set; }
 		/// <summary>
 		/// Get/set the menu options used by the commandbars manager
@@ -610,6 +617,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		}
 		#endregion
+#endif
 
 		#region public static bool ApplicationLoaded {get;}
 		/// <summary>
@@ -717,10 +725,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal static NPalette m_Palette;
 
+#if SECOND_HALF
 		/// <summary>
 		/// NGlobal menu options
 		/// </summary>
 		internal static NGlobalMenuOptions m_MenuOptions;
+#endif
 
 		/// <summary>
 		/// Flag that notifies whewther the application is loaded
@@ -769,6 +779,7 @@ namespace Nevron.UI.WinForm.Controls
 			for (int i = 0; i < count; i++)
 			{
 				object n = NUIManager.m_Components[i];
+#if SECOND_HALF
 				if (n is NCommandBarsManager)
 				{
 					// The first manager that handles the message stops it, so the others never see
@@ -776,6 +787,7 @@ namespace Nevron.UI.WinForm.Controls
 					if (((NCommandBarsManager)n).PreFilterMessage(ref m))
 						return true;
 				}
+#endif
 			}
 			
 			return false;
@@ -885,6 +897,7 @@ namespace Nevron.UI.WinForm.Controls
 	}
 	#endregion
 
+#if SECOND_HALF
 	#region public class CommandEventArgs : EventArgs
 	/// <summary>
 	/// Event data class used in conjunction with all command events.
@@ -978,8 +991,10 @@ namespace Nevron.UI.WinForm.Controls
 		
 	}
 	#endregion
+#endif
 	#region Events With EventArgs
 
+#if SECOND_HALF
 	#region public class CommandPropertyChangedEventArgs : CommandPropertyEventArgs
 	/// <summary>
 	/// Event data class used by PropertyChanged event.
@@ -1340,6 +1355,7 @@ namespace Nevron.UI.WinForm.Controls
 
 	}
 	#endregion
+#endif
 	#region public class PaletteChangeEventArgs : EventArgs
 	/// <summary>
 	/// Class used for palette events
@@ -1556,6 +1572,7 @@ namespace Nevron.UI.WinForm.Controls
 
 	}
 	#endregion
+#if SECOND_HALF
 	#region public class NBandEventArgs : EventArgs
 	/// <summary>
 	/// Event data class for band events.
@@ -1626,6 +1643,7 @@ namespace Nevron.UI.WinForm.Controls
 		#endregion
 	}
 	#endregion
+#endif
 	#endregion
 
 	#endregion

@@ -128,8 +128,8 @@ namespace Nevron.UI.WinForm.Controls
 		{			
 			// Pen and brush start with palette colours but are recoloured freely by the drawing
 			// methods.
-			m_Pen = new Pen(m_Palette.m_ColorTable.Text.Color);
-			m_Brush = new SolidBrush(m_Palette.m_ColorTable.Border.Color);			
+			m_Pen = new Pen(m_Palette.m_ColorTable.m_ControlText.Color);
+			m_Brush = new SolidBrush(m_Palette.m_ColorTable.m_Border.Color);			
 			m_fontSymbol = new Font("Marlett", 8.0f);
 		}
 		#endregion
@@ -141,7 +141,7 @@ namespace Nevron.UI.WinForm.Controls
 			// are skipped.
 			if(r.Width == 0 || r.Height == 0)
 				return;
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.ButtonFaceFirst.Color, m_Palette.m_ColorTable.ButtonFaceSecond.Color, mode );
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_ControlLight.Color, m_Palette.m_ColorTable.m_ControlDark.Color, mode );
 			// m_Blend concentrates the change toward the end. At 70% of the distance only 40% of
 			// the second colour is mixed in.
 			brush.Blend = m_Blend;
@@ -152,7 +152,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(r.Width == 0 || r.Height == 0)
 				return;
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.ButtonHoverFirst.Color, m_Palette.m_ColorTable.ButtonHoverSecond.Color, mode );
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_HighlightLight.Color, m_Palette.m_ColorTable.m_HighlightDark.Color, mode );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
 		}
@@ -162,14 +162,14 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			LinearGradientBrush brush = new LinearGradientBrush
 				(r, 
-				m_Palette.m_ColorTable.ButtonCheckFirst.Color, 
-				m_Palette.m_ColorTable.ButtonCheckSecond.Color, mode );
+				m_Palette.m_ColorTable.m_CheckedLight.Color, 
+				m_Palette.m_ColorTable.m_CheckedDark.Color, mode );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
 		}
 		public virtual void FillPush(Graphics g, Rectangle r, LinearGradientMode mode)
 		{
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.ButtonPushedFirst.Color, m_Palette.m_ColorTable.ButtonPushedSecond.Color, mode );
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_PressedLight.Color, m_Palette.m_ColorTable.m_PressedDark.Color, mode );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
 		}
@@ -178,7 +178,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(r.Width == 0 || r.Height == 0)
 				return;
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.ButtonFaceFirst.Color, m_Palette.m_ColorTable.ButtonFaceSecond.Color, angle );
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_ControlLight.Color, m_Palette.m_ColorTable.m_ControlDark.Color, angle );
 			brush.Blend = m_Blend;
 			g.FillRectangle(brush, r);
 			brush.Dispose();
@@ -187,7 +187,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(r.Width == 0 || r.Height == 0)
 				return;
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.ButtonHoverFirst.Color, m_Palette.m_ColorTable.ButtonHoverSecond.Color, angle );
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_HighlightLight.Color, m_Palette.m_ColorTable.m_HighlightDark.Color, angle );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
 		}
@@ -197,8 +197,8 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			LinearGradientBrush brush = new LinearGradientBrush
 				(r, 
-				m_Palette.m_ColorTable.ButtonCheckFirst.Color, 
-				m_Palette.m_ColorTable.ButtonCheckSecond.Color, angle );
+				m_Palette.m_ColorTable.m_CheckedLight.Color, 
+				m_Palette.m_ColorTable.m_CheckedDark.Color, angle );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
 
@@ -207,7 +207,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(r.Width == 0 || r.Height == 0)
 				return;
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.ButtonPushedFirst.Color, m_Palette.m_ColorTable.ButtonPushedSecond.Color, angle );
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_PressedLight.Color, m_Palette.m_ColorTable.m_PressedDark.Color, angle );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
 		}
@@ -405,6 +405,49 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 			}
 		}
+		/// <summary>
+		/// Draws a filled arrow (a triangle) centred in bounds and pointing in the direction; its height is a
+		/// quarter of the smaller side of bounds plus one, at least two pixels.
+		/// </summary>
+		public static void DrawArrow(Graphics g, Rectangle bounds, Direction dir, Color c)
+		{
+			SharedBrush.Color = c;
+			FillArrow(g, SharedBrush, bounds, dir);
+		}
+		/// <summary>
+		/// Draws the arrow with the renderer's brush, whose colour the caller has set.
+		/// </summary>
+		public void DrawArrow(Graphics g, Rectangle bounds, Direction dir)
+		{
+			FillArrow(g, m_Brush, bounds, dir);
+		}
+		private static void FillArrow(Graphics g, Brush brush, Rectangle bounds, Direction dir)
+		{
+			int h = Math.Max(2, Math.Min(bounds.Width, bounds.Height) / 4 + 1);
+			int cx = bounds.Left + bounds.Width / 2;
+			int cy = bounds.Top + bounds.Height / 2;
+			Point[] points;
+
+			switch(dir)
+			{
+				case Direction.Top:
+					points = new Point[] { new Point(cx - h, cy + h / 2), new Point(cx + h, cy + h / 2), new Point(cx, cy - h / 2 - 1) };
+					break;
+				case Direction.Bottom:
+					points = new Point[] { new Point(cx - h, cy - h / 2), new Point(cx + h, cy - h / 2), new Point(cx, cy + h / 2 + 1) };
+					break;
+				case Direction.Left:
+					points = new Point[] { new Point(cx + h / 2, cy - h), new Point(cx + h / 2, cy + h), new Point(cx - h / 2 - 1, cy) };
+					break;
+				case Direction.Right:
+					points = new Point[] { new Point(cx - h / 2, cy - h), new Point(cx - h / 2, cy + h), new Point(cx + h / 2 + 1, cy) };
+					break;
+				default:
+					return;
+			}
+
+			g.FillPolygon(brush, points);
+		}
 		public static void DrawBorder3D(Graphics g, Rectangle r, BorderStyle3D style, Color baseColor, Color border)
 		{
 			Color light = NColorHelper.Light(baseColor);
@@ -547,14 +590,14 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(bounds.Width == 0 || bounds.Height == 0)
 				return;
-			LinearGradientBrush b = new LinearGradientBrush(bounds, palette.m_ColorTable.ButtonHoverFirst.Color, palette.m_ColorTable.ButtonHoverSecond.Color,angle);
+			LinearGradientBrush b = new LinearGradientBrush(bounds, palette.m_ColorTable.m_HighlightLight.Color, palette.m_ColorTable.m_HighlightDark.Color,angle);
 			g.FillRectangle(b, bounds);
 			b.Dispose();
 		}
 		public static void DrawSizeGrip(Graphics g, Rectangle bounds, Color back, GripperStyle style)
 		{
-			// Default is treated as DotsSunken; an unknown style draws nothing.
-			if(style == GripperStyle.Default)
+			// Automatic is treated as DotsSunken; an unknown style draws nothing.
+			if(style == GripperStyle.Automatic)
 				style =  GripperStyle.DotsSunken;
 
 			switch(style)
@@ -583,7 +626,7 @@ namespace Nevron.UI.WinForm.Controls
 		}	
 		public static void DrawGripper(Graphics g, Rectangle bounds, Color back, GripperStyle style, Orientation orientation)
 		{
-			if(style == GripperStyle.Default)
+			if(style == GripperStyle.Automatic)
 				style =  GripperStyle.DotsSunken;
 
 			switch(style)
@@ -1315,7 +1358,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             // The classic style is delegated completely; the palette colours below are not used by
             // it.
-            if (palette.Style == DrawingStyle.ClassicWindows)
+            if (palette.m_Scheme == ColorScheme.WindowsDefault)
             {
                 DrawClassicCheckBox(g, palette, check, state, hot);
                 return;
@@ -1330,18 +1373,18 @@ namespace Nevron.UI.WinForm.Controls
 
             if (isPushed)
             {
-                border = palette.m_ColorTable.CheckGlyph.Color;
-                background = palette.m_ColorTable.ButtonPushedFirst.Color;
+                border = palette.m_ColorTable.m_SelectedBorder.Color;
+                background = palette.m_ColorTable.m_PressedLight.Color;
             }
             else if (hot)
             {
-                border = palette.m_ColorTable.CheckGlyph.Color;
-                background = palette.m_ColorTable.ButtonHoverSecond.Color;
+                border = palette.m_ColorTable.m_SelectedBorder.Color;
+                background = palette.m_ColorTable.m_HighlightDark.Color;
             }
             else
             {
-                border = palette.m_ColorTable.Border.Color;
-                background = palette.m_ColorTable.ControlLightLight.Color;
+                border = palette.m_ColorTable.m_Border.Color;
+                background = palette.m_ColorTable.m_Window.Color;
             }
 
             // first fill back
@@ -1349,8 +1392,8 @@ namespace Nevron.UI.WinForm.Controls
             g.FillRectangle(SharedBrush, check);
 
             // draw border
-            border = isEnabled ? border : NColorHelper.ToGrayScale(palette.m_ColorTable.Border.Color, 0.5f);
-            BorderStyle3D skinBorderStyle = palette.CheckBorderStyle == DrawingStyle3D.Sunken ? BorderStyle3D.Sunken : BorderStyle3D.Flat;
+            border = isEnabled ? border : NColorHelper.ToGrayScale(palette.m_ColorTable.m_Border.Color, 0.5f);
+            BorderStyle3D skinBorderStyle = palette.m_Style3D == Style3D.Light3D ? BorderStyle3D.Sunken : BorderStyle3D.Flat;
 
             DrawBorder3D(g, check, skinBorderStyle, palette.m_ColorTable.m_Control.Color, border);
 
@@ -1363,7 +1406,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         public static void DrawRadioButton(Graphics g, NPalette palette, Rectangle check, ButtonState state, bool hot)
         {
-            if (palette.Style == DrawingStyle.ClassicWindows)
+            if (palette.m_Scheme == ColorScheme.WindowsDefault)
             {
                 DrawClassicRadioButton(g, palette, check, state, hot);
                 return;
@@ -1378,18 +1421,18 @@ namespace Nevron.UI.WinForm.Controls
 
             if (isPushed)
             {
-                border = palette.m_ColorTable.CheckGlyph.Color;
-                background = palette.m_ColorTable.ButtonPushedFirst.Color;
+                border = palette.m_ColorTable.m_SelectedBorder.Color;
+                background = palette.m_ColorTable.m_PressedLight.Color;
             }
             else if (hot)
             {
-                border = palette.m_ColorTable.CheckGlyph.Color;
-                background = palette.m_ColorTable.ButtonHoverSecond.Color;
+                border = palette.m_ColorTable.m_SelectedBorder.Color;
+                background = palette.m_ColorTable.m_HighlightDark.Color;
             }
             else
             {
-                border = palette.m_ColorTable.Border.Color;
-                background = palette.m_ColorTable.ControlLightLight.Color;
+                border = palette.m_ColorTable.m_Border.Color;
+                background = palette.m_ColorTable.m_Window.Color;
             }
 
             // first fill back
@@ -1397,8 +1440,8 @@ namespace Nevron.UI.WinForm.Controls
             g.FillEllipse(SharedBrush, check);
 
             // draw border
-            border = isEnabled ? border : NColorHelper.ToGrayScale(palette.m_ColorTable.Border.Color, 0.5f);
-            BorderStyle3D skinBorderStyle = palette.CheckBorderStyle == DrawingStyle3D.Sunken ? BorderStyle3D.Sunken : BorderStyle3D.Flat;
+            border = isEnabled ? border : NColorHelper.ToGrayScale(palette.m_ColorTable.m_Border.Color, 0.5f);
+            BorderStyle3D skinBorderStyle = palette.m_Style3D == Style3D.Light3D ? BorderStyle3D.Sunken : BorderStyle3D.Flat;
 
             DrawEllipseBorder3D(g, check, skinBorderStyle, palette.m_ColorTable.m_Control.Color, border);
 
@@ -1451,7 +1494,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Without m_Win98HotTrackColors the stock ControlPaint look is used; otherwise the
 			// themed button part is drawn.
-			if (!palette.m_Win98HotTrackColors)
+			if (!palette.m_ThemeEnabled)
 			{
 				ControlPaint.DrawCheckBox(g, check, state);
 				return;
@@ -1481,7 +1524,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		private static void DrawClassicRadioButton(Graphics g, NPalette palette, Rectangle check, ButtonState state, bool hot)
 		{
-			if (!palette.m_Win98HotTrackColors)
+			if (!palette.m_ThemeEnabled)
 			{
                 ControlPaint.DrawRadioButton(g, check, state);
 				return;

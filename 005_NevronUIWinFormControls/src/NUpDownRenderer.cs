@@ -57,14 +57,14 @@ namespace Nevron.UI.WinForm.Controls
 				case InteractiveState.Default:
 				{
 					m_Brush.Color			= m_Palette.m_ColorTable.m_Control.Color;
-					m_Pen.Color				= m_Palette.m_ColorTable.m_DefaultBorder.Color;
+					m_Pen.Color				= m_Palette.m_ColorTable.m_Border.Color;
 					border_style			= BorderStyle3D.RaisedInner;
 					break;
 				}
 				case InteractiveState.Hovered:
 				{
-					m_Brush.Color			= m_Palette.m_ColorTable.m_Hovered.Color;
-					m_Pen.Color				= m_Palette.m_ColorTable.m_PressedBorder.Color;
+					m_Brush.Color			= m_Palette.m_ColorTable.m_HighlightLight.Color;
+					m_Pen.Color				= m_Palette.m_ColorTable.m_SelectedBorder.Color;
 					border_style			= BorderStyle3D.RaisedInner;
 					break;
 				}
@@ -75,8 +75,8 @@ namespace Nevron.UI.WinForm.Controls
 					if(m_Palette.Style3D == Style3D.Light3D)
 						draw_bounds.Offset(1,1);
 
-					m_Brush.Color			= m_Palette.m_ColorTable.m_Pressed.Color;
-					m_Pen.Color				= m_Palette.m_ColorTable.m_PressedBorder.Color;
+					m_Brush.Color			= m_Palette.m_ColorTable.m_PressedLight.Color;
+					m_Pen.Color				= m_Palette.m_ColorTable.m_SelectedBorder.Color;
 					border_style			= BorderStyle3D.SunkenOuter;
 					break;
 				}
@@ -92,13 +92,13 @@ namespace Nevron.UI.WinForm.Controls
 			g.FillRectangle(m_Brush, btn_bounds);
 
 			// Draw arrow
-			m_Brush.Color = m_Palette.m_ColorTable.m_DefaultCommandBorder.Color;
+			m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 				
 			if (m_Parent.Enabled == false)
 			{
 				// Disabled arrows use a much stronger gray shift (-100) than the disabled fill
 				// (-30).
-				m_Brush.Color = m_Palette.m_ColorTable.m_DefaultCommandBorder.GetGrayed(-100);
+				m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.GetGrayed(-100);
 			}
 
 			DrawArrow(g, draw_bounds, button.Direction);
@@ -133,7 +133,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle btn_bounds = button.ButtonBounds;
 			Rectangle draw_bounds;
 			
-			if (m_Palette.WindowsDefault == false)
+			if (m_Palette.ThemeEnabled == false)
 			{
 				switch (button.State)
 				{
@@ -151,7 +151,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 				}
 			
-				m_Brush.Color = m_Palette.m_ColorTable.m_DefaultCommandBorder.Color;
+				m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 
 				draw_bounds = button.ArrowBounds;
 				

@@ -4,7 +4,6 @@ namespace Nevron.UI.WinForm.Controls
 	using System.ComponentModel;
 	using System.Drawing;
 	using System.Windows.Forms;
-	using Nevron.UI.WinForm.Docking;
 	using Nevron.Utility;
 
 	/// <summary>
@@ -218,13 +217,13 @@ namespace Nevron.UI.WinForm.Controls
 					m_Timer.Interval = m_RenderProperties.Interval;
 					break;
 				case "Position":
-					bounds = m_RenderInfo.m_ProgressBounds;
+					bounds = m_RenderInfo.ClientRectangle;
 					totalLength = m_RenderProperties.m_Orientation == Orientation.Horizontal ? bounds.Width : bounds.Height;
 
 					// Same wrap as OnTimer: a position past the length is pulled back by one
 					// length.
-					if(m_RenderProperties.m_nPosition > totalLength)
-						m_RenderProperties.m_nPosition -= totalLength;
+					if(m_RenderProperties.m_iWaitPos > totalLength)
+						m_RenderProperties.m_iWaitPos -= totalLength;
 
 					break;
 			}
@@ -250,7 +249,7 @@ namespace Nevron.UI.WinForm.Controls
 				value.m_Palette.Copy(m_Renderer.m_Palette);
 
 				// Copy the category as it is not copied via the copy method
-				value.m_Palette.PaletteInheritance = m_Renderer.m_Palette.PaletteInheritance;
+				value.m_Palette.Inheritance = m_Renderer.m_Palette.Inheritance;
 
 				// Assign the renderer
 				m_Renderer = value as NWaitingBarRenderer;
@@ -278,7 +277,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may not assign null as Palette.");
 
 				// Copy the PaletteInheritance as it is not copied via the main copy method
-				value.PaletteInheritance = m_Renderer.Palette.PaletteInheritance;
+				value.Inheritance = m_Renderer.Palette.Inheritance;
 
 				// The given palette object is used as is, not copied.
 				m_Renderer.m_Palette = value;
@@ -302,8 +301,8 @@ namespace Nevron.UI.WinForm.Controls
 		[Description("Gets or sets a value which Palette value will be applied on a higher level Palette change.")]
 		public PaletteInheritance PaletteInheritance
 		{
-			get { return m_Renderer.Palette.PaletteInheritance; }
-			set { m_Renderer.Palette.PaletteInheritance = value; }
+			get { return m_Renderer.Palette.Inheritance; }
+			set { m_Renderer.Palette.Inheritance = value; }
 		}
 		/// <summary>
 		/// Applies the Palette to the control
@@ -352,14 +351,14 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				if(m_Renderer.m_Palette.PaletteStyle == Style3D.System)
+				if(m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 				{
 					// The system style gives no border with the themed look and a sunken one
 					// without it.
-					return m_Renderer.m_Palette.m_bUseOfficeTheme ? BorderStyle3D.None : BorderStyle3D.Sunken;
+					return m_Renderer.m_Palette.m_ThemeEnabled ? BorderStyle3D.None : BorderStyle3D.Sunken;
 				}
 
-				Style3D style = m_Renderer.m_Palette.PaletteTheme;
+				Style3D style = m_Renderer.m_Palette.m_Style3D;
 				if (style == Style3D.Light3D)
 					return BorderStyle3D.SunkenOuter;
 				
@@ -434,14 +433,14 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// Advances the block by one step and wraps by one length; with length 100, position 98
 			// and step 5 it becomes 103, then 3.
-			m_RenderProperties.m_nPosition += m_RenderProperties.m_nStep;
+			m_RenderProperties.m_iWaitPos += m_RenderProperties.m_iStep;
 
 			// Reads the bounds from the last paint, so before the first paint the length may still
 			// be zero.
-			Rectangle bounds = m_RenderInfo.m_ProgressBounds;
+			Rectangle bounds = m_RenderInfo.ClientRectangle;
 			int totalLength = m_RenderProperties.m_Orientation == Orientation.Horizontal ? bounds.Width : bounds.Height;
-			if(m_RenderProperties.m_nPosition > totalLength)
-				m_RenderProperties.m_nPosition -= totalLength;
+			if(m_RenderProperties.m_iWaitPos > totalLength)
+				m_RenderProperties.m_iWaitPos -= totalLength;
 
 			// Refresh repaints at once, so each tick is drawn before the next.
 			Refresh();

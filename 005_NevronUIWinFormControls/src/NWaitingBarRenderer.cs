@@ -18,7 +18,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public virtual void DrawBorder(System.Drawing.Graphics g, NWaitingBarRenderInfo info)
 		{
-			System.Drawing.Rectangle r = info.m_Rect;
+			System.Drawing.Rectangle r = info.m_RawBorderBounds;
 
 			// Shrink by one so the outline's right and bottom edges land inside the bounds; a
 			// 100x20 rectangle then draws its last column at x = 99, not 100.
@@ -30,11 +30,11 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		public virtual void DrawBackground(System.Drawing.Graphics g, NWaitingBarRenderInfo info)
 		{
-			bool draw_themed = base.m_Palette.m_Theme == NUITheme.Default && base.m_Palette.m_bAllowThemedPaint;
+			bool draw_themed = base.m_Palette.m_Scheme == ColorScheme.WindowsDefault && base.m_Palette.m_ThemeEnabled;
 
 			// Clear to ControlDark first, so the unthemed look has a background; the themed track
 			// is painted over it.
-			g.Clear(m_Palette.m_ColorTable.ControlDark.Color);
+			g.Clear(m_Palette.m_ColorTable.m_ControlDark.Color);
 
 			// theme rendering
 			if (draw_themed && info.ControlHandle != System.IntPtr.Zero)
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Called first; every helper below reads info.m_WaitingCurrent and
 			// info.m_WaitingOverlap.
 			GetWaitingRect(info);
-			bool draw_themed = base.m_Palette.m_Theme == NUITheme.Default && base.m_Palette.m_bAllowThemedPaint;
+			bool draw_themed = base.m_Palette.m_Scheme == ColorScheme.WindowsDefault && base.m_Palette.m_ThemeEnabled;
 
 			if (draw_themed)
 			{
@@ -209,7 +209,7 @@ namespace Nevron.UI.WinForm.Controls
 			f[0] = 0; f[1] = 0.5f; f[2] = 1;
 
 			System.Drawing.Color waitingColor = GetWaitingColor();
-			System.Drawing.Color overlapColor = m_Palette.m_ColorTable.ControlDark.Color;
+			System.Drawing.Color overlapColor = m_Palette.m_ColorTable.m_ControlDark.Color;
 
 
 			System.Drawing.Color c1 = overlapColor;
@@ -225,7 +225,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		protected virtual System.Drawing.Color GetWaitingColor()
 		{
-			return m_Palette.m_ColorTable.ControlDarkDark.Color;
+			return m_Palette.m_ColorTable.m_Border.Color;
 		}
 		#endregion
 	}

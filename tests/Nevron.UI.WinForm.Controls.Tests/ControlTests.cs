@@ -1,0 +1,269 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using Nevron.UI.WinForm.Controls;
+using Xunit;
+
+namespace Nevron.UI.WinForm.Controls.Tests
+{
+	[Collection("UI")]
+	public class ControlTests
+	{
+		public ControlTests(EvaluationScreen screen)
+		{
+		}
+
+		[Fact]
+		public void ProgressStepsAndStaysInRange()
+		{
+			NProgressBar bar = new NProgressBar();
+			bar.Properties.Step = 30;
+
+			bar.PerformStep();
+			bar.PerformStep();
+			Assert.Equal(60, bar.Properties.Value);
+
+			bar.PerformStep();
+			bar.PerformStep();
+			Assert.Equal(100, bar.Properties.Value);
+
+			bar.Increment(-500);
+			Assert.Equal(0, bar.Properties.Value);
+		}
+
+		[Fact]
+		public void PoolPicksTheHueUnderTheMouse()
+		{
+			Pool pool = new Pool();
+			pool.Size = new Size(150, 100);
+			pool.Color = Color.Red;
+			int changes = 0;
+			pool.ColorChanged += delegate { changes++; };
+
+			// a third of the way across the top row: hue 1/3 at full saturation, the luminance of red
+			pool.Press(50, 0);
+
+			Assert.Equal(1, changes);
+			Assert.Equal(Color.FromArgb(0, 255, 0).ToArgb(), pool.Color.ToArgb());
+		}
+
+		[Fact]
+		public void ColorBarValueFollowsAClickOnTheBar()
+		{
+			Bar bar = new Bar();
+			bar.Size = new Size(265, 30);
+			int changes = 0;
+			bar.ValueChanged += delegate { changes++; };
+
+			// the bar maps 0..255 onto 5..260, one pixel a step at this width
+			bar.Press(105, 10);
+
+			Assert.Equal(100, bar.Value);
+			Assert.Equal(1, changes);
+
+			bar.Press(300, 10);
+			Assert.Equal(100, bar.Value);
+		}
+
+		[Fact]
+		public void BorderWidthFollowsTheBorderStyle()
+		{
+			NButton button = new NButton();
+
+			button.Border.Style = BorderStyle3D.Flat;
+			Assert.Equal(2, button.BorderWidth);
+			button.Border.Style = BorderStyle3D.Sunken;
+			Assert.Equal(3, button.BorderWidth);
+			button.Border.Style = BorderStyle3D.RaisedFrame;
+			Assert.Equal(5, button.BorderWidth);
+			button.Border.Style = BorderStyle3D.None;
+			Assert.Equal(0, button.BorderWidth);
+		}
+
+		[Fact]
+		public void StatusBarLaysPanelsOutLeavingRoomForTheGripper()
+		{
+			NStatusBar bar = new NStatusBar();
+			bar.Size = new Size(200, 22);
+			NStatusBarPanel first = new NStatusBarPanel("first");
+			first.Width = 80;
+			NStatusBarPanel second = new NStatusBarPanel("second");
+			second.Width = 150;
+
+			bar.Panels.Add(first);
+			bar.Panels.Add(second);
+
+			Assert.Equal(new Rectangle(0, 0, 80, 22), first.Bounds);
+			Assert.Equal(new Rectangle(81, 0, 103, 22), second.Bounds);
+		}
+
+		[Fact]
+		public void ScrollBarArrowsAndTrackChangeTheValue()
+		{
+			HBar bar = new HBar();
+			bar.Bounds = new Rectangle(0, 0, 200, 17);
+			int oldValue = -1;
+			bar.ValueChanged += delegate(object sender, ScrollBarEventArgs e) { oldValue = e.OldValue; };
+
+			bar.Click(195, 8);
+			Assert.Equal(1, bar.Value);
+			Assert.Equal(0, oldValue);
+
+			// the track after the thumb pages by LargeChange
+			bar.Click(150, 8);
+			Assert.Equal(11, bar.Value);
+
+			// the value stops at Maximum - LargeChange
+			bar.Value = 1000;
+			Assert.Equal(90, bar.Value);
+
+			bar.Click(5, 8);
+			Assert.Equal(89, bar.Value);
+		}
+
+		[Fact]
+		public void VerticalScrollBarLaysItsPartsOutTopToBottom()
+		{
+			VBar bar = new VBar();
+			bar.Bounds = new Rectangle(0, 0, 17, 200);
+			bar.Value = 50;
+
+			// above the thumb, which sits half way down the track
+			bar.Click(8, 30);
+			Assert.Equal(40, bar.Value);
+
+			bar.Click(8, 195);
+			Assert.Equal(41, bar.Value);
+		}
+
+		[Fact]
+		public void SchemeSwitchRecoloursTheForm()
+		{
+			using (Form form = new Form())
+			{
+				NButton button = new NButton();
+				NTextBox box = new NTextBox();
+				NComboBox combo = new NComboBox();
+				form.Controls.AddRange(new Control[] { button, box, combo });
+				NUIPalette palette = new NUIPalette();
+				palette.Scheme = ColorScheme.LunaOlive;
+
+				NUIManager.ApplyPalette(form, palette);
+
+				Assert.Equal(Color.FromArgb(226, 231, 191), form.BackColor);
+				Assert.Equal(ColorScheme.LunaOlive, button.Palette.Scheme);
+				Assert.Equal(palette.ColorTable.Window, box.BackColor);
+				Assert.Equal(ColorScheme.LunaOlive, combo.Palette.Scheme);
+			}
+		}
+
+		[Fact]
+		public void WaitingBarMovesItsBlockWhileWaiting()
+		{
+			using (Form form = new Form())
+			{
+				NWaitingBar bar = new NWaitingBar();
+				bar.Size = new Size(100, 20);
+				form.Controls.Add(bar);
+				form.Show();
+
+				bar.BeginWait();
+				DateTime end = DateTime.Now.AddSeconds(10);
+				while (bar.Properties.Position == 0 && DateTime.Now < end)
+					Application.DoEvents();
+				bar.EndWait();
+
+				Assert.True(bar.Properties.Position > 0);
+			}
+		}
+
+		[Fact]
+		public void ComboBoxSelectsByValueAndForgetsClearedItems()
+		{
+			NComboBox combo = new NComboBox();
+			combo.FillFromEnum(typeof(Style3D), true);
+			int changes = 0;
+			combo.SelectedIndexChanged += delegate { changes++; };
+
+			combo.SelectedItem = Style3D.Light3D;
+
+			Assert.Equal(1, combo.SelectedIndex);
+			Assert.Equal(Style3D.Light3D, combo.SelectedListBoxItem.ItemData);
+			Assert.Equal("Light3D", combo.Text);
+			Assert.Equal(1, changes);
+
+			combo.Items.Clear();
+			Assert.Null(combo.SelectedItem);
+			Assert.Equal(-1, combo.SelectedIndex);
+		}
+
+		[Fact]
+		public void NumericTextBoxRefusesOtherCharacters()
+		{
+			Box box = new Box();
+			box.InputMode = TextBoxInputMode.NumericInteger;
+
+			Assert.False(box.Refuses('7'));
+			Assert.True(box.Refuses('x'));
+			Assert.False(box.Refuses('-'));
+			Assert.False(new Box().Refuses('x'));
+		}
+
+		[Fact]
+		public void ModalFilterLetsPaintThroughAndHoldsInput()
+		{
+			NModalFilter filter = new NModalFilter();
+			Message paint = Message.Create(IntPtr.Zero, 0x000F, IntPtr.Zero, IntPtr.Zero);
+			Message click = Message.Create(IntPtr.Zero, 0x0201, IntPtr.Zero, IntPtr.Zero);
+
+			Assert.False(filter.PreFilterMessage(ref paint));
+			Assert.True(filter.PreFilterMessage(ref click));
+		}
+
+		class Pool : NColorPool
+		{
+			public void Press(int x, int y)
+			{
+				OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, x, y, 0));
+			}
+		}
+
+		class Bar : NColorBar
+		{
+			public void Press(int x, int y)
+			{
+				OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, x, y, 0));
+			}
+		}
+
+		class HBar : NHScrollBar
+		{
+			public void Click(int x, int y)
+			{
+				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, x, y, 0);
+				OnMouseDown(e);
+				OnMouseUp(e);
+			}
+		}
+
+		class VBar : NVScrollBar
+		{
+			public void Click(int x, int y)
+			{
+				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, x, y, 0);
+				OnMouseDown(e);
+				OnMouseUp(e);
+			}
+		}
+
+		class Box : NTextBox
+		{
+			public bool Refuses(char c)
+			{
+				KeyPressEventArgs e = new KeyPressEventArgs(c);
+				OnKeyPress(e);
+				return e.Handled;
+			}
+		}
+	}
+}
