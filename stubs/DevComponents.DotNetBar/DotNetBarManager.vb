@@ -27,9 +27,6 @@ Namespace DevComponents.DotNetBar
 
         Public Event ItemClick As EventHandler
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal container As IContainer)
             container.Add(Me)
         End Sub

@@ -39,7 +39,7 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Overridable Property Text As String
+        Public Property Text As String
             Get
                 Return Part.Text
             End Get
