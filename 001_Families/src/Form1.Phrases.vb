@@ -66,7 +66,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         For Each bi As BaseItem In PhraseBar().Items
-            If bi.Text.StartsWith(sPrefix & Chr(e.KeyValue) & " ") Then
+            If bi.Text.StartsWith(sPrefix & (e.KeyCode - Keys.D0).ToString & " ") Then
                 DotNetBar_ItemClick(bi, New EventArgs)
                 e.Handled = True
                 Exit For

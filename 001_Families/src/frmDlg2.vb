@@ -52,6 +52,7 @@ Public Class frmDlg2
         grp.Text = sHeading
         grp.Dock = DockStyle.Fill
         lst.Dock = DockStyle.Fill
+        lst.IntegralHeight = False
         lst.CheckOnClick = True
         lst.Sorted = True
         grp.Controls.Add(lst)

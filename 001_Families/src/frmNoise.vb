@@ -37,7 +37,7 @@ Public Class frmNoise
                         Exit Sub
                     End If
 
-                    lstNoise.Items.Add(TextBox1.Text)
+                    lstNoise.Items.Add(TextBox1.Text.ToLower)
                     ' Saving writes the whole list, reloads sNoise, then refills the box so it
                     ' shows the stored list.
                     Call WriteNoise(Me)

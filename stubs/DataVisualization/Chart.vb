@@ -65,16 +65,17 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                     ca.AreaRect = New RectangleF(ca.Position.X * Width / 100, Math.Max(top, ca.Position.Y * Height / 100), ca.Position.Width * Width / 100, ca.Position.Height * Height / 100)
                 End If
                 Dim lblFont As Font = If(ca.AxisX.LabelStyle.Font, Font)
-                Dim sb As Single = If(ca.AxisX.ScaleView.IsZoomed, CSng(ca.AxisX.ScrollBar.Size), 0)
-                Dim bottom As Single = lblFont.Height * If(ca.AxisX.LabelStyle.IsStaggered, 2, 1) + 4 + sb
+                Dim zoomed As Boolean = ca.AxisX.ScaleView.IsZoomed AndAlso ca.AxisX.ScaleView.Size < ca.XMax - ca.XMin
+                Dim sb As Single = If(zoomed, CSng(ca.AxisX.ScrollBar.Size), 0)
+                Dim bottom As Single = lblFont.Height * If(ca.AxisX.LabelStyle.IsStaggered, 2, 1) + 8 + sb
                 Dim left As Single = If(ca.AxisY.LabelStyle.Enabled, 32, 6)
                 Dim r As RectangleF = ca.AreaRect
                 ca.PlotRect = RectangleF.FromLTRB(r.Left + left, r.Top + Font.Height + 4, r.Right - 6, r.Bottom - bottom)
                 If ca.PlotRect.Height < 1 OrElse ca.PlotRect.Width < 1 Then ca.PlotRect = New RectangleF(r.Location, New SizeF(1, 1))
                 ca.ScrollRect = New RectangleF(ca.PlotRect.Left, r.Bottom - sb, ca.PlotRect.Width, sb)
                 ca.ViewMin = ca.XMin : ca.ViewMax = ca.XMax
-                If ca.AxisX.ScaleView.IsZoomed Then
-                    Dim size As Double = Math.Min(ca.AxisX.ScaleView.Size, ca.XMax - ca.XMin)
+                If zoomed Then
+                    Dim size As Double = ca.AxisX.ScaleView.Size
                     ca.ViewMin = Math.Max(ca.XMin, Math.Min(ca.XMax - size, ca.AxisX.ScaleView.Position))
                     ca.ViewMax = ca.ViewMin + size
                 End If

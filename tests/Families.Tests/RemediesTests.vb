@@ -12,7 +12,7 @@ Public Class RemediesTests
     ''' case whose text holds the words afraid, sudden, anger, hurt, alone, hurry and restless.
     ''' </summary>
     Private Shared Sub LoadCase()
-        sAppPath = IO.Path.GetDirectoryName(GetType(frmRemedies).Assembly.Location) & IO.Path.DirectorySeparatorChar
+        sAppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         GetType(Form1).GetMethod("GetReference", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fm, Nothing)
         aSFamilyResults = {Found("Solanaceae", "afraid", "anger", "sudden"), Found("Compositae", "hurt", "alone"),
             Found("Natrum series", "alone"), Found("Snakes", "anger"), Found("Spiders", "hurry", "restless")}
@@ -32,10 +32,14 @@ Public Class RemediesTests
     ''' Opens the ranking for the case, as frmMiasms' Button1 does with the chosen miasm.
     ''' </summary>
     Private Shared Function OpenRanking(ByVal sMiasm As String) As frmRemedies
+        IO.File.AppendAllText("/tmp/helperH-log", "a" & vbLf)
         LoadCase()
+        IO.File.AppendAllText("/tmp/helperH-log", "b " & My.Application.Info.DirectoryPath & vbLf)
         Dim frm As New frmRemedies
+        IO.File.AppendAllText("/tmp/helperH-log", "c" & vbLf)
         frm.sMiasm = sMiasm
         frm.Show()
+        IO.File.AppendAllText("/tmp/helperH-log", "d" & vbLf)
         Return frm
     End Function
 
@@ -137,7 +141,7 @@ Public Class RemediesTests
 
     <Fact>
     Public Sub RemedyAnalysis_ShowsTheShippedPage()
-        sAppPath = IO.Path.GetDirectoryName(GetType(frmRemedies).Assembly.Location) & IO.Path.DirectorySeparatorChar
+        sAppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         Using frm As New frmRemedyAnalysis
             frm.sRemedyName = "Bell."
             frm.Show()

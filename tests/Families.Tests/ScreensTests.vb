@@ -39,7 +39,7 @@ Public Class ScreensTests
     End Function
 
     Private Shared Function Found(ByVal sName As String, ByVal ParamArray asWords() As String) As FamilyCtr
-        Dim r As New FamilyCtr With {.Word = sName, .aLinkWord = New ArrayList}
+        Dim r As New FamilyCtr With {.Word = sName, .nFactor = 1, .aLinkWord = New ArrayList}
         For Each s As String In asWords
             r.aLinkWord.Add(New MatchWord With {.sRoot = s, .sWord = s, .nCount = 1})
         Next
@@ -102,9 +102,39 @@ Public Class ScreensTests
     End Sub
 
     <Fact>
+    Public Sub Noise_SavedWordIsStoredLowerCase_AndTheAnalysisLeavesItOut()
+        Dim aOld As ArrayList = CType(sNoise.Clone, ArrayList)
+        LoadBase()
+        Try
+            sNoise.Clear()
+            Using dlg As New frmNoise
+                dlg.Show()
+                dlg.TextBox1.Text = "Anger"
+                GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg.ToolBar1, {New ToolBarButtonClickEventArgs(dlg.ToolBarButton2)})
+                Assert.Equal({"anger"}, dlg.lstNoise.Items.Cast(Of String)())
+            End Using
+            sNoise.Clear()
+            LoadNoise()
+            Assert.Equal({"anger"}, sNoise.Cast(Of String)())
+
+            Using frm As New Form1
+                GetType(Form1).GetField("bNoise", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, True)
+                frm.TextControl1.Text = "Sudden anger. Anger again."
+                GetType(Form1).GetMethod("AnalyseCase", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing)
+                Assert.Equal({"sudden"}, frm.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+            End Using
+        Finally
+            File.Delete(sDir & "NoiseSS.dat")
+            sNoise.Clear()
+            sNoise.AddRange(aOld)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Phrases_EachLineIsAButton_AndItsKeyInsertsIt()
+        sAppPath = sDir
         Using frm As New Form1
-            frm.Show()
+            frm.LoadMenuItems()
             Dim items As List(Of BaseItem) = frm.PhraseBar().Items.ToList()
             Assert.Equal("Alt + 1 Since childhood", items(2).Text)
             Assert.Equal("Ctrl + 0 Family history:", items(11).Text)
