@@ -540,8 +540,7 @@ Partial Public Class frmRemedies
         '
         'frmRemedies
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.CancelButton = Me.Button2
         Me.ClientSize = New System.Drawing.Size(1000, 680)
         Me.Controls.Add(Me.pnlLeadingRems)

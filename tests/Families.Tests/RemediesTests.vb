@@ -13,6 +13,7 @@ Public Class RemediesTests
     ''' </summary>
     Private Shared Sub LoadCase()
         sAppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
+        nLangNum = 1
         GetType(Form1).GetMethod("GetReference", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fm, Nothing)
         aSFamilyResults = {Found("Solanaceae", "afraid", "anger", "sudden"), Found("Compositae", "hurt", "alone"),
             Found("Natrum series", "alone"), Found("Snakes", "anger"), Found("Spiders", "hurry", "restless")}
@@ -32,14 +33,10 @@ Public Class RemediesTests
     ''' Opens the ranking for the case, as frmMiasms' Button1 does with the chosen miasm.
     ''' </summary>
     Private Shared Function OpenRanking(ByVal sMiasm As String) As frmRemedies
-        IO.File.AppendAllText("/tmp/helperH-log", "a" & vbLf)
         LoadCase()
-        IO.File.AppendAllText("/tmp/helperH-log", "b " & My.Application.Info.DirectoryPath & vbLf)
         Dim frm As New frmRemedies
-        IO.File.AppendAllText("/tmp/helperH-log", "c" & vbLf)
         frm.sMiasm = sMiasm
         frm.Show()
-        IO.File.AppendAllText("/tmp/helperH-log", "d" & vbLf)
         Return frm
     End Function
 
@@ -104,12 +101,10 @@ Public Class RemediesTests
             frm.ClientSize = New Size(1000, 280)
             ' Answers the Find dialog as a user would, once it is up.
             Dim answer As EventHandler = Sub(s, e)
-                                             For Each f As Form In Application.OpenForms
-                                                 If TypeOf f Is frmFind Then
-                                                     CType(f, frmFind).TextBox1.Text = "tub."
-                                                     CType(f, frmFind).Button1.PerformClick()
-                                                 End If
-                                             Next
+                                             Dim f As frmFind = Application.OpenForms.OfType(Of frmFind).FirstOrDefault
+                                             If f Is Nothing OrElse Not f.Visible Then Return
+                                             f.TextBox1.Text = "tub."
+                                             f.Button1.PerformClick()
                                          End Sub
             AddHandler Application.Idle, answer
             Try

@@ -26,6 +26,8 @@ Public Class StartTests
     Public Sub GetReference_FillsTheTablesFromTheShippedSample()
         Module1.sAppPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         Module1.nLangNum = 1
+        ' Without the native stand-in GetReference would stop in a message box; this fails instead.
+        Module1.Decrypt("", "", 0, 0, 0)
 
         GetType(Form1).GetMethod("GetReference", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Module1.fm, Nothing)
 
