@@ -52,6 +52,7 @@ Public Class RemediesTests
     Public Sub LeadingRemedies_RankEachRemedyOnceByScore_WithAndWithoutMiasms()
         Using frm As frmRemedies = OpenRanking("")
             Assert.True(frm.pnlLeadingRems.Visible)
+            Assert.Equal(-1, CInt(Field(frm, "nSearch")))
             ' Family words times the words of the remedy's miasm: Bell. 3 x 2, Tarent. 2 x 2, ...
             Assert.Equal({"Bell.", "Stram.", "Tarent.", "Col-r.", "Arn.", "Lach.", "Ferr.", "Nat-m.", "Tub."}, Names(frm, "aRemList"))
             frm.CheckBox6.Checked = True
