@@ -548,6 +548,7 @@ Partial Public Class frmRemedies
         Me.Controls.Add(Me.pnlByRemedyFreq)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel8)
+        Me.MinimumSize = New System.Drawing.Size(640, 280)
         Me.Name = "frmRemedies"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Remedy Analysis"
