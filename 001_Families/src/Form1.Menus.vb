@@ -53,6 +53,9 @@ Partial Public Class Form1
         ElseIf e.Control And e.KeyCode = System.Windows.Forms.Keys.Up Then
             MoveToLine(-1)
             e.Handled = True
+        ElseIf e.Alt Or e.Control Then
+            ' Alt, Ctrl and Ctrl + Alt with a digit insert a phrase.
+            PhraseKeyDown(e)
         End If
     End Sub
 

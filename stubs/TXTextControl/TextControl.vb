@@ -487,6 +487,7 @@ Namespace TXTextControl
 #Region "Print"
 
         Public Sub Print(ByVal documentName As String)
+            If Not PrinterReady() Then Exit Sub
             Using dlg As New PrintDialog()
                 dlg.Document = CreatePrintDocument(documentName)
                 If dlg.ShowDialog(FindForm()) = DialogResult.OK Then dlg.Document.Print()
@@ -494,11 +495,19 @@ Namespace TXTextControl
         End Sub
 
         Public Sub PrintPreview(ByVal documentName As String)
+            If Not PrinterReady() Then Exit Sub
             Using dlg As New PrintPreviewDialog()
                 dlg.Document = CreatePrintDocument(documentName)
                 dlg.ShowDialog(FindForm())
             End Using
         End Sub
+
+        ''' <summary>Printing and its preview need a printer; without one the user is told so.</summary>
+        Private Function PrinterReady() As Boolean
+            If PrinterSettings.InstalledPrinters.Count > 0 Then Return True
+            MessageBox.Show(FindForm(), "No printers are installed.", "Print", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return False
+        End Function
 
         ''' <summary>Prints the text page by page within the page size and margins.</summary>
         Private Function CreatePrintDocument(ByVal documentName As String) As PrintDocument
