@@ -42,6 +42,23 @@ Public Class AnalyseTests
         Return cht.ChartAreas(0).AxisX.CustomLabels.Select(Function(l) l.Text).ToArray
     End Function
 
+    ''' <summary>Runs work; the first form of type T that shows meanwhile is handed to look and closed.</summary>
+    Private Shared Sub WhileShown(Of T As Form)(ByVal look As Action(Of T), ByVal work As Action)
+        Dim bShown As Boolean
+        Using closer As New Timer With {.Interval = 50}
+            AddHandler closer.Tick, Sub()
+                                        Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                        If f Is Nothing OrElse bShown Then Return
+                                        bShown = True
+                                        look(f)
+                                        f.Close()
+                                    End Sub
+            closer.Start()
+            work()
+        End Using
+        Assert.True(bShown)
+    End Sub
+
     <Fact>
     Public Sub Analyse_FindsTheCaseWords_AndRanksFamiliesAndMiasms()
         Using frm As Form1 = NewCase(CASE_TEXT)
@@ -139,6 +156,37 @@ Public Class AnalyseTests
                 Assert.Equal({"Snakes"}, Labels(fKingdoms.chtAnimal))
                 Assert.Equal(0, fKingdoms.chtOther.Series.Count)
                 Assert.Equal("Plant Kingdom", fKingdoms.chtPlant.Controls(0).Text)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KingdomDisplay_OpensTheFamilyTheKingdomAndAllFamilies()
+        Using frm As Form1 = NewCase(CASE_TEXT)
+            Analyse(frm)
+            Using fKingdoms As New frmKingdomDisplay
+                fKingdoms.Show()
+                Dim sText As String = Nothing
+                Dim asList() As String = Nothing
+                ' A click on the first plant bar.
+                Dim cht = fKingdoms.chtPlant
+                Dim pt As Point = (From x In Enumerable.Range(0, cht.Width \ 4) From y In Enumerable.Range(0, cht.Height \ 4)
+                                   Let h = cht.HitTest(x * 4, y * 4) Where h.PointIndex = 0 Select New Point(x * 4, y * 4)).First
+                WhileShown(Of frmFamilyAnalysis)(Sub(f)
+                                                     sText = f.TextBox1.Text
+                                                     asList = f.ListBox1.Items.Cast(Of String).ToArray
+                                                 End Sub,
+                    Sub() GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cht, {New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)}))
+                Assert.Contains("Sudden violence and terror", sText)
+                Assert.Contains("anger (2)", sText)
+                Assert.Equal({"Remedies in family", "Bell.  Belladonna", "Col-r.  Color ruber", "Stram.  Stramonium"}, asList)
+
+                WhileShown(Of frmKingdomAnalysis)(Sub(f) asList = f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(si) si.Text))).ToArray,
+                    Sub() fKingdoms.LoadPopup("Plant"))
+                Assert.Equal({"Solanaceae|3|afraid, anger, sudden", "Compositae|2|hurt, alone"}, asList)
+
+                WhileShown(Of frmFamilies)(Sub(f) asList = Labels(f.Chart1), Sub() fKingdoms.Button1.PerformClick())
+                Assert.Equal({"Natrum series", "Snakes", "Compositae", "Solanaceae"}, asList)
             End Using
         End Using
     End Sub
