@@ -39,7 +39,7 @@ Public Class ToolbarHandler
         tbtn.Enabled = MainForm.CanRedo
     End Sub
     Public Sub ToolbarClickEventHandler(ByVal Index As Integer)
-        ' An index outside 0 to 11 matches no case and does nothing.
+        ' An index outside 0 to 13 matches no case and does nothing.
         Select Case Index
             Case 0
                 MainForm.FileNew()
@@ -65,6 +65,10 @@ Public Class ToolbarHandler
                 MainForm.Find()
             Case 11
                 MainForm.RTBColourText(0)
+            Case 12
+                MainForm.RTBColourText(1)
+            Case 13
+                MainForm.RTBColourText(2)
         End Select
     End Sub
 

@@ -31,7 +31,7 @@ Public Class StartTests
 
         GetType(Form1).GetMethod("GetReference", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Module1.fm, Nothing)
 
-        Assert.Equal({"a", "a", "m", "m", "o", "o", "p", "p"}, Module1.aSFamily.Select(Function(f) f.Kingdom).OrderBy(Function(k) k))
+        Assert.Equal({"A", "A", "M", "M", "O", "O", "P", "P"}, Module1.aSFamily.Select(Function(f) f.Kingdom).OrderBy(Function(k) k))
         Dim snakes As Module1.FamilyTable = Module1.aSFamily.Single(Function(f) f.FamilyID = 3001)
         Assert.Equal({"Snakes", "Schlangen", "Serpentes"}, snakes.FamilyName)
         Assert.True(snakes.Sankarans)
