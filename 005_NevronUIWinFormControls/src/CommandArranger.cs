@@ -35,7 +35,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Rows from the previous pass are always discarded, even for layouts that build none.
 			m_RowLayout.m_Rows.Clear();
 
-			switch(m_Parent.m_Layout)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow:
 					ArrangeHorizontalSingleRow();
@@ -60,7 +60,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void ArrangeHorizontalSingleRow()
 		{
-			ArrayList arr   = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, true);
+			ArrayList arr   = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
 			// Starts one pixel in, plus the 3D border horizontally and the plain border
 			// vertically.
@@ -70,13 +70,17 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Parent.m_bThreeDBorder)
 				x += m_Parent.m_ThreeDBorderSize;
 
-			if(m_Parent.m_bShowBorder)
+			if(m_Parent.m_bHasBorder)
 				y += m_Parent.m_BorderSize;
 
+			// The gripper takes the start of the row.
+			if(m_Parent.m_bShowGripper)
+				x += NCommandConstants.GRIPPER_SIZE;
+
 			// The overflow command is refreshed only while it is one of the parent's commands.
-			bool isVisible = this.m_Parent.m_Commands.Contains(this.m_Parent.m_OverflowCommand);
-			if(isVisible)
-				this.m_Parent.m_OverflowCommand.Update();
+			NPendantCommand pendant = this.m_Parent.m_Commands[LoadType.Pendant] as NPendantCommand;
+			if(pendant != null)
+				pendant.Update();
 
 			int iCount = arr.Count;
 			NCommand comm;
@@ -86,11 +90,11 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < iCount; i++)
 			{
 				comm = (NCommand)arr[i];
-				comm.m_Tag.m_bRowBreak = false;
-				if (comm.m_Tag.IsShown == false)
+				comm.m_VisualState.m_bRowBreak = false;
+				if (comm.m_VisualState.m_bVisible == false)
 					continue;
 
-				rc = comm.m_Tag.Bounds;
+				rc = comm.m_VisualState.m_Bounds;
 
 				// A group start adds a 6 pixel gap, even on the first command.
 				if(comm.Properties.BeginGroup)
@@ -107,7 +111,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void ArrangeVerticalMaxWidth()
 		{
-			ArrayList arr = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, true);
+			ArrayList arr = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
 			int x = 2;
 			int y = 2;
@@ -115,7 +119,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Parent.m_bThreeDBorder)
 				y += m_Parent.m_ThreeDBorderSize;
 
-			if(m_Parent.m_bShowBorder)
+			if(m_Parent.m_bHasBorder)
 				y += m_Parent.m_BorderSize;
 						
 			int iCount = arr.Count;
@@ -123,9 +127,9 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < iCount; i++)
 			{
 				NCommand comm = (NCommand)arr[i];
-				comm.m_Tag.m_bRowBreak = false;
+				comm.m_VisualState.m_bRowBreak = false;
 			    
-				Rectangle rc = comm.m_Tag.Bounds;
+				Rectangle rc = comm.m_VisualState.m_Bounds;
 				// The group gap is skipped for the first placed command.
 				if(comm.Properties.BeginGroup && k > 0)
 					y += 6;
@@ -138,7 +142,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void ArrangeVerticalSingleColumn()
 		{
-			ArrayList arr = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, true);
+			ArrayList arr = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
 			int x = 1;
 			int y = 1;
@@ -146,19 +150,24 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Parent.m_bThreeDBorder)
 				y += m_Parent.m_ThreeDBorderSize;
 
-			if(m_Parent.m_Commands.Contains(m_Parent.m_OverflowCommand))
-				this.m_Parent.m_OverflowCommand.Update();
+			// The gripper takes the top of the column.
+			if(m_Parent.m_bShowGripper)
+				y += NCommandConstants.GRIPPER_SIZE;
+
+			NPendantCommand pendant = m_Parent.m_Commands[LoadType.Pendant] as NPendantCommand;
+			if(pendant != null)
+				pendant.Update();
 			
 			int iCount = arr.Count;
 			int k = 0;
 			for(int i = 0; i < iCount; i++)
 			{
 				NCommand comm = (NCommand)arr[i];
-				comm.m_Tag.m_bRowBreak = false;
-				if (comm.m_Tag.Visible == false)
+				comm.m_VisualState.m_bRowBreak = false;
+				if (comm.m_VisualState.m_bVisible == false)
 					continue;
 
-				Rectangle rc = comm.m_Tag.Bounds;
+				Rectangle rc = comm.m_VisualState.m_Bounds;
 				
 				// Each command is centred horizontally in the parent.
 				x = (m_Parent.Width - rc.Width) / 2;
@@ -174,7 +183,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void ArrangeHorizontalWrapping(int iMaxWidth)
 		{
-			ArrayList arr = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, false);
+			ArrayList arr = m_Parent.m_Commands.GetCommands(LoadType.Default, false);
 
 			m_RowLayout.Reset();
 
@@ -188,7 +197,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Arrange rows
 			int count = m_RowLayout.m_Rows.Count;
 			for(int i = 0; i < count; i++)
-				((CommandRow)(m_RowLayout.m_Rows[i])).Arrange();
+				((NCommandRow)(m_RowLayout.m_Rows[i])).Arrange();
 
 			// Control host commands end at the origin after wrapping.
 			ResetControlHostLocations();
@@ -196,7 +205,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void ArrangeVerticalWrapping(int maxHeight)
 		{
-			ArrayList arr = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, false);
+			ArrayList arr = m_Parent.m_Commands.GetCommands(LoadType.Default, false);
 			
 			m_RowLayout.Reset();
 
@@ -209,7 +218,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Arrange rows
 			int count = m_RowLayout.m_Rows.Count;
 			for(int i = 0; i < count; i++)
-				((CommandRow)(m_RowLayout.m_Rows[i])).Arrange();
+				((NCommandRow)(m_RowLayout.m_Rows[i])).Arrange();
 
 			ResetControlHostLocations();
 		}
@@ -221,12 +230,12 @@ namespace Nevron.UI.WinForm.Controls
 			Size sz;
 			// At least m_CommandWidth wide, otherwise the parent width minus a 6 pixel margin;
 			// e.g. width 100 gives 94.
-			int nMaxWidth = Math.Max(m_Parent.Width - 6, m_Parent.m_CommandWidth);
+			int nMaxWidth = Math.Max(m_Parent.Width - 6, m_Parent.m_iMaxCommandWidth);
 
 			for(int i = 0; i < iCount; i++)
 			{
 				comm = m_Parent.m_Commands[i];
-				sz = comm.m_Tag.Bounds.Size;
+				sz = comm.m_VisualState.m_Bounds.Size;
 				sz.Width = nMaxWidth;
 				comm.SetSize(sz);
 			}
@@ -240,6 +249,8 @@ namespace Nevron.UI.WinForm.Controls
 			int left = 1;
 			if(m_Parent.m_bThreeDBorder)
 				left += m_Parent.m_ThreeDBorderSize;
+			if(m_Parent.m_bShowGripper)
+				left += NCommandConstants.GRIPPER_SIZE;
 
 			int right = left;
 
@@ -249,19 +260,19 @@ namespace Nevron.UI.WinForm.Controls
 			maxWidth = Math.Max(maxWidth, m_MaxCommandWidth);
 
 			// Create rows
-			CommandRow row = new CommandRow(this);
+			NCommandRow row = new NCommandRow(this);
 			m_RowLayout.m_Rows.Add(row);
 			int width, count = commands.Count;
 			Rectangle rc;
 			for(int i = 0; i < count; i++)
 			{
 				NCommand comm = (NCommand)commands[i];
-				comm.m_Tag.m_bRowBreak = false;
+				comm.m_VisualState.m_bRowBreak = false;
 
-				if (comm.m_Tag.IsShown == false)
+				if (comm.m_VisualState.m_bVisible == false)
 					continue;
 
-				rc = comm.m_Tag.Bounds;
+				rc = comm.m_VisualState.m_Bounds;
 				// Width the row would reach with this command plus one pixel, including a 6 pixel
 				// group gap after the first command.
 				width = right + rc.Width + 1;
@@ -273,9 +284,9 @@ namespace Nevron.UI.WinForm.Controls
 				if (width > maxWidth)
 				{
 					right = left + rc.Width;
-					comm.m_Tag.m_bRowBreak = true;
+					comm.m_VisualState.m_bRowBreak = true;
 
-					row = new CommandRow(this);
+					row = new NCommandRow(this);
 					m_RowLayout.m_Rows.Add(row);
 				}
 				else
@@ -297,6 +308,8 @@ namespace Nevron.UI.WinForm.Controls
 			int up = 3;
 			if(m_Parent.m_bThreeDBorder)
 				up += m_Parent.m_ThreeDBorderSize;
+			if(m_Parent.m_bShowGripper)
+				up += NCommandConstants.GRIPPER_SIZE;
 
 			int down = up;
 
@@ -305,19 +318,19 @@ namespace Nevron.UI.WinForm.Controls
 			maxHeight = Math.Max(maxHeight, m_MaxCommandHeight);
 
 			// Create rows
-			CommandRow row = new CommandRow(this);
+			NCommandRow row = new NCommandRow(this);
 			m_RowLayout.m_Rows.Add(row);
 			int height, count = commands.Count;
 			Rectangle rc;
 			for(int i = 0; i < count; i++)
 			{
 				NCommand comm = (NCommand)commands[i];
-				comm.m_Tag.m_bRowBreak = false;
+				comm.m_VisualState.m_bRowBreak = false;
 
-				if (comm.m_Tag.IsShown == false)
+				if (comm.m_VisualState.m_bVisible == false)
 					continue;
 
-				rc = comm.m_Tag.Bounds;
+				rc = comm.m_VisualState.m_Bounds;
 				height = down + rc.Height + 1;
 				if (comm.Properties.BeginGroup && i > 0)
 					height += 6;
@@ -325,9 +338,9 @@ namespace Nevron.UI.WinForm.Controls
 				if (height > maxHeight)
 				{
 					down = up + rc.Height;
-					comm.m_Tag.m_bRowBreak = true;	
+					comm.m_VisualState.m_bRowBreak = true;	
 
-					row = new CommandRow(this);
+					row = new NCommandRow(this);
 					m_RowLayout.m_Rows.Add(row);
 				}
 				else
@@ -343,7 +356,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void ResetControlHostLocations()
 		{
-			ArrayList cc = m_Parent.m_Commands.GetCommands(CommandTypeFlags.ControlHost, false);
+			ArrayList cc = m_Parent.m_Commands.GetCommands(LoadType.ControlHost, false);
 			foreach(NCommand comm in cc)
 				comm.SetLocation(Point.Empty);
 		}
@@ -355,16 +368,16 @@ namespace Nevron.UI.WinForm.Controls
 		internal Size GetPrefferedSize()
 		{
 			// arrange wrapping commands
-			if (IsWrapping(m_Parent.m_Layout))
+			if (IsWrapping(m_Parent.m_CommandLayout))
 				return GetWrappingSize();
 
-			ArrayList arr = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, true);
+			ArrayList arr = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
 			// arrange all other commands
 			if(arr.Count == 0)
 				return Size.Empty;
 
-			switch (m_Parent.m_Layout)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow:
 					return GetHorizontalSingleRowSize(arr);
@@ -387,9 +400,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Size sz = new Size(0, 0);
 
-			foreach(CommandRow row in m_RowLayout.m_Rows)
+			foreach(NCommandRow row in m_RowLayout.m_Rows)
 			{
-				switch (m_Parent.m_Layout)
+				switch (m_Parent.m_CommandLayout)
 				{
 					case CommandLayout.HorizontalWrapping:
 						sz.Width  = Math.Max(sz.Width, row.m_Size.Width);
@@ -421,11 +434,11 @@ namespace Nevron.UI.WinForm.Controls
 					continue;
 
                 // A control host that is neither shown nor detached takes no space.
-                if(comm.TypeFlags == CommandTypeFlags.ControlHost && 
-				   comm.m_Tag.IsShown == false && comm.m_Tag.Detached == false)
+                if(comm.m_Kind == LoadType.ControlHost && 
+				   comm.m_VisualState.m_bVisible == false)
                     continue;
 
-                rc  = comm.m_Tag.Bounds;
+                rc  = comm.m_VisualState.m_Bounds;
 
                 w += rc.Width;
                 h = Math.Max(rc.Height, h);
@@ -452,14 +465,14 @@ namespace Nevron.UI.WinForm.Controls
 				if (comm.Properties.m_bVisible == false)
 					continue;
 
-				if(comm.TypeFlags == CommandTypeFlags.ControlHost && 
-				   comm.m_Tag.IsShown == false && comm.m_Tag.Detached == false)
+				if(comm.m_Kind == LoadType.ControlHost && 
+				   comm.m_VisualState.m_bVisible == false)
                     continue;
 			    
-                rc  = comm.m_Tag.Bounds;
+                rc  = comm.m_VisualState.m_Bounds;
 
                 // Width is always the parent's command width, not each command's.
-                w = m_Parent.m_CommandWidth;
+                w = m_Parent.m_iMaxCommandWidth;
                 h += rc.Height;
                 if(comm.Properties.BeginGroup)
                 {
@@ -491,11 +504,11 @@ namespace Nevron.UI.WinForm.Controls
 				if (comm.Properties.m_bVisible == false)
 					continue;
 
-                if(comm.TypeFlags == CommandTypeFlags.ControlHost && 
-				   comm.m_Tag.IsShown == false && comm.m_Tag.Detached == false)
+                if(comm.m_Kind == LoadType.ControlHost && 
+				   comm.m_VisualState.m_bVisible == false)
                     continue;
 			    
-                rc  = comm.m_Tag.Bounds;
+                rc  = comm.m_VisualState.m_Bounds;
 
                 height += rc.Height;
                 width = Math.Max(rc.Width, width);
@@ -509,12 +522,12 @@ namespace Nevron.UI.WinForm.Controls
 		internal void ExtraArrange(bool horizontal)
 		{
 			Rectangle rc;
-            CommandTypeFlags type = CommandTypeFlags.Normal;
+            LoadType type = LoadType.Normal;
 
 			// When horizontal, control hosts count toward the widest command.
 			bool detached = horizontal;
 			if(detached)
-				type |= CommandTypeFlags.ControlHost;
+				type |= LoadType.ControlHost;
 			
 			int iCount = m_Parent.m_Commands.Count;
 			m_MaxCommandWidth = 0;
@@ -522,13 +535,13 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				NCommand comm = m_Parent.m_Commands[i];
 				
-				if(comm.m_Tag.IsShown == false)
+				if(comm.m_VisualState.m_bVisible == false)
 					continue;
 				
-				if((comm.TypeFlags & type) == 0)
+				if((comm.m_Kind & type) == 0)
 					continue;
 
-				rc = comm.m_Tag.Bounds;
+				rc = comm.m_VisualState.m_Bounds;
 
 				m_MaxCommandWidth = Math.Max(m_MaxCommandWidth, rc.Width);
 			}
@@ -537,7 +550,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void MeasureMaxCommandHeight(bool detached)
 		{
 			Rectangle rc;
-            CommandTypeFlags type = CommandTypeFlags.Default;
+            LoadType type = LoadType.Default;
 			
 			int iCount = m_Parent.m_Commands.Count;
 			m_MaxCommandHeight = 0;
@@ -545,16 +558,16 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				NCommand comm = m_Parent.m_Commands[i];
 				
-				if(comm.m_Tag.IsShown == false)
+				if(comm.m_VisualState.m_bVisible == false)
 					continue;
 				
-				if(comm.TypeFlags == CommandTypeFlags.ControlHost && detached == false)
+				if(comm.m_Kind == LoadType.ControlHost && detached == false)
 					continue;
 				
-				if((comm.TypeFlags & type) == 0)
+				if((comm.m_Kind & type) == 0)
 					continue;
 				
-				rc = comm.m_Tag.Bounds;
+				rc = comm.m_VisualState.m_Bounds;
 				
 				m_MaxCommandHeight = Math.Max(m_MaxCommandHeight, rc.Height);
 			}
@@ -577,7 +590,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				comm = m_Parent.m_Commands[i];
 
-				rc1 = comm.m_Tag.Bounds;
+				rc1 = comm.m_VisualState.m_Bounds;
 				rowheight += rc1.Height;
 				
 				if(comm.Properties.BeginGroup)
@@ -599,7 +612,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool SetRowCount(int rows)
 		{
 			int rc = m_RowLayout.m_Rows.Count;
-			ArrayList arr = m_Parent.m_Commands.GetCommands(CommandTypeFlags.Default, false);
+			ArrayList arr = m_Parent.m_Commands.GetCommands(LoadType.Default, false);
 			if(rows > arr.Count || rows <= 0 || rows == rc)
 				return false;
 
@@ -688,10 +701,10 @@ namespace Nevron.UI.WinForm.Controls
 				m_CommandsPerRow = count / m_RowCount;
 
 				for(int i = 0; i < m_RowCount; i++)
-					m_RowLayout.m_Rows.Add(new CommandRow(this));
+					m_RowLayout.m_Rows.Add(new NCommandRow(this));
 
 				int row = 0;
-				CommandRow o = m_RowLayout.m_Rows[row] as CommandRow;
+				NCommandRow o = m_RowLayout.m_Rows[row] as NCommandRow;
 			
 				for (int i = 0; i < arr.Count; i++)
 				{
@@ -699,7 +712,7 @@ namespace Nevron.UI.WinForm.Controls
 					{
 						row++;
 						if(row < m_RowCount)
-							o = m_RowLayout.m_Rows[row] as CommandRow;
+							o = m_RowLayout.m_Rows[row] as NCommandRow;
 					}
 			 
 					o.m_Commands.Add(arr[i]);
@@ -711,12 +724,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Returns null when the command is in no row.
 		/// </summary>
-		internal CommandRow FindRow(NCommand comm)
+		internal NCommandRow FindRow(NCommand comm)
 		{
 			int count = m_RowLayout.m_Rows.Count;
 			for(int i = 0; i < count; i++)
 			{
-				CommandRow row = (CommandRow)m_RowLayout.m_Rows[i];
+				NCommandRow row = (NCommandRow)m_RowLayout.m_Rows[i];
 				if(row.m_Commands.Contains(comm))
 					return row;
 			}

@@ -26,9 +26,9 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override void ArrangeHorizontalWrapping(int iMaxWidth)
 		{
 			NCommandPane pane = m_Parent as NCommandPane;
-			int x = pane.m_rcBorders.Left;
+			int x = pane.m_physMargin.Left;
 			int xStart = x;
-            int y = pane.m_rcBorders.Top + 1;
+            int y = pane.m_physMargin.Top + 1;
 
 			ExtraArrange(true);
 			int maxWidth = m_MaxCommandWidth;
@@ -41,13 +41,13 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < m_Parent.m_Commands.Count; i++)
 			{
 				NCommand comm = m_Parent.m_Commands[i];
-				if(comm.m_Tag.IsShown == false)
+				if(comm.m_VisualState.m_bVisible == false)
 					continue;
 
-				comm.m_Tag.m_bRowBreak = false;
+				comm.m_VisualState.m_bRowBreak = false;
 
-				rc = comm.m_Tag.Bounds;
-				right = x + rc.Width + pane.m_rcBorders.Right;
+				rc = comm.m_VisualState.m_Bounds;
+				right = x + rc.Width + pane.m_physMargin.Right;
 				if (right > maxWidth)
 				{
 					x = xStart;
@@ -57,13 +57,13 @@ namespace Nevron.UI.WinForm.Controls
 						// The new row starts at the bottom of the command at index k - 1, k
 						// counting shown commands.
 						NCommand com = m_Parent.m_Commands[k - 1];
-						y = com.m_Tag.Bounds.Bottom;
-						comm.m_Tag.m_bRowBreak = true;
+						y = com.m_VisualState.m_Bounds.Bottom;
+						comm.m_VisualState.m_bRowBreak = true;
 					}
 				}
 
 				// No group gap at the start of a wrapped row.
-				if(comm.Properties.BeginGroup && comm.m_Tag.m_bRowBreak == false)
+				if(comm.Properties.BeginGroup && comm.m_VisualState.m_bRowBreak == false)
 					x += 6;
 
 				comm.SetLocation(new Point (x, y));
@@ -79,7 +79,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal void ArrangeColors()
 		{
             NCommandPane pane = m_Parent as NCommandPane;
-            Size colrSz = pane.m_cellSize;
+            Size colrSz = pane.m_iMinCommandParentSize;
             int row = 0;
             int cpr = 7;
 	        int left_count = 7;
@@ -96,9 +96,9 @@ namespace Nevron.UI.WinForm.Controls
             float oa       = heighto2 / (float)Math.Sqrt(3);
 
             // Centres the first 7-cell row in the pane.
-            int xStart = (int)Math.Round(((pane.Width - (7 * colrSz.Width)) / 2f) + pane.m_rcBorders.Left + (int)Math.Round(aa / 2));
+            int xStart = (int)Math.Round(((pane.Width - (7 * colrSz.Width)) / 2f) + pane.m_physMargin.Left + (int)Math.Round(aa / 2));
             int x = xStart;
-            int y = pane.m_rcBorders.Top;
+            int y = pane.m_physMargin.Top;
 			int dx   = (int)Math.Round(colrSz.Width - aa / 2);
             int dy   = (int)Math.Round(colrSz.Height - oa);
 
@@ -110,7 +110,7 @@ namespace Nevron.UI.WinForm.Controls
                     break;
 
                 comm = m_Parent.m_Commands[i];
-                Rectangle rc = comm.m_Tag.Bounds;
+                Rectangle rc = comm.m_VisualState.m_Bounds;
                 location.X = x;
                 location.Y = y;
                 comm.SetLocation(location);
@@ -148,7 +148,7 @@ namespace Nevron.UI.WinForm.Controls
                     return;
 
                 comm = m_Parent.m_Commands[i];
-                Rectangle rc = comm.m_Tag.Bounds;
+                Rectangle rc = comm.m_VisualState.m_Bounds;
                 location.X = x;
                 location.Y = y;
                 comm.SetLocation(location);

@@ -117,26 +117,26 @@ namespace Nevron.UI.WinForm.Controls
 
 				// A band that is not in this panel bar belongs to another control, so it is left
 				// untouched.
-				if(!panelBar.l1IlIl1l1.Contains(band))
+				if(!panelBar.m_Bands.Contains(band))
 					return;
 
 				// Wraps the removal in changing/changed notifications so the designer records the
 				// edit for undo and marks the form as modified.
 				changeService.OnComponentChanging(panelBar, null);
-				panelBar.l1IlIl1l1.Remove(band);
+				panelBar.m_Bands.Remove(band);
 				changeService.OnComponentChanged(panelBar, null, null, null);
 			}
 			else if(e.Component == panelBar)
 			{
 				// Walks from the last band down, so removing an entry never shifts the index of
 				// one still to be visited; an empty collection skips the loop.
-				for(int i = panelBar.l1IlIl1l1.Count - 1; i >= 0; i--)
+				for(int i = panelBar.m_Bands.Count - 1; i >= 0; i--)
 				{
-					NBand band = panelBar.l1IlIl1l1[i] as NBand;
+					NBand band = panelBar.m_Bands[i] as NBand;
 
 					changeService.OnComponentChanging(panelBar, null);
 
-					panelBar.l1IlIl1l1.Remove(band);
+					panelBar.m_Bands.Remove(band);
 
 					// Each band is destroyed as well as removed, so deleting the panel bar also
 					// deletes its bands from the design surface.
@@ -186,8 +186,8 @@ namespace Nevron.UI.WinForm.Controls
 			tabControl.Init();
 			// Clicking a tab on the design surface is routed to OnTabStripMouseDown, which selects
 			// the matching tab page.
-			tabControl.l1ll11111I.l1lllIII1l.MouseDown += new MouseEventHandler(OnTabStripMouseDown);
-			tabControl.l1ll11111I.l1lllIII1l.l11I11Ill = true;
+			tabControl.m_TabStripHost.m_TabStrip.MouseDown += new MouseEventHandler(OnTabStripMouseDown);
+			tabControl.m_TabStripHost.m_TabStrip.m_bDesignTime = true;
 
 			selectionService = (ISelectionService)this.GetService(typeof(ISelectionService));
 			// Unlike the panel bar designer, the services here are used without null checks, so
@@ -224,27 +224,27 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle rect;
 
-			foreach(NTab tab in this.tabControl.l1ll11111I.l1lllIII1l.lIlIllIII)
+			foreach(NTab tab in this.tabControl.m_TabStripHost.m_TabStrip.m_Tabs)
 			{
 				// Tab bounds are in tab strip coordinates and the point is in screen coordinates,
 				// so each bound is converted to screen before testing.
-				rect = this.tabControl.l1ll11111I.l1lllIII1l.RectangleToScreen(tab.l111111I1);
+				rect = this.tabControl.m_TabStripHost.m_TabStrip.RectangleToScreen(tab.m_Bounds);
 
 				if (rect.Contains(point)==true)
 					return true;
 			}
 
-			rect = this.tabControl.l1ll11111I.l1ll1l1IlI.RectangleToScreen(this.tabControl.l1ll11111I.l11lI1ll.Bounds);
+			rect = this.tabControl.m_TabStripHost.m_ButtonPanel.RectangleToScreen(this.tabControl.m_TabStripHost.m_CloseButton.Bounds);
 
 			if (rect.Contains(point)==true)
 				return true;
 
-			rect = this.tabControl.l1ll11111I.l1ll1l1IlI.RectangleToScreen(this.tabControl.l1ll11111I.l1I11ll11.Bounds);
+			rect = this.tabControl.m_TabStripHost.m_ButtonPanel.RectangleToScreen(this.tabControl.m_TabStripHost.m_ScrollLeftButton.Bounds);
 
 			if (rect.Contains(point)==true)
 				return true;
 
-			rect = this.tabControl.l1ll11111I.l1ll1l1IlI.RectangleToScreen(this.tabControl.l1ll11111I.lIl1ll11.Bounds);
+			rect = this.tabControl.m_TabStripHost.m_ButtonPanel.RectangleToScreen(this.tabControl.m_TabStripHost.m_ScrollRightButton.Bounds);
 
 			if (rect.Contains(point)==true)
 				return true;
@@ -288,10 +288,10 @@ namespace Nevron.UI.WinForm.Controls
 			if(e.Component is NTabPage)
 			{
 				NTabPage tab = e.Component as NTabPage;
-				if(tabControl.lI1I11l1.Contains(tab))
+				if(tabControl.m_TabPages.Contains(tab))
 				{
 					changeService.OnComponentChanging(tabControl, null);
-					tabControl.lI1I11l1.Remove(tab);
+					tabControl.m_TabPages.Remove(tab);
 					changeService.OnComponentChanged(tabControl, null, null, null);
 				}
 				
@@ -302,13 +302,13 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Iterates backwards so that removing a page never shifts the index of a page
 				// still to be visited.
-				for(int i = tabControl.lI1I11l1.Count - 1; i >= 0; i--)
+				for(int i = tabControl.m_TabPages.Count - 1; i >= 0; i--)
 				{
-					NTabPage tab = tabControl.lI1I11l1[i];
+					NTabPage tab = tabControl.m_TabPages[i];
 
 					changeService.OnComponentChanging(tabControl, null);
 
-					tabControl.lI1I11l1.Remove(tab);
+					tabControl.m_TabPages.Remove(tab);
 					// Unlike the panel bar, there is no null check on designerHost here; each page
 					// is destroyed along with the tab control.
 					designerHost.DestroyComponent(tab);
@@ -361,9 +361,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Uses the strip's current tab at the time of the click, and the page attached to that
 			// tab becomes the only selected component.
-			NTab tab = tabStrip.l1IIlII1;
+			NTab tab = tabStrip.m_SelectedTab;
 
-			NTabPage tabPage = tab.l1IllIl11 as NTabPage;
+			NTabPage tabPage = tab.m_Param as NTabPage;
 
 			ArrayList selection = new ArrayList();
 
@@ -451,7 +451,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// Class used to modify the design time behavior of NTabStrip
 	/// <see cref="Nevron.UI.WinForm.Controls.NTabStrip"/>
 	/// </summary>
-	internal class NTabStripDesigner : l1lllIIlll
+	internal class NTabStripDesigner : NCommandControlDesigner
 	{
 		#region Predefines
 		#endregion
@@ -474,18 +474,18 @@ namespace Nevron.UI.WinForm.Controls
 				// alignment only horizontally; the extra flag turns resizing off entirely.
 				SelectionRules result = SelectionRules.Visible | SelectionRules.Moveable;
 
-				switch(tabStrip.lI1II1l1l)
+				switch(tabStrip.m_TabAlign)
 				{
 					case TabAlign.Left:
 					case TabAlign.Right:
 					{
-						if(!tabStrip.l1lllI11)
+						if(!tabStrip.m_bAutoSize)
 							result |= SelectionRules.TopSizeable | SelectionRules.BottomSizeable;
 						break;
 					}
 					default:
 					{
-						if(!tabStrip.l1lllI11)
+						if(!tabStrip.m_bAutoSize)
 							result |= SelectionRules.RightSizeable | SelectionRules.LeftSizeable;
 						break;
 					}
@@ -534,7 +534,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// Class used to modify the design time behavior of NToolbar
 	/// <see cref="Nevron.UI.WinForm.Controls.NToolbar"/>
 	/// </summary>
-	internal class NToolbarDesigner : l1lllIIlll
+	internal class NToolbarControlDesigner : NCommandControlDesigner
 	{
 		#region Predefines
 		#endregion
@@ -556,7 +556,7 @@ namespace Nevron.UI.WinForm.Controls
 					return base.AssociatedComponents;
 				}
 
-				return toolbar.l11lIl1lI; 
+				return toolbar.m_Commands; 
 			}
 		}
 		public override Control Control
@@ -642,7 +642,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Only a point over a command goes to the toolbar; the rest of its area keeps the
 			// normal designer behaviour for selecting and dragging.
-			NCommand command = toolbar.l11lIl1lI[localPoint];
+			NCommand command = toolbar.m_Commands[localPoint];
 
 			return (command != null);
 		}		
@@ -679,7 +679,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The command is created through the host so it is sited and serialized with the form
 			// before it is added to the toolbar.
 			NCommand command = designerHost.CreateComponent(typeof(NCommand)) as NCommand;
-			toolbar.l11lIl1lI.Add(command);
+			toolbar.m_Commands.Add(command);
 			changeService.OnComponentChanged(toolbar, null, null, null);
 
 			transaction.Commit();
@@ -696,7 +696,7 @@ namespace Nevron.UI.WinForm.Controls
 			IComponentChangeService changeService = GetService(typeof(IComponentChangeService)) as IComponentChangeService;
 			changeService.OnComponentChanging(toolbar, null);
 			NComboBoxCommand command = designerHost.CreateComponent(typeof(NComboBoxCommand)) as NComboBoxCommand;
-			toolbar.l11lIl1lI.Add(command);
+			toolbar.m_Commands.Add(command);
 			changeService.OnComponentChanged(toolbar, null, null, null);
 
 			transaction.Commit();
@@ -729,10 +729,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Clears the edit state and repaints only the command's area of its parent, with child
 			// controls included, so the editing visuals go away.
-			editedCommand.l1ll111IIl = false;
+			editedCommand.m_bSelected = false;
 
 			if(editedCommand.m_Parent != null)
-				editedCommand.m_Parent.Invalidate(editedCommand.lIlII1IlI.l111111I1, true);
+				editedCommand.m_Parent.Invalidate(editedCommand.m_VisualState.m_Bounds, true);
 
 			editedCommand = null;
 		}

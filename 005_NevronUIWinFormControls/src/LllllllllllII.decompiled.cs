@@ -74,7 +74,7 @@ protected override void DrawBorder(Graphics g, NTabStripRenderer renderer, Recta
 protected override void UpdateFirstTabOffset()
 {
     // The first tab sits 2 pixels in for standard tabs, 6 for document tabs and 0 for buttons.
-    switch (this.l1l1lIllI)
+    switch (this.m_TabStyle)
     {
         case TabStyle.Standard:
             this.m_iFirstTabOffset = 2;
@@ -164,7 +164,7 @@ public Size GetPrefferedTabsSize()
     int count = this.m_Tabs.Count;
     for (int i = 0; i < count; i++)
     {
-        Rectangle bounds = this.m_Tabs[i].l11ll1I1l;
+        Rectangle bounds = this.m_Tabs[i].m_ContentBounds;
         switch (this.m_Info.Align)
         {
             case TabAlign.Top:
@@ -204,6 +204,20 @@ public Size GetPrefferedTabsSize()
     return new Size(num, num2);
 }
 
+/// <summary>
+/// The tabs' current extents summed along both axes; the shrink code reads the axis of the strip.
+/// </summary>
+internal Size GetTabsSize()
+{
+    Size size = Size.Empty;
+    foreach (NTab tab in this.m_Tabs)
+    {
+        size.Width += tab.m_Bounds.Width;
+        size.Height += tab.m_Bounds.Height;
+    }
+    return size;
+}
+
 internal void UpdateTabSizes()
 {
     int count = this.m_Tabs.Count;
@@ -218,15 +232,15 @@ internal void UpdateTabSizes()
         {
             case TabAlign.Top:
             case TabAlign.Bottom:
-                tab.l111111I1.Height = this.m_iTabHeight;
-                this.m_PrefferedSize.Width += tab.l111111I1.Width;
+                tab.m_Bounds.Height = this.m_iTabHeight;
+                this.m_PrefferedSize.Width += tab.m_Bounds.Width;
                 this.m_PrefferedSize.Height = this.m_iTabHeight;
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.l111111I1.Width = this.m_iTabWidth;
+                tab.m_Bounds.Width = this.m_iTabWidth;
                 this.m_PrefferedSize.Width = this.m_iTabWidth;
-                this.m_PrefferedSize.Height += tab.l111111I1.Height;
+                this.m_PrefferedSize.Height += tab.m_Bounds.Height;
                 break;
         }
     }
@@ -252,17 +266,17 @@ internal void LayoutStandard()
         {
             case TabAlign.Top:
             case TabAlign.Bottom:
-                tab.l111111I1.X = firstTabOffset;
+                tab.m_Bounds.X = firstTabOffset;
                 // Bottom and right strips start at 0 on the cross axis, while top and left strips
                 // are pushed in by the selected-tab offset.
-                tab.l111111I1.Y = (this.m_Info.Align == TabAlign.Bottom) ? 0: selectedTabOffset;
-                firstTabOffset += (tab.l111111I1.Width + space);
+                tab.m_Bounds.Y = (this.m_Info.Align == TabAlign.Bottom) ? 0: selectedTabOffset;
+                firstTabOffset += (tab.m_Bounds.Width + space);
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.l111111I1.Y = num2;
-                tab.l111111I1.X = (this.m_Info.Align == TabAlign.Left) ? selectedTabOffset : 0;
-                num2 += (tab.l111111I1.Height + space);
+                tab.m_Bounds.Y = num2;
+                tab.m_Bounds.X = (this.m_Info.Align == TabAlign.Left) ? selectedTabOffset : 0;
+                num2 += (tab.m_Bounds.Height + space);
                 break;
         }
     }
@@ -280,17 +294,17 @@ internal void LayoutButtons()
         {
             case TabAlign.Top:
             case TabAlign.Bottom:
-                tab.l111111I1.X = firstTabOffset;
+                tab.m_Bounds.X = firstTabOffset;
                 // Buttons use fixed insets, 1 on the near side and 3 on the far side, with a
                 // 5-pixel gap between buttons.
-                tab.l111111I1.Y = (this.m_Info.Align == TabAlign.Bottom) ? 3: 1;
-                firstTabOffset += (tab.l111111I1.Width + 5);
+                tab.m_Bounds.Y = (this.m_Info.Align == TabAlign.Bottom) ? 3: 1;
+                firstTabOffset += (tab.m_Bounds.Width + 5);
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.l111111I1.Y = num2;
-                tab.l111111I1.X = (this.m_Info.Align == TabAlign.Left) ? 1: 3;
-                num2 += (tab.l111111I1.Height + 5);
+                tab.m_Bounds.Y = num2;
+                tab.m_Bounds.X = (this.m_Info.Align == TabAlign.Left) ? 1: 3;
+                num2 += (tab.m_Bounds.Height + 5);
                 break;
         }
     }
@@ -311,17 +325,17 @@ internal void LayoutMultiDocument()
         {
             case TabAlign.Top:
             case TabAlign.Bottom:
-                tab.l111111I1.X = firstTabOffset;
-                tab.l111111I1.Y = (this.m_Info.Align == TabAlign.Top) ? m_iTabBorderPadding: 0;
+                tab.m_Bounds.X = firstTabOffset;
+                tab.m_Bounds.Y = (this.m_Info.Align == TabAlign.Top) ? m_iTabBorderPadding: 0;
                 // Document tabs sit flush with no gap between them, which matches the zero spacing
                 // added for MultiDocument in GetPrefferedTabsSize.
-                firstTabOffset += tab.l111111I1.Width;
+                firstTabOffset += tab.m_Bounds.Width;
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.l111111I1.Y = num2;
-                tab.l111111I1.X = (this.m_Info.Align == TabAlign.Left) ? m_iTabBorderPadding: 0;
-                num2 += tab.l111111I1.Height;
+                tab.m_Bounds.Y = num2;
+                tab.m_Bounds.X = (this.m_Info.Align == TabAlign.Left) ? m_iTabBorderPadding: 0;
+                num2 += tab.m_Bounds.Height;
                 break;
         }
     }
@@ -418,7 +432,7 @@ internal void ShrinkHorizontal(NTabShrinkInfo info)
     for (int i = 0; i < count; i++)
     {
         NTab tab = this.m_Tabs[i];
-        int num4 = tab.l111111I1.Width;
+        int num4 = tab.m_Bounds.Width;
         // CurrentSize comes from GetTabsSize; if it is zero the float division gives NaN or
         // infinity, and the int cast of that result is not meaningful.
         float num5 = ((float) num4) / ((float) info.CurrentSize);
@@ -426,12 +440,12 @@ internal void ShrinkHorizontal(NTabShrinkInfo info)
         // -7 and the tabs may still overrun the target by up to one pixel each.
         int num6 = (int) Math.Ceiling((double) (num5 * num2));
         num4 += num6;
-        // A tab never grows past the width held in l11ll1I1l, so a positive gap cannot stretch
+        // A tab never grows past the width held in m_ContentBounds, so a positive gap cannot stretch
         // tabs beyond that width.
-        num4 = Math.Min(num4, tab.l11ll1I1l.Width);
+        num4 = Math.Min(num4, tab.m_ContentBounds.Width);
         // Width is never below 3, even when the gap exceeds the current size.
         num4 = Math.Max(3, num4);
-        tab.l111111I1.Width = num4;
+        tab.m_Bounds.Width = num4;
     }
 }
 
@@ -442,16 +456,51 @@ internal void ShrinkVertical(NTabShrinkInfo info)
     for (int i = 0; i < count; i++)
     {
         NTab tab = this.m_Tabs[i];
-        int num4 = tab.l111111I1.Height;
+        int num4 = tab.m_Bounds.Height;
         // Same proportional rule as ShrinkHorizontal, applied to heights for tabs on the left or
         // right side.
         float num5 = ((float) num4) / ((float) info.CurrentSize);
         int num6 = (int) Math.Ceiling((double) (num5 * num2));
         num4 += num6;
-        num4 = Math.Min(num4, tab.l11ll1I1l.Height);
+        num4 = Math.Min(num4, tab.m_ContentBounds.Height);
         num4 = Math.Max(3, num4);
-        tab.l111111I1.Height = num4;
+        tab.m_Bounds.Height = num4;
     }
+}
+
+/// <summary>
+/// Sizes each tab from its text and image (the tab measures itself last, so a separator keeps
+/// its own size), keeps that size as the tab's content bounds, and makes every tab as thick as
+/// the thickest one, at least the strip's tab height.
+/// </summary>
+internal void Measure(NMeasureStringInfo info)
+{
+    int count = this.m_Tabs.Count;
+    int thickness = this.m_Info.Height;
+    bool horizontalStrip = this.m_Info.Align == TabAlign.Top || this.m_Info.Align == TabAlign.Bottom;
+    bool horizontalText = horizontalStrip ? this.m_Info.TextOrientation != TextOrientation.Vertical : this.m_Info.TextOrientation == TextOrientation.Horizontal;
+    for (int i = 0; i < count; i++)
+    {
+        NTab tab = this.m_Tabs[i];
+        tab.m_Info = this.m_Info;
+        tab.m_TextSize = NUIRenderer.MeasureText(info.Graphics, tab.m_sText, info.Font, info.StringFormat);
+        bool showText = this.m_Info.TextVisibility == TabTextVisibility.All || tab.m_bSelected;
+        int along = 2 * NTabStrip.TabPadding + (showText ? tab.m_TextSize.Width : 0);
+        int across = tab.m_TextSize.Height;
+        if (tab.GetImage() != null)
+        {
+            along += (horizontalText ? this.m_Info.ImageSize.Width : this.m_Info.ImageSize.Height) + (showText ? NTabStrip.ImageTextSpacing : 0);
+            across = Math.Max(across, horizontalText ? this.m_Info.ImageSize.Height : this.m_Info.ImageSize.Width);
+        }
+        across += 2 * NTabStrip.TabPadding;
+        tab.m_Bounds.Size = horizontalText ? new Size(along, across) : new Size(across, along);
+        tab.OnMeasure(info);
+        tab.m_ContentBounds = tab.m_Bounds;
+        thickness = Math.Max(thickness, horizontalStrip ? tab.m_Bounds.Height : tab.m_Bounds.Width);
+    }
+    this.m_iTabHeight = thickness;
+    this.m_iTabWidth = thickness;
+    this.UpdateTabSizes();
 }
 
 internal void UpdateTabs()
@@ -460,15 +509,17 @@ internal void UpdateTabs()
     for (int i = 0; i < count; i++)
     {
         NTab tab = this.m_Tabs[i];
-        tab.l1111lIll = i;
-        tab.l1ll1lIl1 = i == 0;
+        tab.m_iIndex = i;
+        tab.m_bFirst = i == 0;
         // When there is a single tab, it is flagged as both first and last.
-        tab.lIlII11II = i == (count - 1);
+        tab.m_bLast = i == (count - 1);
+        tab.m_bPrevSelected = i > 0 && this.m_Tabs[i - 1].m_bSelected;
+        tab.m_bNextSelected = i < count - 1 && this.m_Tabs[i + 1].m_bSelected;
         tab.Update(this.m_Info);
     }
 }
 }
-[Designer(typeof(l1Il11IlI))]
+[Designer(typeof(NTabPageDesigner))]
 [ToolboxItem(false)]
 public class NTabPage : Panel, INRendererProvider, INPaletteProvider, INImageListProvider, INUpdateable
 {
@@ -578,7 +629,7 @@ public ImageList ImageList
         // A parent that is not an NTabControl makes this cast throw, whereas Renderer returns null
         // in that case.
         NTabControl parent = (NTabControl) base.Parent;
-        return parent.l1ll11111I.l1lllIII1l.m_ImageList;
+        return parent.m_TabStripHost.m_TabStrip.m_ImageList;
     }
     set
     {
@@ -619,9 +670,9 @@ internal void SyncTab()
     {
         return;
     }
-    this.m_Tab.lII1IlI1I = this.m_iImageIndex;
+    this.m_Tab.m_iImageIndex = this.m_iImageIndex;
     this.m_Tab.m_sText = base.Text;
-    this.m_Tab.lIlIIlIl = this.m_ToolTipText;
+    this.m_Tab.m_sToolTipText = this.m_ToolTipText;
 }
 
 [EditorBrowsable(EditorBrowsableState.Always), Browsable(true)]
@@ -677,7 +728,7 @@ public DockStyle Dock
         }
     }
 }
-[Category("Nevron.TabPage"), Editor(typeof(l1lllIII1), typeof(UITypeEditor)), Description("Gets or sets the image index for the tabpage."), DefaultValue(-1)]
+[Category("Nevron.TabPage"), Editor(typeof(NImageIndexEditor), typeof(UITypeEditor)), Description("Gets or sets the image index for the tabpage."), DefaultValue(-1)]
 public int ImageIndex
 {
     get
@@ -693,7 +744,7 @@ public int ImageIndex
             if (base.Parent != null)
             {
                 NTabControl parent = (NTabControl) base.Parent;
-                parent.l1ll11111I.l1lllIII1l.Init();
+                parent.m_TabStripHost.m_TabStrip.Init();
             }
         }
     }
@@ -791,11 +842,11 @@ public class NTabPageCollection : NCollectionBase
     }
     internal NTab GetTab(NTabPage page)
     {
-        int count = this.m_TabControl.l1ll11111I.l1lllIII1l.lIlIllIII.Count;
+        int count = this.m_TabControl.m_TabStripHost.m_TabStrip.m_Tabs.Count;
         for (int i = 0; i < count; i++)
         {
-            NTab tab = this.m_TabControl.l1ll11111I.l1lllIII1l.lIlIllIII[i];
-            NTabPage page2 = (NTabPage) tab.l1IllIl11;
+            NTab tab = this.m_TabControl.m_TabStripHost.m_TabStrip.m_Tabs[i];
+            NTabPage page2 = (NTabPage) tab.m_Param;
             if (page2 == page)
             {
                 return tab;
@@ -805,7 +856,7 @@ public class NTabPageCollection : NCollectionBase
     }
     internal NTabPage GetPage(NTab tab)
     {
-        NTabPage page = tab.l1IllIl11 as NTabPage;
+        NTabPage page = tab.m_Param as NTabPage;
         int count = this.Count;
         for (int i = 0; i < count; i++)
         {
@@ -917,9 +968,9 @@ public class NTabSeparator : NTab
 internal SeparatorStyle m_Style;
 public NTabSeparator()
 {
-    this.lIIll1II = true;
-    this.l11lIl1l = true;
-    this.lI1l1l11I = false;
+    this.m_bSeparator = true;
+    this.m_bOwnerDraw = true;
+    this.m_bSelectable = false;
     this.m_Style = SeparatorStyle.Space;
 }
 
@@ -931,11 +982,11 @@ protected internal override void OnMeasure(NMeasureStringInfo info)
         case TabAlign.Bottom:
             // A separator takes a fixed 10 pixels along the strip and the full tab height across
             // it.
-            this.l111111I1.Size = new Size(10, this.m_Info.Height);
+            this.m_Bounds.Size = new Size(10, this.m_Info.Height);
             return;
         case TabAlign.Left:
         case TabAlign.Right:
-            this.l111111I1.Size = new Size(this.m_Info.Height, 10);
+            this.m_Bounds.Size = new Size(this.m_Info.Height, 10);
             return;
         default:
             return;
@@ -958,16 +1009,16 @@ protected internal override void OnPaint(Graphics g)
                 NUIRenderer.SharedPen.Color = palette.m_ColorTable.m_Control.Dark;
                 // A dark line with a light line one pixel beside it gives an etched look.
                 // Space-style separators draw nothing.
-                g.DrawLine(NUIRenderer.SharedPen, (int) (this.l111111I1.Left + 5), (int) (this.l111111I1.Top + 3), (int) (this.l111111I1.Left + 5), (int) (this.l111111I1.Bottom - 4));
+                g.DrawLine(NUIRenderer.SharedPen, (int) (this.m_Bounds.Left + 5), (int) (this.m_Bounds.Top + 3), (int) (this.m_Bounds.Left + 5), (int) (this.m_Bounds.Bottom - 4));
                 NUIRenderer.SharedPen.Color = palette.m_ColorTable.m_Control.LightLight;
-                g.DrawLine(NUIRenderer.SharedPen, (int) (this.l111111I1.Left + 6), (int) (this.l111111I1.Top + 4), (int) (this.l111111I1.Left + 6), (int) (this.l111111I1.Bottom - 3));
+                g.DrawLine(NUIRenderer.SharedPen, (int) (this.m_Bounds.Left + 6), (int) (this.m_Bounds.Top + 4), (int) (this.m_Bounds.Left + 6), (int) (this.m_Bounds.Bottom - 3));
                 return;
             case TabAlign.Left:
             case TabAlign.Right:
                 NUIRenderer.SharedPen.Color = palette.m_ColorTable.m_Control.Dark;
-                g.DrawLine(NUIRenderer.SharedPen, (int) (this.l111111I1.Left + 3), (int) (this.l111111I1.Top + 5), (int) (this.l111111I1.Right - 4), (int) (this.l111111I1.Top + 5));
+                g.DrawLine(NUIRenderer.SharedPen, (int) (this.m_Bounds.Left + 3), (int) (this.m_Bounds.Top + 5), (int) (this.m_Bounds.Right - 4), (int) (this.m_Bounds.Top + 5));
                 NUIRenderer.SharedPen.Color = palette.m_ColorTable.m_Control.LightLight;
-                g.DrawLine(NUIRenderer.SharedPen, (int) (this.l111111I1.Left + 4), (int) (this.l111111I1.Top + 6), (int) (this.l111111I1.Right - 3), (int) (this.l111111I1.Top + 6));
+                g.DrawLine(NUIRenderer.SharedPen, (int) (this.m_Bounds.Left + 4), (int) (this.m_Bounds.Top + 6), (int) (this.m_Bounds.Right - 3), (int) (this.m_Bounds.Top + 6));
                 return;
             default:
                 return;
@@ -989,7 +1040,7 @@ public SeparatorStyle Style
             if (this.m_Info.Parent != null)
             {
                 // Only the separator's own rectangle is repainted when the style changes.
-                this.m_Info.Parent.Invalidate(this.l111111I1);
+                this.m_Info.Parent.Invalidate(this.m_Bounds);
             }
         }
     }

@@ -66,7 +66,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(m_Band == null)
 				return base.GetHitTest(point);
-			Rectangle rect = m_Band.RectangleToScreen(m_Band.m_Header.Bounds);
+			Rectangle rect = m_Band.RectangleToScreen(m_Band.m_CaptionButton.Bounds);
 
 			if(rect.Contains(point))
 				return true;
@@ -81,7 +81,7 @@ namespace Nevron.UI.WinForm.Controls
 				return base.CanParent (control);
 
 			// A frozen band accepts no child controls.
-			if(m_Band.m_State == NBandState.Frozen)
+			if(m_Band.m_State == BandState.Frozen)
 				return false;
 
 			return base.CanParent (control);

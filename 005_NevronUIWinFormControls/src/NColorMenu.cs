@@ -24,16 +24,15 @@ namespace Nevron.UI.WinForm.Controls
 
             ColorCommand colors = new ColorCommand();
             ((NColorPane)colors.m_Control).ColorChanged += new EventHandler(OnColorClick);
-            m_CommandSet.Add(colors);
+            m_Commands.Add(colors);
 
             NCommand more = new NCommand();
             more.Click += new CommandEventHandler(OnMoreColorClick);
-            more.m_CommandData.m_sText = "&More Colors...";
-            more.m_CommandData.m_BeginGroup = true;
-            more.m_CommandData.m_CloseUp = false;
-            m_CommandSet.Add(more);
+            more.m_Properties.m_sText = "&More Colors...";
+            more.m_Properties.m_bBeginGroup = true;
+            more.m_Properties.m_bAutoClose = false;
+            m_Commands.Add(more);
 
-            m_MenuOptions.m_FitCommands = false;
         }
         #endregion
         #region Fields
@@ -62,7 +61,7 @@ namespace Nevron.UI.WinForm.Controls
         #region Methods
         public override void Show(Point pt) 
         {
-            ColorCommand cc = m_CommandSet[0] as ColorCommand;
+            ColorCommand cc = m_Commands[0] as ColorCommand;
             NColorPane cp = cc.m_Control as NColorPane;
             // The current color is loaded into the pane and remembered in m_OldColor before
             // showing.
@@ -124,7 +123,7 @@ namespace Nevron.UI.WinForm.Controls
             // Only OK applies the chosen color, and it goes through Color, so an unchanged color
             // raises no event.
             if(res == DialogResult.OK)
-                this.Color = cd.m_NColor.m_Color;
+                this.Color = cd.Color;
         }
         #endregion
     }

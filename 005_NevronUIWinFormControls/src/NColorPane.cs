@@ -23,7 +23,7 @@ namespace Nevron.UI.WinForm.Controls
 	[ToolboxBitmap(typeof(NColorPane), "Resources.ToolboxBitmaps.NColorPane.bmp")]
 	[DefaultProperty("Color")]
 	[DefaultEvent("ColorChanged")]
-	[LicenseProvider(typeof(NNetLicensingLicenseProvider))]
+	[LicenseProvider(typeof(NLicenseProvider))]
 	[Designer(typeof(NColorPaneDesigner))]
 	[ToolboxItem(true)]
 	public class NColorPane : NCommandPane
@@ -211,6 +211,18 @@ namespace Nevron.UI.WinForm.Controls
 			m_arrGrayScaleColors[16] = Color.FromArgb(0, 0, 0);
 		}
 
+		/// <summary>
+		/// Creates a pane holding the 127 standard and 17 gray swatches, white picked.
+		/// </summary>
+		public NColorPane()
+		{
+			m_iMinCommandParentSize = new Size(21, 21);
+			m_eColorChangeStyle = ColorChangeStyle.OnMouseUp;
+			Selectable = false;
+			BuildDefaultColorSet();
+			SetColor(Color.White);
+		}
+
 		#endregion
 
 		#region Events
@@ -269,7 +281,7 @@ namespace Nevron.UI.WinForm.Controls
 				SetColor(value);
 
 				// In OnMouseUp mode the event is raised here for a programmatic change. In
-				// OnMouseMove mode SetChecked raises it itself when the swatch changes, so raising
+				// OnSelectionChanged mode SetChecked raises it itself when the swatch changes, so raising
 				// it again here would fire it twice.
 				if (m_eColorChangeStyle == ColorChangeStyle.OnMouseUp)
 					OnColorChanged();
@@ -304,7 +316,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Returning null keeps the palette swatches out of the designer and out of
 				// serialization; the control builds them itself. Code inside the class uses
-				// m_CommandCollection directly.
+				// m_Commands directly.
 				return null;
 			}
 		}
@@ -360,7 +372,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="args"></param>
         protected internal override void MeasureCommand(MeasureCommandEventArgs args)
 		{
-			args.m_Size = m_CommandSize;
+			args.Size = m_iMinCommandParentSize;
 		}
 		
 		/// <summary>
@@ -373,12 +385,12 @@ namespace Nevron.UI.WinForm.Controls
 			g.SmoothingMode = SmoothingMode.AntiAlias;
 
 			// get the rect
-			Rectangle rectColor = comm.m_Layout.m_Bounds;
+			Rectangle rectColor = comm.m_VisualState.m_Bounds;
 
 			// create the path
 			GraphicsPath path = BuildPath(rectColor);
 
-			Color cColor = (Color)comm.m_CommandProperties.m_Image;
+			Color cColor = (Color)comm.m_Properties.m_Source;
 
 			// fill the color
 			m_Renderer.m_Brush.Color = cColor;
@@ -439,19 +451,19 @@ namespace Nevron.UI.WinForm.Controls
             NCommand comm;
 			// Unchecked swatches are drawn first and the checked one last, so its outline, which
 			// reaches past its bounds, is not painted over by neighbors.
-			int nCount = m_CommandCollection.Count;
+			int nCount = m_Commands.Count;
 			
 			// draw the inactive commands first
 			for (int i = 0; i < nCount; i++)
 			{
-				comm = m_CommandCollection[i];
+				comm = m_Commands[i];
 				
 				// skip focused commands
 				if (comm.m_bChecked)
 					continue;
 
 				// get the rect
-				Rectangle rectCommand = comm.m_Layout.m_Bounds;
+				Rectangle rectCommand = comm.m_VisualState.m_Bounds;
 
 				// inflate the rect - for the border
 				rectCommand.Inflate(1, 1);
@@ -482,7 +494,7 @@ namespace Nevron.UI.WinForm.Controls
 				return base.ProcessDialogKey(keyData);
 
 			// get the current focused index
-			int nIndex = m_Focused != null ? m_CommandCollection.IndexOf(m_Focused) : 0;
+			int nIndex = m_Focused != null ? m_Commands.IndexOf(m_Focused) : 0;
 
 			// check which key is that
 			switch (keyData)
@@ -493,7 +505,7 @@ namespace Nevron.UI.WinForm.Controls
 				case Keys.Right:
 				case Keys.Down:
 					nIndex++;
-					if (nIndex > m_CommandCollection.Count - 1)
+					if (nIndex > m_Commands.Count - 1)
 						nIndex = 0;
 					break;
 
@@ -501,7 +513,7 @@ namespace Nevron.UI.WinForm.Controls
 				case Keys.Up:
 					nIndex--;
 					if (nIndex < 0)
-						nIndex = m_CommandCollection.Count - 1;
+						nIndex = m_Commands.Count - 1;
 					break;
 
 				default:
@@ -509,9 +521,9 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// set the checked command
-			SetChecked(m_CommandCollection[nIndex]);
+			SetChecked(m_Commands[nIndex]);
 
-			// SetChecked has already raised the event in OnMouseMove mode, so it is raised here
+			// SetChecked has already raised the event in OnSelectionChanged mode, so it is raised here
 			// only in OnMouseUp mode; a key press counts as a completed pick.
 			if (m_eColorChangeStyle == ColorChangeStyle.OnMouseUp)
 				OnColorChanged();
@@ -603,11 +615,11 @@ namespace Nevron.UI.WinForm.Controls
 			Size size = base.GetMinSize();
 
 			// check whether there are commands
-			if (m_CommandCollection.Count == 0)
+			if (m_Commands.Count == 0)
 				return size;
 
 			// get the bounds of the first command
-			Rectangle rectCommand = m_CommandCollection[0].m_Layout.m_Bounds;
+			Rectangle rectCommand = m_Commands[0].m_VisualState.m_Bounds;
 
 			// calculate the padding
 			float fM = rectCommand.Width / 2;
@@ -634,17 +646,17 @@ namespace Nevron.UI.WinForm.Controls
         protected internal override NCommand HitTest(Point pt)
 		{
             NCommand comm;
-			int nCount = m_CommandCollection.Count;
+			int nCount = m_Commands.Count;
 			// Swatches are tested in collection order against their hexagon shape, not their
 			// bounding rectangle, so a point in the corner of a rectangle can hit the neighbor
 			// that interlocks with it.
 			for (int i = 0; i < nCount; i++)
 			{
 				// get the command
-				comm = m_CommandCollection[i];
+				comm = m_Commands[i];
 
 				// get the rectangle
-				Rectangle rectCommand = comm.m_Layout.m_Bounds;
+				Rectangle rectCommand = comm.m_VisualState.m_Bounds;
 
 				// build the path
 				GraphicsPath path = BuildPath(rectCommand);
@@ -679,7 +691,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override bool ShouldSerializeCommandSize()
 		{
 			// check whether it was changed from the default size
-			if (m_CommandSize.Width != 21 || m_CommandSize.Height != 21)
+			if (m_iMinCommandParentSize.Width != 21 || m_iMinCommandParentSize.Height != 21)
 				return true;
 
 			// default
@@ -712,15 +724,17 @@ namespace Nevron.UI.WinForm.Controls
 				col = m_arrStandardColors[i];
 
 				// save the color
-				comm.m_CommandProperties.m_Image = col;
+				comm.m_Properties.m_Source = col;
 
 				// set the tool tip text				
-				comm.m_CommandProperties.m_sText = "RGB(" + col.R + ", " + col.G + ", " + col.B + ") HTML(" + 
+				comm.m_Properties.m_sText = "RGB(" + col.R + ", " + col.G + ", " + col.B + ") HTML(" + 
 					ColorTranslator.ToHtml(col) + ")";
 
-				// Each swatch stores its Color in the image slot; DrawCommand, SetChecked and
+				comm.SetSize(m_iMinCommandParentSize);
+
+				// Each swatch stores its Color in the source slot; DrawCommand, SetChecked and
 				// SetColor cast it back, so anything else put there would fail at those casts.
-				m_CommandCollection.Add(comm);
+				m_Commands.Add(comm);
 			}	
 
 			// now add the gray scale colors
@@ -733,18 +747,20 @@ namespace Nevron.UI.WinForm.Controls
 				col = m_arrGrayScaleColors[i];
 
 				// save the color
-				comm.m_CommandProperties.m_Image = col;
+				comm.m_Properties.m_Source = col;
 
 				// set the tool tip text
-				comm.m_CommandProperties.m_sText = "RGB(" + col.R + ", " + col.G + ", " + col.B + ") HTML(" + 
+				comm.m_Properties.m_sText = "RGB(" + col.R + ", " + col.G + ", " + col.B + ") HTML(" + 
 					ColorTranslator.ToHtml(col) + ")";
+				comm.SetSize(m_iMinCommandParentSize);
 
-				m_CommandCollection.Add(comm);
+				m_Commands.Add(comm);
 			}	
 
 			// Suspend is set back only on the normal path; if an add throws, the pane stays
 			// suspended.
 			this.Suspend = false;
+			m_Layout.Arrange();
 		}
 
 		/// <summary>
@@ -821,7 +837,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_Focused != null)
 			{
 				m_Focused.m_bChecked = false;
-				rectChanged = m_Focused.m_Layout.m_Bounds;
+				rectChanged = m_Focused.m_VisualState.m_Bounds;
 				rectChanged.Inflate(3, 3);
 			}
 
@@ -829,13 +845,13 @@ namespace Nevron.UI.WinForm.Controls
 			comm.m_bChecked = true;
 
 			// get the commands color
-			m_Color = (Color)comm.m_CommandProperties.m_Image;
+			m_Color = (Color)comm.m_Properties.m_Source;
 
 			// set the focused command
 			m_Focused = comm;
 
 			// invalidate the rectangle of the focused command and the old one
-			rectChanged = rectChanged != Rectangle.Empty ? Rectangle.Union(rectChanged, comm.m_Layout.m_Bounds) : comm.m_Layout.m_Bounds;
+			rectChanged = rectChanged != Rectangle.Empty ? Rectangle.Union(rectChanged, comm.m_VisualState.m_Bounds) : comm.m_VisualState.m_Bounds;
 			rectChanged.Inflate(3, 3);
 
 			// invalidate the changed rectangle
@@ -844,9 +860,9 @@ namespace Nevron.UI.WinForm.Controls
 			// mouse is being dragged.
 			Update();
 
-			// In OnMouseMove mode every change of the checked swatch raises ColorChanged right
+			// In OnSelectionChanged mode every change of the checked swatch raises ColorChanged right
 			// away, whether it comes from the mouse, the keys or the Color property.
-			if (m_eColorChangeStyle == ColorChangeStyle.OnMouseMove)
+			if (m_eColorChangeStyle == ColorChangeStyle.OnSelectionChanged)
 				OnColorChanged();
 		}
 
@@ -903,10 +919,10 @@ namespace Nevron.UI.WinForm.Controls
 			int i;
 
 			// iterate
-			for (nCount = this.m_CommandCollection.Count, i = 0; i < nCount; i++)
+			for (nCount = this.m_Commands.Count, i = 0; i < nCount; i++)
 			{
-				comm = this.m_CommandCollection[i];
-				col = (Color)comm.m_CommandProperties.m_Image;
+				comm = this.m_Commands[i];
+				col = (Color)comm.m_Properties.m_Source;
 
 				// check the result
 				if (NColorHelper.AreEqual(c, col, false))
@@ -931,7 +947,7 @@ namespace Nevron.UI.WinForm.Controls
 				this.m_Color = Color.White;
 
 				// invalidate the focused command
-				Rectangle rectFocused = this.m_Focused.m_Layout.m_Bounds;
+				Rectangle rectFocused = this.m_Focused.m_VisualState.m_Bounds;
 				this.m_Focused = null;
 				rectFocused.Inflate(3, 3);
 				this.Invalidate(rectFocused);

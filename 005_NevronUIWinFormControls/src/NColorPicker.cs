@@ -98,7 +98,7 @@ namespace Nevron.UI.WinForm.Controls
 			// init text box input mode
 			m_RedTextBox.InputMode = 
 				m_GreenTextBox.InputMode = 
-				m_BlueTextBox.InputMode = TextBoxInputMode.Number;
+				m_BlueTextBox.InputMode = TextBoxInputMode.NumericInteger;
 
 			// Three digits cover 0 to 255.
 			m_RedTextBox.MaxLength = 

@@ -54,6 +54,21 @@ namespace Nevron.UI.WinForm.Controls
 		public NListBoxProperties ListProperties
 		{
 			get { return m_Properties; }
+			set { m_Properties.Copy(value); }
+		}
+
+		/// <summary>
+		/// Whether the text can be typed in as well as picked from the list.
+		/// </summary>
+		[DefaultValue(false)]
+		public bool Editable
+		{
+			get { return m_bEditable; }
+			set
+			{
+				m_bEditable = value;
+				Invalidate();
+			}
 		}
 
 		[DefaultValue(null)]
@@ -143,6 +158,31 @@ namespace Nevron.UI.WinForm.Controls
 		public void ExitLoop()
 		{
 			m_DropDown.Hide();
+		}
+
+		/// <summary>
+		/// Takes the items, list settings, edit mode, selection and text of another combo box.
+		/// </summary>
+		public void InitFromCombo(NComboBox combo)
+		{
+			if (combo == null || combo == this)
+				return;
+			Items.Clear();
+			foreach (NListBoxItem source in combo.Items)
+			{
+				NListBoxItem item = new NListBoxItem(source.m_Tag);
+				item.m_sText = source.m_sText;
+				item.m_nImageIndex = source.m_nImageIndex;
+				item.m_bChecked = source.m_bChecked;
+				Items.Add(item);
+			}
+			m_Properties.Copy(combo.m_Properties);
+			m_List.ImageList = combo.m_List.ImageList;
+			m_bEditable = combo.m_bEditable;
+			int index = combo.SelectedIndex;
+			m_SelectedItem = index < 0 ? null : Items[index];
+			base.Text = combo.Text;
+			Invalidate();
 		}
 
 		#endregion
@@ -242,7 +282,7 @@ namespace Nevron.UI.WinForm.Controls
 			Focus();
 			if (m_bEnterLoop)
 				ExitLoop();
-			else
+			else if (m_bAutoEnterLoop)
 				EnterLoop();
 		}
 
@@ -263,6 +303,27 @@ namespace Nevron.UI.WinForm.Controls
 				SelectedIndex--;
 			else if (e.KeyCode == Keys.Down && SelectedIndex < Items.Count - 1)
 				SelectedIndex++;
+		}
+
+		/// <summary>
+		/// An editable combo box takes typed characters (and Backspace) as its text.
+		/// </summary>
+		protected override void OnKeyPress(KeyPressEventArgs e)
+		{
+			base.OnKeyPress(e);
+			if (!m_bEditable || e.Handled)
+				return;
+			string text = Text;
+			if (e.KeyChar == '\b')
+				text = text.Length > 0 ? text.Substring(0, text.Length - 1) : text;
+			else if (!char.IsControl(e.KeyChar))
+				text += e.KeyChar;
+			else
+				return;
+			m_SelectedItem = null;
+			base.Text = text;
+			Invalidate();
+			e.Handled = true;
 		}
 
 		protected override void OnGotFocus(EventArgs e)
@@ -298,6 +359,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal NListBoxItem m_SelectedItem;
 		internal NPalette m_Palette;
 		internal bool m_bEnterLoop;
+		internal bool m_bEditable;
+		internal bool m_bAutoEnterLoop = true;
 		readonly NPopupForm m_DropDown;
 
 		#endregion

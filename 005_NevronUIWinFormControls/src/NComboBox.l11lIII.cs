@@ -4,13 +4,8 @@ using System.Windows.Forms;
 using System.Drawing.Drawing2D;
 
 using Nevron.Utility;
-using Nevron.Utility.Win32;
 using Nevron.Utility.NWin32;
-using Nevron.Utility.Win32.NKernel32;
-using Nevron.UI.WinForm.Docking;
 using Nevron.UI.WinForm.Controls;
-using Nevron.UI.WinForm.Drawing;
-using Nevron.UI.WinForm.DataVisualization;
 namespace Nevron.UI.WinForm.Controls
 {
 	#region NComboBoxHook
@@ -19,7 +14,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// outside clicks and system keys, and routes wheel and key input to the list.
 	/// </summary>
 	internal class NComboBoxHook
-		: l111ll1I
+		: NWindowHook
 		{
 		internal NComboBox m_Combo;
 
@@ -32,7 +27,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override int WndProcPreview(int code, IntPtr wparam, ref CWPSTRUCT cwp)
 		{
 			int m = cwp.msg;
-			if(m == WM.WM_ACTIVATEAPP)
+			if(m == NConstants.WM_ACTIVATEAPP)
 			{
 				m_Combo.ExitLoop();
 			}
@@ -63,7 +58,7 @@ namespace Nevron.UI.WinForm.Controls
 				return false;
 			if(m_Combo.m_List.Parent != null && m.HWnd == m_Combo.m_List.Parent.Handle)
 				return false;
-			if(m_Combo.l1I1lI11I && m.HWnd == m_Combo.l111Illl1.Handle)
+			if(m_Combo.m_bEnterLoop && m_Combo.m_List.TopLevelControl != null && m.HWnd == m_Combo.m_List.TopLevelControl.Handle)
 				return false;
 
 			switch(m.Msg)
@@ -106,14 +101,14 @@ namespace Nevron.UI.WinForm.Controls
 							NUser32.SendMessage(m_Combo.m_List.Handle, m.Msg, m.WParam, m.LParam);
 							// The selection change is raised after the list has moved its
 							// selection.
-							m_Combo.OnSelectedIndexChanged();
+							m_Combo.SelectedIndex = m_Combo.m_List.SelectedIndex;
 							return true;
 						case (int)Keys.Escape :
 							m_Combo.ExitLoop();
 							return true;
 						case (int)Keys.Enter:
 							m_Combo.ExitLoop();
-							m_Combo.OnSelectedIndexChanged();
+							m_Combo.SelectedIndex = m_Combo.m_List.SelectedIndex;
 							return true;
 						default:
 							// All other keys are swallowed while the list is open, so they never

@@ -3,10 +3,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Drawing.Design;
-using Nevron.UI.WinForm.Docking;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
-using Nevron.UI.WinForm.Editors;
 using NListBoxItem = Nevron.UI.WinForm.Controls.NListBoxItem;
 using Nevron.UI.WinForm.Controls;
 
@@ -97,9 +94,10 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			m_ComboBox.InitFromCombo(combo);
 
+			// Executing has run above, so only Executed is raised here.
 			object temp = m_Current;
 			m_Current = comm;
-			bool bResult = base.Execute();
+			bool bResult = base.OnExecuted(new CommandContextEventArgs(this));
 			m_Current = temp;
 			return bResult;
 		}

@@ -209,7 +209,7 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized]
 		internal NCommandCollection m_ParentCollection;
 		internal NCommandProperties m_Properties;
-		internal CommandKind m_Kind;
+		internal LoadType m_Kind;
 		[NonSerialized]
 		internal NCommandVisualState m_VisualState;
 		[NonSerialized]
@@ -223,8 +223,17 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bIsOriginal;
 		internal bool m_bEnabled;
 		internal bool m_bChecked;
+		// selected in the designer or while customizing
+		internal bool m_bSelected;
 		internal bool m_bOwnMeasure;
 		internal bool m_bOwnPaint;
+		internal bool m_bExecuteOnMouseDown;
+		internal bool m_bDraggable = true;
+		internal bool m_bAllowSerialize = true;
+		/// <summary>
+		/// True for the commands a parent makes for itself (pendant, close, default).
+		/// </summary>
+		internal bool m_bSystemCommand;
 		#endregion
 
 		#region Overridden methods
@@ -274,7 +283,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(context == null)
 				return null;
 
-			bool bFlag = context.IsDesignMode;
+			bool bFlag = context.InDesignMode;
 			IDesignerHost host = null;
 			// In design mode the components are created through the designer host so that they are
 			// sited and serialized; this needs the host service to be present.
@@ -294,9 +303,9 @@ namespace Nevron.UI.WinForm.Controls
 					NComboBoxCommand comboComm = comm as NComboBoxCommand;
 					// This assumes a ComboBox type always comes with an NComboBoxCommandContext;
 					// any other context class would fail here.
-					comboComm.HostedControl.InitFromCombo(comboContext.m_Combo);
-					comboComm.m_ComboStyle = comboContext.m_ComboStyle;
-					comboComm.m_ComboWidth = comboContext.m_ComboWidth;
+					comboComm.HostedControl.InitFromCombo(comboContext.m_ComboBox);
+					comboComm.m_iPrefWidth = comboContext.m_iPrefWidth;
+					comboComm.m_iPrefHeight = comboContext.m_iPrefHeight;
 					break;
 				case ContextType.ListBox:
 					if(bFlag)
@@ -369,6 +378,10 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					m_Commands[i].Dispose();
 				}
+
+				// A disposed command leaves the collection that holds it.
+				if(m_ParentCollection != null)
+					m_ParentCollection.Remove(this);
 			}
 			base.Dispose(disposing);
 		}
@@ -390,23 +403,32 @@ namespace Nevron.UI.WinForm.Controls
 			command.m_Menu = null;
 		}
 
-		internal void UpdateParent(bool measure, CommandUpdateType type)
+		internal void UpdateParent(bool measure, UpdateScope type)
 		{
 			if(m_Parent == null)
 				return;
 		    switch (type)
 		    {
-		        case CommandUpdateType.Bounds:
+		        case UpdateScope.Bounds:
 		            m_Parent.UpdateCommands(measure, false);
 		            m_Parent.InvalidateCommand(this);
 		            return;
-		        case CommandUpdateType.None:
+		        case UpdateScope.None:
 		            m_Parent.UpdateCommands(measure, false);
 		            return;
-		        case CommandUpdateType.Total:
+		        case UpdateScope.Total:
 		            m_Parent.UpdateCommands(measure, true);
 		            return;
 		    }
+		}
+
+		/// <summary>
+		/// Lays out this command's open menu again, after its menu options changed.
+		/// </summary>
+		internal void LayoutMenus(bool measure, UpdateScope scope)
+		{
+			if(m_Menu != null)
+				m_Menu.UpdateCommands(measure, scope == UpdateScope.Total);
 		}
 
 		internal bool ShouldShowArrow()
@@ -537,7 +559,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			m_Properties = new NCommandProperties(this);
 			m_VisualState = new NCommandVisualState(this);
-			m_Kind = CommandKind.Normal;
+			m_Kind = LoadType.Normal;
 
 			m_Commands = new NCommandCollection(this);
 			m_ParentCollection = null;
@@ -570,7 +592,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(der != null)
 			{
 				der(this, eva);
-				if(eva.m_bHandled)
+				if(eva.m_Handled)
 					return;
 			}
 
@@ -578,7 +600,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(topParent != null)
 			{
 				topParent.OnCommandPopup(eva);
-				if(eva.m_bHandled)
+				if(eva.m_Handled)
 					return;
 			}
 
@@ -620,9 +642,9 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Handlers are tried in order: Click subscribers, then the bound context, then the
 				// top-level parent, then the manager. Each stage can stop the chain by setting
-				// m_bHandled, or for the context by returning true.
+				// m_Handled, or for the context by returning true.
 				der(this, eva);
-				if(eva.m_bHandled)
+				if(eva.m_Handled)
 					return;
 			}
 
@@ -634,7 +656,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			topParent.OnCommandClick(eva);
-			if(eva.m_bHandled)
+			if(eva.m_Handled)
 				return;
 
 			if(topParent.m_Manager != null)
@@ -877,11 +899,10 @@ namespace Nevron.UI.WinForm.Controls
 				// The menu type comes from the command's properties when one is set, otherwise
 				// from the global default; it must derive from NMenuWindow and have a public
 				// parameterless constructor.
-				Type menuType = m_Properties.m_MenuType != null ? m_Properties.m_MenuType : NUIManager.Defaults.MenuWindowType;
+				Type menuType = m_Properties.m_MenuType != null ? m_Properties.m_MenuType : typeof(NMenuWindow);
 				NMenuWindow pm = (NMenuWindow) System.Activator.CreateInstance(menuType);
 
 				pm.m_Manager = m_Parent.m_Manager;
-				pm.m_PopupStyle = m_Properties.m_MenuOptions.m_PopupStyle;
 				pm.m_MenuOptions.Copy(m_Properties.m_MenuOptions);
 
 				// A menu palette set in the menu options wins; otherwise the menu copies the
@@ -960,7 +981,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Context == null)
 				return clone;
 
-			m_Context.m_Commands.Add((object)clone);
+			m_Context.m_arrCommands.Add(clone);
 			clone.m_Context = m_Context;
 			                                    
 			return clone;
@@ -1116,7 +1137,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Kind == CommandKind.Normal || m_Kind == CommandKind.ControlHost;
+				return m_Kind == LoadType.Normal || m_Kind == LoadType.ControlHost;
 			}
 		}
 
@@ -1238,10 +1259,12 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Context == value)
 					return;
 
-				// Binding goes through the context's AddCommand rather than assigning m_Context
-				// here, so the context sets the link itself. A null value other than the current
-				// one ends in a NullReferenceException.
-				value.AddCommand(this);
+				// Binding goes through the contexts' RemoveCommand and AddCommand rather than
+				// assigning m_Context here, so the contexts set the link themselves; null unbinds.
+				if(m_Context != null)
+					m_Context.RemoveCommand(this);
+				if(value != null)
+					value.AddCommand(this);
 			}
 		}
 
@@ -1272,7 +1295,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 
 				SetEnabled(value);
-				UpdateParent(false, CommandUpdateType.Bounds);
+				UpdateParent(false, UpdateScope.Bounds);
 			}
 		}
 
@@ -1300,17 +1323,14 @@ namespace Nevron.UI.WinForm.Controls
 					m_Context.SetChecked(value);
 					return;
 				}
-				// The flag is stored before the parent is asked, so when the parent refuses and
-				// the exception is thrown, m_bChecked already holds the refused value.
-				m_bChecked = value;
-
+				// The parent is asked first, so a refused value is never stored.
 				if(m_Parent != null &&
 					m_Parent.CanAcceptPropertyChange("Checked", value) == false)
 					throw new System.ArgumentException("The parent of this command does not accepts this property value!");
 
 				m_bChecked = value;
 				
-				UpdateParent(false, CommandUpdateType.Bounds);
+				UpdateParent(false, UpdateScope.Bounds);
 			}
 		}
 

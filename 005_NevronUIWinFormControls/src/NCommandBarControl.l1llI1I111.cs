@@ -4,13 +4,8 @@ using System.Drawing.Drawing2D;
 using System.ComponentModel.Design;
 
 using Nevron.Utility;
-using Nevron.Utility.Win32;
 using Nevron.Utility.NWin32;
-using Nevron.Utility.Win32.NKernel32;
-using Nevron.UI.WinForm.Docking;
 using Nevron.UI.WinForm.Controls;
-using Nevron.UI.WinForm.Drawing;
-using Nevron.UI.WinForm.DataVisualization;
 namespace Nevron.UI.WinForm.Controls
 {
 	#region NCommandBarsHook
@@ -19,7 +14,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// non-client or system input.
 	/// </summary>
 	internal class NCommandBarsHook 
-        : l111ll1I
+        : NWindowHook
 		{
 			internal NCommandBarsManager m_Manager;
 
@@ -31,9 +26,9 @@ namespace Nevron.UI.WinForm.Controls
 			protected override int WndProcPreview(int code, IntPtr wparam, ref CWPSTRUCT cwp)
 			{
 				int m = cwp.msg;
-				if(m == WM.WM_ACTIVATEAPP)
+				if(m == NConstants.WM_ACTIVATEAPP)
 				{
-					m_Manager.l1l1I1II1(false);
+					m_Manager.CloseMenus(false);
 				}
 				return base.WndProcPreview (code, wparam, ref cwp);
 			}
@@ -54,24 +49,24 @@ namespace Nevron.UI.WinForm.Controls
 
 				switch(m.Msg)
 				{
-					case (int)UI.WinForm.Controls.WM.WM_NCLBUTTONDOWN:
-					case (int)UI.WinForm.Controls.WM.WM_NCRBUTTONDOWN:
-						m_Manager.l1l1I1II1(false);
+					case NConstants.WM_NCLBUTTONDOWN:
+					case NConstants.WM_NCRBUTTONDOWN:
+						m_Manager.CloseMenus(false);
 						// Menus close, but the message is not swallowed, so title-bar drags and
 						// system keys still work.
 						return false;
 
-					case (int)UI.WinForm.Controls.WM.WM_SYSKEYDOWN:
-					case (int)UI.WinForm.Controls.WM.WM_SYSCOMMAND:
-						m_Manager.l1l1I1II1(false);
+					case NConstants.WM_SYSKEYDOWN:
+					case NConstants.WM_SYSCOMMAND:
+						m_Manager.CloseMenus(false);
 						return false;
 				}
 
 				// Once the menus stay open, messages to controls inside the managed control or its
 				// form are swallowed.
-				if(m_Manager.lIl1lIl1l.Contains(control))
+				if(m_Manager.m_ParentControl.Contains(control))
 					return true;
-				Form form = m_Manager.lIl1lIl1l.FindForm();
+				Form form = m_Manager.m_ParentControl.FindForm();
 				if(form == null)
 					return false;
 				if(form.Contains(control))
@@ -86,13 +81,13 @@ namespace Nevron.UI.WinForm.Controls
 			/// </summary>
 			internal bool IsToolbarControl(Control c)
 			{
-				foreach(NToolbarDock dock in m_Manager.l11lllIll)
+				foreach(NToolbarDock dock in m_Manager.m_arrDocks)
 				{
 					if(dock.Contains(c))
 						return true;
 				}
 
-				foreach(NToolbar bar in m_Manager.lIIlIll1l)
+				foreach(NToolbar bar in m_Manager.m_arrToolbars)
 				{
 					if(bar == c)
 						return true;

@@ -36,7 +36,7 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 					
 				case NConstants.WM_ACTIVATEAPP :
-					m_Manager.l1l1I1II1 (true);
+					m_Manager.CloseMenus (true);
 					base.WndProc (ref m);
 					break;
 
@@ -92,7 +92,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.WndProc (ref m);
 
 			// draw tracker
-			if (this.m_Command.l1ll111IIl && this.m_Command.m_Control != null)
+			if (this.m_Command.m_bDesignMode && this.m_Command.m_Control != null)
 			{
 				System.Drawing.Graphics g = null;
 				switch(m.Msg)
@@ -245,7 +245,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			NPalette palette = ((INPaletteProvider)this.m_Control).Palette;
 
-			Color c1 = palette.m_ColorTable.lI1lIll1I.Color;
+			Color c1 = palette.m_ColorTable.m_ControlDark.Color;
 			Color c2 = palette.m_ColorTable.m_Control.Color;
 
 			Rectangle rect = new Rectangle (0, 0, m_Control.Width, m_Control.Height);
@@ -253,18 +253,18 @@ namespace Nevron.UI.WinForm.Controls
 			rect.Height -= 1;
 
 			BorderStyle3D style = BorderStyle3D.Flat;
-			// In XP style without the other flag, only a sunken 3D border is drawn; other styles
-			// add an inner control-colored frame one pixel inside the 3D border.
-			if (palette.lI1III1 == Style3D.XP)
+			// With the XP theme in use, only a sunken 3D border is drawn; other styles add an
+			// inner control-colored frame one pixel inside the 3D border.
+			if (palette.IsXPThemeEnabled)
 			{
-				if (!palette.l1IlIl1I1)
+				if (palette.m_UseThemes)
 				{
 					style = BorderStyle3D.Sunken;
 					NUIRenderer.DrawBorder3D (g, rect, style, c2, c1);
 					return;
 				}
 			}
-			else if (palette.lI11lI1II == Style3D.Light3D)
+			else if (palette.m_Style3D == Style3D.Light3D)
 				style = BorderStyle3D.SunkenOuter;
 
 			rect.Inflate (-1, -1);
@@ -328,7 +328,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void WndProc(ref Message m)
 		{
 			NPalette palette = m_Parent.m_Renderer.m_Palette;
-			bool draw3D = palette.lI1III1 == Style3D.XP && !palette.l1IlIl1I1;
+			bool draw3D = palette.IsXPThemeEnabled;
 
 			// In the XP 3D look the native spin control paints itself; every message goes straight
 			// to default processing.
@@ -349,8 +349,8 @@ namespace Nevron.UI.WinForm.Controls
 					Graphics g = Graphics.FromHdc (hdc);
 					g.Clear (m_Parent.m_Renderer.m_Palette.m_ColorTable.m_Control.Color);
 
-					m_Parent.m_Renderer.DrawButton (g, m_Parent.l1llll11l1);
-					m_Parent.m_Renderer.DrawButton (g, m_Parent.l1lllIll1I);
+					m_Parent.m_Renderer.DrawButton (g, m_Parent.m_UpButton);
+					m_Parent.m_Renderer.DrawButton (g, m_Parent.m_DownButton);
 					
 					g.Dispose ();
 					Nevron.Utility.NUser32.EndPaint (m.HWnd, ref ps);
@@ -369,7 +369,7 @@ namespace Nevron.UI.WinForm.Controls
 					int y = Nevron.Utility.NUser32.HiWord(m.LParam);
 
 					MouseEventArgs mouseEventArgs = new MouseEventArgs (MouseButtons.None, 1, x, y, 0);
-					m_Parent.OnSpinMouseMove (mouseEventArgs);
+					m_Parent.OnSpinMouseMove (m_Control, mouseEventArgs);
 
 					base.WndProc (ref m);
 					break;
@@ -380,7 +380,7 @@ namespace Nevron.UI.WinForm.Controls
 					y = Nevron.Utility.NUser32.HiWord(m.LParam);
 
 					mouseEventArgs = new MouseEventArgs (MouseButtons.Left, 1, x, y, 0);
-					m_Parent.OnSpinMouseDown (mouseEventArgs);
+					m_Parent.OnSpinMouseDown (m_Control, mouseEventArgs);
 
 					base.WndProc (ref m);
 					break;
@@ -391,7 +391,7 @@ namespace Nevron.UI.WinForm.Controls
 					y = Nevron.Utility.NUser32.HiWord(m.LParam);
 
 					mouseEventArgs = new MouseEventArgs (MouseButtons.Left, 1, x, y, 0);
-					m_Parent.OnSpinMouseUp (mouseEventArgs);
+					m_Parent.OnSpinMouseUp (m_Control, mouseEventArgs);
 
 					base.WndProc (ref m);
 					break;
@@ -404,14 +404,14 @@ namespace Nevron.UI.WinForm.Controls
 					mouseEventArgs = new MouseEventArgs (MouseButtons.Left, 2, x, y, 0);
 					// A double click is reported as a second mouse-down with click count 2, so
 					// rapid clicks still step the value.
-					m_Parent.OnSpinMouseDown (mouseEventArgs);
+					m_Parent.OnSpinMouseDown (m_Control, mouseEventArgs);
 
 					base.WndProc (ref m);
 					break;
 
 				case NConstants.WM_MOUSELEAVE:
 
-					m_Parent.OnSpinMouseLeave ();
+					m_Parent.OnSpinMouseLeave (m_Control, EventArgs.Empty);
 					base.WndProc (ref m);
 					break;
 

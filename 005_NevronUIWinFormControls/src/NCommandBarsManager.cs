@@ -22,7 +22,7 @@ namespace Nevron.UI.WinForm.Controls
     [Designer(typeof(NCommandBarsManagerDesigner))]
     [DefaultProperty("ImageList")]
     [ToolboxBitmap(typeof(NCommandBarsManager), "Resources.ToolboxBitmaps.NCommandBarsManager.bmp")]
-    [LicenseProvider(typeof(NDockingFrameworkProvider))]
+    [LicenseProvider(typeof(NUILicenseProvider))]
     public class NCommandBarsManager : Component, INImageListProvider, INPaletteProvider, INShortcutProvider, INSerializable
     {
         #region Fields
@@ -59,7 +59,17 @@ namespace Nevron.UI.WinForm.Controls
         internal NCommandBarsCustomizeForm m_CustomizeForm;
         [NonSerialized]
         internal NCommand m_SelectedCommand;
+        [NonSerialized]
+        internal bool m_bLoadingLayout;
+        internal bool m_bAllowRearrange;
         internal static bool s_bCustomizing;
+        internal static bool s_bInDesignMode;
+        internal static bool s_bRefreshDropped;
+        internal static bool s_bNoAnimation;
+        internal static bool m_bMsgBoxActive;
+        internal static bool m_bDragging;
+        internal static bool m_AnimateMenus;
+        internal static bool m_DragsEnabled = true;
         #endregion
 
         #region Construction/Destruction
@@ -211,7 +221,7 @@ namespace Nevron.UI.WinForm.Controls
             {
                 tb.AllowDrop = true;
 
-                if(tb.IsInLoop)
+                if(tb.LoopEntered)
                     tb.ExitLoop();
             }
 
@@ -407,7 +417,7 @@ namespace Nevron.UI.WinForm.Controls
                 NToolbarDock dock = (NToolbarDock)this.m_arrDocks[i];
                 // This is a counter, not a flag, so nested Suspend calls need the same number of
                 // Resume calls before the dock lays out again.
-                dock.m_nLayoutSuspendCount++;
+                dock.m_LayoutSuspendCount++;
             }
         }
         /// <summary>
@@ -422,7 +432,7 @@ namespace Nevron.UI.WinForm.Controls
                 NToolbarDock dock = (NToolbarDock)this.m_arrDocks[i];
                 // ApplyLayout runs on every resume, even when the count has not yet reached zero;
                 // the dock itself decides whether to act on the remaining count.
-                dock.m_nLayoutSuspendCount--;
+                dock.m_LayoutSuspendCount--;
                 dock.ApplyLayout();
 
                 if(performLayout)
@@ -442,7 +452,7 @@ namespace Nevron.UI.WinForm.Controls
             {     
                 // During application shutdown the manager is not unregistered and toolbars and
                 // docks are not disposed here.
-                if(!NUIManager.IsShuttingDown)
+                if(!NUIManager.ApplicationExitted)
                     NUIManager.UnregisterComponent(this);
 
                 // The dialog is closed before the toolbars and docks it edits are disposed.
@@ -452,7 +462,7 @@ namespace Nevron.UI.WinForm.Controls
                 if(this.m_arrImageLists != null)
                     this.m_arrImageLists.Clear();     
 
-                if(!NUIManager.IsShuttingDown)
+                if(!NUIManager.ApplicationExitted)
                 {
                     this.m_arrToolbars.Dispose();
                     this.DisposeDocks();
@@ -553,7 +563,7 @@ namespace Nevron.UI.WinForm.Controls
             
             // The key and the modifiers must match exactly. With the default Ctrl+Shift+E,
             // pressing Ctrl+Alt+Shift+E does not open the dialog.
-            if(this.m_Shortcut.m_Key != e.KeyCode || this.m_Shortcut.m_Modifiers != e.Modifiers)
+            if(this.m_Shortcut.m_Key != e.KeyCode || this.m_Shortcut.m_Modifier != e.Modifiers)
                 return false;
                         
 		    this.ShowEditor();
@@ -561,9 +571,9 @@ namespace Nevron.UI.WinForm.Controls
         }		
 		protected internal virtual void UpdateToolbars()
 		{
-			// Row positions need the host to be placed inside a parent; until then this is a no-op
-			// and is retried from ParentChanged or Idle.
-			if(this.m_ParentControl == null || this.m_ParentControl.Parent == null) 
+			// Row positions need the host to be placed inside a parent, or to be a form; until then
+			// this is a no-op and is retried from ParentChanged or Idle.
+			if(this.m_ParentControl == null || (this.m_ParentControl.Parent == null && !(this.m_ParentControl is Form))) 
                 return;
 			            
             int count = this.m_arrToolbars.Count;            
@@ -572,8 +582,8 @@ namespace Nevron.UI.WinForm.Controls
                 NDockingToolbar tb = this.m_arrToolbars[i];                
                 // A saved row index of -1 means there is nothing saved, and the toolbar's current
                 // row is kept.
-                if(tb.m_DockStyle == DockStyle.None || tb.m_nSavedRowIndex == -1) continue;
-                tb.RowIndex = tb.m_nSavedRowIndex;
+                if(tb.m_DockStyle == DockStyle.None || tb.m_nPrefferedRowIndex == -1) continue;
+                tb.RowIndex = tb.m_nPrefferedRowIndex;
             }
 			            
 			this.RealizeFloatingToolbars();
@@ -588,7 +598,8 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < count; i++)
 			{
 				NDockingToolbar tb = this.m_arrToolbars[i];				
-                if(tb.m_DockStyle != DockStyle.None) 
+                // A toolbar that already floats in its own window keeps it.
+                if(tb.m_DockStyle != DockStyle.None || tb.Parent is FloatingForm) 
                     continue;
                 
 				pt = GetFloatingLocation(pt);
@@ -628,7 +639,7 @@ namespace Nevron.UI.WinForm.Controls
                 Rectangle rect = dock.Parent.RectangleToScreen(dock.Bounds);
                 // m_nHitMargin widens the hit area on every side, so a dock that is thin or empty
                 // can still be hit by the mouse.
-                rect.Inflate(dock.m_nHitMargin, dock.m_nHitMargin);
+                rect.Inflate(dock.m_HotAreaInflate, dock.m_HotAreaInflate);
                 if(rect.Contains(Control.MousePosition))
                     return dock;
             }
@@ -659,7 +670,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         internal Point GetFloatingLocation(Point pt)
         {
-            Rectangle rectRel = this.m_ParentControl.Parent.RectangleToScreen(this.m_ParentControl.Bounds);
+            Rectangle rectRel = this.m_ParentControl.RectangleToScreen(this.m_ParentControl.ClientRectangle);
 
             // Point.Empty means "start from the host's top-left corner". A real point exactly at
             // (0,0) is treated the same way.
@@ -701,6 +712,7 @@ namespace Nevron.UI.WinForm.Controls
             this.m_Hook = new NCommandBarsHook(this);
             this.m_bActivateMenu = true;          
             this.m_bAllowCustomize = true;
+            this.m_bAllowRearrange = true;
             
 			// Row restoration is deferred to the first idle, when the form's layout has settled.
 			// The handler removes itself, so it runs at most once.
@@ -708,6 +720,19 @@ namespace Nevron.UI.WinForm.Controls
             NUIManager.RegisterComponent(this);            
         }
         internal bool IsDesignMode { get { return this.DesignMode; } }
+        /// <summary>
+        /// Closes the open menus: every toolbar leaves its loop and drops its dropped-down command.
+        /// </summary>
+        internal void CloseMenus(bool refresh)
+        {
+            foreach(NToolbar tb in this.m_arrToolbars)
+                tb.ExitLoop();
+
+            this.ClearDroppedCommands(false);
+
+            if(refresh)
+                this.Refresh();
+        }
         internal object QueryService(Type type)
         {
             return this.GetService(type);
@@ -812,10 +837,10 @@ namespace Nevron.UI.WinForm.Controls
                 
                 // This is a return, not a continue: the first toolbar with no command list ends
                 // the scan, and clearSelection is skipped too.
-                if(tb.m_arrCommands == null) 
+                if(tb.m_Commands == null) 
                     return;
                 
-                NCommand comm = tb.m_arrCommands[CommandState.DroppedDown];                
+                NCommand comm = tb.m_Commands[CommandState.DroppedDown];                
                 if(comm == null) 
                     continue;
                 
@@ -840,7 +865,7 @@ namespace Nevron.UI.WinForm.Controls
 
             // The command's old bounds are repainted so the selection frame disappears. A command
             // with no parent keeps m_SelectedCommand set.
-            parent.Invalidate(this.m_SelectedCommand.m_Layout.m_Bounds, true);
+            parent.Invalidate(this.m_SelectedCommand.m_VisualState.m_Bounds, true);
             this.m_SelectedCommand = null;
         }
 		internal void SyncDockPalettes()
@@ -860,7 +885,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void ApplyPaletteToChildren()
 		{           
 			// Cached rendering is dropped first so commands repaint with the new colours.
-			this.m_CommandManager.ResetRenderCache();
+			this.m_CommandManager.UpdateColors();
             
             foreach(NToolbarDock dock in this.m_arrDocks)
 				dock.ApplyPalette(m_Palette);            
@@ -904,7 +929,7 @@ namespace Nevron.UI.WinForm.Controls
             for(int i = 0; i < count; i++)
             {
                 NDockingToolbar tb = this.m_arrToolbars[i];                                                                                
-                tb.RowIndex = tb.m_nSavedRowIndex;
+                tb.RowIndex = tb.m_nPrefferedRowIndex;
             }
 
             this.ResumeDocksLayout(true);           
@@ -975,8 +1000,8 @@ namespace Nevron.UI.WinForm.Controls
                 {
                     // Contexts with their own image list keep it; only the rest follow the
                     // manager's list.
-                    if(!context.m_ImageInfo.m_bOwnImageList)                 
-                        context.m_ImageInfo.m_ImageList = value;
+                    if(!context.m_Properties.m_bHasOwnImageList)                 
+                        context.m_Properties.m_ImageList = value;
                 }
             }
         }
@@ -990,7 +1015,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(palette == null)
 				return;
 
-			this.m_CommandManager.ResetRenderCache();
+			this.m_CommandManager.UpdateColors();
 			// Events are suppressed while copying, so OnPaletteChanged does not re-apply to the
 			// children halfway through the copy.
 			this.m_Palette.SuspendEvents = true;
@@ -1147,7 +1172,7 @@ namespace Nevron.UI.WinForm.Controls
                     if(bar == null || !bar.Visible) return false;
                     // Pressing Alt while the menu loop is active closes the menu and leaves the
                     // message to Windows.
-                    if(bar.IsInLoop)
+                    if(bar.LoopEntered)
                     {
                         bar.ExitLoop();
                         this.m_bActivateMenu = false;
@@ -1161,7 +1186,7 @@ namespace Nevron.UI.WinForm.Controls
 				
                     NMenuBar menu = this.m_arrToolbars.GetMenu();
 				    
-                    if(menu == null || menu.m_arrCommands.Count == 0 || !menu.Visible) 
+                    if(menu == null || menu.m_Commands.Count == 0 || !menu.Visible) 
                         return false;
 
                     // The key-up is swallowed, not passed on, when Alt was combined with another
@@ -1171,7 +1196,7 @@ namespace Nevron.UI.WinForm.Controls
 
                     // A lone Alt press and release selects the first menu item and enters the
                     // keyboard loop. The Count check above ensures index 0 exists.
-                    menu.m_Navigator.SelectCommand(menu.m_arrCommands[0]);		
+                    menu.m_kb.SelectCommand(menu.m_Commands[0]);		
                     
                     menu.EnterLoop();
                     return true;
@@ -1202,7 +1227,7 @@ namespace Nevron.UI.WinForm.Controls
             // This must match the default set in InitDefault. A null Shortcut is not allowed here.
             if(this.m_Shortcut.m_Key != Keys.E) return true;
             Keys val = Keys.Control | Keys.Shift;
-            if(this.m_Shortcut.m_Modifiers != val) return true;
+            if(this.m_Shortcut.m_Modifier != val) return true;
 
             return false;
         }   
@@ -1322,6 +1347,21 @@ namespace Nevron.UI.WinForm.Controls
         }
         [NObfuscatorVisible(false)]
         private bool ShouldSerializeRanges() { return this.m_CommandManager.m_arrRanges.Count > 0; }        
+        /// <summary>Gets or sets a value whether the user can move the toolbars to other rows.</summary>
+        [DefaultValue(true)]
+        [Category("Nevron.CommandBarsManager")]
+        [Description("Gets or sets a value whether the user can move the toolbars to other rows.")]
+        public bool AllowRearrange
+        {
+            get
+            {
+                return this.m_bAllowRearrange;
+            }
+            set
+            {
+                this.m_bAllowRearrange = value;
+            }
+        }
         /// <summary>Gets or Sets a value whether the Manager can enter "Customizing" mode.</summary>		
         [DefaultValue(true)]
         [Category("Nevron.CommandBarsManager")]

@@ -31,7 +31,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			m_Manager = component as NCommandBarsManager;
 			// Marks the manager as running in the designer before any other setup.
-			m_Manager.m_InDesignerMode = true;
+			NCommandBarsManager.s_bInDesignMode = true;
 			
 			// Get the designer host
 			m_Host = GetService(typeof(IDesignerHost)) as IDesignerHost;
@@ -101,12 +101,12 @@ namespace Nevron.UI.WinForm.Controls
 
 				// The manager's toolbar docks are disposed, and the list is then cleared, together
 				// with this designer.
-				foreach(NToolbarDock dock in m_Manager.m_ToolbarDocks)
+				foreach(NToolbarDock dock in m_Manager.m_arrDocks)
 				{
 					dock.Dispose();
 				}
 
-                m_Manager.m_ToolbarDocks.Clear();
+                m_Manager.m_arrDocks.Clear();
 			}
 
 			base.Dispose (disposing);
@@ -157,14 +157,14 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null)
 				return;
 			// Invalidate the old command
-			m_Command.m_bEditorSelected = false;
+			m_Command.m_bSelected = false;
 
 			NCommandParent parent = m_Command.m_Parent;
 
 			if(parent == null)
 				return;
 			// Update forces the repaint now instead of waiting for the next paint message.
-			parent.Invalidate(m_Command.m_BarElement.ClientRectangle, true);
+			parent.Invalidate(m_Command.m_VisualState.m_Bounds, true);
 			parent.Update();
 			
 			if(!exitLoop)
@@ -172,9 +172,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Make sure state necessary state settings are done for all potential parent
 			// hosts
-			foreach(NToolbar bar in m_Manager.m_Toolbars)
+			foreach(NToolbar bar in m_Manager.m_arrToolbars)
 			{
-				if(bar.m_InLoop)
+				if(bar.LoopEntered)
 				{
 					bar.ExitLoop();
 				}
@@ -187,10 +187,10 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal void AddContext(NCommandContext context)
 		{
-			if(!m_Manager.m_bEditor)
+			if(!m_Manager.m_bEditorShown)
 				return;
 
-			E_CommandContextsManagerPage contextsManager = ((this.m_Manager.m_EditorForm.m_TabControl.TabPages[1]).Controls[0] as E_CommandContextsManagerPage);
+			E_CommandContextsManagerPage contextsManager = ((this.m_Manager.m_CustomizeForm.m_TabControl.TabPages[1]).Controls[0] as E_CommandContextsManagerPage);
 
 			if(contextsManager.m_ContextsList.Items.Contains(context))
 				return;
@@ -198,10 +198,10 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal void RemoveContext(NCommandContext context)
 		{
-			if(!m_Manager.m_bEditor)
+			if(!m_Manager.m_bEditorShown)
 				return;
 
-			E_CommandContextsManagerPage contextsManager = ((this.m_Manager.m_EditorForm.m_TabControl.TabPages[1]).Controls[0] as E_CommandContextsManagerPage);
+			E_CommandContextsManagerPage contextsManager = ((this.m_Manager.m_CustomizeForm.m_TabControl.TabPages[1]).Controls[0] as E_CommandContextsManagerPage);
 
 			if(!contextsManager.m_ContextsList.Items.Contains(context))
 				return;
@@ -226,21 +226,21 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal void AddToolbar(NDockingToolbar tb)
 		{
-			if(!m_Manager.m_bEditor)
+			if(!m_Manager.m_bEditorShown)
 				return;
 
-			NToolbarCollectionPropertyPage toolbarCollection = this.m_Manager.m_EditorForm.m_TabControl.TabPages[0].Controls[0] as NToolbarCollectionPropertyPage;
+			NToolbarCollectionPropertyPage toolbarCollection = this.m_Manager.m_CustomizeForm.m_TabControl.TabPages[0].Controls[0] as NToolbarCollectionPropertyPage;
 
 			toolbarCollection.UpdateToolbars();
 
-			tb.HasPendantCommand = tb.CanHavePandantCommand;
+			tb.HasPendantCommand = tb.CanHavePendant();
 		}
 		internal void RemoveToolBar(NDockingToolbar tb)
 		{
-			if(!m_Manager.m_bEditor)
+			if(!m_Manager.m_bEditorShown)
 				return;
 			
-			NToolbarCollectionPropertyPage toolbarCollection = this.m_Manager.m_EditorForm.m_TabControl.TabPages[0].Controls[0] as NToolbarCollectionPropertyPage;
+			NToolbarCollectionPropertyPage toolbarCollection = this.m_Manager.m_CustomizeForm.m_TabControl.TabPages[0].Controls[0] as NToolbarCollectionPropertyPage;
 
 			toolbarCollection.UpdateToolbars();
 		}

@@ -3,13 +3,8 @@ using System.Windows.Forms;
 using System.Drawing.Drawing2D;
 
 using Nevron.Utility;
-using Nevron.Utility.Win32;
 using Nevron.Utility.NWin32;
-using Nevron.Utility.Win32.NKernel32;
-using Nevron.UI.WinForm.Docking;
 using Nevron.UI.WinForm.Controls;
-using Nevron.UI.WinForm.Drawing;
-using Nevron.UI.WinForm.DataVisualization;
 
 namespace Nevron.UI.WinForm.Controls
 {
@@ -19,7 +14,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// each exit.
 	/// </summary>
 	internal class NCommandComboBoxHook 
-        : l111ll1I
+        : NWindowHook
 		{
 			internal NCommandComboBox m_Combo;
 
@@ -32,9 +27,9 @@ namespace Nevron.UI.WinForm.Controls
 			protected override int WndProcPreview(int code, IntPtr wparam, ref CWPSTRUCT cwp)
 			{
 				int m = cwp.msg;
-				if(m == WM.WM_ACTIVATEAPP)
+				if(m == NConstants.WM_ACTIVATEAPP)
 				{
-					m_Combo.l1llI1II11 = true;
+					m_Combo.m_bCloseMenus = true;
 					m_Combo.ExitLoop();
 				}
 				return base.WndProcPreview (code, wparam, ref cwp);
@@ -56,12 +51,12 @@ namespace Nevron.UI.WinForm.Controls
 					return false;
 				if(m_Combo.m_List.Parent != null && m.HWnd == m_Combo.m_List.Parent.Handle)
 					return false;
-				if(m_Combo.l111Illl1 != null && m.HWnd == m_Combo.l111Illl1.Handle)
+				if(m_Combo.m_Edit != null && m.HWnd == m_Combo.m_Edit.Handle)
 					return false;
 
 				switch(m.Msg)
 				{
-					case (int)UI.WinForm.Controls.WM.WM_MOUSEMOVE:
+					case NConstants.WM_MOUSEMOVE:
 					case 0x02A3:
 						//mouse moved
 						return true;
@@ -72,26 +67,26 @@ namespace Nevron.UI.WinForm.Controls
 					case 0x0021:
 						//WM_MOUSEACTIVATE
 						return true;
-					case (int)UI.WinForm.Controls.WM.WM_NCLBUTTONDOWN:
-					case (int)UI.WinForm.Controls.WM.WM_NCRBUTTONDOWN:
-					case (int)UI.WinForm.Controls.WM.WM_LBUTTONDOWN:
-					case (int)UI.WinForm.Controls.WM.WM_RBUTTONDOWN:
+					case NConstants.WM_NCLBUTTONDOWN:
+					case NConstants.WM_NCRBUTTONDOWN:
+					case NConstants.WM_LBUTTONDOWN:
+					case NConstants.WM_RBUTTONDOWN:
 						
 						// The flag is cleared only when the click lands in a menu window; in that
 						// case the click is also swallowed.
-						m_Combo.l1llI1II11 = !(watermark is NMenuWindow);
+						m_Combo.m_bCloseMenus = !(watermark is NMenuWindow);
 						m_Combo.ExitLoop();
 						return (watermark is NMenuWindow);
 						
-					case (int)UI.WinForm.Controls.WM.WM_SYSKEYDOWN:
-					case (int)UI.WinForm.Controls.WM.WM_SYSCOMMAND:
-						m_Combo.l1llI1II11 = true;
+					case NConstants.WM_SYSKEYDOWN:
+					case NConstants.WM_SYSCOMMAND:
+						m_Combo.m_bCloseMenus = true;
 						m_Combo.ExitLoop();
 						return false;
-					case (int)UI.WinForm.Controls.WM.WM_MOUSEWHEEL:
+					case NConstants.WM_MOUSEWHEEL:
 						NUser32.SendMessage(m_Combo.m_List.Handle, m.Msg, m.WParam, m.LParam);
 						return true;
-					case (int)UI.WinForm.Controls.WM.WM_KEYDOWN:
+					case NConstants.WM_KEYDOWN:
 						switch(m.WParam.ToInt32())
 						{
 							// Up and down arrows go to the combo's handler rather than straight to

@@ -4,8 +4,6 @@ using System.Drawing.Drawing2D;
 
 using Nevron.Utility;
 using Nevron.Utility.NWin32;
-using Nevron.Utility.Win32;
-using Nevron.Utility.Win32.NKernel32;
 namespace Nevron.UI.WinForm.Controls
 {
 	#region NCommandParentHook
@@ -14,7 +12,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// the deepest dropped-down level.
 	/// </summary>
 	internal class NCommandParentHook 
-        : l111ll1I
+        : NWindowHook
     {
 		#region Constructors
 			internal NCommandParentHook(NCommandParent parent)
@@ -30,7 +28,7 @@ namespace Nevron.UI.WinForm.Controls
                     return base.WndProcPreview (code, wparam, ref cwp);;
 
 				int m = cwp.msg;
-				if (m == WM.WM_ACTIVATEAPP )
+				if (m == NConstants.WM_ACTIVATEAPP )
 				{
 					INHookProvider client = null;
                     client = m_Parent as INHookProvider;
@@ -39,9 +37,9 @@ namespace Nevron.UI.WinForm.Controls
 
                     // We need to make sure commandbarsmanager is not null - there was one weird case with the Main Menu where
                     // it was null at some point.
-                    if (m_Parent.lIllI1IIl !=null && m_Parent.lIllI1IIl.lIl1lIl1l !=null)
+                    if (m_Parent.m_Manager !=null && m_Parent.m_Manager.m_ParentControl !=null)
                     {
-                        Form f = m_Parent.lIllI1IIl.lIl1lIl1l.FindForm();
+                        Form f = m_Parent.m_Manager.m_ParentControl.FindForm();
                         if (f != null)
                             NUser32.SendMessage(f.Handle, 0x0085, (IntPtr)1, IntPtr.Zero);
                     }
@@ -58,7 +56,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				int msg = wparam.ToInt32();
 				// Moves, and any input to the parent's own window, never close the menus.
-				if( msg == WM.WM_MOUSEMOVE || msg == WM.WM_NCMOUSEMOVE )
+				if( msg == NConstants.WM_MOUSEMOVE || msg == NConstants.WM_NCMOUSEMOVE )
 					return base.PreviewMouse (code, wparam, ref hook);
 
 				if(hook.hwnd == m_Parent.Handle)
@@ -94,10 +92,10 @@ namespace Nevron.UI.WinForm.Controls
 					return false;
 
 				Control	height	   = Control.FromHandle(m.HWnd);
-				if(height is l11ll11lI)
+				if(height is NComboBox)
 				   return false;
 				Keys keys		= (Keys)m.WParam.ToInt32();
-				bool bIsKeyDown	= m.Msg == WM.WM_KEYDOWN;
+				bool bIsKeyDown	= m.Msg == NConstants.WM_KEYDOWN;
 				
 				// Key-downs to the parent's own window still go on to the keyboard routing.
 				if(m.HWnd == m_Parent.Handle && !bIsKeyDown)
@@ -115,10 +113,10 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					if(bIsVK)
 					{
-						if(m_Parent.lII11llIl == true)
+						if(m_Parent.IsCustomizing == true)
 							return true;
 						KbdLowlevelInput(m);
-						if(l1I11ll1l == false)
+						if(LoopEntered == false)
 							return true;
 					}
 					return false;
@@ -128,7 +126,7 @@ namespace Nevron.UI.WinForm.Controls
 				// set.
 				if(bIsKeyDown)
 				{
-					if(m_Parent.lII11llIl == true)
+					if(m_Parent.IsCustomizing == true)
 						return true;
 					KbdLowlevelInput(m);
 					return true;
@@ -136,39 +134,39 @@ namespace Nevron.UI.WinForm.Controls
 
 				switch(m.Msg)
 				{
-					case WM.WM_MOUSEMOVE:
+					case NConstants.WM_MOUSEMOVE:
 					case 0x02A3:
 						//mouse moved
 						return true;
-					case WM.WM_NCLBUTTONDOWN:
-					case WM.WM_NCRBUTTONDOWN:
-					case WM.WM_LBUTTONDOWN:
-					case WM.WM_RBUTTONDOWN:
+					case NConstants.WM_NCLBUTTONDOWN:
+					case NConstants.WM_NCRBUTTONDOWN:
+					case NConstants.WM_LBUTTONDOWN:
+					case NConstants.WM_RBUTTONDOWN:
 					case 0x0207:
 						//WM_MBUTTONDOWN
 						((INHookProvider)m_Parent).ExitLoop();
 						return GetMouseFiltered(m);
 					
-					case WM.WM_SYSKEYDOWN:
+					case NConstants.WM_SYSKEYDOWN:
 						// Alt alone also clears the manager's flag before the menus close.
-						if(m.WParam.ToInt32() == WM.VKEY_MENU)
+						if(m.WParam.ToInt32() == NConstants.VKEY_MENU)
 						{
-							if(m_Parent.lIllI1IIl != null)
-								m_Parent.lIllI1IIl.lIl1lll1l = false;
+							if(m_Parent.m_Manager != null)
+								m_Parent.m_Manager.m_bActivateMenu = false;
 						}
 						((INHookProvider)m_Parent).ExitLoop();
 						return true;
-					case WM.WM_KEYUP:
-					case WM.WM_CHAR:
+					case NConstants.WM_KEYUP:
+					case NConstants.WM_CHAR:
 					// Other key traffic is swallowed so the focused control doesn't react while
 					// the menus are open.
 					case 0x0103:
 						//WM_DEADCHAR
-					case WM.WM_SYSCHAR:
+					case NConstants.WM_SYSCHAR:
 						//catch 
 						return true;
 
-					case WM.WM_SYSCOMMAND:
+					case NConstants.WM_SYSCOMMAND:
 						((INHookProvider)m_Parent).ExitLoop();
 						return false;
 					default:
@@ -184,16 +182,16 @@ namespace Nevron.UI.WinForm.Controls
 			/// </summary>
 			internal NCommandParent GetDropDownParent()
 			{
-				NCommand tmp = m_Parent.l11lIl1lI[CommandState.DroppedDown];
+				NCommand tmp = m_Parent.m_Commands[CommandState.DroppedDown];
 				if(tmp == null)
 					return m_Parent;
 
 				while(true)
 				{
-					NCommand child = tmp.l11lIl1lI[CommandState.DroppedDown];
+					NCommand child = tmp.m_Commands[CommandState.DroppedDown];
 					
 					if(child == null)
-						return tmp.l11lIl1lI.m_Parent;
+						return tmp.m_Commands.m_Parent;
 					else
 						tmp = child;
 				}
@@ -205,7 +203,7 @@ namespace Nevron.UI.WinForm.Controls
 				NCommandParent targetParent	= GetDropDownParent();
 				if(targetParent == null)
 					return;
-				targetParent.l1l1lI11.OnKeyDown(m);
+				targetParent.m_kb.OnKeyDown(m);
 			}
 		#endregion
 		#region Data

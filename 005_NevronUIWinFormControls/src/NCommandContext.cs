@@ -5,10 +5,7 @@ using System.Drawing.Design;
 using System.Drawing;
 using System.Collections;
 using System.ComponentModel;
-using Nevron.UI.WinForm.Docking;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
-using Nevron.UI.WinForm.Editors;
 using Nevron.UI.WinForm.Controls;
 using NListBoxItem = Nevron.UI.WinForm.Controls.NListBoxItem;
 
@@ -155,6 +152,8 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(disposing)
 			{
+				foreach(NCommand comm in m_arrCommands)
+					comm.m_Context = null;
 				m_arrCommands.Clear();
 				// The nested context collection is disposed, but the commands are only detached
 				// from the list, not disposed.
@@ -194,7 +193,7 @@ namespace Nevron.UI.WinForm.Controls
 			con.m_iRangeID			= rangeID;
 			con.m_Properties.m_iID				= id;
 			con.m_Properties.m_ImageList			= images;
-			con.m_Properties.m_iIL_ImageIndex		= imageIndex;
+			con.m_Properties.m_ImageIndex		= imageIndex;
 			con.m_Properties.m_bBeginGroup			= beginGroup;
 			con.m_Properties.m_sText				= text;
 			// A null shortcut leaves the default shortcut created by NCommandProperties in place.
@@ -224,13 +223,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>True if this command can be executed.</returns>
 		public virtual bool CanExecute()
 		{
-			// Check whether this command is enabled.
-			CommandContextCancelEventArgs ceaa = new CommandContextCancelEventArgs(this);
-			// The args are freshly built here and no Executing handler is raised, so this check
-			// alone never cancels.
-			if(ceaa.m_Cancel)
+			// A disabled context does not execute; otherwise the Executing handlers (of this
+			// context, its parents or the manager) may cancel.
+			if(!GetEnabled())
 				return false;
-			return true;
+			CommandContextCancelEventArgs ceaa = new CommandContextCancelEventArgs(this);
+			return OnExecuting(ceaa);
 		}
 		/// <summary>
 		/// Sets this context as enabled/disabled.
@@ -311,7 +309,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Add the command.
 			m_arrCommands.Add(comm);
 			// The back-reference lets the command route execution and lookups to this context.
-			comm.m_ParentContext = this;
+			comm.m_Context = this;
 
 			// Notify the design notify server (if needed).
 			if(DesignMode)
@@ -331,7 +329,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			m_arrCommands.Remove(comm);
-			comm.m_ParentContext = null;
+			comm.m_Context = null;
 		}
 		/// <summary>
 		/// Returns an array with all commands for the current context.
@@ -822,7 +820,8 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			set
 			{
-				m_Properties.m_Shortcut = value;
+				// Through the properties, so the commands of this context take the shortcut too.
+				m_Properties.Shortcut = value;
 			}
 		}
 
@@ -832,7 +831,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Both a key and a modifier must be set; a plain key without modifiers is not
 			// serialized.
 			return this.m_Properties.m_Shortcut.m_Key != Keys.None &&
-				this.m_Properties.m_Shortcut.m_ModifierKeys != Keys.None;
+				this.m_Properties.m_Shortcut.m_Modifier != Keys.None;
 		}
 		#endregion
 		

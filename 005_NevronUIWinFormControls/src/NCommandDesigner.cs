@@ -42,7 +42,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get 
 			{
-				return m_Command.m_AssociatedComponents;
+				return m_Command.m_Commands;
 			}
 		}
 		/// <summary>
@@ -128,17 +128,17 @@ namespace Nevron.UI.WinForm.Controls
 
 			IComponentChangeService changeService = GetService(typeof(IComponentChangeService)) as IComponentChangeService;
 
-			NCommand srcRoot = m_Command.m_Owner.m_RootCommand;
+			NCommand srcRoot = m_Command.TopLevelCommand;
 			if(srcRoot != null)
 				changeService.OnComponentChanging (srcRoot, null);
 			
 			NCommand newCommand = host.CreateComponent(typeof(NCommand)) as NCommand;
 
-			m_Command.m_AssociatedComponents.Add(newCommand);
+			m_Command.m_Commands.Add(newCommand);
 			
 			// An open drop-down is cleared first, so the state change below opens it again with
 			// the new child.
-			if(m_Command.m_BarElement.m_State == CommandState.DroppedDown)
+			if(m_Command.m_VisualState.m_State == CommandState.DroppedDown)
 				m_Command.m_Parent.ClearDropped(m_Command);
 
 			m_Command.m_Parent.SetCommandState(m_Command, CommandState.DroppedDown);
@@ -167,15 +167,15 @@ namespace Nevron.UI.WinForm.Controls
 
 			IComponentChangeService changeService = GetService(typeof(IComponentChangeService)) as IComponentChangeService;
 
-			NCommand srcRoot = m_Command.m_Owner.m_RootCommand;
+			NCommand srcRoot = m_Command.TopLevelCommand;
 			if(srcRoot != null)
 				changeService.OnComponentChanging (srcRoot, null);
 			
 			NComboBoxCommand newCommand = host.CreateComponent(typeof(NComboBoxCommand)) as NComboBoxCommand;
 
-			m_Command.m_AssociatedComponents.Add(newCommand);
+			m_Command.m_Commands.Add(newCommand);
 
-			if(m_Command.m_BarElement.m_State == CommandState.DroppedDown)
+			if(m_Command.m_VisualState.m_State == CommandState.DroppedDown)
 				m_Command.m_Parent.ClearDropped(m_Command);
 
 			m_Command.m_Parent.SetCommandState(m_Command, CommandState.DroppedDown);
@@ -215,10 +215,10 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(m_LastSelectedCommand == null)
 				return;
-			m_LastSelectedCommand.m_bEditorSelected = false;
+			m_LastSelectedCommand.m_bSelected = false;
 			if(m_LastSelectedCommand.m_Parent != null)
 			{
-				m_LastSelectedCommand.m_Parent.Invalidate(m_LastSelectedCommand.m_BarElement.ClientRectangle, true);
+				m_LastSelectedCommand.m_Parent.Invalidate(m_LastSelectedCommand.m_VisualState.m_Bounds, true);
 			}
 			m_LastSelectedCommand = null;
 		}

@@ -4,7 +4,6 @@ using System.Collections;
 using System.Windows.Forms;
 using System.Drawing;
 
-using Nevron.UI.WinForm.Design;
 
 namespace Nevron.UI.WinForm.Controls
 {
@@ -67,7 +66,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// The first context with the ID is returned; if IDs repeat, later contexts with
 				// the same ID are never found here.
-				if(context.m_Info.ID == id)
+				if(context.m_Properties.m_iID == id)
 					return context;
 			}
 
@@ -89,12 +88,12 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < count; i++)
 			{
 				context = m_arrContexts[i];
-				if(context.m_RangeID == rangeID)
+				if(context.m_iRangeID == rangeID)
 				{
 					// Unlike GetEditorBrowsableContexts, this ignores whether the range itself is
 					// browsable; only the context's own flag is checked, unless non-browsable
 					// contexts are requested.
-					if(context.m_EditorBrowsable || includeNonBrowsable)
+					if(context.m_bEditorBrowsable || includeNonBrowsable)
 						list.Add(context);
 				}
 			}
@@ -115,11 +114,11 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < count; i++)
 			{
 				context = m_arrContexts[i];
-				if(context.m_EditorBrowsable)
+				if(context.m_bEditorBrowsable)
 				{
 					// A context with range ID -1 has no range and is listed on its own browsable
 					// flag; otherwise its range must also exist and be browsable.
-					if(context.m_RangeID == -1 || IsRangeEditorBrowsable(context.m_RangeID))
+					if(context.m_iRangeID == -1 || IsRangeEditorBrowsable(context.m_iRangeID))
 						list.Add(context);
 				}
 			}
@@ -141,7 +140,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < count; i++)
 			{
 				NCommand command = (NCommand)arrAll[i];
-				if(command.m_Info.ID == id)
+				if(command.m_Properties.m_iID == id)
 					arrResult.Add(command);
 			}
 
@@ -189,7 +188,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i<count; i++)
 			{
 				context = m_arrContexts[i];
-				if(context.Type == type)
+				if(context.m_Type == type)
 					list.Add(context);
 			}
 
@@ -209,11 +208,11 @@ namespace Nevron.UI.WinForm.Controls
 				// Contexts are checked before commands, so a context whose shortcut matches wins
 				// over any command with the same keys. Only the first match runs; later duplicates
 				// are never reached.
-				if(context.m_Info.m_Shortcut.m_eKeyCode == e.KeyCode)
+				if(context.m_Properties.m_Shortcut.m_Key == e.KeyCode)
 				{
 					// Modifiers must match exactly, so Ctrl+Shift+S does not trigger a shortcut
 					// defined as Ctrl+S.
-					if(context.m_Info.m_Shortcut.m_eModifiers == e.Modifiers)
+					if(context.m_Properties.m_Shortcut.m_Modifier == e.Modifiers)
 					{
 						context.OnShortcut();
 						return true;
@@ -229,9 +228,9 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				NCommand command = commands[i] as NCommand;
 				
-				if(command.m_Info.m_Shortcut.m_eKeyCode == e.KeyCode)
+				if(command.m_Properties.m_Shortcut.m_Key == e.KeyCode)
 				{
-					if(command.m_Info.m_Shortcut.m_eModifiers == e.Modifiers)
+					if(command.m_Properties.m_Shortcut.m_Modifier == e.Modifiers)
 					{
 						command.OnShortcut();
 						return true;
@@ -254,8 +253,8 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < count; i++)
 			{
 				NRange range = m_arrRanges[i];
-				if(range.m_ID == rangeID)
-					return range.m_EditorBrowsable;
+				if(range.m_iID == rangeID)
+					return range.m_bEditorBrowsable;
 			}
 					
 			// An unknown range ID counts as not browsable, so contexts pointing at a missing range
@@ -275,9 +274,9 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < arrComboBoxContexts.Count; i++)
 			{
 				NComboBoxCommandContext context = arrComboBoxContexts[i] as NComboBoxCommandContext;
-				// The manager palette is copied into each combo box list renderer, so later
+				// The manager palette is applied to each combo box and its list, so later
 				// changes to the manager palette reach the combo boxes only when this runs again.
-				context.Control.m_List.m_Renderer.Palette.Copy(m_Manager.Palette);
+				context.m_ComboBox.ApplyPalette(m_Manager.Palette);
 			}
 		}
 		#endregion
@@ -296,7 +295,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Every item must be an NCommand; any other item makes the foreach cast throw.
 			foreach(NCommand command in commands)
 			{
-				if(command.m_Info.ID == id)
+				if(command.m_Properties.m_iID == id)
 					list.Add(command);
 			}
 

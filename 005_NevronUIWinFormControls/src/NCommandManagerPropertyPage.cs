@@ -48,17 +48,17 @@ namespace Nevron.UI.WinForm.Controls
 		internal NCommandManagerPropertyPage(NCommandManager manager) : this()
 		{
 			this.m_Manager = manager;
-			m_bDesignTime = m_Manager.m_Dispenser.DesignMode;
+			m_bDesignTime = m_Manager.m_Manager.IsDesignMode;
 
 			// At run time the services stay null, and the context selection handler returns before
 			// using them.
 			if (!m_bDesignTime)
 				return;
 
-			m_DesignerHost = m_Manager.m_Dispenser.GetService(typeof(IDesignerHost)) as IDesignerHost;
-			m_SelectionService = m_Manager.m_Dispenser.GetService(typeof(ISelectionService)) as ISelectionService;
-			m_ComponentChangeService = m_Manager.m_Dispenser.GetService(typeof(IComponentChangeService)) as IComponentChangeService;
-			IComponentChangeService changeService = m_Manager.m_Dispenser.GetService(typeof(IComponentChangeService)) as IComponentChangeService;
+			m_DesignerHost = m_Manager.m_Manager.QueryService(typeof(IDesignerHost)) as IDesignerHost;
+			m_SelectionService = m_Manager.m_Manager.QueryService(typeof(ISelectionService)) as ISelectionService;
+			m_ComponentChangeService = m_Manager.m_Manager.QueryService(typeof(IComponentChangeService)) as IComponentChangeService;
+			IComponentChangeService changeService = m_Manager.m_Manager.QueryService(typeof(IComponentChangeService)) as IComponentChangeService;
 			// Removed in Dispose; the new delegate there has the same target and method, so it
 			// compares equal and unsubscribes this one.
 			changeService.ComponentChanged += new ComponentChangedEventHandler(OnComponentChanged);
@@ -78,7 +78,7 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					m_DesignerHost = null;
 					m_SelectionService = null;
-					IComponentChangeService changeService = m_Manager.m_Dispenser.GetService(typeof(IComponentChangeService)) as IComponentChangeService;
+					IComponentChangeService changeService = m_Manager.m_Manager.QueryService(typeof(IComponentChangeService)) as IComponentChangeService;
 					changeService.ComponentChanged -= new ComponentChangedEventHandler(OnComponentChanged);
 				}
 
@@ -100,7 +100,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void InitRanges()
 		{
 			this.m_lbRanges.SelectedIndexChanged += new EventHandler(m_lbRanges_SelectedIndexChanged);
-			m_lbRanges.UpdateItems = false;
+			m_lbRanges.UpdateItems();
 
 			this.m_lbContexts.SelectedIndexChanged += new EventHandler(m_lbContexts_SelectedIndexChanged);
 
@@ -109,7 +109,7 @@ namespace Nevron.UI.WinForm.Controls
 			//
 			foreach(NRange range in this.m_Manager.m_arrRanges)
 			{
-				if (range.m_bIsUserRange)
+				if (range.m_bEditorBrowsable)
 				{
 					NListBoxItem li = new NListBoxItem(range);
 					m_lbRanges.Items.Add(li);
@@ -152,7 +152,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (item == null)
 				return;
 
-			NCommandContext nContext = item.m_Value as NCommandContext;
+			NCommandContext nContext = item.m_Tag as NCommandContext;
 
 			ArrayList contexts = new ArrayList();
 			contexts.Add(nContext);
@@ -167,11 +167,11 @@ namespace Nevron.UI.WinForm.Controls
 			if (item == null)
 				return;
 			
-			NRange range = item.m_Value as NRange;
+			NRange range = item.m_Tag as NRange;
 			ArrayList contexts = null;
 			if (range != null)
 			{
-				contexts = m_Manager.GetContextsByRangeID(range.m_iRangeID, false);
+				contexts = m_Manager.GetContextsByRangeID(range.m_iID, false);
 			}
 
 			FillContextsList(contexts);

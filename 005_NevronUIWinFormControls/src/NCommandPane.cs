@@ -18,9 +18,10 @@ namespace Nevron.UI.WinForm.Controls
 		#region Fields
 
 		internal Margins m_physMargin;
-		internal CommandPaneHook m_Hook;
+		internal NCommandParentHook m_Hook;
 		internal bool m_LoopEntered;
 		internal int m_NumColumns;
+		internal bool m_BorderPainted;
 
 		#endregion
 
@@ -33,11 +34,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			m_CommandLayout = CommandLayout.HorizontalWrapping;
 			m_BackgroundType = BackgroundType.SolidColor;
-			m_Style = CommandStyle.Image;
-			m_DrawFlat = false;
-			m_AutoFadeOut = false;
+			m_CommandStyle = CommandStyle.Image;
 			m_physMargin = new Margins(4, 4, 4, 4);
-			m_Hook = new CommandPaneHook(this);
+			m_Hook = new NCommandParentHook(this);
 			m_NumColumns = 0;
 			m_BorderPainted = true;
 		}
@@ -98,18 +97,18 @@ namespace Nevron.UI.WinForm.Controls
 			r.Width -= 1;
 			r.Height -= 1;
 
-			m_Renderer.m_Pen.Color = m_Renderer.m_Palette.m_ColorTable.Etching.Color;
+			m_Renderer.m_Pen.Color = m_Renderer.m_Palette.m_ColorTable.m_ControlBorder.Color;
 			e.Graphics.DrawRectangle(m_Renderer.m_Pen, r);
 		}
 
 		/// <summary>
 		/// GetCommandSupported
 		/// </summary>
-		protected override bool GetCommandSupported(CommandMeaning meaning)
+		protected override bool GetCommandSupported(LoadType meaning)
 		{
 			// Hosted controls and window-state commands are not supported in this pane.
-			if (meaning == CommandMeaning.ControlHost ||
-				meaning == CommandMeaning.WindowState)
+			if (meaning == LoadType.ControlHost ||
+				meaning == LoadType.WindowState)
 			{
 				return false;
 			}
@@ -118,12 +117,20 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
+		/// Every command of a pane gets the pane's command size.
+		/// </summary>
+		protected internal override void MeasureCommand(MeasureCommandEventArgs args)
+		{
+			args.Size = m_iMinCommandParentSize;
+		}
+
+		/// <summary>
 		/// CreateLayout
 		/// </summary>
 		internal override void CreateLayout()
 		{
 			//set the layout
-			m_Layout = new CommandPaneLayout(this);
+			m_Layout = new CommandPaneArranger(this);
 		}
 
 		/// <summary>
@@ -131,7 +138,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected override NCommandRenderer CreateRendererCore()
 		{
-			return new CommandPaneRenderer(this);
+			return new NCommandRendererNoBorder(this);
 		}
 
 		/// <summary>
@@ -178,7 +185,7 @@ namespace Nevron.UI.WinForm.Controls
 			NCommand c = NKeyboardManager.OnMouseDown(e);
 
 			//if the command is dropped down give it a chance to process the mouse down
-			if (c != null && c.m_State == CommandState.DroppedDown)
+			if (c != null && c.m_VisualState.m_State == CommandState.DroppedDown)
 				base.OnMouseDown(e);
 			else
 			{
@@ -194,13 +201,13 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal override Size GetMinSize()
 		{
-			Size physSize = m_ButtonSize;
+			Size physSize = m_iMinCommandParentSize;
 			int hPhys = m_physMargin.Left + m_physMargin.Right;
 			int vPhys = m_physMargin.Top + m_physMargin.Bottom;
 
 			// With no column count or no active commands the minimum is one button plus the
 			// margins, which also keeps GetRows from dividing by zero.
-			if (m_NumColumns == 0 || m_ActiveCommands.Count == 0)
+			if (m_NumColumns == 0 || m_Commands.Count == 0)
 			{
 				physSize.Width += hPhys;
 				physSize.Height += vPhys;
@@ -224,7 +231,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal int GetRows()
 		{
-			float count = m_ActiveCommands.Count;
+			float count = m_Commands.Count;
 			float columns = m_NumColumns;
 			int NumRows = (int)Math.Ceiling(count / columns);
 			return NumRows;
@@ -239,14 +246,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal virtual NCommand HitTest(System.Drawing.Point pt)
 		{
-			return m_ActiveCommands[pt];
+			return m_Commands[pt];
 		}
 
 		/// <summary>
 		/// Hook
 		/// </summary>
 		[Browsable(false)]
-		public INHook Hook
+		public NWindowHook Hook
 		{
 			get
 			{
@@ -275,7 +282,8 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_LoopEntered)
 				return;
 
-			m_HookActive = true;
+			m_LoopEntered = true;
+			NKeyboardManager.Create(this);
 
 			m_Hook.WndProcHook();
 			m_Hook.BeginMessageLoop();
@@ -294,13 +302,13 @@ namespace Nevron.UI.WinForm.Controls
 			// returns early.
 			m_LoopEntered = false;
 
-			m_HookActive = false;
+			NKeyboardManager.Destroy(this);
 
 			m_Hook.EndMessageLoop();
 
 			// While an animated submenu is open only tooltips are cleared, and the dropped and
 			// hovered commands are left as they are.
-			if (m_OpenSubMenu != null && NCommandBarsManager.m_AnimateMenus)
+			if (m_Commands[CommandState.DroppedDown] != null && NCommandBarsManager.m_AnimateMenus)
 			{
 				NKeyboardManager.ExitToolTips();
 				return;
@@ -308,13 +316,13 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The loop is over, so any dropped-down command is closed and any hover highlight
 			// removed, leaving no command in a stale state.
-			NCommand c = m_ActiveCommands[CommandState.DroppedDown];
+			NCommand c = m_Commands[CommandState.DroppedDown];
 
 			if (c != null)
 				ClearDropped(c);
 
 			//clean up the hovered command
-			NCommand cHov = m_ActiveCommands[CommandState.Hovered];
+			NCommand cHov = m_Commands[CommandState.Hovered];
 
 			if (cHov != null)
 				ClearHovered(cHov);

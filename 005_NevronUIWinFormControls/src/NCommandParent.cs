@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
             this.SetStyle(ControlStyles.SupportsTransparentBackColor, true);
             
             m_Timer = new Timer();
-            m_Timer.Interval = NUIManager.Instance.AutoDropDownDelay ;
+            m_Timer.Interval = NUIManager.MenuOptions.DropDownDelay ;
             m_Timer.Tick += new EventHandler(this.OnTimer);
 
             m_iInternalState = 0;
@@ -80,24 +80,24 @@ namespace Nevron.UI.WinForm.Controls
             ArrayList list = new ArrayList();
             NCommand command;
             int count = m_Commands.Count;
-            CommandStoreEntryMeaning meaning = CommandStoreEntryMeaning.Default;
+            LoadType meaning = LoadType.Default;
             for(int i = 0 ; i < count ; i++)
             {
                 command = m_Commands[i];
-                // Only entries whose meaning shares a bit with CommandStoreEntryMeaning.Default
+                // Only entries whose meaning shares a bit with LoadType.Default
                 // are listed; entries of other meanings and their children are left out.
-                if((command.InternalMeaning & meaning) == 0)
+                if((command.m_Kind & meaning) == 0)
                     continue;
                 // In visible-only mode a command is skipped when m_bHidden is false or it has no
                 // parent, so m_bHidden set to true is what marks a command as shown.
-                if(visibleOnly && (!command.m_StatusInfo.m_bHidden || command.m_Parent == null))
+                if(visibleOnly && (!command.m_VisualState.m_bVisible || command.m_Parent == null))
                     continue;
                 list.Add(command);
 				if(command.m_Commands.Count == 0)
 					continue;
 				// In visible-only mode the children of a command are listed only while it is
 				// dropped down, so closed sub-menus add nothing.
-				if(visibleOnly && command.m_StatusInfo.m_State != CommandState.DroppedDown)
+				if(visibleOnly && command.m_VisualState.m_State != CommandState.DroppedDown)
 					continue;
 				list.AddRange(GetCommands(command, visibleOnly));
             }
@@ -115,18 +115,18 @@ namespace Nevron.UI.WinForm.Controls
 				return list;
 			NCommand command;
 			int count = parent.m_Commands.Count;
-            CommandStoreEntryMeaning meaning = CommandStoreEntryMeaning.Default;
+            LoadType meaning = LoadType.Default;
 			for(int i = 0 ; i < count ; i++)
 			{
 				command = parent.m_Commands[i];
-                if((command.InternalMeaning & meaning) == 0)
+                if((command.m_Kind & meaning) == 0)
                     continue;
-				if(visibleOnly && (!command.m_StatusInfo.m_bHidden || command.m_Parent == null))
+				if(visibleOnly && (!command.m_VisualState.m_bVisible || command.m_Parent == null))
 					continue;
 				list.Add(command);
 				if(command.m_Commands.Count == 0)
 					continue;
-				if(visibleOnly && command.m_StatusInfo.m_State != CommandState.DroppedDown)
+				if(visibleOnly && command.m_VisualState.m_State != CommandState.DroppedDown)
 					continue;
 				list.AddRange(GetCommands(command, visibleOnly));
 			}
@@ -139,14 +139,14 @@ namespace Nevron.UI.WinForm.Controls
         public virtual void ApplyStyle(NCommand comm)
         {
             //apply style
-            if(comm.Style.m_Style == CommandStyle.Default)
-                comm.m_StatusInfo.m_Style = m_CommandStyle;
+            if(comm.m_Properties.m_Style == CommandStyle.Default)
+                comm.m_VisualState.m_Style = m_CommandStyle;
             else
-                comm.m_StatusInfo.m_Style = comm.Style.m_Style;
+                comm.m_VisualState.m_Style = comm.m_Properties.m_Style;
             
             //apply image list
-            if(comm.Style.m_ImageList == null)
-                comm.Style.m_ImageList = m_ImageList; 
+            if(comm.m_Properties.m_ImageList == null)
+                comm.m_Properties.m_ImageList = m_ImageList; 
         }
         /// <summary>
         /// Checks whether the parameters specified will be accepted for property change.
@@ -174,11 +174,11 @@ namespace Nevron.UI.WinForm.Controls
 				// Only commands that are enabled, shown (m_bHidden true) and style-enabled take
 				// part at the top level. Nested commands found by the private overload are not
 				// checked for these flags.
-				if(!comm.m_bEnabled || !comm.m_StatusInfo.m_bHidden || !comm.Style.m_bEnabled)
+				if(!comm.m_bEnabled || !comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
 					continue;
 				// A shortcut matches only when both the key and the modifier set are equal; the
 				// first match in collection order wins and is clicked.
-				if(comm.Style.m_Shortcut.m_Key == e.KeyCode && comm.Style.m_Shortcut.m_Modifiers == e.Modifiers)
+				if(comm.m_Properties.m_Shortcut.m_Key == e.KeyCode && comm.m_Properties.m_Shortcut.m_Modifier == e.Modifiers)
 				{
 					comm.PerformClick();
 					return true;
@@ -218,7 +218,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_iDefaultRangeID == -1 || m_Manager == null)
 			{
 				foreach(NCommand comm in m_Commands)
-					comm.SetVisibility(comm.Style.m_bVisible, false);
+					comm.SetVisibility(comm.m_Properties.m_bVisible, false);
 				this.UpdateCommands(true, true);
 				return;
 			}
@@ -233,7 +233,7 @@ namespace Nevron.UI.WinForm.Controls
 			//remove all commands managed by the bars manager
 			for(int i = count - 1 ; i >= 0 ; i--)
 				m_Commands[i].Dispose();
-			ArrayList contexts = m_Manager.m_CommandStore.GetContextsByRangeID(m_iDefaultRangeID, true);
+			ArrayList contexts = m_Manager.m_CommandManager.GetContextsByRangeID(m_iDefaultRangeID, true);
 			NCommandContext context;
 			NCommand temp;
 			int tCount = contexts.Count;
@@ -270,17 +270,17 @@ namespace Nevron.UI.WinForm.Controls
             int changeCount = 0;
 
             NCommandUIState state = NCommandUIState.Empty;
-            CommandStoreEntryMeaning meaning = CommandStoreEntryMeaning.Default;
+            LoadType meaning = LoadType.Default;
             for(int i = 0 ; i < nCount ; i++)
             {
                 comm = m_Commands[i];
                 //skip false commands
-                if((comm.InternalMeaning & meaning) == 0 || !comm.m_StatusInfo.m_bHidden)
+                if((comm.m_Kind & meaning) == 0 || !comm.m_VisualState.m_bVisible)
 					continue;
                 state.Reset();
                 // When the style hint holds another NCommand, the UI state is queried on behalf of
                 // that command and its context.
-                state.Command = (comm.Style.m_arbHint is NCommand) ? (NCommand)comm.Style.m_arbHint : comm;
+                state.Command = (comm.m_Properties.m_Source is NCommand) ? (NCommand)comm.m_Properties.m_Source : comm;
                 state.Context = state.Command.m_Context;
 				comm.OnQueryUIState(ref state);
                 
@@ -289,7 +289,7 @@ namespace Nevron.UI.WinForm.Controls
                 // The first changed command sets the area and each later one grows it by union, so
                 // one invalidation covers all changes. For example, changes at (0,0,20,20) and
                 // (40,0,20,20) repaint (0,0,60,20).
-                changed = (changeCount == 0) ? comm.m_StatusInfo.m_rLocation : Rectangle.Union(changed, comm.m_StatusInfo.m_rLocation);
+                changed = (changeCount == 0) ? comm.m_VisualState.m_Bounds : Rectangle.Union(changed, comm.m_VisualState.m_Bounds);
                 changeCount++;
             }
             if(changeCount == 0)
@@ -333,7 +333,7 @@ namespace Nevron.UI.WinForm.Controls
             if(m_Manager == null || !NCommandBarsManager.m_bDragging)
                 return;
             dropped = m_Commands[CommandState.DroppedDown];
-            if(dropped == null || dropped.InternalMeaning == CommandStoreEntryMeaning.Pendant)
+            if(dropped == null || dropped.m_Kind == LoadType.Pendant)
                 return;
 			this.ClearDropped(dropped);
             this.SetDropped(dropped);
@@ -364,11 +364,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             if(!this.m_Commands.Contains(comm))
                 return;
-            Rectangle rCommand = comm.m_StatusInfo.m_rLocation;
-            // Spread commands draw outside their bounds, so 6 pixels are added on each side,
-            // turning a 20x20 command into 32x32.
-            if(comm.Style.m_bSpread)
-                rCommand.Inflate(6, 6);
+            Rectangle rCommand = comm.m_VisualState.m_Bounds;
             this.Invalidate(rCommand, true);
         }
         #endregion
@@ -421,7 +417,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The vertical text direction flag is cleared so measurement always uses horizontal
 			// text.
-			this.m_Renderer.m_TextFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+			this.m_Renderer.m_SF.FormatFlags &= ~StringFormatFlags.DirectionVertical;
             NCommand comm;
             int iCount = m_Commands.Count;
             MeasureCommandEventArgs args = new MeasureCommandEventArgs(null,g);
@@ -432,21 +428,19 @@ namespace Nevron.UI.WinForm.Controls
                 // Commands outside the Default meaning measure themselves. In design mode the
                 // built-in measurement is always used, so user measure handlers do not run in the
                 // designer.
-                if((comm.InternalMeaning & CommandStoreEntryMeaning.Default) == 0)//custom type
+                if((comm.m_Kind & LoadType.Default) == 0)//custom type
                     comm.OnMeasure(args);
                 else if(m_bDesignMode)
 					this.MeasureCommand(args);
-                else if(comm.m_bHasMeasureHandlers)
+                else if(comm.m_bOwnMeasure)
                     comm.OnMeasure(args);
                 else
 					this.MeasureCommand(args);
-                comm.m_StatusInfo.m_rLocation.Size = args.m_Size;
-				comm.m_StatusInfo.m_bSubMenuBell = args.m_bSubMenuBell;
-				comm.m_StatusInfo.m_bSubMenuCheckedBell = args.m_bSubMenuCheckedBell;
+                comm.m_VisualState.m_Bounds.Size = args.m_Size;
                 // The largest width and height seen are kept for the layout; they start from 0
                 // each pass.
-                m_iMaxCommandWidth = Math.Max(m_iMaxCommandWidth, comm.m_StatusInfo.m_rLocation.Width);
-                m_iMaxCommandHeight = Math.Max(m_iMaxCommandHeight, comm.m_StatusInfo.m_rLocation.Height);
+                m_iMaxCommandWidth = Math.Max(m_iMaxCommandWidth, comm.m_VisualState.m_Bounds.Width);
+                m_iMaxCommandHeight = Math.Max(m_iMaxCommandHeight, comm.m_VisualState.m_Bounds.Height);
             }
             //measure control hosted in custom command types
             this.UpdateControlHosts();
@@ -464,7 +458,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void UpdateControlHosts()
 		{
-			ArrayList list = m_Commands.GetCommands(CommandStoreEntryMeaning.ControlHost, true);
+			ArrayList list = m_Commands.GetCommands(LoadType.ControlHost, true);
             if(list.Count == 0)
                 return;
 			int count = list.Count;
@@ -472,24 +466,22 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0 ; i < count ; i++)
 			{
 				comm = list[i] as NControlHostCommand;
-				if(comm.Style.m_bVisible && comm.m_Control != null)
+				if(comm.m_Properties.m_bVisible && comm.m_Control != null)
 				{
 					// In the designer a host set to Hide keeps its configured size instead of
 					// being hidden or resized.
 					if(this.DesignMode && comm.m_ExceedBounds == ExceedBoundsLogic.Hide)
 					{
-						comm.m_Control.Width = comm.m_iWidth;
-						comm.m_Control.Height = comm.m_iHeight;
+						comm.m_Control.Width = comm.m_iPrefWidth;
+						comm.m_Control.Height = comm.m_iPrefHeight;
 						continue;
 					}
 					//Fit contents or resize
-					if(comm.m_ExceedBounds == ExceedBoundsLogic.FitContents)
+					if(comm.m_ExceedBounds == ExceedBoundsLogic.None)
 					{
-						comm.m_Control.Width = comm.m_iWidth;
-						comm.m_Control.Height = comm.m_iHeight;
-						comm.SetVisibility(comm.Style.m_bVisible, false);
-						comm.m_StatusInfo.m_bHostVisible = true;
-						comm.m_bStay = false;
+						comm.m_Control.Width = comm.m_iPrefWidth;
+						comm.m_Control.Height = comm.m_iPrefHeight;
+						comm.SetVisibility(comm.m_Properties.m_bVisible, false);
 						continue;
 					}
 					// What happens when a hosted control exceeds its bounds depends on the layout
@@ -505,20 +497,17 @@ namespace Nevron.UI.WinForm.Controls
 							{
 								case ExceedBoundsLogic.Hide:
 									comm.SetVisibility(false, false);
-									comm.m_StatusInfo.m_bHostVisible = false;
 									break;
 								case ExceedBoundsLogic.Resize:
 									// For example, with a maximum command width of 100 and a host
 									// 120 wide, the width becomes 95; the height is the configured
 									// height.
-									comm.m_StatusInfo.m_rLocation.Width = Math.Min(m_iMaxCommandSize.Width - 5, comm.m_StatusInfo.m_rLocation.Width);
-									comm.m_StatusInfo.m_rLocation.Height = comm.m_iHeight;
-									m_iMaxCommandWidth = Math.Max(m_iMaxCommandWidth, comm.m_StatusInfo.m_rLocation.Width);
-									comm.m_Control.Size = comm.m_StatusInfo.m_rLocation.Size;
+									comm.m_VisualState.m_Bounds.Width = Math.Min(m_iMaxCommandSize.Width - 5, comm.m_VisualState.m_Bounds.Width);
+									comm.m_VisualState.m_Bounds.Height = comm.m_iPrefHeight;
+									m_iMaxCommandWidth = Math.Max(m_iMaxCommandWidth, comm.m_VisualState.m_Bounds.Width);
+									comm.m_Control.Size = comm.m_VisualState.m_Bounds.Size;
 									break;
 							}
-							// m_bStay is true only for hosts in vertical layouts.
-							comm.m_bStay = true;
 							break;
 						case CommandLayout.HorizontalSingleRow:
 						case CommandLayout.HorizontalWrapping:
@@ -527,17 +516,15 @@ namespace Nevron.UI.WinForm.Controls
 							switch(comm.m_ExceedBounds)
 							{
 								case ExceedBoundsLogic.Hide:
-									comm.SetVisibility(comm.Style.m_bVisible, false);
-									comm.m_StatusInfo.m_bHostVisible = true;
+									comm.SetVisibility(comm.m_Properties.m_bVisible, false);
 									break;
 								case ExceedBoundsLogic.Resize:
-									comm.m_StatusInfo.m_rLocation.Width = comm.m_iWidth;
-									comm.m_StatusInfo.m_rLocation.Height = Math.Min(m_iMaxCommandSize.Height - 5, comm.m_StatusInfo.m_rLocation.Height);
-									m_iMaxCommandHeight = Math.Max(m_iMaxCommandHeight, comm.m_StatusInfo.m_rLocation.Height);
-									comm.m_Control.Size = comm.m_StatusInfo.m_rLocation.Size;
+									comm.m_VisualState.m_Bounds.Width = comm.m_iPrefWidth;
+									comm.m_VisualState.m_Bounds.Height = Math.Min(m_iMaxCommandSize.Height - 5, comm.m_VisualState.m_Bounds.Height);
+									m_iMaxCommandHeight = Math.Max(m_iMaxCommandHeight, comm.m_VisualState.m_Bounds.Height);
+									comm.m_Control.Size = comm.m_VisualState.m_Bounds.Size;
 									break;
 							}
-							comm.m_bStay = false;
 							break;
 					}
 				}
@@ -559,18 +546,18 @@ namespace Nevron.UI.WinForm.Controls
         /// <param name="state"></param>
         protected internal virtual void SetCommandState(NCommand comm, CommandState state)
         {
-            if(comm.m_StatusInfo.m_State == state)
+            if(comm.m_VisualState.m_State == state)
                 return;
             bool bWasHovered;
             bool bDesignMode;
             switch(state)
             {
                 case CommandState.Hovered:
-                    if(!comm.Style.m_bEnabled)
+                    if(!comm.m_bEnabled)
                         return;
                     // The delay is read again on every hover, so a change to the global auto
                     // drop-down delay is picked up without recreating the parent.
-                    m_Timer.Interval = NUIManager.Instance.AutoDropDownDelay ;
+                    m_Timer.Interval = NUIManager.MenuOptions.DropDownDelay ;
                     this.SetHovered(comm);
                     if(comm is NControlHostCommand)
 						((NControlHostCommand)comm).OnSelect();
@@ -579,7 +566,7 @@ namespace Nevron.UI.WinForm.Controls
                     this.SetPushed(comm);
                     break;
                 case CommandState.Default:
-                    bWasHovered = (comm.m_StatusInfo.m_State == CommandState.Hovered);
+                    bWasHovered = (comm.m_VisualState.m_State == CommandState.Hovered);
                     this.SetDefault(comm);
                     if(bWasHovered)
                         comm.OnDeselect();
@@ -593,9 +580,9 @@ namespace Nevron.UI.WinForm.Controls
             bDesignMode = false;
             // For control host commands the child controls are repainted only while the host is in
             // design mode.
-            if(comm.InternalMeaning == CommandStoreEntryMeaning.ControlHost)
+            if(comm.m_Kind == LoadType.ControlHost)
                 bDesignMode = ((NControlHostCommand)comm).m_bDesignMode;
-            this.Invalidate(comm.m_StatusInfo.m_rLocation, bDesignMode);
+            this.Invalidate(comm.m_VisualState.m_Bounds, bDesignMode);
         }
 		/// <summary>
 		/// Sets the size of the control based on the command views. This is invoked by UpdateCommands.
@@ -644,7 +631,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         /// <param name="meaning"></param>
         /// <returns></returns>
-        protected virtual bool GetCommandSupported(CommandStoreEntryMeaning meaning)
+        protected virtual bool GetCommandSupported(LoadType meaning)
         {
             return true;
         }
@@ -694,7 +681,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         internal virtual void CreateDrag()
         {
-            m_Drag = new DragManager(this);
+            m_Drag = new NDragDropTool(this);
         }
 		internal virtual void CreateTooltipsCore()
 		{
@@ -705,7 +692,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
         internal virtual void CreateLayout()
         {
-            m_Layout = new LayoutManager(this);
+            m_Layout = new CommandArranger(this);
         }
 		/// <summary>
 		/// Sets the whether a command is hovered.
@@ -719,7 +706,7 @@ namespace Nevron.UI.WinForm.Controls
             if(prev != null && prev != comm)
                 this.ClearHovered(prev);
             //ignore this state
-            if(!comm.Style.m_bEnabled)
+            if(!comm.m_bEnabled)
                 return;
 			INHookProvider provider = null;
 			if(this is  INHookProvider)
@@ -729,7 +716,7 @@ namespace Nevron.UI.WinForm.Controls
 			// when the cursor is over it.
 			if(provider == null || !provider.LoopEntered)
 			{
-				comm.m_StatusInfo.m_State = CommandState.Hovered;
+				comm.m_VisualState.m_State = CommandState.Hovered;
                 comm.OnSelect();
 			}
 			else { ///Handle active loop #B
@@ -748,7 +735,7 @@ namespace Nevron.UI.WinForm.Controls
 					
 					Point curPos = PointToClient(Control.MousePosition);
 					//must popup the first window
-					if(comm.HitTest(curPos, false))
+					if(comm.m_VisualState.m_Bounds.Contains(curPos))
 					{
 						// Dropping down replaces the hover state, so the method returns before
 						// marking the command hovered.
@@ -760,7 +747,7 @@ namespace Nevron.UI.WinForm.Controls
 					if(submenuParent != comm)
 						this.ClearDropped(submenuParent);
 				}
-				comm.m_StatusInfo.m_State = CommandState.Hovered;
+				comm.m_VisualState.m_State = CommandState.Hovered;
 				comm.OnSelect();
 			}
         }
@@ -775,8 +762,8 @@ namespace Nevron.UI.WinForm.Controls
 			//clear whatever is dropped down
 			if(prev != null)
 				this.ClearDropped(prev);
-			comm.m_StatusInfo.m_bPressed = true;
-			comm.m_StatusInfo.m_State = CommandState.Pushed;
+			comm.m_VisualState.m_bPressed = true;
+			comm.m_VisualState.m_State = CommandState.Pushed;
 		}
 		/// <summary>
 		/// Sets the whether a command is dropped down.
@@ -790,14 +777,15 @@ namespace Nevron.UI.WinForm.Controls
 			//clear whatever is dropped down
 			if(prev != null)
 				this.ClearDropped(prev);
-			comm.m_StatusInfo.m_State = CommandState.DroppedDown;
+			comm.m_VisualState.m_State = CommandState.DroppedDown;
 			bool bDesignMode = false;
 			//drop the command menu down
-            if(comm.InternalMeaning == CommandStoreEntryMeaning.ControlHost)
+            if(comm.m_Kind == LoadType.ControlHost)
                 bDesignMode = ((NControlHostCommand)comm).m_bDesignMode;
-            this.Invalidate(comm.m_StatusInfo.m_rLocation, bDesignMode);
+            this.Invalidate(comm.m_VisualState.m_Bounds, bDesignMode);
 			// The argument tells the menu whether no other menu was open just before.
 			comm.ShowMenu(prev == null);
+			m_Mouse.m_bPopupOpened = (comm.m_Menu != null);
 		}
 		/// <summary>
 		/// Sets the whether a command is default.
@@ -806,15 +794,15 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual void SetDefault(NCommand comm)
 		{
 			//before setting comm to stay, invalidate its contents
-			if(comm.m_StatusInfo.m_State == CommandState.DroppedDown)
+			if(comm.m_VisualState.m_State == CommandState.DroppedDown)
 				this.ClearDropped(comm);
-			else if(comm.m_StatusInfo.m_State == CommandState.Hovered)
+			else if(comm.m_VisualState.m_State == CommandState.Hovered)
 				this.ClearHovered(comm);
-			comm.m_StatusInfo.m_State = CommandState.Default;
+			comm.m_VisualState.m_State = CommandState.Default;
 			bool bDesignMode = false;
-            if(comm.InternalMeaning == CommandStoreEntryMeaning.ControlHost)
+            if(comm.m_Kind == LoadType.ControlHost)
                 bDesignMode = ((NControlHostCommand)comm).m_bDesignMode;
-			this.Invalidate(comm.m_StatusInfo.m_rLocation, bDesignMode);
+			this.Invalidate(comm.m_VisualState.m_Bounds, bDesignMode);
 		}
         protected virtual void UpdateChildControl(Control c)
         {
@@ -829,14 +817,14 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void ClearHovered(NCommand comm)
 		{
 			//clear command
-			comm.m_StatusInfo.m_State = CommandState.Default;
+			comm.m_VisualState.m_State = CommandState.Default;
 			bool bDesignMode = false;
 			if(comm is NControlHostCommand)
 			{
 				((NControlHostCommand)comm).OnDeselect();
                 bDesignMode = ((NControlHostCommand)comm).m_bDesignMode; ;
 			}
-			this.Invalidate(comm.m_StatusInfo.m_rLocation, bDesignMode);
+			this.Invalidate(comm.m_VisualState.m_Bounds, bDesignMode);
 		}
 		/// <summary>
 		/// Clears the dropdown state of the specified command or the dropped one.
@@ -852,12 +840,12 @@ namespace Nevron.UI.WinForm.Controls
 				comm = m_Commands[CommandState.DroppedDown];
 			if(comm == null)
 				return;
-			comm.m_StatusInfo.m_State = CommandState.Default;
+			comm.m_VisualState.m_State = CommandState.Default;
 			comm.CloseMenu();
 			// Tells the mouse tool that no popup is open, so the next mouse up is handled as a
 			// click.
 			m_Mouse.m_bPopupOpened = false;
-			this.Invalidate(comm.m_StatusInfo.m_rLocation, true);
+			this.Invalidate(comm.m_VisualState.m_Bounds, true);
 		}
         /// <summary>
         /// Raises the CommandClick event.
@@ -913,22 +901,20 @@ namespace Nevron.UI.WinForm.Controls
                 comm = m_Commands[i];
                 // Hidden commands are not painted; each command is painted only if its area, grown
                 // by 1 pixel and by 4 more when spread, meets the clip rectangle.
-                if(!comm.m_StatusInfo.m_bHidden)
+                if(!comm.m_VisualState.m_bVisible)
                     continue;
 
-                rClip = comm.m_StatusInfo.m_rLocation;
+                rClip = comm.m_VisualState.m_Bounds;
                 rClip.Inflate(1,1);
-                if(comm.Style.m_bSpread)
-                    rClip.Inflate(4,4);
                 if(!rClip.IntersectsWith(rUpdate))
                     continue;
                 // Custom commands paint themselves. In design mode the renderer always draws, and
                 // outside it commands whose caption changed paint themselves.
-                if((comm.InternalMeaning & CommandStoreEntryMeaning.Default) == 0)//custom type
+                if((comm.m_Kind & LoadType.Default) == 0)//custom type
                     comm.OnPaint(g);
                 else if(m_bDesignMode)
 					this.DrawCommand(comm, g);
-                else if(comm.m_bCaptionChanged)
+                else if(comm.m_bOwnPaint)
                     comm.OnPaint(g);
                 else
 					this.DrawCommand(comm, g);
@@ -943,9 +929,9 @@ namespace Nevron.UI.WinForm.Controls
             if(!NCommandBarsManager.m_bDragging)
                 return;
 
-			if(!rUpdate.IntersectsWith(m_Drag.m_rDropLocation))
+			if(!rUpdate.IntersectsWith(m_Drag.m_DragRect))
 				return;
-			m_Renderer.DrawDragMark(g, m_Drag.m_rDropLocation);
+			m_Renderer.DrawDragMark(g, m_Drag.m_DragRect);
         }
         protected override void OnPaintBackground(PaintEventArgs e)
         {
@@ -996,7 +982,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void OnMouseLeave(EventArgs e)
 		{
 			// Any tooltip is removed on leave, even when the mouse is not tracked.
-			m_Mouse.m_ToolTipCommand = null;
+			m_Mouse.m_TooltipCommand = null;
 			m_TooltipManager.RemoveTooltip();
 			if(!m_Mouse.IsTrackingMouse())
 			{
@@ -1032,16 +1018,13 @@ namespace Nevron.UI.WinForm.Controls
         protected override void OnHandleCreated(EventArgs e)
         {
 			base.OnHandleCreated (e);
-			if(m_TooltipManager == null || m_TooltipManager.m_Source.m_bDisposed)
-				return;
-			m_TooltipManager.m_Source.Create();
         }
         protected override void OnHandleDestroyed(EventArgs e)
         {
 			base.OnHandleDestroyed (e);
-			if(m_TooltipManager == null || m_TooltipManager.m_Source.m_bDisposed)
+			if(m_TooltipManager == null || m_TooltipManager.m_bDisposed)
 				return;
-			m_TooltipManager.m_Source.Destroy();
+			m_TooltipManager.RemoveTooltip();
         }
 		protected override void OnFontChanged(EventArgs e)
 		{
@@ -1069,7 +1052,7 @@ namespace Nevron.UI.WinForm.Controls
             if(comm == null)
                 return result;
 			if(m_Drag != null)
-				m_Drag.OnCommandSpat();
+				m_Drag.DeleteDraggedCommand();
             return result;
         }
         protected override void OnDragEnter(DragEventArgs e)
@@ -1130,8 +1113,8 @@ namespace Nevron.UI.WinForm.Controls
                 // On 0x0082 the tooltip window is destroyed before the default handling.
                 case 0x0082:
 					//check for disposed
-					if(m_TooltipManager != null && m_TooltipManager.m_Source != null)
-						m_TooltipManager.m_Source.Destroy();
+					if(m_TooltipManager != null && !m_TooltipManager.m_bDisposed)
+						m_TooltipManager.RemoveTooltip();
                     base.WndProc (ref m);
                     break;
                 default:
@@ -1231,8 +1214,8 @@ namespace Nevron.UI.WinForm.Controls
         {
             // With a manager attached, the form of the manager's container is used; otherwise the
             // owner chain is followed to the top-most owning form.
-            if(this.m_Manager != null && this.m_Manager.m_Container != null)
-                return this.m_Manager.m_Container.FindForm();
+            if(this.m_Manager != null && this.m_Manager.m_ParentControl != null)
+                return this.m_Manager.m_ParentControl.FindForm();
             Form form = this.FindForm();
             if(form == null)
                 return null;
@@ -1244,7 +1227,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             NCommand comm = this.m_Commands.GetCapture();
             if(comm != null)
-				comm.m_StatusInfo.m_bPressed = false;
+				comm.m_VisualState.m_bPressed = false;
         }
         internal void ClearToolTipText()
         {
@@ -1259,7 +1242,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				cmd = m_Commands[i];
 				// Only top-level Normal commands whose style is Default get the new default style.
-				if(cmd.InternalMeaning != CommandStoreEntryMeaning.Normal || cmd.Style.m_Style != CommandStyle.Default)
+				if(cmd.m_Kind != LoadType.Normal || cmd.m_Properties.m_Style != CommandStyle.Default)
 					continue;
 				this.ApplyStyle(cmd);
 			}
@@ -1284,7 +1267,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0 ; i < count ; i++)
 			{
 				comm = parent.m_Commands[i];
-				if(comm.Style.m_Shortcut.m_Key == e.KeyCode && comm.Style.m_Shortcut.m_Modifiers == e.Modifiers)
+				if(comm.m_Properties.m_Shortcut.m_Key == e.KeyCode && comm.m_Properties.m_Shortcut.m_Modifier == e.Modifiers)
 					return comm;
 				if(comm.m_Commands.Count == 0)
 					continue;
@@ -1307,9 +1290,9 @@ namespace Nevron.UI.WinForm.Controls
             NCommand comm = sender as NCommand;
 
 			// A command type this parent does not support is reported and removed again.
-			if(!this.GetCommandSupported(comm.InternalMeaning))
+			if(!this.GetCommandSupported(comm.m_Kind))
 			{
-				MessageBox.Show("This command parent does not supports the \"" + comm.InternalMeaning +
+				MessageBox.Show("This command parent does not supports the \"" + comm.m_Kind +
 					"\" command type");
 				m_Commands.Remove(comm);
 				return;
@@ -1340,7 +1323,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			Point p = this.PointToClient(Control.MousePosition);
 			//must popup the first window
-			if(comm.HitTest(p, false))
+			if(comm.m_VisualState.m_Bounds.Contains(p))
 			{
 				this.SetCommandState(comm, CommandState.DroppedDown);
 				return;
@@ -1471,7 +1454,7 @@ namespace Nevron.UI.WinForm.Controls
 				ArrayList commands = this.GetCommands(false);
 				foreach(NCommand comm in commands)
 				{
-					if(!comm.Style.m_bUserImageList)
+					if(!comm.m_Properties.m_bHasOwnImageList)
 						comm.SetImageList(value);
 				}
 				UpdateCommands(true, true);
@@ -1771,11 +1754,11 @@ namespace Nevron.UI.WinForm.Controls
         [NonSerialized]
         internal bool m_bDesignMode = false;
         [NonSerialized]
-		internal LayoutManager m_Layout;
+		internal CommandArranger m_Layout;
         [NonSerialized]
         internal NMouseTool m_Mouse ;
         [NonSerialized]
-        internal DragManager m_Drag;
+        internal NDragDropTool m_Drag;
         [NonSerialized]
         internal TooltipManager m_TooltipTool;
         [NonSerialized]

@@ -56,24 +56,24 @@ namespace Nevron.UI.WinForm.Controls
 			this.Visible = true;
 			m_nUpdating ++;
 
-			beginGroupCheckBox.Checked = comm.l1ll1l111I.lIIIl1II;
-			selectableCheckBox.Checked = comm.l1ll1l111I.l11ll11Il;
-			fadeImageCheckBox.Checked = m_Command.l1ll1l111I.lII1lIIl1;
-			imageShadowCheckBox.Checked = m_Command.l1ll1l111I.l1l1II1II;
+			beginGroupCheckBox.Checked = comm.m_Properties.BeginGroup;
+			selectableCheckBox.Checked = comm.m_Properties.Selectable;
+			fadeImageCheckBox.Checked = m_Command.m_Properties.FadeImage;
+			imageShadowCheckBox.Checked = m_Command.m_Properties.ImageShadow;
 
 			// The style combo is filled from CommandStyle in declaration order, so this cast to a
 			// position assumes the enum values run 0, 1, 2... with no gaps.
-			styleCombo.SelectedIndex = (int)comm.l1ll1l111I.m_Style;
+			styleCombo.SelectedIndex = (int)comm.m_Properties.Style;
 
-			showArrowStyleCombo.SelectedItem = comm.l1ll1l111I.l11llIIl;
+			showArrowStyleCombo.SelectedItem = comm.m_Properties.ShowArrowStyle;
 
-			textBox.Text = comm.l1ll1l111I.m_sText;
+			textBox.Text = comm.m_Properties.m_sText;
 			// Set after the text box is filled, because filling it raises TextChanged, which would
 			// otherwise leave the button state from the comparison.
 			setTextButton.Enabled = false;
 
-			menuOptionsButton.Enabled = m_Command.l11lIl1lI.Count > 0;
-			menuCenteredTextCheckBox.Checked = comm.l1ll1l111I.lI111IIl1;
+			menuOptionsButton.Enabled = m_Command.m_Commands.Count > 0;
+			menuCenteredTextCheckBox.Checked = comm.m_Properties.MenuCenteredText;
 
 			this.UpdateImageLists();
 
@@ -88,7 +88,7 @@ namespace Nevron.UI.WinForm.Controls
 			selectedImageIndexCombo.Items.Clear();
 			pressedImageIndexCombo.Items.Clear();
 
-			if(m_Command.l1ll1l111I.m_ImageList == null)
+			if(m_Command.m_Properties.m_ImageList == null)
 			{
 				imageIndexCombo.Enabled = false;
 				selectedImageIndexCombo.Enabled = false;
@@ -102,9 +102,9 @@ namespace Nevron.UI.WinForm.Controls
 			imageIndexCombo.Enabled = true;
 			selectedImageIndexCombo.Enabled = true;
 			pressedImageIndexCombo.Enabled = true;
-			imageIndexCombo.ImageList = m_Command.l1ll1l111I.m_ImageList;
-			selectedImageIndexCombo.ImageList = m_Command.l1ll1l111I.m_ImageList;
-			pressedImageIndexCombo.ImageList = m_Command.l1ll1l111I.m_ImageList;
+			imageIndexCombo.ImageList = m_Command.m_Properties.m_ImageList;
+			selectedImageIndexCombo.ImageList = m_Command.m_Properties.m_ImageList;
+			pressedImageIndexCombo.ImageList = m_Command.m_Properties.m_ImageList;
 			imageIndexCombo.Items.Add(new NListBoxItem(
 									 -1,
 									 "(none)",
@@ -120,7 +120,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The same NListBoxItem instance is added to all three combos, so the loop creates one
 			// item per image, not three.
-			for(int idx = 0; idx < m_Command.l1ll1l111I.m_ImageList.Images.Count; idx ++)
+			for(int idx = 0; idx < m_Command.m_Properties.m_ImageList.Images.Count; idx ++)
 			{
 				NListBoxItem item = new NListBoxItem(idx, idx.ToString(), false);
 				imageIndexCombo.Items.Add(item);
@@ -130,9 +130,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Combo position 0 is the "(none)" entry for -1, so a command image index maps to
 			// index + 1; for example, image 3 sits at combo position 4 and -1 at position 0.
-			imageIndexCombo.SelectedIndex = m_Command.l1ll1l111I.lII1IlI1I + 1;
-			selectedImageIndexCombo.SelectedIndex = m_Command.l1ll1l111I.l1lIlIlI + 1;
-			pressedImageIndexCombo.SelectedIndex = m_Command.l1ll1l111I.lIl11I1I1 + 1;
+			imageIndexCombo.SelectedIndex = m_Command.m_Properties.ImageIndex + 1;
+			selectedImageIndexCombo.SelectedIndex = m_Command.m_Properties.SelectedImageIndex + 1;
+			pressedImageIndexCombo.SelectedIndex = m_Command.m_Properties.PressedImageIndex + 1;
 
 			m_nUpdating --;
 		}
@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.Style = (CommandStyle)styleCombo.SelectedIndex;
+			m_Command.m_Properties.Style = (CommandStyle)styleCombo.SelectedIndex;
 		}
 		
 		private void OnImageIndexChanged(object sender, System.EventArgs e)
@@ -157,7 +157,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Undoes the +1 shift from UpdateImageLists: position 0 ("(none)") becomes -1 and
 			// position 4 becomes image 3.
 			int idx = imageIndexCombo.SelectedIndex-1;
-			m_Command.l1ll1l111I.ImageIndex = idx;
+			m_Command.m_Properties.ImageIndex = idx;
 		}
 		
 		private void OnSelectedImageIndexChanged(object sender, System.EventArgs e)
@@ -166,7 +166,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			int idx = selectedImageIndexCombo.SelectedIndex-1;
-			m_Command.l1ll1l111I.SelectedImageIndex = idx;
+			m_Command.m_Properties.SelectedImageIndex = idx;
 		}
 		
 		private void OnPressedImageIndexChanged(object sender, System.EventArgs e)
@@ -175,14 +175,14 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			int idx = pressedImageIndexCombo.SelectedIndex-1;
-			m_Command.l1ll1l111I.PressedImageIndex = idx;
+			m_Command.m_Properties.PressedImageIndex = idx;
 		}
 
 		private void OnShowArrowStyleChanged(object sender, System.EventArgs e)
 		{
 			if(m_nUpdating != 0 || m_Command == null)
 				return;
-			m_Command.l1ll1l111I.ShowArrowStyle = (ShowArrowStyle)showArrowStyleCombo.SelectedItem;
+			m_Command.m_Properties.ShowArrowStyle = (ShowArrowStyle)showArrowStyleCombo.SelectedItem;
 		}
 
 		/// <summary>
@@ -191,7 +191,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		private void OnTextBoxTextChanged(object sender, System.EventArgs e)
 		{
-			setTextButton.Enabled = textBox.Text != m_Command.l1ll1l111I.m_sText;
+			setTextButton.Enabled = textBox.Text != m_Command.m_Properties.m_sText;
 		}
 		
 		private void OnBeginGroupChanged(object sender, System.EventArgs e)
@@ -199,7 +199,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.BeginGroup = beginGroupCheckBox.Checked;
+			m_Command.m_Properties.BeginGroup = beginGroupCheckBox.Checked;
 		}
 		
 		private void OnSelectableChanged(object sender, System.EventArgs e)
@@ -207,7 +207,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.Selectable = selectableCheckBox.Checked;
+			m_Command.m_Properties.Selectable = selectableCheckBox.Checked;
 		}
 		
 		private void OnSetTextClick(object sender, System.EventArgs e)
@@ -215,7 +215,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.Text = textBox.Text;
+			m_Command.m_Properties.Text = textBox.Text;
 			setTextButton.Enabled = false;
 		}
 		
@@ -251,7 +251,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.FadeImage = fadeImageCheckBox.Checked;
+			m_Command.m_Properties.FadeImage = fadeImageCheckBox.Checked;
 		}
 		
 		private void OnImageShadowChanged(object sender, System.EventArgs e)
@@ -259,7 +259,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.ImageShadow = imageShadowCheckBox.Checked;
+			m_Command.m_Properties.ImageShadow = imageShadowCheckBox.Checked;
 		}
 		
 		private void OnMenuCenteredTextChanged(object sender, System.EventArgs e)
@@ -267,14 +267,14 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Command == null || m_nUpdating != 0)
 				return;
 
-			m_Command.l1ll1l111I.MenuCenteredText = menuCenteredTextCheckBox.Checked;
+			m_Command.m_Properties.MenuCenteredText = menuCenteredTextCheckBox.Checked;
 		}
 		
 		private void OnMenuOptionsClick(object sender, System.EventArgs e)
 		{
 			// A command that is currently dropped down is reset to its default state before the
 			// menu options editor opens.
-			if(m_Command.lIlII1IlI.lIlII1IlI == CommandState.DroppedDown && 
+			if(m_Command.m_VisualState.m_State == CommandState.DroppedDown && 
 				m_Command.m_Parent != null)
 				m_Command.m_Parent.SetCommandState(m_Command, CommandState.Default);
 
@@ -284,7 +284,7 @@ namespace Nevron.UI.WinForm.Controls
 				m_Command.Renderer.Palette : 
 				Nevron.UI.WinForm.Controls.NUIManager.m_Palette;
 
-			m_Command.l1ll1l111I.l11I1I1Il.ShowEditor(palette);
+			m_Command.m_Properties.MenuOptions.ShowEditor(palette);
 		}
 
 		#endregion

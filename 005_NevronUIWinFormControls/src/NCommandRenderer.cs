@@ -24,6 +24,7 @@ namespace Nevron.UI.WinForm.Controls
 		public NCommandRenderer(NCommandParent parent) : base(parent)
 		{
 			m_Parent = parent;
+			m_SF = new StringFormat(NUIRenderer.DefaultStringFormat);
 		}
 
 		#endregion
@@ -32,6 +33,7 @@ namespace Nevron.UI.WinForm.Controls
 		
 		[NonSerialized]	internal	NCommandParent	m_Parent;
 		internal bool m_bHasHovered;
+		internal StringFormat m_SF;
 
 		#endregion
 
@@ -53,7 +55,7 @@ namespace Nevron.UI.WinForm.Controls
 			else
 				DrawStandardParentBackground(g);
 
-			if(m_Parent.ShowCaption)
+			if(m_Parent.m_bShowCaption)
 				DrawCaption(g);
 		}
 
@@ -86,7 +88,7 @@ namespace Nevron.UI.WinForm.Controls
 			// whether any command on the parent is currently hovered.
 			m_bHasHovered = m_Parent.m_Commands[CommandState.Hovered] != null;
 			//Designing
-			if (comm.m_Designing)
+			if (comm.m_bSelected)
 			{
 				DrawDesigning(comm, g);
 				return;
@@ -95,11 +97,11 @@ namespace Nevron.UI.WinForm.Controls
 			//Typical drawing
 
 			//Separator
-			if (comm.m_Appearance.m_SeparatorBefore)
+			if (comm.m_Properties.m_bBeginGroup)
 				DrawSeparator(comm, g);
 
 			//Background and border
-			bool draw_backgorund = comm.IsEnabled || comm.IsChecked;
+			bool draw_backgorund = comm.m_bEnabled || comm.m_bChecked;
 
 			if (draw_backgorund)
 			{
@@ -108,15 +110,15 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 			//Image
-			if (comm.m_State.m_Appearance != CommandStyle.Text)
+			if (comm.m_VisualState.m_Style != CommandStyle.Text)
 				DrawImage(comm, g);
 
 			//Text
-			if (comm.m_State.m_Appearance != CommandStyle.Image)
+			if (comm.m_VisualState.m_Style != CommandStyle.Image)
 				DrawText(comm, g);
 
 			//Arrow if command has dropdown
-			if (comm.HasDropDown())
+			if (comm.ShouldShowArrow())
 				DrawArrow(comm, g);
 		}
 
@@ -128,28 +130,28 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawDesigning(NCommand comm, Graphics g)
 		{
 			//Separator
-			if (comm.m_Appearance.m_SeparatorBefore)
+			if (comm.m_Properties.m_bBeginGroup)
 				DrawSeparator(comm, g);
 
-			if (comm.IsEnabled)
+			if (comm.m_bEnabled)
 				DrawCommandBackground(comm, g);
 
 			//Image
-			if (comm.m_State.m_Appearance != CommandStyle.Text)
+			if (comm.m_VisualState.m_Style != CommandStyle.Text)
 				DrawImage(comm, g);
 
 			//Text
-			if (comm.m_State.m_Appearance != CommandStyle.Image)
+			if (comm.m_VisualState.m_Style != CommandStyle.Image)
 				DrawText(comm, g);
 
 			//Arrow if command has dropdown
-			if (comm.HasDropDown())
+			if (comm.ShouldShowArrow())
 				DrawArrow(comm, g);
 
 			// The design-time frame is a 2-pixel pen inset by 1 pixel, so the stroke, which is
 			// centered on the rectangle edge, stays inside the command's bounds.
 			Pen pen = new Pen(SystemColors.ControlText, 2.0f);
-			Rectangle rect = comm.m_State.m_Rect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 			rect.Inflate(-1, -1);
 			g.DrawRectangle(pen, rect);
 		}
@@ -175,8 +177,8 @@ namespace Nevron.UI.WinForm.Controls
 			// Light3D style, where pushed buttons look sunken. DrawText applies the same rule so
 			// the text and image stay aligned.
 			bool button_pressed = 
-				(m_Palette.m_ColorScheme == ColorScheme.WindowsDefault || m_Palette.m_Style3D == Style3D.Light3D) &&
-				comm.m_State.m_State == CommandState.Pushed;
+				(m_Palette.m_Scheme == ColorScheme.WindowsDefault || m_Palette.m_Style3D == Style3D.Light3D) &&
+				comm.m_VisualState.m_State == CommandState.Pushed;
 
 			if(button_pressed)
 				r.Offset(1, 1);
@@ -184,12 +186,12 @@ namespace Nevron.UI.WinForm.Controls
 			// Graying applies only in the Default (not hovered or pressed) state, and only when
 			// the appearance asks for it. Disabled commands are dimmed separately through the
 			// first flag passed to DrawImage.
-			bool gray_image = comm.m_State.m_State == CommandState.Default && comm.m_Appearance.m_GrayDisabled;
+			bool gray_image = comm.m_VisualState.m_State == CommandState.Default && comm.m_Properties.m_bFadeImage;
 			//The image is never grayed in design mode
-			if (comm.m_Designing)
+			if (comm.m_bSelected)
 				gray_image = false;
-			bool draw_shadow = comm.m_Appearance.m_ShadowedImages && 
-				(comm.m_State.m_State == CommandState.Hovered || comm.m_State.m_State == CommandState.DroppedDown);
+			bool draw_shadow = comm.m_Properties.m_bImageShadow && 
+				(comm.m_VisualState.m_State == CommandState.Hovered || comm.m_VisualState.m_State == CommandState.DroppedDown);
 
 			if(draw_shadow)
 			{
@@ -203,7 +205,7 @@ namespace Nevron.UI.WinForm.Controls
 				NUIRenderer.DrawImage(g, img, r, false, false);
 			}
 			else
-				NUIRenderer.DrawImage(g, img, r, !comm.IsEnabled, gray_image);			
+				NUIRenderer.DrawImage(g, img, r, !comm.m_bEnabled, gray_image);			
 		}
 
 		/// <summary>
@@ -221,13 +223,13 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle rect = GetTextRect(comm);
 			
 			bool button_pressed = 
-				(m_Palette.m_ColorScheme == ColorScheme.WindowsDefault || m_Palette.m_Style3D == Style3D.Light3D) &&
-				comm.m_State.m_State == CommandState.Pushed;
+				(m_Palette.m_Scheme == ColorScheme.WindowsDefault || m_Palette.m_Style3D == Style3D.Light3D) &&
+				comm.m_VisualState.m_State == CommandState.Pushed;
 
 			if(button_pressed)
 				rect.Offset(1, 1);
 
-			g.DrawString(comm.m_Appearance.m_sText, m_Parent.Font, m_Brush, rect, m_SF);
+			g.DrawString(comm.m_Properties.m_sText, m_Parent.Font, m_Brush, rect, m_SF);
 		}
 		
 		/// <summary>
@@ -237,32 +239,32 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g">Graphics object to be used.</param>
 		public virtual void DrawCommandBackground(NCommand comm, Graphics g)
 		{
-			if (m_Palette.m_ColorScheme == ColorScheme.WindowsDefault)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawCommandBackgroundWinDef(comm, g);
 				return;
 			}
 
-			Rectangle rect = comm.m_State.m_Rect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 			LinearGradientMode mode = LinearGradientMode.Vertical;
 			
-			switch (comm.m_State.m_State)
+			switch (comm.m_VisualState.m_State)
 			{
 				case CommandState.Default:
-					if (comm.IsChecked)
+					if (comm.m_bChecked)
 						FillCheck(g, rect, mode);
 					break;
 				case CommandState.Hovered:
-					if (comm.IsChecked)
+					if (comm.m_bChecked)
 						FillPush(g, rect, mode);
-					else if (m_Parent is INHookProvider && ((INHookProvider)m_Parent).LoopEntered && comm.m_ChildPath.Count > 0)
+					else if (m_Parent is INHookProvider && ((INHookProvider)m_Parent).LoopEntered && comm.m_Commands.Count > 0)
 						FillPush(g, rect, mode);
 					else
 						FillHover(g, rect, mode);
 					break;
 				case CommandState.Pushed:
 					FillPush(g, rect, mode);
-					if (comm.HasDropDown())
+					if (comm.ShouldShowArrow())
 					{
 						// A pushed command with a dropdown gets the hover fill over its arrow
 						// part, which sets the split arrow apart from the pushed body.
@@ -283,15 +285,15 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g"></param>
 		protected internal virtual void DrawCommandBackgroundWinDef(NCommand comm, Graphics g)
 		{
-			Rectangle rect = comm.m_State.m_Rect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 			LinearGradientMode mode = LinearGradientMode.Vertical;
 
 			// Without a visual style, the Windows default scheme draws only the dropped-down
 			// background here. The other states get their look from the 3D borders in
 			// DrawCommandBorder.
-			if(!m_Palette.m_bXPThemeEnabled)
+			if(!m_Palette.m_XPThemesEnabled)
 			{
-				if(comm.m_State.m_State == CommandState.DroppedDown)				
+				if(comm.m_VisualState.m_State == CommandState.DroppedDown)				
 					FillDefault(g, rect, mode);
 				return;
 			}
@@ -301,14 +303,14 @@ namespace Nevron.UI.WinForm.Controls
 			// to the theme call.
 			int part = 1;
 			int state = 0;
-			switch (comm.m_State.m_State)
+			switch (comm.m_VisualState.m_State)
 			{
 				case CommandState.Default:				
-					if(comm.IsChecked)
+					if(comm.m_bChecked)
 						state = 5; //TS_CHECKED
 					break;
 				case CommandState.Hovered:					
-					if(comm.IsChecked)
+					if(comm.m_bChecked)
 						state = 6; //TS_HOTCHECKED
 					else
 						state = 2; //TS_HOT
@@ -330,16 +332,16 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g">Graphics object to be used.</param>
 		public virtual void DrawSeparator(NCommand comm, Graphics g)
 		{
-			if(comm.m_State.m_IsInOverFlow)
+			if(comm.m_VisualState.m_bHiddenOverflow)
 				return;
 
-			Rectangle command_rect = comm.m_State.m_Rect;
+			Rectangle command_rect = comm.m_VisualState.m_Bounds;
 
 			Rectangle parent_rect = m_Parent.ClientRectangle;
 			Rectangle sepnext;
 			Color lighter = m_Palette.m_ColorTable.m_Control.LightLight;
 			Color dark = m_Palette.m_ColorTable.m_Control.Dark;
-			CommandLayout mode = m_Parent.m_LayoutMode;
+			CommandLayout mode = m_Parent.m_CommandLayout;
 
 			switch (mode) 
 			{
@@ -360,7 +362,7 @@ namespace Nevron.UI.WinForm.Controls
 					g.DrawLine(m_Pen, 4, command_rect.Top - 3, parent_rect.Width - 6, command_rect.Top - 3);
 					break;
 				case CommandLayout.HorizontalWrapping		: 
-					LayoutInfo command_layout = m_Parent.m_Layout.FindCommandLayout(comm);
+					NCommandRow command_layout = m_Parent.m_Layout.FindRow(comm);
 					
 					// In wrapping layouts the separator spans the command's own row or column. A
 					// command with no layout entry gets no separator.
@@ -374,7 +376,7 @@ namespace Nevron.UI.WinForm.Controls
 					g.DrawLine(m_Pen, command_rect.Left - 3, sepnext.Top + 4, command_rect.Left - 3, sepnext.Bottom - 4);
 					break;
 				case CommandLayout.VerticalWrapping			: 
-					command_layout = m_Parent.m_Layout.FindCommandLayout(comm); 
+					command_layout = m_Parent.m_Layout.FindRow(comm); 
 					
 					if (command_layout == null)
 						return;
@@ -389,35 +391,44 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
+		/// Draws the mark where a dragged command will be dropped.
+		/// </summary>
+		protected internal virtual void DrawDragMark(Graphics g, Rectangle rect)
+		{
+			using(SolidBrush brush = new SolidBrush(m_Palette.m_ColorTable.m_ControlText.Color))
+				g.FillRectangle(brush, rect);
+		}
+
+		/// <summary>
 		/// Draws the command border.
 		/// </summary>
 		/// <param name="comm">Command that needs painting.</param>
 		/// <param name="g">Graphics object to be used.</param>
 		public virtual void DrawCommandBorder(NCommand comm, Graphics g)
 		{
-			Rectangle rect = comm.m_State.m_Rect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 
 			bool draw_border = false;
 			// The pen color is changed here and not restored, so later users of m_Pen must set
 			// their own color.
-			m_Pen.Color = m_Palette.m_ColorTable.m_CommandBorder.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
 
-			if (m_Palette.m_ColorScheme == ColorScheme.WindowsDefault)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
-				if(m_Palette.m_bXPThemeEnabled)
+				if(m_Palette.m_XPThemesEnabled)
 				{
-					draw_border = comm.m_State.m_State == CommandState.DroppedDown;
+					draw_border = comm.m_VisualState.m_State == CommandState.DroppedDown;
 				}
 				else
 				{
-					switch (comm.m_State.m_State)
+					switch (comm.m_VisualState.m_State)
 					{
 						case CommandState.Default:
-							if(comm.IsChecked)
+							if(comm.m_bChecked)
 								ControlPaint.DrawBorder3D(g, rect, Border3DStyle.SunkenOuter);
 							break;
 						case CommandState.Hovered:
-							if(comm.IsChecked)
+							if(comm.m_bChecked)
 								ControlPaint.DrawBorder3D(g, rect, Border3DStyle.SunkenOuter);
 							else
 								ControlPaint.DrawBorder3D(g, rect, Border3DStyle.RaisedInner);
@@ -433,21 +444,21 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				switch (comm.m_State.m_State)
+				switch (comm.m_VisualState.m_State)
 				{
 					case CommandState.Default:
-						m_Pen.Color = m_Palette.m_ColorTable.m_CommandBorder.Color;
-						if(comm.IsChecked)
+						m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
+						if(comm.m_bChecked)
 							draw_border = true;
 						break;
 					case CommandState.Pushed:
 					case CommandState.Hovered:
 						draw_border = true;
-						m_Pen.Color = m_Palette.m_ColorTable.m_CommandHotBorder.Color;
+						m_Pen.Color = m_Palette.m_ColorTable.m_SelectedBorder.Color;
 						break;
 					case CommandState.DroppedDown:
 						draw_border = true;
-						m_Pen.Color = m_Palette.m_ColorTable.m_CommandBorder.Color;
+						m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
 						break;
 				}
 			}
@@ -459,7 +470,7 @@ namespace Nevron.UI.WinForm.Controls
 				// command.
 				rect.Width -= 1;
 				rect.Height -= 1;
-				NUIRenderer.DrawBorder3D(g, rect, GetBorderStyle(comm), m_Palette.m_ColorTable.m_BackgroundBegin.Color, m_Pen.Color);
+				NUIRenderer.DrawBorder3D(g, rect, GetBorderStyle(comm), m_Palette.m_ColorTable.m_ControlLight.Color, m_Pen.Color);
 			}
 		}
 		
@@ -479,14 +490,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g"></param>
 		protected internal virtual void DrawCaption(Graphics g)
 		{
-			NCommand caption = m_Parent.m_Commands[CommandPath.Caption];
+			NCommand caption = m_Parent.m_Commands[LoadType.Caption];
 			// The caption text leaves room at the right edge: one caption height normally, or two
 			// when a caption command is present.
 			int	indent = m_Parent.m_iCaptionHeight;
 			if (caption != null)
 				indent *= 2;
 			Rectangle rect = new Rectangle(0, 0, m_Parent.Width, m_Parent.m_iCaptionHeight + 1);
-			m_Brush.Color = m_Palette.m_ColorTable.m_CaptionBackground.Color ;
+			m_Brush.Color = m_Palette.m_ColorTable.m_Caption.Color ;
 			g.FillRectangle(m_Brush, rect);
 			SmoothingMode old_smoothing = g.SmoothingMode;
 			g.SmoothingMode = SmoothingMode.AntiAlias;
@@ -520,7 +531,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawGripper(Graphics g, Rectangle r)
 		{
 			Rectangle spot;
-			switch (m_Parent.m_LayoutMode)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow		: 
 				case CommandLayout.HorizontalWrapping		:
@@ -584,16 +595,16 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual Rectangle GetGripperRect()
 		{
 			Rectangle gripper_rect = Rectangle.Empty;
-			switch (m_Parent.m_LayoutMode)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow		: 
 				case CommandLayout.HorizontalWrapping		: 
-					gripper_rect = new Rectangle(0, 0, m_Parent.m_iGripperWidth, m_Parent.Height);
+					gripper_rect = new Rectangle(0, 0, NCommandConstants.GRIPPER_SIZE, m_Parent.Height);
 					break;
 				case CommandLayout.VerticalMaxWidth		:
 				case CommandLayout.VerticalSingleColumn		:
 				case CommandLayout.VerticalWrapping			: 
-					gripper_rect = new Rectangle(0, 0, m_Parent.Width, m_Parent.m_iGripperWidth);
+					gripper_rect = new Rectangle(0, 0, m_Parent.Width, NCommandConstants.GRIPPER_SIZE);
 					break;
 			}
 
@@ -626,30 +637,30 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void UpdateTextBrush(NCommand comm)
 		{
-			if (!comm.IsEnabled)
+			if (!comm.m_bEnabled)
 			{
 				m_Brush.Color = SystemColors.GrayText;
 				return;
 			}
 			
-			bool winDef = m_Palette.m_ColorScheme == ColorScheme.WindowsDefault;
+			bool winDef = m_Palette.m_Scheme == ColorScheme.WindowsDefault;
 
-			switch (comm.m_State.m_State )
+			switch (comm.m_VisualState.m_State )
 			{
 				case CommandState.Default:
 				case CommandState.DroppedDown:
-					m_Brush.Color = m_Palette.m_ColorTable.m_CommandText.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 				case CommandState.Pushed:
 				case CommandState.Hovered:
-					m_Brush.Color = winDef ? m_Palette.m_ColorTable.m_CommandText.Color : m_Palette.m_ColorTable.m_CommandHotText.Color;
+					m_Brush.Color = winDef ? m_Palette.m_ColorTable.m_ControlText.Color : m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 			}
 		}
 
 		protected internal virtual void UpdateStringFormat()
 		{
-			switch (m_Parent.m_LayoutMode)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow		: 
 				case CommandLayout.HorizontalWrapping		:  
@@ -677,10 +688,10 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle rect;
 
 			int caption_height = 0;
-			if(m_Parent.ShowCaption)
+			if(m_Parent.m_bShowCaption)
 				caption_height += m_Parent.m_iCaptionHeight;
 
-			switch (m_Parent.m_LayoutMode)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.VerticalSingleColumn		:
 				case CommandLayout.VerticalWrapping			:
@@ -699,15 +710,15 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// Standard gradient
-			if (m_Palette.m_ColorScheme == ColorScheme.WindowsDefault && !m_Palette.m_bXPThemeEnabled)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault && !m_Palette.m_XPThemesEnabled)
 			{
 				m_Brush.Color = NColorHelper.CalculateColor(SystemColors.Control, SystemColors.ControlLightLight, 190);
 				g.FillRectangle(m_Brush, rect);
 				return;
 			}
 
-			Color dark = m_Palette.m_ColorTable.m_BackgroundBegin.Color ;
-			Color light = m_Palette.m_ColorTable.m_BackgroundEnd.Color ;
+			Color dark = m_Palette.m_ColorTable.m_ControlLight.Color ;
+			Color light = m_Palette.m_ColorTable.m_ControlDark.Color ;
 
 			LinearGradientBrush lgb = new LinearGradientBrush(rect, dark, light, mode);
 			lgb.Blend = m_Blend;
@@ -754,10 +765,10 @@ namespace Nevron.UI.WinForm.Controls
 				case Style3D.Flat:
 					return BorderStyle3D.Flat;
 				case Style3D.Light3D:
-					switch (comm.m_State.m_State)
+					switch (comm.m_VisualState.m_State)
 					{
 						case CommandState.Default:
-							if (comm.IsChecked)
+							if (comm.m_bChecked)
 								return BorderStyle3D.SunkenOuter;
 							else
 								return BorderStyle3D.None;
@@ -776,7 +787,7 @@ namespace Nevron.UI.WinForm.Controls
 	
 #region Chevron
 
-		internal void DrawChevron(Graphics g, NChevronCommand chevron)
+		internal void DrawChevron(Graphics g, NPendantCommand chevron)
 		{
 			if (chevron.IsSimple())
 			{
@@ -784,7 +795,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			Rectangle rect = chevron.m_State.m_Rect;
+			Rectangle rect = chevron.m_VisualState.m_Bounds;
 			// A zero-sized rectangle is skipped, because a LinearGradientBrush cannot be built
 			// from an empty rectangle.
 			if (rect.Width == 0 || rect.Height == 0)
@@ -797,22 +808,22 @@ namespace Nevron.UI.WinForm.Controls
 			g.SetClip(chevron.m_Path);
 
 			LinearGradientMode mode = GradientMode;
-			if(chevron.m_State.m_State == CommandState.Default)
+			if(chevron.m_VisualState.m_State == CommandState.Default)
 			{
-				LinearGradientBrush bkg =  new LinearGradientBrush(rect, m_Palette.m_ColorTable.m_BackgroundEnd.Color, m_Palette.m_ColorTable.m_Control.Dark, mode);
+				LinearGradientBrush bkg =  new LinearGradientBrush(rect, m_Palette.m_ColorTable.m_ControlDark.Color, m_Palette.m_ColorTable.m_Control.Dark, mode);
 				g.FillRectangle(bkg, rect);
 				bkg.Dispose();
 			}
-			else if (chevron.m_State.m_State == CommandState.Hovered)
+			else if (chevron.m_VisualState.m_State == CommandState.Hovered)
 				FillHover(g, rect, mode);
-			else if (chevron.m_State.m_State == CommandState.DroppedDown)
+			else if (chevron.m_VisualState.m_State == CommandState.DroppedDown)
 				FillPush(g, rect, mode);
 			
 			g.Restore(old);
 			DrawChevronArrows(g, chevron);
 		}
 
-		internal void DrawSimpleChevron(Graphics g, NChevronCommand chevron)
+		internal void DrawSimpleChevron(Graphics g, NPendantCommand chevron)
 		{
 			DrawCommandBackground(chevron, g);
 
@@ -820,23 +831,23 @@ namespace Nevron.UI.WinForm.Controls
 			DrawCommandBorder(chevron, g);
 
 			//Brush color
-			switch (chevron.m_State.m_State)
+			switch (chevron.m_VisualState.m_State)
 			{
 				case CommandState.Default:
 					m_Brush.Color = m_Palette.m_ColorTable.m_CaptionText.Color ;
 					break;
 				case CommandState.Hovered:
 				case CommandState.DroppedDown:
-					m_Brush.Color = m_Palette.m_ColorTable.m_CommandText.Color ;
+					m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color ;
 					break;
 			}
 
 			DrawChevronArrows(g, chevron);
 		}
 
-		internal void DrawChevronArrows(Graphics g, NChevronCommand comm)
+		internal void DrawChevronArrows(Graphics g, NPendantCommand comm)
 		{
-			Rectangle r = comm.m_State.m_Rect;
+			Rectangle r = comm.m_VisualState.m_Bounds;
 			Rectangle r0 = r;
 			bool simple = comm.IsSimple();
 			
@@ -965,7 +976,7 @@ namespace Nevron.UI.WinForm.Controls
 				if (m_Parent == null)
 					return LinearGradientMode.Horizontal;	
 			
-				switch (m_Parent.m_LayoutMode)
+				switch (m_Parent.m_CommandLayout)
 				{
 					case CommandLayout.HorizontalSingleRow		: 
 					case CommandLayout.HorizontalWrapping		: 

@@ -17,7 +17,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// NCommandRow's constructor type 0.
 		/// </summary>
-		public NCommandRow(lIIII11Il layout)
+		public NCommandRow(CommandArranger layout)
 		{
 			m_Size = Size.Empty;
 			m_Commands = new System.Collections.ArrayList();
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Only the two wrapping layouts are placed here; any other layout value leaves command
 			// locations unchanged.
-			switch(m_Layout.m_Parent.l1l1I11l)
+			switch(m_Layout.m_Parent.m_CommandLayout)
 			{	
 				case CommandLayout.HorizontalWrapping:
 					ArrangeHorizontally();
@@ -71,11 +71,11 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < m_Commands.Count; i++)
 			{
 				Command = m_Commands[i] as NCommand;
-				rect = Command.lIlII1IlI.l111111I1;
+				rect = Command.m_VisualState.m_Bounds;
 
 				// A flagged command gets a 6-pixel gap before it, except the first one, so a row
 				// never starts with a gap.
-				if(Command.l1ll1l111I.lIIIl1II && (i > 0))
+				if(Command.m_Properties.m_bBeginGroup && (i > 0))
 				{
 					x += 6;
 				}
@@ -106,9 +106,9 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < m_Commands.Count; i++)
 			{
 				Command = m_Commands[i] as NCommand;
-				rect = Command.lIlII1IlI.l111111I1;
+				rect = Command.m_VisualState.m_Bounds;
 
-				if(Command.l1ll1l111I.lIIIl1II && (i > 0))
+				if(Command.m_Properties.m_bBeginGroup && (i > 0))
 				{
 					y += 6;
 				}
@@ -124,6 +124,47 @@ namespace Nevron.UI.WinForm.Controls
 
 				y += rect.Height;
 			}
+		}
+		/// <summary>
+		/// Measures the row: along it the commands and group gaps add up, across it the largest
+		/// command counts.
+		/// </summary>
+		internal void GetSize()
+		{
+			bool horizontal = m_Layout.m_Parent.m_CommandLayout != CommandLayout.VerticalWrapping;
+			int along = 0, across = 0;
+			for(int i = 0; i < m_Commands.Count; i++)
+			{
+				Size sz = ((NCommand)m_Commands[i]).m_VisualState.m_Bounds.Size;
+				along += horizontal ? sz.Width : sz.Height;
+				across = Math.Max(across, horizontal ? sz.Height : sz.Width);
+				if(((NCommand)m_Commands[i]).m_Properties.m_bBeginGroup && i > 0)
+					along += 6;
+			}
+			m_Size = horizontal ? new Size(along, across) : new Size(across, along);
+		}
+		/// <summary>
+		/// Places the row after the previous one: below it in horizontal wrapping, right of it in
+		/// vertical wrapping.
+		/// </summary>
+		internal void GetLocation()
+		{
+			NCommandParent parent = m_Layout.m_Parent;
+			int border = 1 + (parent.m_bThreeDBorder ? parent.m_ThreeDBorderSize : 0);
+			m_Location = new Point(border, border);
+			// the gripper takes the start of each row or column
+			if(parent.m_bShowGripper && parent.m_CommandLayout == CommandLayout.VerticalWrapping)
+				m_Location.Y += NCommandConstants.GRIPPER_SIZE;
+			else if(parent.m_bShowGripper)
+				m_Location.X += NCommandConstants.GRIPPER_SIZE;
+			int index = m_Layout.m_RowLayout.m_Rows.IndexOf(this);
+			if(index <= 0)
+				return;
+			NCommandRow prev = (NCommandRow)m_Layout.m_RowLayout.m_Rows[index - 1];
+			if(parent.m_CommandLayout == CommandLayout.VerticalWrapping)
+				m_Location.X = prev.m_Location.X + prev.m_Size.Width;
+			else
+				m_Location.Y = prev.m_Location.Y + prev.m_Size.Height;
 		}
 		/// <summary>
 		/// Updates the bounds.
@@ -143,7 +184,7 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized]
 		internal System.Collections.ArrayList m_Commands;
 		[NonSerialized]
-		internal lIIII11Il m_Layout;
+		internal CommandArranger m_Layout;
 		#endregion
 	}
 	#endregion

@@ -7,13 +7,7 @@ using System.Drawing.Design;
 using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using Nevron.Utility;
-using Nevron.Utility.Win32;
 using Nevron.Utility.NWin32;
-using Nevron.Utility.Win32.NKernel32;
-using Nevron.UI.WinForm.Docking;
-using Nevron.UI.WinForm.Drawing;
-using Nevron.UI.WinForm.Controls.Drawing;
-using Nevron.UI.WinForm.DataVisualization;
 namespace Nevron.UI.WinForm.Controls
 {
 	#region NCommandToolTipHook
@@ -22,16 +16,16 @@ namespace Nevron.UI.WinForm.Controls
 	/// leaves the tooltip's owner.
 	/// </summary>
 	internal class NCommandToolTipHook 
-        : l111ll1I
+        : NWindowHook
 	{
-        internal lI1I1IlII m_ToolTip;
+        internal NCommandToolTip m_ToolTip;
 
         #region Constructor
         /// <summary>
         /// Initializes a new instance of the NCommandToolTipHook class.
         /// </summary>
         /// <param name="tooltip"></param>
-        internal NCommandToolTipHook(  lI1I1IlII tooltip )
+        internal NCommandToolTipHook(  NCommandToolTip tooltip )
         {
             m_ToolTip = tooltip;
         }
@@ -49,7 +43,7 @@ namespace Nevron.UI.WinForm.Controls
                 return (0);
             }
             int m = wparam.ToInt32();
-            if(m != WM.WM_MOUSEMOVE )
+            if(m != NConstants.WM_MOUSEMOVE )
             {
                 m_ToolTip.RemoveTooltip();
                 return base.PreviewMouse (code, wparam, ref hook);

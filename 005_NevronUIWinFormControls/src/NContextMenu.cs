@@ -12,8 +12,8 @@ namespace Nevron.UI.WinForm.Controls
 {
 	[System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Design", "CA1001:TypesThatOwnDisposableFieldsShouldBeDisposable", Justification="Code Review required.")]
 	[ToolboxBitmap(typeof(NContextMenu), "Resources.ToolboxBitmaps.NContextMenu.bmp")]
-	[Designer(typeof(GlobalMenusDesigner))]
-	[LicenseProvider(typeof(VersionLicenseProvider))]
+	[Designer(typeof(NContextMenuDesigner))]
+	[LicenseProvider(typeof(NUILicenseProvider))]
 	public class NContextMenu : Component
 	{
 		//////////////////////////////////////////////////////////////////////
@@ -161,7 +161,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may not assign null as Palette.");
 				// The inheritance setting stays with the component, not with the palette assigned,
 				// so the new palette takes the current value.
-				value.m_PaletteInheritance = m_Menu.m_Renderer.m_Palette.m_PaletteInheritance;
+				value.m_Inheritance = m_Menu.m_Renderer.m_Palette.m_Inheritance;
 								
 				m_Menu.m_Renderer.m_Palette = value;
 				
@@ -174,11 +174,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Menu.m_Renderer.m_Palette.m_PaletteInheritance;
+				return m_Menu.m_Renderer.m_Palette.m_Inheritance;
 			}
 			set
 			{
-				m_Menu.m_Renderer.m_Palette.m_PaletteInheritance = value;
+				m_Menu.m_Renderer.m_Palette.m_Inheritance = value;
 			}
 		}
 
@@ -204,14 +204,14 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Menu.m_Options;
+				return m_Menu.m_MenuOptions;
 			}
 			set
 			{
 				// Null is rejected because the menu reads its options directly.
 				if(value == null)
 					throw new ArgumentNullException("Menu Options");
-				m_Menu.m_Options = value;
+				m_Menu.m_MenuOptions = value;
 			}
 		}
 		////////////////////////end public properties/////////////////////////////////////

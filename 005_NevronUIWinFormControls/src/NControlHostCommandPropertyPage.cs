@@ -61,12 +61,13 @@ namespace Nevron.UI.WinForm.Controls
 			// While updateCount is nonzero, every change handler returns early, so filling the
 			// controls here does not write back to the command.
 			this.updateCount++;
-			this.heightUpDown.Value = comm.lI1lllIl1;
-			this.widthUpDown.Value = comm.lI1I1I;
+			this.heightUpDown.Value = comm.PrefferedHeight;
+			this.widthUpDown.Value = comm.PrefferedWidth;
 			// The selected item index is later cast straight to ExceedBoundsLogic, so the items
 			// must stay in the order Enum.GetValues returns, one item per enum value.
-			this.exceedBoundsComboBox.SelectedItem = comm.lIlIl11II;
+			this.exceedBoundsComboBox.SelectedItem = comm.ExceedBoundsLogic;
 			this.textTextBox.Text = comm.ControlText;
+			this.beginGroupCheckBox.Checked = comm.m_Properties.BeginGroup;
 			// The text box now matches ControlText, so nothing is pending. Disabling the button
 			// also gives the form its previous accept button back.
 			this.setTextButton.Enabled = false;
@@ -90,7 +91,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			this.command.l1ll1l111I.Text = this.textTextBox.Text;
+			this.command.m_Properties.Text = this.textTextBox.Text;
 			this.setTextButton.Enabled = false;
 		}
 
@@ -165,7 +166,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			this.command.l1ll1l111I.BeginGroup = this.beginGroupCheckBox.Checked;
+			this.command.m_Properties.BeginGroup = this.beginGroupCheckBox.Checked;
 		}
 
 		private void InitializeComponent()

@@ -1,6 +1,5 @@
 namespace Nevron.UI.WinForm.Controls
 {
-#if SECOND_HALF
 	/// <summary>
 	/// Event signatures whose arguments are the library's own event-args types.
 	/// </summary>
@@ -26,14 +25,11 @@ namespace Nevron.UI.WinForm.Controls
 	/// Lets a handler measure a command.
 	/// </summary>
 	public delegate void MeasureCommandEventHandler(object sender, MeasureCommandEventArgs e);
-#endif
 	public delegate void NListBoxItemCheckedEventHandler(object sender, NListBoxItemCheckEventArgs e);
 	public delegate void PropertyChangingEventHandler(object sender, PropertyChangingEventArgs e);
-#if SECOND_HALF
 	/// <summary>
 	/// Lets a handler answer a query about a command's UI state.
 	/// </summary>
 	public delegate void QueryCommandUIStateEventHandler(object sender, QueryCommandUIStateEventArgs e);
-#endif
 	public delegate void ScrollBarEventHandler(object sender, ScrollBarEventArgs e);
 }

@@ -102,7 +102,7 @@ namespace Nevron.UI.WinForm.Controls
                 {
                     throw new ArgumentException("You may not assign null as Palette.");
                 }
-                value.m_PaletteInheritance = this.m_Renderer.m_Palette.m_PaletteInheritance;
+                value.m_Inheritance = this.m_Renderer.m_Palette.m_Inheritance;
                 this.m_Renderer.m_Palette = value;
                 this.Invalidate(true);
             }
@@ -119,11 +119,11 @@ namespace Nevron.UI.WinForm.Controls
         {
             get
             {
-                return this.Palette.m_PaletteInheritance;
+                return this.Palette.m_Inheritance;
             }
             set
             {
-                this.Palette.m_PaletteInheritance = value;
+                this.Palette.m_Inheritance = value;
             }
         }
 
@@ -238,7 +238,7 @@ namespace Nevron.UI.WinForm.Controls
                     throw new ArgumentException("You may assign a only valid NToolbarDockRenderer to a NToolbarDock!");
                 }
                 value.m_Palette.Copy(this.m_Renderer.m_Palette);
-                value.m_Palette.m_PaletteInheritance = this.m_Renderer.m_Palette.m_PaletteInheritance;
+                value.m_Palette.m_Inheritance = this.m_Renderer.m_Palette.m_Inheritance;
                 this.m_Renderer = value as NToolbarDockRenderer;
                 this.m_Renderer.m_Parent = this;
                 this.Invalidate(true);

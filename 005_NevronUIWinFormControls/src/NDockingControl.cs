@@ -1,7 +1,6 @@
 using System.Drawing;
 using System.Windows.Forms;
 using System.Security.Permissions;
-using Nevron.Utility.XmlHelpers;
 
 namespace Nevron.UI.WinForm.Controls
 {

@@ -50,19 +50,19 @@ namespace Nevron.UI.WinForm.Controls
 			// The concrete type is stored so CreateObject can instantiate the same toolbar class.
 			m_Type = m_Tb.GetType();
 
-			this.m_FloatingPosition = m_Tb.m_FloatingPosition;
+			this.m_FloatingPosition = m_Tb.DefaultLocation;
 			this.m_RowIndex = m_Tb.RowIndex;
-			this.m_ColIndex = m_Tb.m_ColIndex;
+			this.m_ColIndex = m_Tb.m_nPrefferedRowIndex;
 			this.m_DockStyle = m_Tb.m_DockStyle;
 			this.m_bThreeDBorder = m_Tb.m_bThreeDBorder;
-			this.m_bVisible = m_Tb.Visible;
+			this.m_bVisible = !m_Tb.m_bHidden;
 			this.m_sText = m_Tb.Text;
 			// A floating toolbar keeps its last docked placement in m_DockData; a docked one
 			// records its position within its row.
 			if(this.m_DockStyle == DockStyle.None) 
-				m_DockData = m_Tb.m_Tb_Dock;
+				m_DockData = m_Tb.m_DockStore;
 			else 
-				this.m_Index = m_Tb.m_Tb_Row.m_Toolbars.IndexOf(m_Tb);
+				this.m_Index = m_Tb.m_Row.m_Bars.IndexOf(m_Tb);
 
 			this.m_ImageList = NCommandBarsState.ImageListIndex(m_Owner, m_Tb.m_ImageList);
 			SaveCommandsData();
@@ -72,35 +72,54 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// If the toolbar is floating save its bounds
 			if(m_Tb.Parent != null)
-				this.m_FloatingTbBounds = ((NDockingToolbarParent)m_Tb.Parent).DesktopBounds;
+				this.m_FloatingTbBounds = ((FloatingForm)m_Tb.Parent).DesktopBounds;
 		}
 
 		/// <summary>
-		/// Row index and dock style are not applied here; only floating bounds are handed to the
-		/// toolbar for later placement.
+		/// The toolbar goes back to its saved dock (a floating one to its saved bounds), row and
+		/// place in the row, with its saved text, commands and visibility.
 		/// </summary>
 		public override void LoadData()
 		{
 			if(m_Tb == null || m_Owner == null) 
 				return;
 
-			m_Tb.m_FloatingPosition = m_FloatingPosition;
-			m_Tb.m_ColIndex = m_ColIndex;
+			m_Tb.DefaultLocation = m_FloatingPosition;
+			m_Tb.m_nPrefferedRowIndex = m_RowIndex;
 			m_Tb.m_ImageList = NCommandBarsState.ImageListObject(m_Owner, m_ImageList);
 			m_Tb.m_bThreeDBorder = m_bThreeDBorder;
-			// Commands are appended to the existing collection, so loading twice onto the same
-			// toolbar duplicates them.
+			// The saved commands replace the toolbar's serializable ones.
 			LoadCommandsData();
 			m_Tb.Text = m_sText;
 
 			// If the toolbar is floating load its bounds
 			if(m_DockStyle != DockStyle.None)
+			{
+				PlaceToolbar();
 				return;
+			}
 
 			// Only a toolbar saved as floating gets floating bounds, taken from its saved desktop
 			// window bounds.
-			m_Tb.m_FloatingBoundsInfo.m_bFloating = true;
-			m_Tb.m_FloatingBoundsInfo.m_ToolbarBounds = m_FloatingTbBounds;
+			m_Tb.m_RowStore.m_bFloating = true;
+			m_Tb.m_RowStore.m_ToolbarBounds = m_FloatingTbBounds;
+			PlaceToolbar();
+		}
+
+		/// <summary>
+		/// Puts the toolbar in its saved dock (a floating one at its floating bounds), row and
+		/// place in the row, and gives it its saved visibility.
+		/// </summary>
+		private void PlaceToolbar()
+		{
+			m_Tb.Dock = m_DockStyle;
+			m_Tb.RowIndex = m_RowIndex;
+			if(m_Tb.m_Row != null)
+			{
+				m_Tb.m_Row.InsertToolbar(m_Tb, m_Index);
+				m_Tb.m_Row.Parent.UpdateRows(true);
+			}
+			m_Tb.Visible = m_bVisible;
 		}
 
 		/// <summary>
@@ -120,8 +139,8 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Protected Methods
 		/// <summary>
-		/// Commands with m_bAllowSerialize false are dropped, so a restored toolbar may hold fewer
-		/// commands than the saved one.
+		/// Commands with m_bAllowSerialize false and the toolbar's own system commands (pendant,
+		/// close) are dropped, so a restored toolbar may hold fewer commands than the saved one.
 		/// </summary>
 		protected virtual void SaveCommandsData()
 		{
@@ -130,7 +149,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < iCount; i++)
 			{
 				NCommand com = m_Tb.m_Commands[i];
-				if(com.m_bAllowSerialize)
+				if(com.m_bAllowSerialize && !com.m_bSystemCommand)
 				{
 					NCommandData comData = (NCommandData)com.GetSerializationData();
 					comData.Manager = this.m_Owner;
@@ -145,6 +164,13 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void LoadCommandsData()
 		{
+			for(int i = m_Tb.m_Commands.Count - 1; i >= 0; i--)
+			{
+				NCommand com = m_Tb.m_Commands[i];
+				if(com.m_bAllowSerialize && !com.m_bSystemCommand)
+					m_Tb.m_Commands.Remove(com);
+			}
+
 			int iCount = m_CommandData.Count;
 			for(int i = 0; i < iCount; i++)
 			{
@@ -196,7 +222,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// until Save runs again.
 		/// </summary>
 		[NonSerialized] internal NDockingToolbar m_Tb;
-		[NonSerialized] internal Tb_Row			m_Row;
+		[NonSerialized] internal NToolbarDockRow			m_Row;
 		[NonSerialized] internal bool		m_bValid;
 
 		internal bool		m_bFixedLayout;
@@ -218,12 +244,12 @@ namespace Nevron.UI.WinForm.Controls
 		#region Methods
 		internal void Save()
 		{
-			m_Row = m_Tb.m_Tb_Row;
+			m_Row = m_Tb.m_Row;
 			
 			if(m_Row != null)
 			{
-				m_Index = m_Row.m_Toolbars.IndexOf(m_Tb);
-				m_RowIndex = m_Row.m_Row_Dock.m_Rows.IndexOf(m_Row);
+				m_Index = m_Row.m_Bars.IndexOf(m_Tb);
+				m_RowIndex = m_Row.Parent.m_Rows.IndexOf(m_Row);
 			}
 			else
 			{
@@ -240,7 +266,7 @@ namespace Nevron.UI.WinForm.Controls
 				m_DockStyle = DockStyle.Top;
 
 			m_bFixedLayout = m_Tb.m_bFixedLayout;
-			m_bShowBorder = m_Tb.m_bShowBorder;
+			m_bShowBorder = m_Tb.m_bHasBorder;
 			m_bThreeDBorder = m_Tb.m_bThreeDBorder;
 			m_bValid = true;
 		}
@@ -259,11 +285,11 @@ namespace Nevron.UI.WinForm.Controls
 			// With no remembered row, a new row is created on the owner's top dock.
 			if(m_Row == null)
 			{
-				m_Row = new Tb_Row(m_Tb.m_Owner.GetDock(DockStyle.Top));
-				m_Row.m_Row_Dock.AddRow(m_Row);
+				m_Row = new NToolbarDockRow(m_Tb.m_Manager.GetDock(DockStyle.Top));
+				m_Row.Parent.AddRow(m_Row);
 			}
 
-			NToolbarDock td = m_Row.m_Row_Dock;
+			NToolbarDock td = m_Row.Parent;
 			m_Tb.m_DockStyle = td.Dock;
 			// A row removed from its dock since Save is reinserted with the saved index clamped to
 			// 0..row count; e.g. index 5 with 3 rows gives 3.
@@ -275,19 +301,21 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			// Position in the row is clamped the same way, since the row may have fewer toolbars
 			// now.
-			m_Index = Math.Min(m_Index, m_Row.m_Toolbars.Count);
+			m_Index = Math.Min(m_Index, m_Row.m_Bars.Count);
 			m_Index = Math.Max(m_Index, 0);
 
-			m_Tb.m_Owner.m_Toolbars.AttachToolbar(td, m_Tb, m_Row, false);
+			m_Tb.m_Manager.m_arrToolbars.AddToRow(td, m_Tb, m_Row, false);
 			m_Row.InsertToolbar(m_Tb, m_Index);
 			// The size must be known before clipping and adjusting the saved location within the
 			// row.
 			m_Tb.SetSize();         
 			Point pt = m_Bounds.Location;
 
-			m_Row.ClipPosition(m_Tb, ref pt);
-			m_Row.AdjustPosition(m_Tb, ref pt);
-			m_Tb.m_FloatingPosition = pt;
+			if(td.IsHorizontal)
+				m_Row.GetDropPoint(m_Tb, ref pt);
+			else
+				m_Row.vGetDropPoints(m_Tb, ref pt);
+			m_Tb.DefaultLocation = pt;
 			
 			// Rows are laid out again after the insertion.
 			td.UpdateRows(false);
@@ -318,15 +346,15 @@ namespace Nevron.UI.WinForm.Controls
 	
 		#region Methods
 		/// <summary>
-		/// The parent must be an NFloatingWindow; the cast throws otherwise.
+		/// The parent must be an FloatingForm; the cast throws otherwise.
 		/// </summary>
 		internal void Save()
 		{
-			m_ToolbarBounds = ((NFloatingWindow)m_Tb.Parent).DesktopBounds;
+			m_ToolbarBounds = ((FloatingForm)m_Tb.Parent).DesktopBounds;
 			m_Size          = m_Tb.Size;
 			m_bFixedLayout  = m_Tb.m_bFixedLayout;
 			m_bThreeDBorder = m_Tb.m_bThreeDBorder;
-			m_bShowBorder   = m_Tb.m_bShowBorder;
+			m_bShowBorder   = m_Tb.m_bHasBorder;
 			m_bFloating     = true;
 		}
 		#endregion

@@ -8,7 +8,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using Nevron.UI;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
 using Nevron.UI.WinForm.Controls;
 
 #endregion Using directives
@@ -26,7 +25,7 @@ namespace Nevron.UI.WinForm.Controls
 		private const int WM_RBUTTONDOWN = 0x0204;
 
 		[NonSerialized()]
-		internal RowContainer m_Row;
+		internal NToolbarDockRow m_Row;
 		[NonSerialized()]
 		internal int m_nPrefferedRowIndex;
 		internal NShortcut m_Shortcut;
@@ -42,11 +41,16 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bAllowDelete;
 		internal bool m_bAllowRearrange;
 		internal System.Windows.Forms.DockStyle m_DockStyle;
-		internal DockStore m_DockStore;
-		internal RowStore m_RowStore;
+		internal Tb_Dock m_DockStore;
+		internal Tb_TbBounds m_RowStore;
 		internal System.Drawing.Size m_PrefferedSize;
 		internal System.Drawing.Point m_DefaultLocation;
 		internal System.Drawing.Point m_StartMousePt;
+		internal NPendantCommand m_PendantCommand;
+		internal bool m_bHasPendantCommand;
+		internal bool m_bHidden;
+		internal bool m_bDropDownArrow;
+		internal int m_nDropDownSpace;
 		
 		#endregion
 		
@@ -73,7 +77,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// The manager is told first, so it drops this toolbar from its collections before
 				// the floating parent goes away.
-				m_Manager.CloseToolbarExternal(this);
+				m_Manager.RemoveToolbar(this);
 			}
 
 			// A floating toolbar owns its FloatingForm, so it disposes the form too. Docked
@@ -100,9 +104,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// A reset can remove the pendant command from the command list, so it is put back and
 			// repositioned when the property still asks for it.
-			if(m_bHasPendantCommand && !m_CommandInfo.Contains(m_PendantCommand))
+			if(m_bHasPendantCommand && !m_Commands.Contains(m_PendantCommand))
 			{
-				m_CommandInfo.Add(m_PendantCommand);
+				m_Commands.Add(m_PendantCommand);
 
 				LocatePendant();
 			}
@@ -123,7 +127,7 @@ namespace Nevron.UI.WinForm.Controls
 			// layout commands
 			
 			if(m_DockStyle == System.Windows.Forms.DockStyle.None)
-				m_Layout.PerformLayout();
+				m_Layout.Arrange();
 			
 		}
 		/// <summary>
@@ -134,10 +138,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.OnLocationChanged (e);
 
-			// When the grip stripes show the frame behind them, or the background is transparent,
+			// When the toolbar does not draw its background, or the background is transparent,
 			// the dock area under the toolbar must be repainted after a move.
-			bool stripesAreTransparent = m_Renderer.m_Palette.GripBackground == NArea.Frame &&
-										m_Renderer.m_Palette.DrawGripBackgroundAsStripes;
+			bool stripesAreTransparent = !m_bDrawBackground;
 
 			bool witTransparency = stripesAreTransparent || m_BackgroundType == BackgroundType.Transparent;
 			if(!witTransparency)
@@ -145,10 +148,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			// if (this toolbar and the dock have the same parent and this toolbar is transparent or 
 			// it draws its grip background as stripes, we need to update that dock
-			if(m_Row == null || m_Row.ParentDock.m_nSuspendCount > 0)
+			if(m_Row == null || m_Row.Parent.m_LayoutSuspendCount > 0)
 				return;
 
-			m_Row.ParentDock.Update(m_Row.m_Bounds, true);
+			m_Row.Parent.Update(m_Row.m_StopArea, true);
 		}
 		/// <summary>
 		/// initialize member data
@@ -159,18 +162,17 @@ namespace Nevron.UI.WinForm.Controls
 			// -1 means there is no preferred row.
 			m_nPrefferedRowIndex 			  	   = -1;
 			m_BackgroundType   						= BackgroundType.ControlSpecific;
-			m_HasBorder								   = true;
+			m_bHasBorder								   = true;
 			// Keys.None for both keys means no shortcut, which ShouldSerializeShortcut relies on.
 			m_Shortcut 		                           = new NShortcut(System.Windows.Forms.Keys.None, System.Windows.Forms.Keys.None);
-			m_PendantCommand = new PendantCommand();
+			m_PendantCommand = new NPendantCommand();
 			m_Row										   = null;
 			HasPendantCommand					   = true;
 			m_bAllowHide							   = true;
 			m_bAllowDelete							   = true;
 			m_bAllowRename							   = true;
-			m_bDockingToolbar						   = true;
-			m_DockStore							      = new DockStore(this);
-			m_RowStore							      = new RowStore(this);
+			m_DockStore							      = new Tb_Dock(this);
+			m_RowStore							      = new Tb_TbBounds(this);
 			m_DockStyle								   = System.Windows.Forms.DockStyle.Top;
 			m_bAllowMakeDocked						   = true;
 			m_bAllowMakeFloating					   = true;
@@ -179,64 +181,74 @@ namespace Nevron.UI.WinForm.Controls
 			m_bAllowMakeRight						      = true;
 			m_bAllowMakeTop						      = true;
 			m_bAllowMakeBottom						   = true;
+			m_bShowGripper							   = true;
 		}
 		/// <summary>
 		/// Computes the preffered size of the toolbar and applies it.
 		/// </summary>
 		protected internal override void SetSize()
 		{
+			// Commands hidden for lack of room count again: the preferred size holds all of them,
+			// and the pendant hides again those that do not fit.
+			foreach(NCommand comm in m_Commands.CreateList())
+			{
+				comm.m_VisualState.m_bHiddenOverflow = false;
+				comm.SetVisibility(comm.m_Properties.m_bVisible, false);
+			}
+			LocatePendant();
+
 			System.Drawing.Size size = m_Layout.GetPrefferedSize();
 			
 			int nMarginsH, nMarginsV;
 			nMarginsH = nMarginsV = 2;
 			
-			switch(m_eLayout)
+			switch(m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow : 
 				{
-					if(m_bGripper)
-						nMarginsH += m_nGripperSpace;
+					if(m_bShowGripper)
+						nMarginsH += NCommandConstants.GRIPPER_SIZE;
 					if(m_bDropDownArrow)
 						nMarginsV += m_nDropDownSpace;
 							
 					// The extra constant pixels cover the border in each layout. In the horizontal
 					// layouts the gripper adds width; in the vertical layout it adds height.
-					size.Width = Math.Max(m_MinimumSize.Width, size.Width + nMarginsH + 2);
+					size.Width = Math.Max(m_iMinCommandParentSize.Width, size.Width + nMarginsH + 2);
 					size.Height += nMarginsV + 3;
 			
 					if(m_bHasPendantCommand)
-						size.Width += m_PendantCommand.m_renderablePart.m_Bounds.Width;
+						size.Width += m_PendantCommand.m_VisualState.m_Bounds.Width;
 				}
 					break;
 				case CommandLayout.HorizontalWrapping : 
 				{
-					if(m_bGripper)
-						nMarginsH += m_nGripperSpace;
+					if(m_bShowGripper)
+						nMarginsH += NCommandConstants.GRIPPER_SIZE;
 					if(m_bDropDownArrow)
 						nMarginsV += m_nDropDownSpace;
 							
-					size.Width = Math.Max(m_MinimumSize.Width, size.Width + nMarginsH + 1);
+					size.Width = Math.Max(m_iMinCommandParentSize.Width, size.Width + nMarginsH + 1);
 					size.Height += nMarginsV + 1;
 				}
 					break;
 				case CommandLayout.VerticalSingleColumn : 
 				{
-					if(m_bGripper)
-						nMarginsV += m_nGripperSpace;
+					if(m_bShowGripper)
+						nMarginsV += NCommandConstants.GRIPPER_SIZE;
 					if(m_bDropDownArrow)
 						nMarginsV += m_nDropDownSpace;
 							
 					size.Width += nMarginsH + 3;
-					size.Height = Math.Max(m_MinimumSize.Height, size.Height + nMarginsV + 2);
+					size.Height = Math.Max(m_iMinCommandParentSize.Height, size.Height + nMarginsV + 2);
 			
 					if(m_bHasPendantCommand)
-						size.Height += m_PendantCommand.m_renderablePart.m_Bounds.Height;
+						size.Height += m_PendantCommand.m_VisualState.m_Bounds.Height;
 				}
 					break;
 			}
 
-			size.Width = Math.Max(m_MinimumSize.Width, size.Width);
-			size.Height = Math.Max(m_MinimumSize.Height, size.Height);
+			size.Width = Math.Max(m_iMinCommandParentSize.Width, size.Width);
+			size.Height = Math.Max(m_iMinCommandParentSize.Height, size.Height);
 			
 			System.Drawing.Size oldSize = this.Size;
 			
@@ -265,6 +277,41 @@ namespace Nevron.UI.WinForm.Controls
 			
 			m_bMoving = true;
 			Cursor = System.Windows.Forms.Cursors.SizeAll;
+
+			// the row's drag starts from the press point
+			if(m_Row != null)
+				m_Row.m_DragHelper.OriginalDropPoint = m_Row.Parent.PointToClient(Control.MousePosition);
+		}
+
+		/// <summary>
+		/// Drags the toolbar after BeginMove: a docked one moves within its dock (and may leave
+		/// it), a floating one carries its window and docks on the dock under the mouse.
+		/// </summary>
+		protected override void OnMouseMove(MouseEventArgs e)
+		{
+			if(!m_bMoving || e.Button != MouseButtons.Left)
+			{
+				base.OnMouseMove(e);
+				return;
+			}
+
+			if(m_DockStyle != DockStyle.None)
+			{
+				if(m_Row != null)
+					m_Row.m_DragHelper.Drag(this);
+				return;
+			}
+
+			FloatingForm form = Parent as FloatingForm;
+			if(form == null)
+				return;
+
+			Point pt = Control.MousePosition;
+			form.Location = new Point(pt.X - m_StartMousePt.X - Left, pt.Y - m_StartMousePt.Y - Top);
+
+			NToolbarDock dock = m_Manager == null ? null : m_Manager.GetDockUnderMouse();
+			if(dock != null)
+				dock.PerformDock(this);
 		}
 
 		/// <summary>
@@ -306,7 +353,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Row != null)
 				{ 
 					if(measure)  
-						m_Row.ParentDock.UpdateRows(true);
+						m_Row.Parent.UpdateRows(true);
 				}
 			}
 			
@@ -319,9 +366,9 @@ namespace Nevron.UI.WinForm.Controls
 			// the relayout. The pendant command is excluded from this.
 			if( this.m_Manager != null && NCommandBarsManager.s_bRefreshDropped)
 			{
-				NCommand dropped = m_CommandInfo[CommandState.DroppedDown];
+				NCommand dropped = m_Commands[CommandState.DroppedDown];
 
-				if (dropped != null && (dropped.Type != CommandType.Pendant))
+				if (dropped != null && (dropped.m_Kind != LoadType.Pendant))
 				{
 					ClearDropped(dropped);
 					SetDropped(dropped);
@@ -348,6 +395,10 @@ namespace Nevron.UI.WinForm.Controls
 			// location.
 			if(m_bMoving)
 				DefaultLocation = m_DefaultLocation;
+
+			// A dock that kept its size during the drag fits its rows again.
+			if(m_bMoving && m_Row != null)
+				m_Row.Parent.UpdateRows(true);
 			
 			m_bMoving = false;
 			base.OnMouseUp (e);
@@ -365,7 +416,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if(bar != this)
 				{
-					NCommand dropped = bar.m_CommandInfo[CommandState.DroppedDown];
+					NCommand dropped = bar.m_Commands[CommandState.DroppedDown];
 					if(dropped != null)
 						bar.ClearDropped(dropped);
 				}
@@ -380,7 +431,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			switch(m.Msg)
 			{	
-				case NMsg.WM_MOUSEACTIVATE:
+				case NUser32.WM_MOUSEACTIVATE:
 				{
 					// In design mode the message goes straight to the base handler, so the
 					// designer host form is not activated.
@@ -403,15 +454,15 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					// prevent floating toolbar being under a docking toolbar
 					if(Parent is FloatingForm)
-						NUser32.BringToFront((Parent as Control).Handle, false);
+						Parent.BringToFront();
 
 					// complete an interaction (menu, drop down)
-					if(m_bInteractive)
+					if(m_MessageLoopEntered)
 						ExitLoop();
 					else
 					{
 						// update by clearing the hover ( if any)
-						NCommand hovered = m_CommandInfo[CommandState.Hovered];
+						NCommand hovered = m_Commands[CommandState.Hovered];
 						if(hovered != null)
 						{
 							ClearHovered(hovered);
@@ -438,7 +489,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// A double-click on a command is left to that command. Only a click on empty toolbar
 			// area toggles between docked and floating.
-			NCommand hit = m_CommandInfo[pt];
+			NCommand hit = m_Commands[pt];
 			if(hit != null)
 				return;
 		
@@ -473,7 +524,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The border defaults to true in InitDefault, so it is serialized only when it has
 			// been turned off.
 			bool val = true;
-			return (m_HasBorder != val);
+			return (m_bHasBorder != val);
 		}
 		
 		#endregion
@@ -566,7 +617,7 @@ namespace Nevron.UI.WinForm.Controls
 		[NObfuscatorVisible(false)]
 		private bool ShouldSerializeShortcut()
 		{
-			return ( m_Shortcut.FirstKey != NKeyBinding.None);
+			return !m_Shortcut.IsEmpty();
 		}
 		#endregion
      
@@ -611,7 +662,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// Updates are suspended while the dock state, layout and parent window all change, so
 			// no relayout runs on a half-switched toolbar.
-			this.Suspend = true;
+			m_nSuspendCount++;
 
 			// The docked position is stored before the dock style changes, so MakeDocked can
 			// restore the same dock and row.
@@ -619,9 +670,9 @@ namespace Nevron.UI.WinForm.Controls
 			
 			m_DockStyle = System.Windows.Forms.DockStyle.None;
 			
-			m_eLayout = CommandLayout.HorizontalWrapping;
+			m_CommandLayout = CommandLayout.HorizontalWrapping;
 			
-			m_bGripper = false;
+			m_bShowGripper = false;
 			m_bDropDownArrow = true;
 			
 			InitPendantCommand();
@@ -629,22 +680,29 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// The manager collection is updated before the FloatingForm is created and becomes the
 			// parent.
-			m_Manager.Toolbars.MakeFloating(this, !undocking);
+			m_Manager.Toolbars.DisposeFromRow(this, !undocking);
 			
-			FloatingForm form = new FloatingForm(((System.Windows.Forms.Control)m_Manager.m_associatedControl).FindForm(), this);
+			FloatingForm form = new FloatingForm(((System.Windows.Forms.Control)m_Manager.m_ParentControl).FindForm(), this);
 			
 			// When a floating position was saved earlier and this is not a drag undock, the
 			// toolbar reopens where it last floated instead of at the cursor.
-			if(m_RowStore.bValid && !undocking)
-				pt = m_RowStore.m_Bounds.Location;
+			if(m_RowStore.m_bFloating && !undocking)
+				pt = m_RowStore.m_ToolbarBounds.Location;
 
 			form.Show(pt);
 			
 			// This runs after the form is shown, so the mouse-down offset is rescaled to the
 			// floating size.
 			CalcPercentDistance(prevSize);
+			if(m_bMoving)
+				Capture = true;
+
+			// The floating toolbar is as long as it was docked, or as wide as when it last
+			// floated, and wraps its commands within that width.
+			Width = m_RowStore.m_bFloating && !undocking ? m_RowStore.m_Size.Width : (int)Math.Max(prevSize.Width, prevSize.Height);
 			
-			this.Suspend = false;
+			m_nSuspendCount--;
+			UpdateCommands(true, true);
 		}
 		
 		/// <summary>
@@ -661,7 +719,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_RowStore.Save();
 
 			// hide and dispose the floating window
-			NFloatingWindow parent = this.Parent as NFloatingWindow;
+			FloatingForm parent = this.Parent as FloatingForm;
 			// The window is hidden before the toolbar is removed and the window disposed, so the
 			// empty frame is not painted in between.
 			NUser32.ShowWindow(parent.Handle, NUser32.SW_HIDE);
@@ -670,6 +728,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// back to row
 			m_bDropDownArrow = false;
+			m_bShowGripper = true;
 			m_DockStore.Restore(restoreRow);
 			
 			// This disposes the Caption-type commands, reversing what InitPendantCommand added for
@@ -690,7 +749,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			Point pt = parentDock.PointToClient(Control.MousePosition);
 			
-			RowContainer row = null;
+			NToolbarDockRow row = null;
 		
 			switch(parentDock.Dock)
 			{
@@ -712,11 +771,11 @@ namespace Nevron.UI.WinForm.Controls
 			// exist, it starts at the last row's location.
 			if(row == null)
 			{
-				row = new RowContainer(parentDock);
-				if(parentDock.ChildBars.Count > 0)
+				row = new NToolbarDockRow(parentDock);
+				if(parentDock.m_Rows.Count > 0)
 				{
-					RowContainer prevRow = parentDock.ChildBars[parentDock.ChildBars.Count - 1] as RowContainer;
-					row.m_Bounds.Location = prevRow.m_Bounds.Location;
+					NToolbarDockRow prevRow = parentDock.m_Rows[parentDock.m_Rows.Count - 1] as NToolbarDockRow;
+					row.m_StopArea.Location = prevRow.m_StopArea.Location;
 				}
 				parentDock.AddRow(row);
 			}
@@ -724,15 +783,24 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The index is taken before the manager moves the toolbar, because the insert below
 			// uses the position computed for the drop point.
-			int index = row.FindIndex();
+			row.m_DragHelper.DropPoint = pt;
+			int index = row.GetDropIndex();
 			
 			m_DockStyle = parentDock.Dock;
 
 			// move toolbar from toolbars to dock
-			m_Manager.Toolbars.Move(parentDock, this, row, false);
+			m_Manager.Toolbars.AddToRow(parentDock, this, row, false);
 			
 			// add toolbar at the computed row
 			m_Row.InsertToolbar(this, index);
+
+			// The bar takes its docked size, keeps the drop position along the row, and a drag
+			// goes on in the dock.
+			UpdateCommands(true, true);
+			DefaultLocation = new Point(pt.X - m_StartMousePt.X, pt.Y - m_StartMousePt.Y);
+			parentDock.UpdateRows(true);
+			if(m_bMoving)
+				Capture = true;
 		}
 
 		/// <summary>
@@ -746,7 +814,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			bool update = false;
 
-			switch(m_Row.ParentDock.Dock)
+			switch(m_Row.Parent.Dock)
 			{
 				case DockStyle.Top :
 				case DockStyle.Bottom :
@@ -763,7 +831,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 			if(update)
-				m_Row.ParentDock.UpdateRows(false);
+				m_Row.Parent.UpdateRows(false);
 		}
 		
 		/// <summary>
@@ -800,17 +868,17 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal void SetCommandKinds(bool normal)
 		{
-			ArrayList commands = m_CommandInfo.GetCommands(CommandType.Default, true);
+			ArrayList commands = m_Commands.GetCommands(LoadType.Default, true);
 			
 			NCommand c;
 			for(int i = 0; i < commands.Count; i++)
 			{
 				c = commands[i] as NCommand;
-				c.SetVisibility( c.m_ctrlInfo.m_bVisible, false);
+				c.SetVisibility( c.m_Properties.m_bVisible, false);
 			}
 			
 			if(m_bHasPendantCommand)
-				m_PendantCommand.UpdateAfterCommandKindChange();
+				m_PendantCommand.Update();
 			
 		}
 
@@ -820,12 +888,12 @@ namespace Nevron.UI.WinForm.Controls
 			int i;
 			
 			// The loop walks backwards because disposing a command may remove it from
-			// m_CommandInfo, which would shift later indices.
-			for(i = m_CommandInfo.Count - 1; i >= 0; i--)							
+			// m_Commands, which would shift later indices.
+			for(i = m_Commands.Count - 1; i >= 0; i--)							
 			{
-				command = m_CommandInfo[i];
+				command = m_Commands[i];
 				
-				if(command.Type == CommandType.Caption)
+				if(command.m_Kind == LoadType.Caption)
 					command.Dispose();
 			}
 		}
@@ -836,10 +904,10 @@ namespace Nevron.UI.WinForm.Controls
 			if(!m_bDropDownArrow || !this.m_bAllowHide)
 				return;
 			CloseCommand command = new CloseCommand();
-			command.m_ctrlInfo.m_sText = "r";
+			command.m_Properties.m_sText = "r";
 			command.Click += new CommandEventHandler(PendantCommand_Click);
 			
-			m_CommandInfo.Add(command);
+			m_Commands.Add(command);
 		}
 		
 		private void PendantCommand_Click(object sender, CommandEventArgs e)
@@ -907,7 +975,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal virtual void LocatePendant()
 		{
-			if(m_PendantCommand == null || !m_CommandInfo.Contains(m_PendantCommand))
+			if(m_PendantCommand == null || !m_Commands.Contains(m_PendantCommand))
 				return;
 
 			m_PendantCommand.SetLocation(Point.Empty);
@@ -958,6 +1026,9 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			set
 			{
+				// The toolbar's own setting; base.Visible also reads false while the form is hidden.
+				m_bHidden = !value;
+
 				// Without a parent there is no floating window or dock to update.
 				if(Parent == null)
 				{
@@ -968,7 +1039,7 @@ namespace Nevron.UI.WinForm.Controls
 				// close drop down
 				if(!value)
 				{
-					NCommand dropped = m_CommandInfo[CommandState.DroppedDown];
+					NCommand dropped = m_Commands[CommandState.DroppedDown];
 					
 					if (dropped != null)
 						ClearDropped(dropped);
@@ -1002,7 +1073,7 @@ namespace Nevron.UI.WinForm.Controls
 							return;
 					
 						// let the dock handle things
-						m_Row.ParentDock.UpdateRows(false);
+						m_Row.Parent.UpdateRows(false);
 					}
 						break;
 				}
@@ -1061,6 +1132,10 @@ namespace Nevron.UI.WinForm.Controls
 						break;
 				}
 
+				// a floating toolbar leaves its window before it goes to the dock
+				if(m_DockStyle == DockStyle.None && Parent is FloatingForm)
+					MakeDocked(false);
+
 				// set dock style
 				m_DockStyle = value;
 
@@ -1068,9 +1143,9 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Manager.Toolbars.IndexOf(this) == -1)
 					return;
 				
-				// do move if already added to toolbars
-				m_Manager.Toolbars.Remove(this);
-				m_Manager.Toolbars.Add(this);
+				// do move if already added to toolbars; the toolbar keeps its collection index
+				m_Manager.Toolbars.DisposeFromRow(this, true);
+				m_Manager.Toolbars.Place(this, m_Manager.Toolbars.IndexOf(this));
 
 			}
 			get{ return m_DockStyle; }
@@ -1092,9 +1167,9 @@ namespace Nevron.UI.WinForm.Controls
 				m_bHasPendantCommand = value;
 
 				if(m_bHasPendantCommand)
-					m_CommandInfo.Add(m_PendantCommand);
+					m_Commands.Add(m_PendantCommand);
 				else
-					m_CommandInfo.Remove(m_PendantCommand);
+					m_Commands.Remove(m_PendantCommand);
 
 				LocatePendant();
 			}
@@ -1138,28 +1213,28 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Row == null || m_DockStyle == DockStyle.None)
 					return;
 
-				NToolbarDock parentDock = m_Row.ParentDock;
+				NToolbarDock parentDock = m_Row.Parent;
 				
 				value = Math.Max(0, value);
 				
-				RowContainer row;
+				NToolbarDockRow row;
 
 				// An index past the last row appends one new row rather than creating the gap
 				// rows, so asking for row 7 on a dock with 2 rows puts the toolbar on row 2.
-				if(value > parentDock.ChildBars.Count - 1)
+				if(value > parentDock.m_Rows.Count - 1)
 				{
-					row = new RowContainer(parentDock);
+					row = new NToolbarDockRow(parentDock);
 					parentDock.AddRow(row);
 				}
 				else
 				{
-					row = parentDock.ChildBars[value] as RowContainer;
+					row = parentDock.m_Rows[value] as NToolbarDockRow;
 					if(row == m_Row)
 						return;
 
-					// If either row is flagged for removal, the two rows are switched whole
-					// instead of moving this toolbar between them.
-					if(m_Row.bRemoveRow || row.bRemoveRow)
+					// If either row is a menu row, which takes no other bar, the two rows are
+					// switched whole instead of moving this toolbar between them.
+					if(m_Row.m_IsMenu || row.m_IsMenu)
 					{
 						parentDock.SwitchRows(this.m_Row, row);
 						return;
@@ -1169,8 +1244,8 @@ namespace Nevron.UI.WinForm.Controls
 				// The toolbar is taken out of the old row before it is added to the new one, so it
 				// never belongs to two rows. The dock relayout runs last, once both rows are
 				// consistent.
-				m_Row.RemoveToolbar(this, false);
-				row.AddToolbar(this);
+				m_Row.RemoveCommandBar(this, false);
+				row.AddCommandBar(this);
 
 				parentDock.UpdateRows(false);
 			}
@@ -1180,7 +1255,7 @@ namespace Nevron.UI.WinForm.Controls
 					return -1;
 				// The index is recomputed from the parent dock each time, so it follows rows being
 				// added, removed or switched; -1 means the toolbar is not in any row.
-				return m_Row.ParentDock.ChildBars.IndexOf(m_Row);
+				return m_Row.Parent.m_Rows.IndexOf(m_Row);
 			}
 		}
 

@@ -57,10 +57,20 @@ namespace Nevron.UI.WinForm.Controls
 				return -1;
 
 			int index = List.Add(tb);
+			Place(tb, index);
 
+			return index;
+		}
+
+		/// <summary>
+		/// Places a toolbar of the collection, at the given collection index, in the dock of its
+		/// dock style.
+		/// </summary>
+		internal void Place(NDockingToolbar tb, int index)
+		{
 			// The toolbar is first taken out of any dock so that it can be placed again from
 			// scratch below.
-			tb.Dock(DockStyle.None);
+			tb.SetLocation(DockStyle.None);
 
 			NToolbarDock p = m_CommandBarsManager.GetDock(tb.m_DockStyle);
 
@@ -69,18 +79,18 @@ namespace Nevron.UI.WinForm.Controls
 			if(p == null)
 				p = m_CommandBarsManager.GetDock(DockStyle.Top);
 
-			CommandBarRow row;
+			NToolbarDockRow row;
 						
 			// The new toolbar's list index also picks its row: toolbar 2 reuses row 2 when the
 			// dock has at least 3 rows, and otherwise gets a new row.
 			if(index + 1 <= p.m_Rows.Count)
-				row = p.m_Rows[index] as CommandBarRow;
+				row = p.m_Rows[index] as NToolbarDockRow;
 			else
-				row = new CommandBarRow(p);
+				row = new NToolbarDockRow(p);
 
 			// The manager reference is set before AddToRow, which reads manager state such as the
-			// image list and the palette panel.
-			tb.m_CommandBarsManager = m_CommandBarsManager;
+			// image list and the palette.
+			tb.m_Manager = m_CommandBarsManager;
 
 			p.AddRow(row);
 			// The toolbar takes a copy of the manager palette so that it is drawn like the other
@@ -88,8 +98,6 @@ namespace Nevron.UI.WinForm.Controls
 			tb.m_Renderer.m_Palette.Copy(m_CommandBarsManager.m_Palette);
 
 			AddToRow(p, tb, row, true);
-
-			return index;
 		}
 
 		/// <summary>
@@ -185,10 +193,10 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				tb = this[i];
 
-				if(e.Modifiers == tb.m_Shortcut.m_Modifiers && e.KeyCode == tb.m_Shortcut.m_KeyCode)
+				if(!tb.m_Shortcut.IsEmpty() && tb.m_Shortcut.Match(e))
 				{
 					if(tb.m_Commands.Count > 0)
-						tb.m_Layout.SelectCommand(tb.m_Commands[0]);
+						tb.m_kb.SelectCommand(tb.m_Commands[0]);
 
 					e.Handled = true;
 					tb.EnterLoop();
@@ -220,16 +228,16 @@ namespace Nevron.UI.WinForm.Controls
 
 			foreach(NDockingToolbar tb in ToArraySortedByText())
 			{
-				if(!tb.m_bUserCanHide)
+				if(!tb.m_bAllowHide)
 					continue;
 
 				command = new NCommand();
 					
-				command.m_Params.m_sText = tb.ToString();
-				command.m_Params.m_Tag  = tb;
-				command.m_Params.m_bDraw = false;
-				command.m_Params.m_bStartGroup = false;
-				command.m_bChecked = tb.Visible;
+				command.m_Properties.m_sText = tb.ToString();
+				command.m_Properties.m_Source = tb;
+				command.m_Properties.m_bImage = false;
+				command.m_Properties.m_bBeginGroup = false;
+				command.m_bChecked = !tb.m_bHidden;
 
 				command.Click += new CommandEventHandler(OnShowToolBarClick);
 
@@ -239,38 +247,38 @@ namespace Nevron.UI.WinForm.Controls
 			// When no toolbar can be hidden and the user may not customize, the menu would be
 			// empty, so it is not shown.
 			if(m_ContextMenu.m_Menu.m_Commands.Count == 0 
-				&& !m_CommandBarsManager.m_bUserCanChange)
+				&& !m_CommandBarsManager.m_bAllowCustomize)
 				return;
 
 			command = new NCommand();
 				
-			command.m_Params.m_sText = "&Customize...";
-			command.m_Params.m_bDraw = false;
+			command.m_Properties.m_sText = "&Customize...";
+			command.m_Properties.m_bImage = false;
 
 			// The Customize entry is always added, but it is visible only when the user may change
 			// the bars.
-			command.m_bVisible = m_CommandBarsManager.m_bUserCanChange;
+			command.m_Properties.m_bVisible = m_CommandBarsManager.m_bAllowCustomize;
 
 			command.Click += new CommandEventHandler(OnCustomizeClick);
-			command.m_Params.m_bBeginGroup = true;
+			command.m_Properties.m_bBeginGroup = true;
 
 			m_ContextMenu.Commands.Add(command);
 
 			m_ContextMenu.Show(Control.MousePosition);
 		}
 		/// <summary>
-		/// Places a toolbar in a dock. A row that does not yet hold the toolbar is not used; a
-		/// fresh row is inserted at its index instead. A toolbar with DockStyle.None floats near
-		/// the palette panel rather than joining the row.
+		/// Places a toolbar in a dock. A row that cannot take the toolbar (a menu row, or any
+		/// row for a menu bar) is not used; a fresh row is inserted after it instead. A toolbar
+		/// with DockStyle.None floats near the manager's parent control rather than joining the row.
 		/// </summary>
-		internal void AddToRow(NToolbarDock dock, NDockingToolbar tb, CommandBarRow row, bool layout)
+		internal void AddToRow(NToolbarDock dock, NDockingToolbar tb, NToolbarDockRow row, bool layout)
 		{
-			if(!row.Contains(tb))
+			if(!row.CanAddToolbar(tb))
 			{
 				int index = dock.m_Rows.IndexOf(row);
 
-				row = new CommandBarRow(dock);
-				dock.m_Rows.Insert(index, row);
+				row = new NToolbarDockRow(dock);
+				dock.AddRow(row, index + 1);
 			}
 
 			switch(dock.Dock)
@@ -297,25 +305,44 @@ namespace Nevron.UI.WinForm.Controls
 
 			if(tb.m_DockStyle == DockStyle.None)
 			{
-				// A floating position can only be computed once the palette panel has a parent, so
-				// an unparented panel leaves the toolbar unplaced.
-				if(m_CommandBarsManager.m_PalettePanel.Parent == null)
+				// A floating position can only be computed once the manager has a parent control,
+				// so without one the toolbar is left unplaced.
+				if(m_CommandBarsManager.m_ParentControl == null)
 					return;
 				
-				Rectangle r = m_CommandBarsManager.m_PalettePanel.Parent.RectangleToScreen(
-					m_CommandBarsManager.m_PalettePanel.Bounds);			
+				Rectangle r = m_CommandBarsManager.m_ParentControl.RectangleToScreen(
+					m_CommandBarsManager.m_ParentControl.ClientRectangle);			
                 
 				tb.MakeFloating(r.Location, false);
 			}
 			else
 			{
-				row.Add(tb);
+				row.AddCommandBar(tb);
 				dock.Controls.Add(tb);
 
 				if(layout)
 					dock.UpdateRows(false);
 			}
 		}		
+		/// <summary>
+		/// Puts every docked toolbar back into its dock's controls, after the docks got a new
+		/// parent.
+		/// </summary>
+		internal void AttachToolbars(bool layout)
+		{
+			foreach(NDockingToolbar tb in this)
+			{
+				if(tb.m_Row == null || tb.m_DockStyle == DockStyle.None)
+					continue;
+
+				NToolbarDock dock = tb.m_Row.Parent;
+				if(!dock.Controls.Contains(tb))
+					dock.Controls.Add(tb);
+				if(layout)
+					dock.UpdateRows(false);
+			}
+		}
+
 		/// <summary>
 		/// Takes a toolbar out of its row and out of its dock's controls. Toolbars that are not in
 		/// the collection or have no row are left as they are.
@@ -325,14 +352,14 @@ namespace Nevron.UI.WinForm.Controls
 			if(!Contains(tb))
 				return;
 				
-			CommandBarRow row = tb.m_Row;
+			NToolbarDockRow row = tb.m_Row;
 
 			if(row == null)
 				return;
 
-			NToolbarDock dock = row.m_Dock;
+			NToolbarDock dock = row.Parent;
 
-			row.Remove(tb, layout);
+			row.RemoveCommandBar(tb, layout);
 
 			dock.Controls.Remove(tb);
 
@@ -341,7 +368,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
-		/// Each floating toolbar, one whose parent is an NToolbarPopup, saves its config before its
+		/// Each floating toolbar, one whose parent is an FloatingForm, saves its config before its
 		/// popup is disposed. The toolbar is removed from the popup first, so disposing the popup
 		/// does not take the toolbar with it.
 		/// </summary>
@@ -351,10 +378,10 @@ namespace Nevron.UI.WinForm.Controls
 			{	
 				Control c = tb.Parent;
 				
-				if(!(c is NToolbarPopup))
+				if(!(c is FloatingForm))
 					continue;
 
-				tb.Config.Save();
+				tb.m_RowStore.Save();
 
 				c.Controls.Remove(tb);
 				c.Dispose();
@@ -371,14 +398,14 @@ namespace Nevron.UI.WinForm.Controls
 			NMenuBar menu = GetMenu();
 
 			if(menu != null 
-				&& menu.HandleMnemonic(charCode))
+				&& menu._PublicProcessMnemonic(charCode))
 					return true;
 
 			foreach(NDockingToolbar tb in this)
 			{
 				if(tb.Visible
 					&& !(tb is NMenuBar)
-					&& tb.HandleMnemonic(charCode))
+					&& tb._PublicProcessMnemonic(charCode))
 						return true;
 			}
 
@@ -397,7 +424,7 @@ namespace Nevron.UI.WinForm.Controls
 			// of the entry.
 			command.Checked ^= true;
 					
-			NDockingToolbar tb = command.m_Params.m_Tag as NDockingToolbar;
+			NDockingToolbar tb = command.m_Properties.m_Source as NDockingToolbar;
 
 			tb.Visible = command.m_bChecked;
 		}
@@ -511,12 +538,12 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_bDisposed)
 				return;
 
-			int count = m_CommandBarsManager.m_Docks.Count;
+			int count = m_CommandBarsManager.m_arrDocks.Count;
 			int rows  = 0;
 
 			for(int i = 0; i < count; i++)
 			{
-				NToolbarDock dock = (NToolbarDock)m_CommandBarsManager.m_Docks[i];
+				NToolbarDock dock = (NToolbarDock)m_CommandBarsManager.m_arrDocks[i];
 				dock.Controls.Clear();
 
 				rows	    = dock.m_Rows.Count;
@@ -524,21 +551,21 @@ namespace Nevron.UI.WinForm.Controls
 				// These counters are raised while the rows are disposed, so the dock skips layout
 				// and row upkeep. They are lowered again afterwards so each returns to its former
 				// value.
-				dock.m_alloc_rows++;
-				dock.m_PreventLayout++;
-				dock.m_Disposing++;
+				dock.m_LockCount++;
+				dock.m_LayoutSuspendCount++;
+				dock.m_LockCount++;
 
 				// Rows are disposed from the end because disposing a row can remove it from
 				// m_Rows.
 				for(int j = rows - 1; j >= 0; j--)
 				{
-					CommandBarRow row = (CommandBarRow)dock.m_Rows[j];
+					NToolbarDockRow row = (NToolbarDockRow)dock.m_Rows[j];
 					row.Dispose();
 				}
 
-				dock.m_alloc_rows--;
-				dock.m_Disposing--;
-				dock.m_PreventLayout--;
+				dock.m_LockCount--;
+				dock.m_LockCount--;
+				dock.m_LayoutSuspendCount--;
 			}
 		}
 

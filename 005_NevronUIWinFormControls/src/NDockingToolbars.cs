@@ -6,8 +6,6 @@ using System.ComponentModel;
 using System.Drawing.Drawing2D;
 
 using Nevron.UI;
-using Nevron.UI.WinForm.Docking;
-using Nevron.UI.WinForm.Command;
 
 namespace Nevron.UI.WinForm.Controls
 {
@@ -22,7 +20,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		// the row which owns this drag info
 		[NonSerializedAttribute()]
-		internal ToolbarRow m_Row;
+		internal NToolbarDockRow m_Row;
 
 		// the toolbar dock we are dragging in
 		[NonSerializedAttribute()]
@@ -52,10 +50,31 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Constructors
 
-		internal ToolbarDragInfo(ToolbarRow row)
+		internal ToolbarDragInfo(NToolbarDockRow row)
 		{
 			m_Row = row;
-			m_ToolbarDock = row.ToolbarDock;
+			m_ToolbarDock = row.Parent;
+		}
+
+		#endregion
+
+		#region Properties
+
+		// the point (dock coordinates) a toolbar is dropped at, and the drag direction there
+		internal Point DropPoint
+		{
+			get { return m_CurrentPoint; }
+			set { m_CurrentPoint = value; }
+		}
+		internal Point OriginalDropPoint
+		{
+			get { return m_LastPoint; }
+			set { m_LastPoint = value; }
+		}
+		internal Direction DropDirection
+		{
+			get { return m_Direction; }
+			set { m_Direction = value; }
 		}
 
 		#endregion
@@ -92,11 +111,11 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					case DockStyle.Top:
 					case DockStyle.Bottom :
-						m_Row.Redock(tb, true);
+						m_Row.ParentNewRow(tb, true);
 						break;
 					case DockStyle.Left:
 					case DockStyle.Right :
-						m_Row.Redock(tb, false);
+						m_Row.ParentNewRow(tb, false);
 						break;
 				}
 			
@@ -114,7 +133,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 						
 			// check whether we have no horizontal flow
-			if (m_Row.HasNoFlow)
+			if (m_Row.m_IsMenu)
 				return;
 
 			// check whether the toolbar can be docked
@@ -122,7 +141,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 						
 			// align the row
-			m_Row.m_Layout.Align();
+			m_Row.m_Layout.UpdateMeasures();
 			
 			// check whether we are docked top bottom or left right
 			switch(m_ToolbarDock.Dock)
@@ -147,7 +166,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void DragHorizontally(NDockingToolbar tb)
 		{
 			// check whether the width of the docking area is big enough
-			if(m_Row.m_Layout.TotalWidth >= m_ToolbarDock.Width)
+			if(m_Row.m_Layout.m_TotalWidth >= m_ToolbarDock.Width)
 				return;
 			
 			// get the toolbar position
@@ -158,7 +177,7 @@ namespace Nevron.UI.WinForm.Controls
 			Point np;
 			
 			// get the undocking offset
-			Point offset = tb.UndockOffset;
+			Point offset = tb.m_StartMousePt;
 			
 			// calculate new position
 			Point pt = new Point(this.m_CurrentPoint.X - offset.X, op.Y);
@@ -172,12 +191,12 @@ namespace Nevron.UI.WinForm.Controls
 
 				if (ltb != null)
 				{
-					np = ltb.Origin;
+					np = ltb.DefaultLocation;
 					// Hop over: once the toolbar's new left edge reaches the previous toolbar's
 					// origin, the two swap order. Only the neighbour in the direction of motion is
 					// checked, and left wins over right.
 					if (np.X >= pt.X)
-						m_Row.SwapToolbars(tb, ltb);
+						m_Row.SwapCommandBars(tb, ltb);
 				}
 			}
 
@@ -189,29 +208,29 @@ namespace Nevron.UI.WinForm.Controls
 
 				if (ntb != null)
 				{
-					np = ntb.Origin;
+					np = ntb.DefaultLocation;
 					// This uses strict >, so the swap happens only once the toolbar is past the
 					// next neighbour's origin, unlike the >= used for the left neighbour.
 					if (pt.X > np.X)
-						m_Row.SwapToolbars(tb, ntb);
+						m_Row.SwapCommandBars(tb, ntb);
 				}
 			}
 		
 			// correct the position
-			m_Row.CorrectHorizontalPosition(tb, ref pt);
+			m_Row.GetDropPoint(tb, ref pt);
 			
 			// check whether we have moved
 			if (pt.X == tb.Left)
 				return;
 			
 			// store new origin
-			tb.Origin = pt;
+			tb.DefaultLocation = pt;
 			
 			// set new location for the windows...
 			tb.Location = pt;
 			// Origin and Location are both set, and the layout is told only when the corrected
 			// position actually differs from the current one.
-			m_Row.m_Layout.OnToolbarMovedHorizontally(tb);
+			m_Row.m_Layout.MoveAroundHorizontal(tb);
 		}
 
 		/// <summary>
@@ -221,14 +240,14 @@ namespace Nevron.UI.WinForm.Controls
 		internal void DragVertically(NDockingToolbar tb)
 		{
 			// check whether the height of the docking area is big enough
-			if(m_Row.m_Layout.TotalHeight >= m_ToolbarDock.Height)
+			if(m_Row.m_Layout.m_TotalHeight >= m_ToolbarDock.Height)
 				return;
 			
 			// get the toolbar position
 			Point op = tb.Location;
 			
 			// get the undocking offset
-			Point offset = tb.UndockOffset;
+			Point offset = tb.m_StartMousePt;
 
 			Point np;
 			
@@ -244,11 +263,11 @@ namespace Nevron.UI.WinForm.Controls
 
 				if (ltb != null)
 				{
-					np = ltb.Origin;
+					np = ltb.DefaultLocation;
 					// Same asymmetry as horizontally: >= toward the top, strict > toward the
 					// bottom.
 					if (np.Y >= pt.Y)
-						m_Row.SwapToolbars(tb, ltb);
+						m_Row.SwapCommandBars(tb, ltb);
 				}
 			}
 
@@ -260,25 +279,25 @@ namespace Nevron.UI.WinForm.Controls
 
 				if (ntb != null)
 				{
-					np = ntb.Origin;
+					np = ntb.DefaultLocation;
 					if (pt.Y > np.Y)
-						m_Row.SwapToolbars(tb, ntb);
+						m_Row.SwapCommandBars(tb, ntb);
 				}
 			}
 		
 			// correct the position
-			m_Row.CorrectVerticalPosition(tb, ref pt);
+			m_Row.vGetDropPoints(tb, ref pt);
 			
 			// check whether we have moved
 			if (pt.Y == tb.Top)
 				return;
 			
 			// store new origin
-			tb.Origin = pt;
+			tb.DefaultLocation = pt;
 			
 			// set new location for the windows...
 			tb.Location = pt;
-			m_Row.m_Layout.OnToolbarMovedVertically(tb);		
+			m_Row.m_Layout.MoveAroundVertical(tb);		
 		}
 
 		/// <summary>
@@ -313,7 +332,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_LastPoint = m_CurrentPoint;
 			
 			// check whether we are in the area...
-			if (m_Row.FreeSpaceBounds.Contains(m_CurrentPoint))
+			if (m_Row.m_StopArea.Contains(m_CurrentPoint))
 				return;
 			
 			// create rect with some free space
@@ -331,7 +350,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		
 			// get free space area
-			rect = m_Row.FreeSpaceBounds;
+			rect = m_Row.m_StopArea;
 
 			// check whether we want to re-dock by checking the againt the free space area
 			switch (m_ToolbarDock.Dock)
@@ -416,13 +435,13 @@ namespace Nevron.UI.WinForm.Controls
 		internal ArrayList m_Activities;
 
 		// the layout we belong to
-		internal ToolbarRowLayout m_Layout;
+		internal NToolbarRowLayout m_Layout;
 
 		#endregion
 
 		#region Constructors
 
-		internal RowActivities(ToolbarRowLayout layout)
+		internal RowActivities(NToolbarRowLayout layout)
 		{
 			m_Layout = layout;
 			
@@ -476,6 +495,11 @@ namespace Nevron.UI.WinForm.Controls
 		// local field used for storing the MenuOptionsButton setting
 		internal bool m_HasMenuOptionsButton;
 
+		// whether the run-time dialog shows its New, Rename and Delete toolbar buttons
+		internal bool m_bShowNewToolbar;
+		internal bool m_bShowRenameToolbar;
+		internal bool m_bShowDeleteToolbar;
+
 		#endregion
 
 		#region Constructors
@@ -490,6 +514,9 @@ namespace Nevron.UI.WinForm.Controls
 			m_HasPaletteButton = true;
 			m_HasKeyboardButton = true;
 			m_HasMenuOptionsButton = true;
+			m_bShowNewToolbar = true;
+			m_bShowRenameToolbar = true;
+			m_bShowDeleteToolbar = true;
 		}
 
 		#endregion

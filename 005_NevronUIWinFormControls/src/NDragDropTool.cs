@@ -117,7 +117,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			Point ptClient = m_Parent.PointToClient(new Point(e.X, e.Y));
 
-			NCommand target = m_Parent.l11lIl1lI[ptClient];
+			NCommand target = m_Parent.m_Commands[ptClient];
 			// Over empty space the drag mark is still updated, since the drop index comes from the
 			// mouse position and not the hit command.
 			if(target == null)
@@ -128,21 +128,21 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// Hovering a command with children opens it so the drag can go into its drop-down; the
 			// dragged command itself is never opened, and its own open drop-down is closed.
-			if(target.l11lIl1lI.Count > 0)
+			if(target.m_Commands.Count > 0)
 			{
-				if((target != Command) && target.l1ll1l111I.lI11l11I1)
+				if((target != Command) && target.m_Properties.m_bCustomizable)
 				{
-					if(target.lII1lIlI1)
+					if(target.m_bEnabled)
 						m_Parent.SetCommandState(target, CommandState.DroppedDown);
 				}
-				else if(target.lIlII1IlI.lIlII1IlI == CommandState.DroppedDown)
+				else if(target.m_VisualState.m_State == CommandState.DroppedDown)
 				{
 					m_Parent.ClearDropped(target);
 				}
 			}
 			else
 			{
-				NCommand Dropped = m_Parent.l11lIl1lI[CommandState.DroppedDown];
+				NCommand Dropped = m_Parent.m_Commands[CommandState.DroppedDown];
 				
 				if(Dropped != null)
 				{
@@ -194,13 +194,13 @@ namespace Nevron.UI.WinForm.Controls
 				m_Parent.Suspend = true;
 
 			// Clear the dropped command
-			NCommand Dropped = m_Parent.l11lIl1lI[CommandState.DroppedDown];
+			NCommand Dropped = m_Parent.m_Commands[CommandState.DroppedDown];
 
 			if(Dropped != null)
 				m_Parent.SetCommandState(Dropped, CommandState.Default);
 
 			// Get a writeable style flag
-			bool bWriteStyle = (m_Parent.lIllI1IIl != null) && m_Parent.lIllI1IIl.lII11llIl;
+			bool bWriteStyle = (m_Parent.m_Manager != null) && m_Parent.m_Manager.IsDesignMode;
 	
 			// Notify changing
 			IDesignerHost Host			= null;
@@ -211,10 +211,10 @@ namespace Nevron.UI.WinForm.Controls
 			// both the target and the source parent are reported as changing.
 			if(bWriteStyle)
 			{
-				Host = m_Parent.l1lllIIIlI(typeof(IDesignerHost)) as IDesignerHost;
+				Host = m_Parent.RequestDependentService(typeof(IDesignerHost)) as IDesignerHost;
 				trans = Host.CreateTransaction("Drag-drop command");
 
-				changeService = m_Parent.l1lllIIIlI(typeof(IComponentChangeService)) as IComponentChangeService;
+				changeService = m_Parent.RequestDependentService(typeof(IComponentChangeService)) as IComponentChangeService;
 
 				changeService.OnComponentChanging(m_Parent, null);
 
@@ -235,8 +235,8 @@ namespace Nevron.UI.WinForm.Controls
 			// first.
 			if(DragParent == m_Parent || m_Parent is NMenuWindow)
 			{
-				if(m_Parent.lI1I1IlIl != 0)
-					m_Parent.lI1I1IlIl = 0;
+				if(m_Parent.m_nSuspendCount != 0)
+					m_Parent.m_nSuspendCount = 0;
 		
 				m_Parent.UpdateCommands(true, true);
 			}
@@ -269,7 +269,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_DropAfter)
 				m_DropIndex++;
 
-			m_Parent.l11lIl1lI.Insert(m_DropIndex, Command);
+			m_Parent.m_Commands.Insert(m_DropIndex, Command);
 
 			if(m_Parent is NMenuWindow)
 				m_Parent.ApplyStyle(Command);
@@ -277,20 +277,20 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void MoveCommand(NCommand command)
 		{
-			if(command.lIl11IIlI == null)
+			if(command.m_ParentCollection == null)
 				return;
 
-			int oldIndex = command.lIl11IIlI.IndexOf(command);
+			int oldIndex = command.m_ParentCollection.IndexOf(command);
 
-			bool bSameOwner = command.lIl11IIlI == m_Parent.l11lIl1lI;
+			bool bSameOwner = command.m_ParentCollection == m_Parent.m_Commands;
 
 			if(bSameOwner)
 			{
 				// The counter is raised around Remove and Insert within the same collection and
 				// lowered afterwards, so the two steps are bracketed together.
-				command.lIl11IIlI.lI1I1IlIl ++;
+				command.m_ParentCollection.m_SuspendCount ++;
 
-				command.lIl11IIlI.Remove(command);
+				command.m_ParentCollection.Remove(command);
 
 				// After removing, indices above the old slot shift down by one. Moving index 1 to
 				// before index 4 gives 4 - 1 + 1 = 4 after the shift, which lands it just before
@@ -300,25 +300,25 @@ namespace Nevron.UI.WinForm.Controls
 				else
 					m_DropIndex = m_DropAfter ? m_DropIndex : (m_DropIndex + 1);
 
-				m_Parent.l11lIl1lI.Insert(m_DropIndex, command);
+				m_Parent.m_Commands.Insert(m_DropIndex, command);
 
 				if(m_Parent is NMenuWindow)
 					m_Parent.ApplyStyle(command);
 
-				command.lIl11IIlI.lI1I1IlIl --;
+				command.m_ParentCollection.m_SuspendCount --;
 			}
 			else
 			{
 				m_DropIndex = m_DropAfter ? m_DropIndex + 1 : m_DropIndex;
 
-				command.lIl11IIlI.Remove(command);
+				command.m_ParentCollection.Remove(command);
 
 				// For a move between parents the index is clamped to 0..Count so Insert stays in
 				// range.
-				m_DropIndex = Math.Min(m_DropIndex, m_Parent.l11lIl1lI.Count);
+				m_DropIndex = Math.Min(m_DropIndex, m_Parent.m_Commands.Count);
 				m_DropIndex = Math.Max(m_DropIndex, 0);
 
-				m_Parent.l11lIl1lI.Insert(m_DropIndex, command);
+				m_Parent.m_Commands.Insert(m_DropIndex, command);
 
 				if(m_Parent is NMenuWindow)
 					m_Parent.ApplyStyle(command);
@@ -329,8 +329,8 @@ namespace Nevron.UI.WinForm.Controls
 			// Check if there is a command dropping into the toolbox
 			NCommand command = null;
 
-			if(m_Parent.lIllI1IIl != null)
-				command = m_Parent.lIllI1IIl.lIIllIl1l;
+			if(m_Parent.m_Manager != null)
+				command = m_Parent.m_Manager.m_SelectedCommand;
 
 			if(command == null)
 				return;
@@ -338,16 +338,16 @@ namespace Nevron.UI.WinForm.Controls
 			// Remove the command fron the outside parent and dispose of it
 			NCommandParent parent = command.m_Parent;
 
-			int index = (parent != null) ? parent.l11lIl1lI.IndexOf(command) : -1;
+			int index = (parent != null) ? parent.m_Commands.IndexOf(command) : -1;
 
 			// Only inner positions pass this check: index 1 and the last item are excluded. The
 			// flag moves to the next command so the gap before it is kept after removal.
-			if(index > 1 && index < parent.l11lIl1lI.Count - 1)
+			if(index > 1 && index < parent.m_Commands.Count - 1)
 			{
-				NCommand next = parent.l11lIl1lI[index + 1];
+				NCommand next = parent.m_Commands[index + 1];
 			
-				if(command.l1ll1l111I.lIIIl1II)
-					next.l1ll1l111I.lIIIl1II = true;
+				if(command.m_Properties.m_bBeginGroup)
+					next.m_Properties.m_bBeginGroup = true;
 			}
 
 			// Dispose is called before the old parent relays out, so the removed command is gone
@@ -387,7 +387,7 @@ namespace Nevron.UI.WinForm.Controls
 			// 6-pixel bar starts at Width / 2 - 2.
 			if(m_DropIndex == -1)
 			{
-				switch(m_Parent.l1l1I11l)
+				switch(m_Parent.m_CommandLayout)
 				{
 					case CommandLayout.HorizontalSingleRow: 
 					case CommandLayout.HorizontalWrapping:
@@ -406,11 +406,11 @@ namespace Nevron.UI.WinForm.Controls
 				return result;
 			}
 
-			NCommand Command = m_Parent.l11lIl1lI[m_DropIndex];
+			NCommand Command = m_Parent.m_Commands[m_DropIndex];
 
-			Rectangle rect = Command.lIlII1IlI.l111111I1;
+			Rectangle rect = Command.m_VisualState.m_Bounds;
 
-			switch(m_Parent.l1l1I11l)
+			switch(m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow:
 					if(m_DropAfter)
@@ -471,13 +471,13 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Every position is valid when the checked value is null, or when the command comes
 			// from another parent.
-			if(m_Parent.lIIll11.lIIllIl1l == null)
+			if(m_Parent.m_Manager.m_SelectedCommand == null)
 				return true;
 				
 			if(m_Parent != command.m_Parent)
 				return true;
 
-			int n = m_Parent.l11lIl1lI.IndexOf(command);
+			int n = m_Parent.m_Commands.IndexOf(command);
 
 			// Dropping on itself is only a change when copying after itself; next to itself a move
 			// would change nothing, so it is refused.
@@ -501,7 +501,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Positions are found among the default set of commands only, but indices refer to the
 			// full collection.
-			ArrayList commands = m_Parent.l11lIl1lI.GetCommands(l1lIII11l.Default, false);
+			ArrayList commands = m_Parent.m_Commands.GetCommands(LoadType.Default, false);
       
 			int count = commands.Count;
 
@@ -519,7 +519,7 @@ namespace Nevron.UI.WinForm.Controls
 			// get the pointer in client coordinates
 			Point ptClient = m_Parent.PointToClient(Control.MousePosition);
 
-			switch(m_Parent.l1l1I11l)
+			switch(m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow:
 					FindDropIndexHorizontal(commands, ptClient);
@@ -546,9 +546,9 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				Command = commands[i] as NCommand;
 
-				rect = Command.lIlII1IlI.l111111I1;
+				rect = Command.m_VisualState.m_Bounds;
 
-				int n = m_Parent.l11lIl1lI.IndexOf(Command);
+				int n = m_Parent.m_Commands.IndexOf(Command);
 
 				m_DropIndex = n;
 
@@ -569,9 +569,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			Command = commands[commands.Count - 1] as NCommand;
 
-			rect = Command.lIlII1IlI.l111111I1;
+			rect = Command.m_VisualState.m_Bounds;
 
-			int m = m_Parent.l11lIl1lI.IndexOf(Command);
+			int m = m_Parent.m_Commands.IndexOf(Command);
 
 			m_DropIndex = m;
 
@@ -590,9 +590,9 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0, count = commands.Count; i < count ; i++)
 			{
 				Command = commands[i] as NCommand;
-				rect = Command.lIlII1IlI.l111111I1;
+				rect = Command.m_VisualState.m_Bounds;
 
-				int n = m_Parent.l11lIl1lI.IndexOf(Command);
+				int n = m_Parent.m_Commands.IndexOf(Command);
 
 				m_DropIndex = n;
 
@@ -607,9 +607,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			Command = commands[commands.Count - 1] as NCommand;
 
-			rect = Command.lIlII1IlI.l111111I1;
+			rect = Command.m_VisualState.m_Bounds;
 
-			int m = m_Parent.l11lIl1lI.IndexOf(Command);
+			int m = m_Parent.m_Commands.IndexOf(Command);
 
 			m_DropIndex = m;
 
@@ -626,9 +626,9 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0, count = commands.Count; i < count ; i++)
 			{
 				Command = commands[i] as NCommand;
-				rect = Command.lIlII1IlI.l111111I1;
+				rect = Command.m_VisualState.m_Bounds;
 
-				int n = m_Parent.l11lIl1lI.IndexOf(Command);
+				int n = m_Parent.m_Commands.IndexOf(Command);
 
 				m_DropIndex = n;
 
@@ -641,9 +641,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			Command = commands[commands.Count - 1] as NCommand;
 
-			rect = Command.lIlII1IlI.l111111I1;
+			rect = Command.m_VisualState.m_Bounds;
 
-			int m = m_Parent.l11lIl1lI.IndexOf(Command);
+			int m = m_Parent.m_Commands.IndexOf(Command);
 
 			m_DropIndex = m;
 
@@ -663,9 +663,9 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				Command = commands[i] as NCommand;
 
-				rect = Command.lIlII1IlI.l111111I1;
+				rect = Command.m_VisualState.m_Bounds;
 
-				int n = m_Parent.l11lIl1lI.IndexOf(Command);
+				int n = m_Parent.m_Commands.IndexOf(Command);
 
 				m_DropIndex = n;
 
@@ -682,9 +682,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			Command = commands[commands.Count - 1] as NCommand;
 
-			rect = Command.lIlII1IlI.l111111I1;
+			rect = Command.m_VisualState.m_Bounds;
 
-			int m = m_Parent.l11lIl1lI.IndexOf(Command);
+			int m = m_Parent.m_Commands.IndexOf(Command);
 
 			m_DropIndex = m;
 
@@ -696,29 +696,29 @@ namespace Nevron.UI.WinForm.Controls
 		#endregion
 		internal void FindDropIndexInRow(NCommand start, Point pt)
 		{
-			int index = m_Parent.l11lIl1lI.IndexOf(start);
+			int index = m_Parent.m_Commands.IndexOf(start);
 
-			int row = start.lIlII1IlI.lIl11IlI;
+			NCommandRow row = m_Parent.m_Layout.FindRow(start);
 
-			for(int i = index; i < m_Parent.l11lIl1lI.Count;i++)
+			for(int i = index; i < m_Parent.m_Commands.Count;i++)
 			{
-				NCommand Command = m_Parent.l11lIl1lI[i];
+				NCommand Command = m_Parent.m_Commands[i];
 
 				// Commands without the flag are skipped, so they never take a drop index.
-				if(Command.lIlII1IlI.l1IIII)
+				if(Command.m_VisualState.m_bVisible)
 				{
 					m_DropIndex = i;
 
 					// Reaching the next row puts the drop after the last command of the pointer's
 					// row.
-					if(Command.lIlII1IlI.lIl11IlI != row)
+					if(m_Parent.m_Layout.FindRow(Command) != row)
 					{
 						m_DropIndex = i - 1;
 						break;
 					}
 					else
 					{
-						Rectangle rect = Command.lIlII1IlI.l111111I1;
+						Rectangle rect = Command.m_VisualState.m_Bounds;
 
 						if(rect.Right >= pt.X)
 						{
@@ -740,24 +740,24 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal void FindDropIndexInColumn(NCommand start, Point pt)
 		{
-			int index = m_Parent.l11lIl1lI.IndexOf(start);
+			int index = m_Parent.m_Commands.IndexOf(start);
 
-			int row= start.lIlII1IlI.lIl11IlI;
+			NCommandRow row = m_Parent.m_Layout.FindRow(start);
 
-			for(int i = index, max = m_Parent.l11lIl1lI.Count; i< max; i++)
+			for(int i = index, max = m_Parent.m_Commands.Count; i< max; i++)
 			{
-				NCommand Command = m_Parent.l11lIl1lI[i];
+				NCommand Command = m_Parent.m_Commands[i];
 
 				m_DropIndex = i;
 
-				if(!(Command.lIlII1IlI.lIl11IlI == row))
+				if(!(m_Parent.m_Layout.FindRow(Command) == row))
 				{
 					m_DropIndex = i - 1;
 					break;
 				}
 				else
 				{
-					Rectangle rect = Command.lIlII1IlI.l111111I1;
+					Rectangle rect = Command.m_VisualState.m_Bounds;
 
 					if(rect.Bottom >= pt.Y)
 					{

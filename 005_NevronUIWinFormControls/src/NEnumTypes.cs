@@ -75,7 +75,15 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Raised frame 3d border.
 		/// </summary>
-		RaisedFrame = 11  
+		RaisedFrame = 11,
+		/// <summary>
+		/// Soft raised border: one ring in the given colours, border colour on the top and left.
+		/// </summary>
+		SoftRaisedOuter = 12,
+		/// <summary>
+		/// Soft bump: a soft raised ring with a soft sunken ring inside.
+		/// </summary>
+		SoftBumpUp = 13
 	}
 
 	/// <summary>
@@ -154,7 +162,6 @@ namespace Nevron.UI.WinForm.Controls
 	}
 	#endregion
 
-#if SECOND_HALF
 	#region Shortcut
 	/// <summary>
 	/// Interface implemented by objects that provide a shortcut.
@@ -175,7 +182,6 @@ namespace Nevron.UI.WinForm.Controls
 		}
 	}
 	#endregion
-#endif
 
 	#region Style
 	/// <summary>
@@ -359,7 +365,6 @@ namespace Nevron.UI.WinForm.Controls
 		Pressed
 	}
 
-#if SECOND_HALF
 	/// <summary>
 	/// Interface implemented by objects that belong to a command bars manager.
 	/// </summary>
@@ -373,7 +378,6 @@ namespace Nevron.UI.WinForm.Controls
 			get;
 		}
 	}
-#endif
 
 	/// <summary>
 	/// Interface implemented by objects that provide an image list.
@@ -404,7 +408,6 @@ namespace Nevron.UI.WinForm.Controls
 		void OnPaddingChanged();
 	}
 
-#if SECOND_HALF
 	/// <summary>
 	/// Interface implemented by objects that provide serialization data.
 	/// </summary>
@@ -415,7 +418,6 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		NSerializationData GetSerializationData();
 	}
-#endif
 
 	/// <summary>
 	/// Interface implemented by objects whose updates can be suspended.

@@ -213,11 +213,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// Collapsed is 0, so a band whose state is never set counts as collapsed.
 		/// </summary>
 		Collapsed	= 0,
-		Expanded	= 1
+		Expanded	= 1,
+		/// <summary>
+		/// A frozen band accepts no child controls at design time.
+		/// </summary>
+		Frozen		= 2
 	}
 	#endregion 
 
-#if SECOND_HALF
 	#region Command Collection
 	/// <summary>
 	/// Interface implemented by objects that hold a collection of commands.
@@ -234,7 +237,6 @@ namespace Nevron.UI.WinForm.Controls
 		}
 	}
 	#endregion
-#endif
 
 	#region Drawing Logic
 	/// <summary>

@@ -127,25 +127,25 @@ namespace Nevron.UI.WinForm.Controls
 		internal void SelectCommand(NCommand comm)
 		{
 			// Commands whose flag is off, or that have no parent, cannot be selected.
-			if(!comm.l1ll1l111I.l11ll11Il)
+			if(!comm.m_Properties.m_bSelectable)
 				return;
 
 			if(comm.m_Parent == null)
 				return;
 			
 			// Only one command stays hovered: the previously hovered one is cleared first.
-			NCommand Select = comm.m_Parent.l11lIl1lI[CommandState.Hovered];
+			NCommand Select = comm.m_Parent.m_Commands[CommandState.Hovered];
 
 			if(Select != null)
 				comm.m_Parent.ClearHovered(Select);
 
 			// Check special commands
-			comm.lIlII1IlI.lIlII1IlI = CommandState.Hovered;
+			comm.m_VisualState.m_State = CommandState.Hovered;
 
 			if(comm is NControlHostCommand)
 				((NControlHostCommand)comm).OnSelect();
 
-			comm.m_Parent.Invalidate(comm.lIlII1IlI.l111111I1, true);
+			comm.m_Parent.Invalidate(comm.m_VisualState.m_Bounds, true);
 		}
 		/// <summary>
 		/// Processes the enter key.
@@ -178,15 +178,15 @@ namespace Nevron.UI.WinForm.Controls
 		internal virtual void ProcessMnemonic(char ch)
 		{
 			NCommand Command = null;
-			int count = m_Parent.l11lIl1lI.Count;
+			int count = m_Parent.m_Commands.Count;
 
 			bool bFound = false;
 			int i;
 			// The first command with a matching mnemonic wins; later duplicates are never reached.
 			for(i = 0; i < count; i++)
 			{
-				Command = m_Parent.l11lIl1lI[i];
-				if(Control.IsMnemonic(ch, Command.l1ll1l111I.m_sText))
+				Command = m_Parent.m_Commands[i];
+				if(Control.IsMnemonic(ch, Command.m_Properties.m_sText))
 				{
 					bFound = true;
 					break;
@@ -198,7 +198,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 				
 			// Set the dropped state of dropable commands
-			if(Command.l11lIl1lI.Count > 0)
+			if(Command.m_Commands.Count > 0)
 			{
 				Command.m_Parent.SetCommandState(Command, CommandState.DroppedDown);
 				return;

@@ -45,4 +45,11 @@ namespace Nevron.UI.WinForm.Controls
 	public class NNevronLicenseProvider : NUILicenseProvider
 	{
 	}
+
+	/// <summary>
+	/// The provider named by the panel bar.
+	/// </summary>
+	public class NPanelBar_LicenseProvider : NUILicenseProvider
+	{
+	}
 }

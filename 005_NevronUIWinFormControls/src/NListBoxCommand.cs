@@ -4,10 +4,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Drawing.Design;
-using Nevron.UI.WinForm.Docking;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
-using Nevron.UI.WinForm.Editors;
 using NListBoxItem = Nevron.UI.WinForm.Controls.NListBoxItem;
 using Nevron.UI.WinForm.Controls;
 
@@ -87,8 +84,8 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override NCommand CloneForPendant(NCommand from)
 		{
 			NListBoxCommand comm = this.Clone() as NListBoxCommand;
-			comm.m_Flags.m_bCloned = true;
-			comm.m_Properties.m_CloneOf = from;
+			comm.m_bIsOriginal = false;
+			comm.m_Properties.m_Source = from;
 			return comm;
 		}
 
@@ -105,12 +102,12 @@ namespace Nevron.UI.WinForm.Controls
 			// The count is read before the loop exits, as closing the menu may change the list.
 			int iNumSelected = m_List.SelectedIndices.Count;
 			((INHookProvider)TopParent).ExitLoop();
-			if(m_ParentContext != null)
+			if(m_Context != null)
 			{
-				CommandContextCancelEventArgs e = new CommandContextCancelEventArgs(m_ParentContext);
+				CommandContextCancelEventArgs e = new CommandContextCancelEventArgs(m_Context);
 				// Executing is raised on the context directly; a cancel stops the commit, though
 				// the menu is already closed.
-				m_ParentContext.OnExecuting(e);
+				m_Context.OnExecuting(e);
 				if(e.m_Cancel)
 					return;
 			}
@@ -137,7 +134,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NListBoxCommand comm = new NListBoxCommand();
 			comm.m_Properties.Copy(this.m_Properties);
-			comm.m_ParentContext = this.m_ParentContext;
+			comm.m_Context = this.m_Context;
 			return comm;
 		}
 		#endregion
@@ -147,7 +144,6 @@ namespace Nevron.UI.WinForm.Controls
 			// The summary line matches the list width and is fixed at 24 pixels high.
 			e.m_Size.Width = m_List.Width;
 			e.m_Size.Height = 24;
-			e.m_szStd = e.m_Size;
 		}
 
 		private void OnHostedControlMeasure(object sender, MeasureCommandEventArgs e)
@@ -169,12 +165,10 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override NMenuWindow CreateMenu()
 		{
 			NMenuWindow menu = base.CreateMenu();
-			menu.m_Container.KeyDown += new KeyEventHandler(OnMenuKeyDown);
+			menu.KeyDown += new KeyEventHandler(OnMenuKeyDown);
 			// The list is refilled each time the menu opens, so it shows the context's current
 			// items.
 			PopulateList();
-			menu.m_CommandBar.m_bSizable			= false;
-			menu.m_CommandBar.m_bShowResizeBar		= false;
 			return menu;
 		}
 
@@ -193,7 +187,7 @@ namespace Nevron.UI.WinForm.Controls
 		private void PopulateList()
 		{
 			m_List.Items.Clear();
-			NListBoxCommandContext container = m_ParentContext as NListBoxCommandContext;
+			NListBoxCommandContext container = m_Context as NListBoxCommandContext;
 			if(container == null)
 				return;
 			container.PopulateList(m_List);
@@ -201,7 +195,7 @@ namespace Nevron.UI.WinForm.Controls
 		
 		private int QueryListWidth()
 		{
-			NListBoxCommandContext container = m_ParentContext as NListBoxCommandContext;
+			NListBoxCommandContext container = m_Context as NListBoxCommandContext;
 			if(container == null)
 				return this.m_HostedControl.m_iPrefWidth;
 			return container.QueryListWidth(this.m_List);
@@ -209,7 +203,7 @@ namespace Nevron.UI.WinForm.Controls
 		
 		private string QueryDescription()
 		{
-			NListBoxCommandContext container = m_ParentContext as NListBoxCommandContext;
+			NListBoxCommandContext container = m_Context as NListBoxCommandContext;
 			if(container == null)
 				return "Undo";
 			// A null description from the context falls back to "Undo".
@@ -225,14 +219,14 @@ namespace Nevron.UI.WinForm.Controls
 			NListBoxCommand command;
 			// A clone shown in a pendant menu forwards the commit to the command it was cloned
 			// from.
-			if(this.m_Flags.m_bCloned)
+			if(!this.m_bIsOriginal)
 			{
-				command = m_Properties.m_CloneOf as NListBoxCommand;
+				command = m_Properties.m_Source as NListBoxCommand;
 				if(command != null)
 					command.OnSelectionCommited(selectionCount);
 				return;
 			}
-			NListBoxCommandContext container = m_ParentContext as NListBoxCommandContext;		
+			NListBoxCommandContext container = m_Context as NListBoxCommandContext;		
 			if(container == null)
 				return;
 			container.OnSelectionCommited(selectionCount);
@@ -310,7 +304,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Example: description "Undo" with 3 selected items gives "Undo 3 Actions".
 			m_ResetCommand.m_Properties.m_sText = sDescr + " " + m_List.SelectedIndices.Count + " Actions";
 			if(m_ResetCommand.m_Parent != null)
-				m_ResetCommand.m_Parent.Invalidate(m_ResetCommand.m_Flags.m_rcBounds);
+				m_ResetCommand.m_Parent.Invalidate(m_ResetCommand.m_VisualState.m_Bounds);
 		}
 		#endregion
 	}

@@ -1,8 +1,5 @@
 using System.Windows.Forms;
-using Nevron.UI.WinForm.Docking;
 using Nevron.Utility;
-using Nevron.UI.WinForm.Design;
-using Nevron.UI.WinForm.Editors;
 using System.Drawing.Design;
 using NListBoxItem = Nevron.UI.WinForm.Controls.NListBoxItem;
 
@@ -16,7 +13,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Type = ContextType.ListBox;
 			// Override PopulateList, QueryListWidth, QueryDescription and OnSelectionCommited to
 			// supply the list content and act on what the user picks.
-			m_Properties.m_ShowArrowStyle = ShowArrowStyle.Default;
+			m_Properties.m_ShowArrow = ShowArrowStyle.Default;
 		}
 		#endregion
 		#region Virtual methods

@@ -31,7 +31,7 @@ namespace Nevron.UI.WinForm.Controls
 			else
 			{
 				// A command that keeps the menu open is clicked without leaving the hook loop.
-				if (!comm.Options.CloseMenuOnClick)
+				if (!comm.m_Properties.m_bAutoClose)
 				{
 					comm.PerformClick();
 					return;
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal override void ProcessUp()
 		{
-			int index = m_Parent.m_Commands.IndexOfPrevious(CommandState.Hovered, Flags.Default); 
+			int index = m_Parent.m_Commands.IndexOfPrevious(CommandState.Hovered, LoadType.Default); 
 			if (index == -1)
 				return;
 
@@ -55,7 +55,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal override void ProcessDown()
 		{
-			int index = m_Parent.m_Commands.IndexOfNext(CommandState.Hovered, Flags.Default);
+			int index = m_Parent.m_Commands.IndexOfNext(CommandState.Hovered, LoadType.Default);
 			if (index == -1)
 				return;
 
@@ -68,7 +68,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal override void ProcessRight()
 		{
 			NCommand comm = m_Parent.m_Commands[CommandState.Hovered];
-			if (comm != null && comm.m_Commands.Count > 0 && comm.IsVisible)
+			if (comm != null && comm.m_Commands.Count > 0 && comm.m_VisualState.m_bVisible)
 			{
 				m_Parent.SetCommandState(comm, CommandState.DroppedDown);
 				SelectCommand(comm.m_Commands[0]);
@@ -83,7 +83,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (parComm == null)
 				return;
 
-			int index = parComm.m_Parent.m_Commands.IndexOfNext(CommandState.DroppedDown, Flags.Default);
+			int index = parComm.m_Parent.m_Commands.IndexOfNext(CommandState.DroppedDown, LoadType.Default);
 			if (index == -1)
 				return;
 
@@ -119,7 +119,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			int index = parComm.m_Parent.m_Commands.IndexOfPrevious(CommandState.DroppedDown, Flags.Default);
+			int index = parComm.m_Parent.m_Commands.IndexOfPrevious(CommandState.DroppedDown, LoadType.Default);
 			if (index == -1)
 				return;
 
@@ -144,8 +144,8 @@ namespace Nevron.UI.WinForm.Controls
 			NMenuWindow mnu = m_Parent as NMenuWindow;
 			if (mnu.ParentCommand == null)
 			{
-				if (mnu is NPopupMenuWindow)
-					((NPopupMenuWindow)mnu).ExitLoop();
+				if (mnu is INHookProvider)
+					((INHookProvider)mnu).ExitLoop();
 				
 				return;
 			}

@@ -37,6 +37,15 @@ namespace Nevron.UI.WinForm.Controls
 		[NNonCloneableField]
 		internal NDrawImageInfo m_BackgroundImageInfo;
 
+		public NMenuOptions()
+		{
+			m_ColOnLeft = true;
+			m_ImageSpace = true;
+			m_Shadow = true;
+			m_szImageSize = new Size(16, 16);
+			m_szCommandSize = new Size(20, 20);
+			m_BackgroundImageInfo = new NDrawImageInfo();
+		}
 		internal NMenuOptions(NCommandProperties props)
 			:this()
 		{
@@ -128,8 +137,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if(value == m_ImageAndCheck)return;
 				m_ImageAndCheck = value;
-				if(m_Props != null && m_Props.m_PropsMenu != null)
-					m_Props.m_PropsMenu.LayoutMenus(true,LayoutType.Total);
+				if(m_Props != null && m_Props.m_Owner != null)
+					m_Props.m_Owner.LayoutMenus(true,UpdateScope.Total);
 			}
 		}        
 		[Description("Gets or sets a value indicating whether the menu window will have a column on its left side.")]
@@ -145,8 +154,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if(value == m_ColOnLeft)return;
 				m_ColOnLeft = value;
-				if(m_Props != null && m_Props.m_PropsMenu != null)
-					m_Props.m_PropsMenu.LayoutMenus(true,LayoutType.Total);
+				if(m_Props != null && m_Props.m_Owner != null)
+					m_Props.m_Owner.LayoutMenus(true,UpdateScope.Total);
 			}
 		}
 		[Category("Nevron.MenuOptions")]
@@ -162,8 +171,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if(value == m_ImageSpace)return;
 				m_ImageSpace = value;
-				if(m_Props != null && m_Props.m_PropsMenu != null)
-					m_Props.m_PropsMenu.LayoutMenus(true,LayoutType.Total);
+				if(m_Props != null && m_Props.m_Owner != null)
+					m_Props.m_Owner.LayoutMenus(true,UpdateScope.Total);
 			}
 		}
         [Description("Gets or sets a value whether the menu will display shadow.")]
@@ -242,8 +251,8 @@ namespace Nevron.UI.WinForm.Controls
 
 				if(m_szImageSize == value)return;
 				m_szImageSize = value;
-				if(m_Props != null && m_Props.m_PropsMenu != null)
-					m_Props.m_PropsMenu.LayoutMenus(true,LayoutType.Total);
+				if(m_Props != null && m_Props.m_Owner != null)
+					m_Props.m_Owner.LayoutMenus(true,UpdateScope.Total);
 			}
 		}
 		[NObfuscatorVisible(false)]
@@ -268,8 +277,8 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_szCommandSize == value)
 					return;
 				m_szCommandSize = value;
-				if(m_Props != null && m_Props.m_PropsMenu != null)
-					m_Props.m_PropsMenu.LayoutMenus(true,LayoutType.Total);
+				if(m_Props != null && m_Props.m_Owner != null)
+					m_Props.m_Owner.LayoutMenus(true,UpdateScope.Total);
 			}
 		}
 		[NObfuscatorVisible(false)]

@@ -66,17 +66,17 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The alpha box has a range of 0 to 1 in steps of 0.1, so the stored Alpha must lie in
 			// that range or setting Value throws.
-			this.m_AlphaNumericUpDown.Value = (decimal)m_Options.m_BackgroundImageInfo.Alpha;
+			this.m_AlphaNumericUpDown.Value = (decimal)m_Options.m_BackgroundImageInfo.fAlpha;
 			this.m_ImageSpaceCheckBox.Checked = m_Options.ImageSpace;
 			this.m_ImageAndCheckCheckBox.Checked = m_Options.ImageAndCheck;
-			this.m_GrayScaleCheckBox.Checked = m_Options.m_BackgroundImageInfo.GrayScale;
+			this.m_GrayScaleCheckBox.Checked = m_Options.m_BackgroundImageInfo.bGrayScale;
 			this.m_ColumnOnLeftCheckBox.Checked = m_Options.ColumnOnLeft;
 			// Image sizes must lie between 16 and 300 and command sizes between 20 and 500, the
 			// ranges of their up-down controls; a value outside them makes the Value setter throw.
-			this.m_ImageWidthNumericUpDown.Value = (decimal)m_Options.m_ImageSize.Width;
-			this.m_ImageHeightNumericUpDown.Value = (decimal)m_Options.m_ImageSize.Height;
-			this.m_CommandWidthNumericUpDown.Value = (decimal)m_Options.m_CommandSize.Width;
-			this.m_CommandHeightNumericUpDown.Value = (decimal)m_Options.m_CommandSize.Height;
+			this.m_ImageWidthNumericUpDown.Value = (decimal)m_Options.m_szImageSize.Width;
+			this.m_ImageHeightNumericUpDown.Value = (decimal)m_Options.m_szImageSize.Height;
+			this.m_CommandWidthNumericUpDown.Value = (decimal)m_Options.m_szCommandSize.Width;
+			this.m_CommandHeightNumericUpDown.Value = (decimal)m_Options.m_szCommandSize.Height;
 
 			// The list is cleared before refilling so that loading content again does not add each
 			// ImageDrawMode value a second time.
@@ -84,7 +84,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			foreach(object mode in System.Enum.GetValues(typeof(ImageDrawMode)))
 			{this.m_DrawModeComboBox.Items.Add(mode);}
-			this.m_DrawModeComboBox.SelectedItem = m_Options.m_BackgroundImageInfo.DrawMode;
+			this.m_DrawModeComboBox.SelectedItem = m_Options.m_BackgroundImageInfo.mode;
 
 			m_UpdateCount--;
 
@@ -122,7 +122,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_UpdateCount != 0)
 			{return;}
 
-			m_Options.BackgroundImageInfo.DrawMode = (ImageDrawMode)this.m_DrawModeComboBox.SelectedItem;
+			m_Options.BackgroundImageInfo.mode = (ImageDrawMode)this.m_DrawModeComboBox.SelectedItem;
 			this.m_PreviewLabel.Refresh();
 		}
 
@@ -140,12 +140,12 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The image is loaded straight from the chosen file; a file that is not a valid image
 			// makes FromFile throw here.
-			m_Options.m_BackgroundImageInfo.Image = System.Drawing.Image.FromFile(file_dlg.FileName);
+			m_Options.m_BackgroundImageInfo.img = System.Drawing.Image.FromFile(file_dlg.FileName);
 			this.m_PreviewLabel.Refresh();
 		}
 		private void OnClearImageClick(object sender, System.EventArgs e)
 		{
-			m_Options.m_BackgroundImageInfo.Image = null;
+			m_Options.m_BackgroundImageInfo.img = null;
 			this.m_PreviewLabel.Refresh();
 		}
 		private void OnAlphaValueChanged(object sender, System.EventArgs e)
@@ -153,7 +153,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_UpdateCount != 0)
 			{return;}
 
-			m_Options.m_BackgroundImageInfo.Alpha = (float)this.m_AlphaNumericUpDown.Value;
+			m_Options.m_BackgroundImageInfo.fAlpha = (float)this.m_AlphaNumericUpDown.Value;
 			this.m_PreviewLabel.Refresh();
 		}
 
@@ -162,7 +162,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_UpdateCount != 0)
 			{return;}
 
-			m_Options.m_BackgroundImageInfo.GrayScale = this.m_GrayScaleCheckBox.Checked;
+			m_Options.m_BackgroundImageInfo.bGrayScale = this.m_GrayScaleCheckBox.Checked;
 			this.m_PreviewLabel.Refresh();
 		}
 
@@ -198,7 +198,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The image info takes the preview label's client area as its bounds, so the preview
 			// draws scaled to that box.
-			m_Options.m_BackgroundImageInfo.Bounds = rect;
+			m_Options.m_BackgroundImageInfo.rDrawRect = rect;
 			NUIRenderer.DrawImage(e.Graphics, m_Options.m_BackgroundImageInfo);
 		}
 		

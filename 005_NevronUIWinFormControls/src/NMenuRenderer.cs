@@ -16,6 +16,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// Width of the left (image) column.
 		/// </summary>
 		internal int m_iColumnWidth;
+		/// <summary>
+		/// True while a dropped-down command is drawn without its highlight.
+		/// </summary>
+		internal bool m_bColumnMode;
+		/// <summary>
+		/// Right-aligned format of the shortcut text.
+		/// </summary>
+		internal StringFormat m_sfRight;
 
 		#endregion
 
@@ -27,6 +35,9 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="parent">Parent window.</param>
 		public NMenuRenderer (NMenuWindow parent) : base(parent)
 		{
+			m_sfRight = new StringFormat ();
+			m_sfRight.Alignment = StringAlignment.Far;
+			m_sfRight.LineAlignment = StringAlignment.Center;
 		}
 
 		#endregion
@@ -99,12 +110,12 @@ namespace Nevron.UI.WinForm.Controls
 			g.Clear (m_Palette.m_ColorTable.m_Menu.Color);
 
 			// Paint the background image.
-			if (pWnd.m_Params.m_BackgroundImage.m_Image != null)
+			if (pWnd.m_MenuOptions.m_BackgroundImageInfo.img != null)
 				DrawParentBackgroundImage (g, pWnd);
 
 			// A zero width means the menu has no column break (see UpdateColumnWidth), so only the
 			// plain color and the background image are painted.
-			if (m_iColumnWidth == 0 || pWnd.m_Params.m_bDrawColumn == false)
+			if (m_iColumnWidth == 0 || pWnd.m_MenuOptions.m_ColOnLeft == false)
 				return;
 			
 			// Get the column rectangle.
@@ -127,8 +138,8 @@ namespace Nevron.UI.WinForm.Controls
 			// Create a gradient brush.
 			LinearGradientBrush gp = new LinearGradientBrush (
 				rFinalColumn,
-				m_Palette.m_ColorTable.m_ColumnBackgroundBegin.Color,
-				m_Palette.m_ColorTable.m_ColumnBackgroundEnd.Color,
+				m_Palette.m_ColorTable.m_ControlLight.Color,
+				m_Palette.m_ColorTable.m_Control.Color,
 				mode
 				);
 
@@ -156,7 +167,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Setup for drawing.
 			m_Pen.Color = m_Palette.m_ColorTable.m_ControlBorder.Color;
 			// Any other 3D style draws no border, but still gets the connecting line below.
-			switch (m_Palette.m_e3DStyle)
+			switch (m_Palette.m_Style3D)
 			{
 				case Style3D.Flat:
 					// We are using the colors set by the user.
@@ -164,23 +175,23 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				case Style3D.Light3D:
 					// We need to setup the colors by ourselves.
-					NUIRenderer.DrawBorder3D (g, r, BorderStyle3D.RaisedInner, m_Palette.m_ColorTable.m_ColumnBackgroundBegin.Color, m_Pen.Color);
+					NUIRenderer.DrawBorder3D (g, r, BorderStyle3D.RaisedInner, m_Palette.m_ColorTable.m_ControlLight.Color, m_Pen.Color);
 					break;
 			}
 			// Draw the connecting line if needed.
-			if (pWnd.m_pActiveCommand  == null)
+			if (pWnd.m_Parent == null)
 				return;
 			// The connecting line is drawn only when the menu was dropped down from a toolbar
 			// command and is currently open.
-			if (!(pWnd.m_pActiveCommand .m_Parent is NToolbar))
+			if (!(pWnd.m_Parent.m_Parent is NToolbar))
 				return;
-			NCommand pCurCommand = pWnd.m_pActiveCommand ;
+			NCommand pCurCommand = pWnd.m_Parent;
 			if (pCurCommand == null)
 				return;
-			if (!(pCurCommand.m_Parent  is NToolbar) || pWnd.m_bCurrentlyOpened == false)
+			if (!(pCurCommand.m_Parent  is NToolbar) || pWnd.m_Visible == false)
 				return;
 			// Get the command rectangle.
-			r = pCurCommand.m_Parent .RectangleToScreen (pCurCommand.m_Params.m_rRect);
+			r = pCurCommand.m_Parent .RectangleToScreen (pCurCommand.m_VisualState.m_Bounds);
 			// Get the client coordinates of the rectangle.
 			r = pWnd.RectangleToClient (r);
 			
@@ -237,7 +248,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override Rectangle GetArrowRect (NCommand comm)
 		{
 			// Get the command rectangle.
-			Rectangle rect = comm.m_Params.m_rRect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 
 			// Get the width of the arrow.
 			int nArrowWidth = m_Parent.m_iArrowWidth;
@@ -289,7 +300,7 @@ namespace Nevron.UI.WinForm.Controls
 		public override void DrawSeparator (NCommand comm, Graphics g)
 		{                                                                                      
 			// Get the command rectangle.
-			Rectangle rect = comm.m_Params.m_rRect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 
 			// Save the old color.
 			Color oldColor = m_Pen.Color;
@@ -331,15 +342,15 @@ namespace Nevron.UI.WinForm.Controls
 		public override void DrawCommandBackground (NCommand comm, Graphics g)
 		{
 			// Get command's rectangle.
-			Rectangle rect = comm.m_Params.m_rRect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 
 			// Call the suitable draw method.
-			switch (comm.m_Params.m_State)
+			switch (comm.m_VisualState.m_State)
 			{
 				// States not listed here keep the background untouched; only the check mark below
 				// may still be drawn.
 				case CommandState.Hovered:
-					m_Brush.Color = m_Palette.m_ColorTable.m_MenuItemBackground.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_Highlight.Color;
 				g.FillRectangle (m_Brush, rect);
 				break;
 				case CommandState.DroppedDown:
@@ -347,7 +358,7 @@ namespace Nevron.UI.WinForm.Controls
 					// because this returns before the check-mark step.
 					if (m_bColumnMode)
 						return;
-					m_Brush.Color = m_Palette.m_ColorTable.m_MenuItemBackground.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_Highlight.Color;
 				g.FillRectangle (m_Brush, rect);
 				break;
 			}
@@ -370,24 +381,24 @@ namespace Nevron.UI.WinForm.Controls
 		public override void DrawCommandBorder (NCommand comm, Graphics g)
 		{
 			// Get command's rectangle.
-			Rectangle r = comm.m_Params.m_rRect;
+			Rectangle r = comm.m_VisualState.m_Bounds;
 
 			// Setup for further drawing.
 			bool bToDraw = true;
-			switch (comm.m_Params.m_State)
+			switch (comm.m_VisualState.m_State)
 			{
 				case CommandState.Default:
 					bToDraw = false;
 					break;
 				case CommandState.Hovered:
-					m_Pen.Color = m_Palette.m_ColorTable.m_MenuItemBorder.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_SelectedBorder.Color;
 					break;
 				case CommandState.DroppedDown:
 					// As with the background, column mode suppresses the border of a dropped-down
 					// command.
 					if (m_bColumnMode)
 						return;
-					m_Pen.Color = m_Palette.m_ColorTable.m_MenuItemBorder.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_SelectedBorder.Color;
 					break;
 			}
 
@@ -417,18 +428,18 @@ namespace Nevron.UI.WinForm.Controls
 			NMenuWindow pWnd = (NMenuWindow)m_Parent ;
 
 			// Get the image size.
-			Size rc = pWnd.m_Params.m_ImageSize ;
+			Size rc = pWnd.m_MenuOptions.m_szImageSize ;
 
 			// Compute the column width.
 			m_iColumnWidth = rc.Width + 10;
 
 			// Owner-drawn menus get a double-width column, and GetImageRect shifts images right by
 			// half of it. Example: 16-pixel images give 26, or 52 when owner drawn.
-			if (pWnd.m_Params.m_bOwnerDrawn)
+			if (pWnd.m_MenuOptions.m_ImageAndCheck)
 				m_iColumnWidth = m_iColumnWidth * 2;
 	
 			// Without a column break there is no need for a special column.
-			if (!pWnd.m_Params.m_bColumnBreak)
+			if (!pWnd.m_MenuOptions.m_ImageSpace)
 				m_iColumnWidth = 0;
 		}
 
@@ -471,7 +482,7 @@ namespace Nevron.UI.WinForm.Controls
 			NMenuWindow pWnd = m_Parent  as NMenuWindow;
 
 			// Get command's rectangle.
-			Rectangle r = comm.m_Params.m_rRect;
+			Rectangle r = comm.m_VisualState.m_Bounds;
 
 			// Initialize a rectangle that will be used for check drawing.
 			bool bHasImage = comm.GetImage() != null;
@@ -486,7 +497,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// If there is no image, or an owner drawn popup is being drawn
 			// we draw a old fashioned check mark.
-			if (!bHasImage || pWnd.m_Params.m_bOwnerDrawn)
+			if (!bHasImage || pWnd.m_MenuOptions.m_ImageAndCheck)
 			{
 				// Owner-drawn menus always use the classic check, even when the command has an
 				// image.
@@ -501,7 +512,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// States other than Default and Hovered get only the border, over whatever background
 			// is already there.
-			switch (comm.m_Params.m_State)				
+			switch (comm.m_VisualState.m_State)				
 			{		
 				case CommandState.Default:
 					FillCheck (g, rCheck, 0.0f);
@@ -512,7 +523,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// Draw a flat border.
-			m_Pen.Color = m_Palette.m_ColorTable.m_MenuItemBorder.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_SelectedBorder.Color;
 			g.DrawRectangle (m_Pen, rCheck);
 		}
 
@@ -534,22 +545,22 @@ namespace Nevron.UI.WinForm.Controls
 			rInner.Inflate (-6, -6);
 			
 			// Switch to the desired drawing method.			
-			switch (comm.m_Params.m_State)				
+			switch (comm.m_VisualState.m_State)				
 			{		
 				// Default uses the column color and inactive text color; every other state uses
 				// the checked background and active text color.
 				case CommandState.Default:
-					m_Brush.Color = m_Palette.m_ColorTable.m_ColumnBackgroundBegin.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_ControlLight.Color;
 					g.FillRectangle (m_Brush, r);
-					NUIRenderer.DrawCheckGlyph (g, rInner, m_Palette.m_ColorTable.m_MenuItemInactiveText.Color);
+					NUIRenderer.DrawCheckGlyph (g, rInner, m_Palette.m_ColorTable.m_MenuText.Color);
 					m_Pen.Color = m_Palette.m_ColorTable.m_ControlBorder.Color;
 					g.DrawRectangle (m_Pen, r);
 					break;
 				default:
-					m_Brush.Color = m_Palette.m_ColorTable.m_CheckedBackground.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_CheckedLight.Color;
 					g.FillRectangle (m_Brush, r);
-					NUIRenderer.DrawCheckGlyph (g, rInner, m_Palette.m_ColorTable.m_MenuItemActiveText.Color);
-					m_Pen.Color = m_Palette.m_ColorTable.m_MenuItemBorder.Color;
+					NUIRenderer.DrawCheckGlyph (g, rInner, m_Palette.m_ColorTable.m_HighlightText.Color);
+					m_Pen.Color = m_Palette.m_ColorTable.m_SelectedBorder.Color;
 					g.DrawRectangle (m_Pen, r);
 					break;							
 			}
@@ -572,7 +583,7 @@ namespace Nevron.UI.WinForm.Controls
 			// With the column drawn, the image area starts past the column and one more pixel in
 			// at top and bottom. Example: a 200 by 100 client with a 26-pixel column gives (28, 2,
 			// 170, 96).
-			if (menu.m_Params.m_bDrawColumn)
+			if (menu.m_MenuOptions.m_ColOnLeft)
 			{
 				r.Y += 1;
 				r.Height -= 2;
@@ -580,8 +591,8 @@ namespace Nevron.UI.WinForm.Controls
 				r.Width -= m_iColumnWidth + 2;
 			}
 			// Paint it.
-			menu.m_Params.m_BackgroundImage.m_rDestRect = r;
-			NUIRenderer.DrawImage (g, menu.m_Params.m_BackgroundImage);
+			menu.m_MenuOptions.m_BackgroundImageInfo.rDrawRect = r;
+			NUIRenderer.DrawImage (g, menu.m_MenuOptions.m_BackgroundImageInfo);
 		}
 
 		#endregion
@@ -596,7 +607,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual Rectangle GetShortcutRect (NCommand pCmd)
 		{
 			// Get the size of the shortcut.
-			Size szShortcut = pCmd.m_Params.m_ShortcutTextSize;
+			Size szShortcut = pCmd.m_VisualState.m_ShortcutSize;
 
 			// An empty measured size means there is no shortcut text, and callers get a zero-width
 			// rectangle.
@@ -604,7 +615,7 @@ namespace Nevron.UI.WinForm.Controls
 				return Rectangle.Empty;
 
 			//	Get the command's rectangle.
-			Rectangle rMenuItemRect = pCmd.m_Params.m_rRect;
+			Rectangle rMenuItemRect = pCmd.m_VisualState.m_Bounds;
 
 			// The shortcut is right-aligned to the item width, leaving 2 pixels free, or the full
 			// arrow width when a submenu arrow is drawn. Example: item width 200 and shortcut
@@ -612,7 +623,7 @@ namespace Nevron.UI.WinForm.Controls
 			int nArrowOffset = 2;
 	                      
 			// If ever there is an arrow, position it before it.
-	        if (pCmd.HasDrawableArrow ())                
+	        if (pCmd.ShouldShowArrow ())                
 	                nArrowOffset = m_Parent.m_iArrowWidth;                                     
 	        	                                                                                             
 			//	Now calculate the shortcut rectangle.
@@ -636,10 +647,10 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override Rectangle GetImageRect (NCommand comm)
 		{
 			// Get the size of the image.
-			Size szImage = m_Parent.m_ImageSize ;
+			Size szImage = ((NMenuWindow)m_Parent).m_MenuOptions.m_szImageSize;
 
 			// Get the bounding rectangle of the command.
-			Rectangle rMenuItemRect = comm.m_Params.m_rRect;
+			Rectangle rMenuItemRect = comm.m_VisualState.m_Bounds;
 
 			// Set values for image offset.
 			int nxOffset = 4;
@@ -650,12 +661,12 @@ namespace Nevron.UI.WinForm.Controls
 			NMenuWindow pMenu = m_Parent as NMenuWindow;
 
 			// Get the offset.
-			int x = comm.m_Params.m_rRect.Left + nxOffset;
+			int x = comm.m_VisualState.m_Bounds.Left + nxOffset;
 
 			// If this is owner drawn, move the image by half the column width.
-			if (pMenu.m_Params.m_bOwnerDrawn)
+			if (pMenu.m_MenuOptions.m_ImageAndCheck)
 				x += m_iColumnWidth / 2;
-			int y = comm.m_Params.m_rRect.Top +  nyOffset;
+			int y = comm.m_VisualState.m_Bounds.Top +  nyOffset;
 
 			Rectangle rImageRect = new Rectangle (new Point (x, y), szImage);
 			return rImageRect;
@@ -674,12 +685,12 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override Rectangle GetTextRect (NCommand comm)
 		{
 			// Get the text size.
-			Size textSize = comm.m_Params.m_TextSize;
+			Size textSize = comm.m_VisualState.m_TextSize;
 			// Get the command rectangle.
-			Rectangle r = comm.m_Params.m_rRect;
+			Rectangle r = comm.m_VisualState.m_Bounds;
 
 			// If there is no short-cut string, return the text rectangle.
-			if (!comm.m_Properties.m_bHasShortcut)
+			if (comm.m_Properties.m_Shortcut.IsEmpty())
 				return new Rectangle (m_iColumnWidth + 4, r.Top, textSize.Width + 8, r.Height);
 			
 			// Get the shortcut string rectangle.
@@ -712,22 +723,22 @@ namespace Nevron.UI.WinForm.Controls
 			if (!comm.m_bEnabled)
 			{
 				// Disabled commands always use a grayed inactive color, whatever their state.
-				m_Brush.Color = m_Palette.m_ColorTable.m_MenuItemInactiveText.GetGrayed (-60);
+				m_Brush.Color = m_Palette.m_ColorTable.m_MenuText.GetGrayed (-60);
 				return;
 			}
-			switch (comm.m_Params.m_State)
+			switch (comm.m_VisualState.m_State)
 			{
 				case CommandState.Default:
-					m_Brush.Color = m_Palette.m_ColorTable.m_MenuItemInactiveText.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_MenuText.Color;
 					break;
 				case CommandState.Pushed:
 				case CommandState.Hovered:
-					m_Brush.Color = m_Palette.m_ColorTable.m_MenuItemActiveText.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 				// In column mode a dropped-down command keeps the inactive color, matching its
 				// unfilled background.
 				case CommandState.DroppedDown:
-					m_Brush.Color = m_bColumnMode ? m_Palette.m_ColorTable.m_MenuItemInactiveText.Color : m_Palette.m_ColorTable.m_MenuItemActiveText.Color;
+					m_Brush.Color = m_bColumnMode ? m_Palette.m_ColorTable.m_MenuText.Color : m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 			}
 		}
@@ -748,7 +759,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.DrawText (comm, g);
 			
 			// Draw the short-cut string.
-			if (comm.m_Properties.m_Shortcut.m_eKeys != Keys.None)
+			if (!comm.m_Properties.m_Shortcut.IsEmpty())
 				DrawShortcut (comm, g);
 		}
 

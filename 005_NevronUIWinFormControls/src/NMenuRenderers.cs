@@ -21,24 +21,24 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal override System.Drawing.Rectangle GetTextRect(NCommand comm)
 		{
-			if(comm.m_Style == CommandStyle.Image)
+			if(comm.m_VisualState.m_Style == CommandStyle.Image)
 				return Rectangle.Empty;
 			NCommandParent Parent =this.m_Parent;
 			Rectangle imageRect = GetImageRect(comm);
-			Rectangle rect = comm.m_DrawRect;
-			bool hasArrow = comm.HasArrow();
+			Rectangle rect = comm.m_VisualState.m_Bounds;
+			bool hasArrow = comm.ShouldShowArrow();
 			int arrowWidth = (hasArrow)?Parent.m_iArrowWidth:0;
 			// With no image, the empty image rectangle is moved to the command's corner, so its
 			// Right and Bottom equal the draw rect's Left and Top and the text centres across the
 			// whole command.
 			if(imageRect == Rectangle.Empty)
 			{
-				imageRect.X =comm.m_DrawRect.Left;
-				imageRect.Y = comm.m_DrawRect.Top;
+				imageRect.X =comm.m_VisualState.m_Bounds.Left;
+				imageRect.Y = comm.m_VisualState.m_Bounds.Top;
 			}
 
 			Rectangle rect2;
-			Size sz = comm.m_TextSize;
+			Size sz = comm.m_VisualState.m_TextSize;
 			//drawTextRect is of the SAME size
 			//as the NCommand rectangle.
 			//so,we DONT need to measure the "text" in this case
@@ -51,7 +51,7 @@ namespace Nevron.UI.WinForm.Controls
 			int iTextWidth = 0;//width
 			int iTextHeight = 0;//height
 			
-			switch(Parent.Layout)
+			switch(Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow:						
 				case CommandLayout.HorizontalWrapping:
@@ -61,21 +61,21 @@ namespace Nevron.UI.WinForm.Controls
 					// command right 100, text width 40, arrow 10 gives 24 + (100-40-24-10)/2 = 37.
 					xTextTL = imageRect.Right+
 						(rect.Right-sz.Width-imageRect.Right-arrowWidth)/2;
-					yTextTL = comm.m_DrawRect.Top;
+					yTextTL = comm.m_VisualState.m_Bounds.Top;
 					iTextWidth = sz.Width;
-					iTextHeight = comm.m_DrawRect.Height;
+					iTextHeight = comm.m_VisualState.m_Bounds.Height;
 					break;
 
 				case CommandLayout.VerticalSingleColumn:
 				case CommandLayout.VerticalWrapping:
-					rect2 = comm.m_DrawRect;
+					rect2 = comm.m_VisualState.m_Bounds;
 					xTextTL = rect2.Left-2;
 						// Vertical layouts run text top to bottom, so the text width is used as
 						// the height. Example: image bottom 20, rect bottom 100, text width 40
 						// gives 20 + 40/2 = 40.
 						yTextTL = imageRect.Bottom+
 							(rect.Bottom-sz.Width-imageRect.Bottom)/2;
-						iTextWidth = comm.m_DrawRect.Width;
+						iTextWidth = comm.m_VisualState.m_Bounds.Width;
 						if(hasArrow)
 							iTextWidth -=Parent.m_iArrowWidth;
 						iTextHeight = sz.Width;
@@ -93,22 +93,22 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			//first check if the command has image at all
 			Image image = comm.GetImage();
-			if(comm.m_Style == CommandStyle.Text || image == null)
+			if(comm.m_VisualState.m_Style == CommandStyle.Text || image == null)
 				return Rectangle.Empty;
 
 			//image space == 2*image sz +4
-			Size sz =m_Parent.m_ImageSpace;
-			Size szImage = m_Parent.m_ImageSize;
+			Size sz =m_Parent.m_iImageSize;
+			Size szImage = m_Parent.m_iImageSize;
 			// The image cell is at least the image size plus 4 in each direction, even if the
 			// parent's ImageSpace is smaller.
 			sz.Width = Math.Max(sz.Width,szImage.Width+ 4);
 			sz.Height = Math.Max(sz.Height,szImage.Height+ 4);
 
-			Rectangle rect = comm.m_DrawRect;
+			Rectangle rect = comm.m_VisualState.m_Bounds;
 			int leftMargin =0, topMargin = 0;
-            bool hasArrow = comm.HasArrow();
+            bool hasArrow = comm.ShouldShowArrow();
 			int arrowWidth = (hasArrow)?m_Parent.m_iArrowWidth:0;
-			switch(m_Parent.Layout)
+			switch(m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow:	
 				case CommandLayout.VerticalMaxWidth:					
@@ -127,8 +127,8 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 			}			
 
-			int imgLeft = comm.m_DrawRect.Left+ leftMargin;
-			int imgTop = comm.m_DrawRect.Top + topMargin;
+			int imgLeft = comm.m_VisualState.m_Bounds.Left+ leftMargin;
+			int imgTop = comm.m_VisualState.m_Bounds.Top + topMargin;
 
 			Rectangle imgRect = new Rectangle(new Point(imgLeft,imgTop),szImage) ;
 			return imgRect;
@@ -141,22 +141,22 @@ namespace Nevron.UI.WinForm.Controls
                 base.DrawParentBackground(g);
                 return;
             }
-            bool bDropDown = this.m_Parent.Parent is NDropDownWindow;
+            bool bDropDown = this.m_Parent.Parent is NPopupForm;
             bool bTransparent =
-                this.m_Parent.Layout == CommandLayout.HorizontalWrapping && bDropDown;
+                this.m_Parent.m_CommandLayout == CommandLayout.HorizontalWrapping && bDropDown;
             // Per-row gradients are drawn only for a wrapping toolbar hosted in a drop-down window
             // that has at least one row.
-            if (!bTransparent || this.m_Parent.m_Layout.m_Rows.m_Items.Count == 0)
+            if (!bTransparent || this.m_Parent.m_Layout.m_RowLayout.m_Rows.Count == 0)
             {
                 base.DrawParentBackground(g);
                 return;
             }
 
             Size size = this.m_Parent.Size;
-            int rowCount = this.m_Parent.m_Layout.m_Rows.m_Items.Count;
+            int rowCount = this.m_Parent.m_Layout.m_RowLayout.m_Rows.Count;
             for (int i = 0; i < rowCount; i++)
             {
-                NCommandLayoutRow row = this.m_Parent.m_Layout.m_Rows.m_Items[i] as NCommandLayoutRow;
+                NCommandRow row = this.m_Parent.m_Layout.m_RowLayout.m_Rows[i] as NCommandRow;
                 Rectangle rect = new Rectangle(0, row.m_Location.Y, size.Width, row.m_Size.Height);
                 // Width and height are kept at 1 or more, since a gradient brush cannot be built
                 // over an empty rectangle.
@@ -167,8 +167,8 @@ namespace Nevron.UI.WinForm.Controls
                 // edge rows do not pick up wrapped colour from the brush's tiling.
                 rect2.Inflate(1, 1);
                 LinearGradientBrush brush = new LinearGradientBrush(rect2,
-                    this.m_Palette.m_ColorTable.m_GradientBegin.Color,
-                    this.m_Palette.m_ColorTable.m_GradientEnd.Color,
+                    this.m_Palette.m_ColorTable.m_ControlLight.Color,
+                    this.m_Palette.m_ColorTable.m_Control.Color,
                     LinearGradientMode.Vertical);
                 brush.Blend = this.m_Blend;
                 g.FillRectangle(brush, rect);
@@ -177,18 +177,18 @@ namespace Nevron.UI.WinForm.Controls
 
             // Separator under the caption when shown, plus lines at the top and bottom edges.
             int lineY = 1;
-            if (this.m_Parent.m_ShowCaption)
-                lineY += this.m_Parent.m_CaptionHeight;
+            if (this.m_Parent.m_bShowCaption)
+                lineY += this.m_Parent.m_iCaptionHeight;
 
-            this.m_Pen.Color = this.m_Palette.m_ColorTable.m_GradientBegin.Color;
+            this.m_Pen.Color = this.m_Palette.m_ColorTable.m_ControlLight.Color;
             g.DrawLine(this.m_Pen, 0, lineY, this.m_Parent.Width, lineY);
             g.DrawLine(this.m_Pen, 0, 1, this.m_Parent.Width, 1);
-            this.m_Pen.Color = this.m_Palette.m_ColorTable.m_GradientEnd.Color;
+            this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Control.Color;
             g.DrawLine(this.m_Pen, 0, this.m_Parent.Height - 1, this.m_Parent.Width, this.m_Parent.Height - 1);
         }
 		protected internal override System.Drawing.Rectangle GetArrowRect(NCommand comm)
 		{
-			Rectangle commRect = comm.m_DrawRect;
+			Rectangle commRect = comm.m_VisualState.m_Bounds;
 
 			int iArrowWidth =  m_Parent.m_iArrowWidth;
 			int iArrowLeft = commRect.Right - iArrowWidth;
@@ -199,14 +199,14 @@ namespace Nevron.UI.WinForm.Controls
 		public override void DrawArrow(NCommand comm, Graphics g)
 		{
 			//the arrow glyph is always drawn horizontally
-            m_TextFormat.FormatFlags &= (~StringFormatFlags.DirectionVertical);
+            m_SF.FormatFlags &= (~StringFormatFlags.DirectionVertical);
 		
 			Rectangle rect = GetArrowRect(comm);
 			Rectangle rect2 = rect;
 			rect2.Inflate(-1,-1);
 
 			bool bPushed = false;
-			switch(comm.m_State)
+			switch(comm.m_VisualState.m_State)
 			{
 				case CommandState.Hovered:					
 					// The pushed fill is drawn for a hovered arrow only while the parent's timer
@@ -215,19 +215,19 @@ namespace Nevron.UI.WinForm.Controls
 						FillPush(g,rect2,LinearGradientMode.Vertical);
 					bPushed = true;
 					// The Website rendering mode with a theme never draws the divider.
-					if (m_Palette.m_RenderingMode == RenderingMode.Website && m_Palette.m_ThemeEnabled)
+					if (m_Palette.IsXPThemeEnabled)
 						bPushed = false;
 					break;
 				case CommandState.Pushed:
 					bPushed = true;
-					if (m_Palette.m_RenderingMode == RenderingMode.Website && m_Palette.m_ThemeEnabled)
+					if (m_Palette.IsXPThemeEnabled)
 						bPushed = false;
 					break;
 			}
 
 			//if the command layout is VerticalMaxWidth,draw a triangle instead of the arrow glyph,
 			//because the arrow glyph is not very big and is not properly alligned
-			if(m_Parent.Layout == CommandLayout.VerticalMaxWidth)
+			if(m_Parent.m_CommandLayout == CommandLayout.VerticalMaxWidth)
 			{
 				Rectangle trgRect = rect;
 				trgRect.Inflate(-2, 0);
@@ -256,15 +256,15 @@ namespace Nevron.UI.WinForm.Controls
 				NUIRenderer.DrawArrow(g, trgRect, Direction.Right, m_Brush.Color);
 			}
 			else
-				g.DrawString("6",s_WEBDINGS_FONT,m_Brush,rect,m_TextFormat);
+				NUIRenderer.DrawArrow(g, rect, Direction.Bottom, m_Brush.Color);
 		
 			//there is no need to draw a dividing line
-			if(!bPushed ||comm.m_DropDownBehaviour == DropDownBehaviour.AlwaysDropDown)
+			if(!bPushed ||comm.m_Properties.m_DropDownBehaviour == DropDownBehaviour.AlwaysDropDown)
 				return;
 
-			if(m_Palette.m_RenderingMode == RenderingMode.Website || m_Palette.m_ArrowStyle == Style3D.Light3D)
+			if(m_Palette.m_Style3D == Style3D.Light3D)
 			{
-				if (comm.m_State == CommandState.Pushed)
+				if (comm.m_VisualState.m_State == CommandState.Pushed)
 				{
 					// The order of light and dark swaps between pushed and raised to give a sunken
 					// or raised divider.
@@ -311,7 +311,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Menu bar text is centred horizontally; UpdateStringFormat keeps this and centres
 			// vertically as well.
-			m_TextFormat.Alignment = StringAlignment.Center;
+			m_SF.Alignment = StringAlignment.Center;
 		}
 
 		///<summary>
@@ -320,8 +320,8 @@ namespace Nevron.UI.WinForm.Controls
         protected internal override void UpdateStringFormat()
         {
             base.UpdateStringFormat();
-            this.m_TextFormat.LineAlignment = StringAlignment.Center;
-            this.m_TextFormat.Alignment = StringAlignment.Center;
+            this.m_SF.LineAlignment = StringAlignment.Center;
+            this.m_SF.Alignment = StringAlignment.Center;
         }
 		///<summary>
 		///Fills the entire rectangle of the command parent with color taking in account the caption
@@ -345,12 +345,12 @@ namespace Nevron.UI.WinForm.Controls
             NUIRenderer.DrawTransparentBackground(g, menuBar.Parent, menuBar, rect);
 
 			//if the bar has a caption - draw it
-			if(m_Parent.m_ShowCaption)
+			if(m_Parent.m_bShowCaption)
 				DrawCaption(g);
 
 			//draw the gripper,if shown
 			rect = GetGripperRect();			
-			if(m_Parent.m_ShowGripper)
+			if(m_Parent.m_bShowGripper)
 				DrawGripper(g,rect);
 		}
 

@@ -44,9 +44,9 @@ namespace Nevron.UI.WinForm.Controls
         [NonSerialized]
         internal NCommand m_Parent;
         [NonSerialized]
-        internal ScrollBar m_UpArrow;
+        internal NMenuScrollArrow m_UpArrow;
         [NonSerialized]
-        internal ScrollBar m_DownArrow;
+        internal NMenuScrollArrow m_DownArrow;
         internal Align m_Alignment;
         internal bool m_AllowShadow;
         internal bool m_Visible;
@@ -54,6 +54,10 @@ namespace Nevron.UI.WinForm.Controls
         internal bool m_SolidBackground;
         internal bool m_Embedded;
         internal bool m_Active;
+        /// <summary>
+        /// True for the chevron menu of a floating toolbar.
+        /// </summary>
+        internal bool m_bFloating;
         internal Control m_TopWindow;
         internal NMenuOptions m_MenuOptions;
         #endregion
@@ -74,7 +78,7 @@ namespace Nevron.UI.WinForm.Controls
                 if(DesignMode)
                     return base.CreateParams;
 
-                CreateParams create = new CreateParams();
+                CreateParams create = base.CreateParams;
 
                 // A popup style plus topmost and tool-window extended styles keeps the menu above
                 // other windows and out of the taskbar.
@@ -156,7 +160,7 @@ namespace Nevron.UI.WinForm.Controls
 
             // The loop is left before the click runs, so the whole menu chain is closed by the
             // time the command's handler executes.
-            if(comm.m_CommandData.m_ExitLoopAll)
+            if(comm.m_Properties.m_bAutoClose)
                 OnExitLoopAll();
 
             comm.PerformClick();	
@@ -165,7 +169,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             if(MouseTool.IsCaptured())
             {
-                m_CaptureTool.OnMouseDown(e);
+                m_CustomizeTool.OnMouseDown(e);
                 return;
             }
 
@@ -173,16 +177,16 @@ namespace Nevron.UI.WinForm.Controls
         }
         protected override void OnMouseLeave(EventArgs e)
         {
-            NCommand comm = m_CommandSet[CommandState.Hovered];
+            NCommand comm = m_Commands[CommandState.Hovered];
             // A hosted control that has focus keeps its hover state while the pointer is outside,
             // so typing into it is not interrupted.
             if(comm is NControlHostCommand && ((NControlHostCommand)comm).Focused)
                 return;
 
             base.OnMouseLeave(e);
-            comm = m_CommandSet[CommandState.DroppedDown];
+            comm = m_Commands[CommandState.DroppedDown];
             if(comm != null)
-                Invalidate(comm.m_StateData.m_Bounds);
+                Invalidate(comm.m_VisualState.m_Bounds);
         }
         #endregion
 
@@ -191,28 +195,26 @@ namespace Nevron.UI.WinForm.Controls
         #region Initialization
         protected override void PreInit()
         {
-            m_bTopLevel = false;
+            m_bAcceptCommandsSet = false;
         }
         protected override void InitDefault()
         {
             m_MenuOptions = new NMenuOptions();
             Font = SystemInformation.MenuFont;
             base.InitDefault();
-            m_IsPopup = true;
             m_Visible = false;
             m_Active = true;
             m_AllowShadow = NUser32.CanHaveShadow();
             m_Alignment = Align.Default;
-            m_ShowTooltips = false;
-            m_AllowCustomize = false;
-            m_AllowOverflow = false;
+            m_bShowTooltips = false;
             m_CommandLayout = CommandLayout.VerticalMaxWidth;
             BackColor = SystemColors.Window;
-            m_DefaultCommandStyle = CommandStyle.ImageAndText;
+            m_CommandStyle = CommandStyle.ImageAndText;
         }
         protected override void PerformDispose()
         {
             m_Visible = false;
+            NPopupMenu.Remove(this);
             if(m_Shadow != null)
                 m_Shadow.Dispose();
 
@@ -222,13 +224,13 @@ namespace Nevron.UI.WinForm.Controls
         {
             return new NMenuRenderer(this);
         }
-        internal override void CreateNavigatorCore()
+        internal override void CreateKeyTool()
         {
-            m_Navigator = new NMenuNavigator(this);
+            m_kb = new NMenuKeyboardTool(this);
         }
         protected override void CreateMouseToolCore()
         {
-            MouseTool = new NMenuMouseTool(this);
+            m_Mouse = new NMenuMouseTool(this);
         }
         #endregion
 
@@ -252,8 +254,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         protected internal virtual void Show(NCommand parent, bool animate)
         {
-            m_SolidBackground = m_Renderer.m_Palette.ImageBackgroundStyle == ColorBackgroundStyle.Solid && 
-                !m_Renderer.m_Palette.ImageBackgroundTransparent;
+            m_SolidBackground = m_MenuOptions.m_BackgroundImageInfo.img == null;
 
             AllowDrop = (m_Manager != null && NCommandBarsManager.m_DragsEnabled);
 
@@ -299,19 +300,41 @@ namespace Nevron.UI.WinForm.Controls
                 return;
             }
 
-            size.Height = m_Layout.GetScrollHeight() + 4;
+            size.Height = workingArea.Height;
             base.Size = size;
             CreateScrollBars();
             m_Scrolling = true;
 
-            foreach(NCommand comm in m_CommandSet)
+            foreach(NCommand comm in m_Commands)
             {
-                comm.SetVisibility(comm.m_CommandData.m_bVisible, false);
+                comm.SetVisibility(comm.m_Properties.m_bVisible, false);
             }
+        }
+        /// <summary>
+        /// An item is the image column, the text with a margin of 4 and 8, the shortcut with a gap of
+        /// 16 and the arrow wide, and at least as high as the command size of the options.
+        /// </summary>
+        protected internal override void MeasureCommand(MeasureCommandEventArgs args)
+        {
+            NCommand comm = args.m_Command;
+            NMenuRenderer renderer = (NMenuRenderer)m_Renderer;
+            renderer.UpdateColumnWidth();
+
+            Size text = NUIRenderer.MeasureText(args.m_Graphics, comm.m_Properties.m_sText, Font, renderer.m_SF);
+            Size shortcut = Size.Empty;
+            if(!comm.m_Properties.m_Shortcut.IsEmpty())
+                shortcut = NUIRenderer.MeasureText(args.m_Graphics, comm.m_Properties.m_Shortcut.ToString(), Font, renderer.m_sfRight);
+            comm.m_VisualState.m_TextSize = text;
+            comm.m_VisualState.m_ShortcutSize = shortcut;
+
+            int width = renderer.m_iColumnWidth + 4 + text.Width + 8 + m_iArrowWidth;
+            if(shortcut.Width > 0)
+                width += 16 + shortcut.Width;
+            args.m_Size = new Size(width, Math.Max(m_MenuOptions.m_szCommandSize.Height, text.Height + 8));
         }
         protected override void SetHovered(NCommand comm)
         {
-            NCommand hovered = m_CommandSet[CommandState.Hovered];
+            NCommand hovered = m_Commands[CommandState.Hovered];
             if(hovered != null)
                 ClearHovered(hovered);
 
@@ -323,22 +346,22 @@ namespace Nevron.UI.WinForm.Controls
                 m_Timer.Start();
             }
 
-            comm.m_StateData.m_State = CommandState.Hovered;
+            comm.m_VisualState.m_State = CommandState.Hovered;
 
-            NCommand dropped = m_CommandSet[CommandState.DroppedDown];
+            NCommand dropped = m_Commands[CommandState.DroppedDown];
             if(dropped != null)
-                Invalidate(dropped.m_StateData.m_Bounds);
+                Invalidate(dropped.m_VisualState.m_Bounds);
         }
         /// <summary>
-        /// When the timer fires, the hovered command drops down if the mouse is still over it;
-        /// otherwise any open drop-down is closed and the timer stops.
+        /// When the timer fires, the hovered command drops its submenu down if the mouse is still
+        /// over it; otherwise any open drop-down is closed and the timer stops.
         /// </summary>
         protected override void OnTimer(object sender, EventArgs e)
         {
             if(m_bDisposing)
                 return;
 
-            NCommand hovered = m_CommandSet[CommandState.Hovered];
+            NCommand hovered = m_Commands[CommandState.Hovered];
             if(hovered == null)
             {
                 m_Timer.Stop();
@@ -346,13 +369,13 @@ namespace Nevron.UI.WinForm.Controls
             }
 
             Point pt = PointToClient(Control.MousePosition);
-            if(hovered.HitTest(pt, false))
+            if(hovered.m_VisualState.m_Bounds.Contains(pt) && hovered.ShouldDropDown(pt, false))
             {
                 SetCommandState(hovered, CommandState.DroppedDown);
                 return;
             }
 
-            NCommand dropped = m_CommandSet[CommandState.DroppedDown];
+            NCommand dropped = m_Commands[CommandState.DroppedDown];
             if(dropped != null)
                 ClearDropped(dropped);
 
@@ -367,7 +390,7 @@ namespace Nevron.UI.WinForm.Controls
             if(Controls.Count > 0 || MouseTool.IsCaptured())
                 return false;
             else
-                return NUIManager.m_MenuAnimationParams.m_MenuAnimation != MenuAnimation.None;
+                return NUIManager.m_MenuOptions.m_Animation != MenuAnimation.None;
         }
         /// <summary>
         /// The window is registered with the top-level hook first, so the message loop sees it as
@@ -380,6 +403,7 @@ namespace Nevron.UI.WinForm.Controls
                 ((INHookProvider)top).Hook.AddChainedWindow(this);
 
             m_Visible = true;
+            NPopupMenu.Add(this);
 
             FitWindowInScreen();
             
@@ -397,8 +421,8 @@ namespace Nevron.UI.WinForm.Controls
             }
             else
             {
-                int time = NUIManager.m_MenuAnimationParams.m_AnimationDuration;
-                switch(NUIManager.m_MenuAnimationParams.m_MenuAnimation)
+                int time = NUIManager.m_MenuOptions.m_AnimLength;
+                switch(NUIManager.m_MenuOptions.m_Animation)
                 {
                     case MenuAnimation.Fade:
                         NUser32.AnimateWindow(Handle, time, AW_BLEND);
@@ -426,10 +450,10 @@ namespace Nevron.UI.WinForm.Controls
             if(m_Shadow != null)
                 m_Shadow.Dispose();
 
-            if(!m_AllowShadow || !m_MenuOptions.AllowShadow || MouseTool.IsCaptured())
+            if(!m_AllowShadow || !m_MenuOptions.m_Shadow || MouseTool.IsCaptured())
                 return;
 
-            if(!NUIManager.m_MenuAnimationParams.m_AllowShadow)
+            if(!NUIManager.m_MenuOptions.m_Shadow)
                 return;
 
             m_Shadow = new ShadowWindow(this);
@@ -523,7 +547,7 @@ namespace Nevron.UI.WinForm.Controls
 
             // Parent command bounds are converted to screen coordinates through the bar that owns
             // the command.
-            Rectangle bnds = m_Parent.m_Parent.RectangleToScreen(m_Parent.m_StateData.m_Bounds);
+            Rectangle bnds = m_Parent.m_Parent.RectangleToScreen(m_Parent.m_VisualState.m_Bounds);
 
             int left = 0;
             int top = 0;
@@ -571,7 +595,7 @@ namespace Nevron.UI.WinForm.Controls
                 return;
 
             Rectangle screen = Screen.PrimaryScreen.WorkingArea;
-            Rectangle bnds = m_Parent.m_StateData.m_Bounds;
+            Rectangle bnds = m_Parent.m_VisualState.m_Bounds;
             bnds = m_Parent.m_Parent.RectangleToScreen(bnds);
 
             bool trans = m_Parent.m_Parent is NToolbar;
@@ -633,7 +657,7 @@ namespace Nevron.UI.WinForm.Controls
             Point pt = Bounds.Location;
             // A location relative to the main window is converted to screen coordinates before it
             // is checked against the working area.
-            if(m_TopWindow != null && !m_ComplexMenu)
+            if(m_TopWindow != null && m_Embedded)
                 pt = m_TopWindow.PointToScreen(pt);
 
             // Only the axis along the parent's edge is corrected; the other axis keeps the
@@ -668,8 +692,14 @@ namespace Nevron.UI.WinForm.Controls
         #region Scrolling
         internal void CreateScrollBars()
         {
+            // Arrows of an earlier sizing are replaced.
+            if(m_UpArrow != null)
+            {
+                m_UpArrow.Dispose();
+                m_DownArrow.Dispose();
+            }
             // up arrow for scrolling
-            m_UpArrow = new ScrollBar(this, Direction.Top);
+            m_UpArrow = new NMenuScrollArrow(this, Direction.Top);
             // The arrows span the width minus a one-pixel border on each side. The up arrow starts
             // disabled because nothing is scrolled above yet.
             m_UpArrow.Location = new System.Drawing.Point(1, 2);
@@ -679,7 +709,7 @@ namespace Nevron.UI.WinForm.Controls
             Controls.Add(m_UpArrow);
 
             // down arrow for scrolling
-            m_DownArrow = new ScrollBar(this, Direction.Bottom);
+            m_DownArrow = new NMenuScrollArrow(this, Direction.Bottom);
             // The down arrow sits inside the bottom scroll area, which is 24 pixels tall, 2 more
             // than the 22-pixel arrow.
             m_DownArrow.Location = new  System.Drawing.Point(1, Height - ScrollAreaHeight);
@@ -697,27 +727,27 @@ namespace Nevron.UI.WinForm.Controls
             NCommand comm;
             Rectangle bnds;
             
-            int comms = m_CommandSet.Count;
+            int comms = m_Commands.Count;
 
             bool bScrolledUp = false;
             bool bScrolledDown = false;
 
             for(int i = 0; i < comms; i++) 
             {
-                comm = m_CommandSet[i];
-                bnds = comm.m_StateData.m_Bounds;
+                comm = m_Commands[i];
+                bnds = comm.m_VisualState.m_Bounds;
                 loc = bnds.Location;
                 loc.Offset(0, scrollV);
                 comm.SetLocation(loc);
 
-                bnds = comm.m_StateData.m_Bounds;
+                bnds = comm.m_VisualState.m_Bounds;
 
-                if(bnds.Y < ScrollAreaHeight && comm.m_CommandData.m_bVisible) 
+                if(bnds.Y < ScrollAreaHeight && comm.m_Properties.m_bVisible) 
                 {
                     comm.SetVisibility(false, false);
                     bScrolledUp = true;
                 }
-                else if(bnds.Y + bnds.Height > Height - ScrollAreaHeight && comm.m_CommandData.m_bVisible) 
+                else if(bnds.Y + bnds.Height > Height - ScrollAreaHeight && comm.m_Properties.m_bVisible) 
                 {
                     comm.SetVisibility(false, false);
                     bScrolledDown = true;
@@ -726,7 +756,7 @@ namespace Nevron.UI.WinForm.Controls
                 {
                     // Commands inside the view return to their own visibility setting, so commands
                     // hidden by the user stay hidden.
-                    comm.SetVisibility(comm.m_CommandData.m_bVisible, false);
+                    comm.SetVisibility(comm.m_Properties.m_bVisible, false);
                 }
             }
 
@@ -740,12 +770,12 @@ namespace Nevron.UI.WinForm.Controls
         internal void HideCommands() 
         {
             NCommand comm; int top;
-            int comms = m_CommandSet.Count;
+            int comms = m_Commands.Count;
             top = m_Scrolling ? ScrollAreaHeight : 0;
             for(int i = 0; i < comms; i++) 
             {
-                comm = m_CommandSet[i];
-                Rectangle bnds = comm.m_StateData.m_Bounds;
+                comm = m_Commands[i];
+                Rectangle bnds = comm.m_VisualState.m_Bounds;
 
                 if (bnds.Y < top || bnds.Y + bnds.Height > Height - top) 
                 {
@@ -762,11 +792,11 @@ namespace Nevron.UI.WinForm.Controls
             Point loc;
             NCommand comm;
 
-            int comms = m_CommandSet.Count;
+            int comms = m_Commands.Count;
             for(int i = 0; i < comms; i++) 
             {
-                comm = m_CommandSet[i];
-                loc = comm.m_StateData.m_Bounds.Location;
+                comm = m_Commands[i];
+                loc = comm.m_VisualState.m_Bounds.Location;
                 loc.Offset(scrollH, scrollV);
                 comm.SetLocation(loc);
             }
@@ -812,6 +842,23 @@ namespace Nevron.UI.WinForm.Controls
             get
             {
                 return m_Alignment;
+            }
+        }
+        /// <summary>
+        /// The command whose submenu this window is; null for a context menu.
+        /// </summary>
+        public NCommand ParentCommand
+        {
+            get
+            {
+                return m_Parent;
+            }
+        }
+        internal NMenuMouseTool MouseTool
+        {
+            get
+            {
+                return (NMenuMouseTool)m_Mouse;
             }
         }
         #endregion

@@ -17,6 +17,9 @@ namespace Nevron.UI.WinForm.Controls
 		// on first click the droppeddown state is not cleared
 		[NonSerialized]
 		internal bool m_CanClearDroppedOnMouseUp;
+		// true while a command of the parent shows its drop-down menu
+		[NonSerialized]
+		internal bool m_bPopupOpened;
 
 		// constructors
 		internal NMouseTool(NCommandParent parent)
@@ -53,6 +56,18 @@ namespace Nevron.UI.WinForm.Controls
 
 			return frame.ContainsFocus;
 		}
+		/// <summary>
+		/// Moves are tracked (hover and tooltips) while the parent's form is active or the parent
+		/// holds the capture.
+		/// </summary>
+		internal bool IsTrackingMouse()
+		{
+			return m_Parent.Capture || IsFormActive();
+		}
+		internal bool PopupOpened()
+		{
+			return m_bPopupOpened;
+		}
 		internal bool IsInCustomizeMode()
 		{
 			if (m_Parent.IsCustomizing)
@@ -64,7 +79,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_Parent.m_Manager == null)
 				return false;
 			
-			if (!NCommandBarsManager.IsCustomizeMode && !m_Parent.m_Manager.IsCustomizing)
+			if (!NCommandBarsManager.s_bCustomizing)
 				return false;
 			
 			return true;
@@ -105,14 +120,14 @@ namespace Nevron.UI.WinForm.Controls
 			Point pt = new Point(e.X, e.Y);
 			NCommand comm = m_Parent.m_Commands[pt];
 
-			if (comm == null || !comm.IsVisible)
+			if (comm == null || !comm.m_VisualState.m_bVisible)
 				return null;
 
-			if (!comm.IsVisible || !comm.Options.IsEnabled)
+			if (!comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
 				return null;
 
 			// drop down button
-			if (comm.m_StateInfo.State == CommandState.DroppedDown)
+			if (comm.m_VisualState.m_State == CommandState.DroppedDown)
 			{
 				// The first mouse up after a drop-down opens keeps it open; the next one closes
 				// it, so a single click does not open and close it at once.
@@ -129,7 +144,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 			// pushed button
-			if (comm.m_StateInfo.State == CommandState.Pushed)
+			if (comm.m_VisualState.m_State == CommandState.Pushed)
 			{
 				m_Parent.SetCommandState(comm, CommandState.Default);
 				return comm;
@@ -161,7 +176,7 @@ namespace Nevron.UI.WinForm.Controls
 					return null;
 				
 				// hittest and set pushed and hovered state depending on the hit test
-				if (comm.m_StateInfo.Bounds.Contains(pt))
+				if (comm.m_VisualState.m_Bounds.Contains(pt))
 					m_Parent.SetCommandState(comm, CommandState.Pushed);
 				else
 					m_Parent.SetCommandState(comm, CommandState.Hovered);
@@ -193,7 +208,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 			// if the command is disabled or invisible, set the hovered state to null
-			if (!comm.IsVisible || !comm.Options.IsEnabled)
+			if (!comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
 			{
 				NCommand hovered = m_Parent.m_Commands[CommandState.Hovered];
 
@@ -205,9 +220,9 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// invalidate the bounds of this command if it is dropped down
-			if (comm.m_StateInfo.State == CommandState.DroppedDown)
+			if (comm.m_VisualState.m_State == CommandState.DroppedDown)
 			{
-				m_Parent.Invalidate(comm.m_StateInfo.Bounds);
+				m_Parent.Invalidate(comm.m_VisualState.m_Bounds);
 				return null;
 			}
 
@@ -226,11 +241,11 @@ namespace Nevron.UI.WinForm.Controls
 			// if the command is not valid or it is disabled, return
 			if (comm == null)
 				return null;
-			if (!comm.IsVisible || !comm.Options.IsEnabled)
+			if (!comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
 				return null;
 
 			// check whether the command wants the dropdown bounds
-			bool bHit = comm.HitTestDropDown(pt, true);
+			bool bHit = comm.ShouldDropDown(pt, true);
 
 			// if this is a normal button, set its state to pushed and return
 			if (!bHit)
@@ -262,7 +277,7 @@ namespace Nevron.UI.WinForm.Controls
 			// retrieve the command that is under the current hit point
 			NCommand comm = m_Parent.m_Commands[pt];
 
-			if (comm == null || comm.m_StateInfo.State == CommandState.DroppedDown)
+			if (comm == null || comm.m_VisualState.m_State == CommandState.DroppedDown)
 			{
 				// remove the currently displaying tooltip if any
 				m_Parent.m_TooltipManager.RemoveTooltip(true);
@@ -282,7 +297,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// if tooltips are not tracked per command, set the tooltip of the m_Parent and return
-			if (!m_Parent.m_TooltipManager.Settings.ShowCommandTooltips)
+			if (!m_Parent.m_TooltipTool.ShowCommandTooltips)
 			{
 				if (str != null)
 				{
@@ -307,7 +322,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// if the command is dropped down, return at this point - 
 			// this will be executed on the next mouse up
-			if (comm.m_StateInfo.State == CommandState.DroppedDown)
+			if (comm.m_VisualState.m_State == CommandState.DroppedDown)
 				m_CanClearDroppedOnMouseUp = true;
 			else
 				m_Parent.SetCommandState(comm, CommandState.DroppedDown);
@@ -356,7 +371,7 @@ namespace Nevron.UI.WinForm.Controls
 			NCommand comm = m_Parent.m_Commands[pt];
 
 			// if the command is not valid or it is disabled, return
-			if (comm == null || !comm.Options.IsEnabled)
+			if (comm == null || !comm.m_bEnabled)
 				return null;
 
 			// unhover the currently hovered command
@@ -367,13 +382,13 @@ namespace Nevron.UI.WinForm.Controls
 				m_Parent.ClearHovered(hovered);
 
 			// if the command is invisible, do not process anything
-			if (!comm.IsVisible)
+			if (!comm.m_VisualState.m_bVisible)
 				return null;
 			
 			// invalidate the bounds of this command and return
-			if (comm.m_StateInfo.State == CommandState.DroppedDown)
+			if (comm.m_VisualState.m_State == CommandState.DroppedDown)
 			{
-				m_Parent.Invalidate(comm.m_StateInfo.Bounds);
+				m_Parent.Invalidate(comm.m_VisualState.m_Bounds);
 				return null;
 			}
 			
@@ -397,7 +412,7 @@ namespace Nevron.UI.WinForm.Controls
 			// if the command is not valid or it is disabled, return
 			if (comm == null)
 				return null;
-			if (!comm.IsVisible || !comm.Options.IsEnabled)
+			if (!comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
 				return null;
 
 			// if the control wants to process the mouse down
@@ -408,7 +423,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// the command toggles its drop down on mouse down
-			if (comm.IsDropDownToggle)
+			if (comm.m_Properties.m_DropDownBehaviour == DropDownBehaviour.AlwaysDropDown)
 			{
 				if (comm.m_Commands.Count > 0)
 				{
@@ -429,13 +444,13 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (comm.m_Commands.Count == 0)
 			{
-				if (comm.m_StateInfo.State != CommandState.Hovered)
+				if (comm.m_VisualState.m_State != CommandState.Hovered)
 					m_Parent.SetCommandState(comm, CommandState.Hovered);
 
 				return comm;
 			}
 
-			if (comm.m_StateInfo.State != CommandState.DroppedDown)
+			if (comm.m_VisualState.m_State != CommandState.DroppedDown)
 				m_Parent.SetCommandState(comm, CommandState.DroppedDown);
 			
 			return comm;
@@ -448,7 +463,7 @@ namespace Nevron.UI.WinForm.Controls
 			NCommand comm = m_Parent.m_Commands[pt];
 
 			// if the command is not valid or it is disabled, return
-			if (comm == null || !comm.IsVisible || !comm.Options.IsEnabled)
+			if (comm == null || !comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
 				return null;
 
 			// the command wants the mouse up
@@ -483,7 +498,7 @@ namespace Nevron.UI.WinForm.Controls
 		// methods
 		internal override void ProcessLeft()
 		{
-			int index = m_Parent.m_Commands.IndexOfPrevious(CommandState.Hovered, Flags.Default);
+			int index = m_Parent.m_Commands.IndexOfPrevious(CommandState.Hovered, LoadType.Default);
 			if (index == -1)
 				return;
 
@@ -491,7 +506,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal override void ProcessRight()
 		{
-			int index = m_Parent.m_Commands.IndexOfNext(CommandState.Hovered, Flags.Default);
+			int index = m_Parent.m_Commands.IndexOfNext(CommandState.Hovered, LoadType.Default);
 			if (index == -1)
 				return;
 
@@ -512,7 +527,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// With false, the test only asks whether the command has a drop-down part; the pointer
 			// position is not used.
-			if (!comm.HitTestDropDown(Point.Empty, false))
+			if (!comm.ShouldDropDown(Point.Empty, false))
 				return;
 
 			m_Parent.SetCommandState(comm, CommandState.DroppedDown);

@@ -12,7 +12,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// Represents a class that provides mouse functionality for a command parent.
 	/// </summary>
-	internal class NMouseTool
+	internal class NCustomizeMouseTool
 	{
 		#region Constructors
 
@@ -20,7 +20,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// NMouseTool's constructor type 0.
 		/// </summary>
 		/// <param name="parent"></param>
-		internal NMouseTool(NCommandParent parent)
+		internal NCustomizeMouseTool(NCommandParent parent)
 		{
 			m_Parent = parent;
 
@@ -41,15 +41,15 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Point pt = new Point(e.X, e.Y);
 
-			NCommand Command = m_Parent.l11lIl1lI[pt];
+			NCommand Command = m_Parent.m_Commands[pt];
 
 			// A press on empty space or on a command whose flag is off ends the current menu or
 			// hook loop and cancels any pending drag.
-			if((Command == null) || !Command.l1ll1l111I.lI11l11I1)
+			if((Command == null) || !Command.m_Properties.m_bCustomizable)
 			{
-				if(m_Parent.lIllI1IIl != null)
+				if(m_Parent.m_Manager != null)
 				{
-					m_Parent.lIllI1IIl.l1l1I1II1(true);
+					m_Parent.m_Manager.CloseMenus(true);
 				}
 				else if(m_Parent is INHookProvider)
 				{
@@ -64,27 +64,27 @@ namespace Nevron.UI.WinForm.Controls
 
 			m_bMouseDown = true;
 			m_MouseDownPoint = pt;
-			Command.l1ll111IIl = true;
+			Command.m_bSelected = true;
 			m_DragCommand = Command;
 
-			if(m_Parent.lIllI1IIl != null)
-				m_Parent.lIllI1IIl.lIIIIIlIl(Command);
+			if(m_Parent.m_Manager != null)
+				m_Parent.m_Manager.SelectCommand(Command);
 
 			// Invalidate plus Update repaints the pressed command at once, before a possible
 			// drop-down or designer selection change.
-			m_Parent.Invalidate(Command.lIlII1IlI.l111111I1, true);
+			m_Parent.Invalidate(Command.m_VisualState.m_Bounds, true);
 			m_Parent.Update();
 
 			// Commands with children drop down on press; a childless command instead closes any
 			// other dropped-down command.
-			if(Command.l11lIl1lI.Count > 0)
+			if(Command.m_Commands.Count > 0)
 			{
-				if(Command.lII1lIlI1)
+				if(Command.m_bEnabled)
 					m_Parent.SetCommandState(Command, CommandState.DroppedDown);
 			}
 			else
 			{
-				NCommand Dropped = m_Parent.l11lIl1lI[CommandState.DroppedDown];
+				NCommand Dropped = m_Parent.m_Commands[CommandState.DroppedDown];
 		
 				if((Dropped != null) && (Dropped != Command))
 					m_Parent.ClearDropped(Dropped);
@@ -105,7 +105,7 @@ namespace Nevron.UI.WinForm.Controls
 				return false;
 			
 			// While the parent's flag is set, moving never starts a drag.
-			if(m_Parent.lIllI11)
+			if(m_Parent.m_bDesignMode)
 				return false;
 				
 			// The dead zone is a square of side 2 * m_DragThreshold around the press point; with
@@ -117,7 +117,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Any open drop-down is closed first so it does not stay open during the modal
 			// DoDragDrop loop.
-			NCommand Command = m_Parent.l11lIl1lI[CommandState.DroppedDown];
+			NCommand Command = m_Parent.m_Commands[CommandState.DroppedDown];
 		
 			if(Command != null)
 				m_Parent.ClearDropped(Command);
@@ -138,7 +138,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Designer selection happens only when the parent's flag is set; otherwise this
 			// returns without selecting.
-			if(!m_Parent.lIllI11)
+			if(!m_Parent.m_bDesignMode)
 				return;
 				
 			NCommandParent TopLevelParent = m_Parent.TopLevelParent;
@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(TopLevelParent == null)
 				return;
 
-			ISelectionService SelService = TopLevelParent.l1lllIIIlI(typeof(ISelectionService)) as ISelectionService;
+			ISelectionService SelService = TopLevelParent.RequestDependentService(typeof(ISelectionService)) as ISelectionService;
 
 			if(SelService == null)
 				return;
@@ -165,14 +165,14 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_DragCommand == null)
 				return;
 				
-			m_DragCommand.l1ll111IIl = false;
+			m_DragCommand.m_bSelected = false;
 
 			// A dropped-down drag command is closed; otherwise only its area is repainted to drop
 			// the pressed look.
-			if(m_DragCommand.lIlII1IlI.lIlII1IlI == CommandState.DroppedDown)
+			if(m_DragCommand.m_VisualState.m_State == CommandState.DroppedDown)
 				m_Parent.ClearDropped(m_DragCommand);
 			else
-				m_Parent.Invalidate(m_DragCommand.lIlII1IlI.l111111I1, true);
+				m_Parent.Invalidate(m_DragCommand.m_VisualState.m_Bounds, true);
 		}
 
 

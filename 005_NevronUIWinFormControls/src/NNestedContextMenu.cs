@@ -15,18 +15,18 @@ namespace Nevron.UI.WinForm.Controls
 
         public NNestedContextMenu()
         {
-            m_Hook = new ChainCommands(this); 
+            m_Hook = new NCommandParentHook(this); 
         }
         public NNestedContextMenu(NCommandBarsManager manager) : base(manager)
         {
             m_Manager = manager;
-            m_Hook = new ChainCommands(this); 
+            m_Hook = new NCommandParentHook(this); 
         }
         #endregion
 
         #region Fields
         [NonSerialized]
-        internal ChainCommands m_Hook;
+        internal NCommandParentHook m_Hook;
         [NonSerialized]
         internal Object m_LoopTag;
         [NonSerialized]
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         protected internal override void OnCommandClick(CommandEventArgs args)
         {
-            if(args.m_Command.m_CommandData.m_ExitLoopAll)
+            if(args.m_Command.m_Properties.m_bAutoClose)
                 ExitLoop();
 
             base.OnCommandClick (args);
@@ -68,7 +68,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         protected override void PreInit()
         {
-            m_bTopLevel = true;
+            m_bAcceptCommandsSet = true;
         }
         /// <summary>
         /// Styles are applied before measuring, and EnterLoop runs after showing, so the call
@@ -76,7 +76,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         public override void Show(Point pt) 
         {
-            foreach(NCommand comm in m_CommandSet)
+            foreach(NCommand comm in m_Commands)
             {
                 ApplyStyle(comm);
             }
@@ -105,7 +105,7 @@ namespace Nevron.UI.WinForm.Controls
         #region INHook Members
 
         [Browsable(false)]
-        public MessageHook Hook 
+        public NWindowHook Hook 
         {
             get 
             {
@@ -139,6 +139,8 @@ namespace Nevron.UI.WinForm.Controls
                 UpdateChildControl(c);
             }
             m_Hook.WndProcHook();
+            // The filter also sees the messages the application loop pumps, where no hook runs.
+            m_Hook.AddFilter();
             m_Hook.BeginMessageLoop();
         }
         public virtual void ExitLoop()
@@ -157,17 +159,18 @@ namespace Nevron.UI.WinForm.Controls
 
             m_LoopTag = null;
 
-            NCommand comm = m_CommandSet[CommandState.DroppedDown];
+            NCommand comm = m_Commands[CommandState.DroppedDown];
             if(comm != null)
                 ClearDropped(comm);
 
-            comm = m_CommandSet[CommandState.Hovered];
+            comm = m_Commands[CommandState.Hovered];
             if(comm != null)
                 ClearHovered(comm);
 
             m_Visible = false;
-            IsClosing = false;
+            m_bClosingDroppedDownParent = false;
             m_InLoop = false;
+            m_Hook.RemoveFilter();
             m_Hook.EndMessageLoop();
 
             EventHandler eh = Events[EVENT_CLOSED] as EventHandler;
@@ -181,7 +184,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             get 
             {
-                return m_ShowTooltips;
+                return m_bShowTooltips;
             }
             // Tooltips cannot be turned on for context menus; the value set is ignored.
             set 

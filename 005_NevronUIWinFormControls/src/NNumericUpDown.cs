@@ -50,22 +50,22 @@ namespace Nevron.UI.WinForm.Controls
 			m_Renderer.DrawButton(e.Graphics, m_DownButton);
 		}
 
-		protected virtual void OnSpinMouseDown(object sender, MouseEventArgs e)
+		protected internal virtual void OnSpinMouseDown(object sender, MouseEventArgs e)
 		{
 			SetSpinStates(e.Location, e.Button == MouseButtons.Left ? InteractiveState.Pressed : InteractiveState.Hovered);
 		}
 
-		protected virtual void OnSpinMouseMove(object sender, MouseEventArgs e)
+		protected internal virtual void OnSpinMouseMove(object sender, MouseEventArgs e)
 		{
 			SetSpinStates(e.Location, e.Button == MouseButtons.Left ? InteractiveState.Pressed : InteractiveState.Hovered);
 		}
 
-		protected virtual void OnSpinMouseUp(object sender, MouseEventArgs e)
+		protected internal virtual void OnSpinMouseUp(object sender, MouseEventArgs e)
 		{
 			SetSpinStates(e.Location, InteractiveState.Hovered);
 		}
 
-		protected virtual void OnSpinMouseLeave(object sender, EventArgs e)
+		protected internal virtual void OnSpinMouseLeave(object sender, EventArgs e)
 		{
 			SetSpinStates(new Point(-1, -1), InteractiveState.Default);
 		}

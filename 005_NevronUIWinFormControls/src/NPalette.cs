@@ -98,11 +98,7 @@ namespace Nevron.UI.WinForm.Controls
 		[Browsable(false)]
 		public NPropertyPage PropertyPage
 		{
-#if SECOND_HALF
 			get { return new NPalettePropertyPage( this ); }
-#else
-			get { return null; }
-#endif
 		}		
 		#endregion
 
@@ -262,7 +258,6 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>The dialog DialogResult</returns>
 		public DialogResult ShowEditor()
 		{
-#if SECOND_HALF
 			// Get a copy of this palette that the user
 			// will edit, and the current palette will paste
 			// its changes
@@ -294,10 +289,6 @@ namespace Nevron.UI.WinForm.Controls
 			form.Dispose();
 
 			return result;
-#else
-			// The palette page rests on NColorPicker, which is not yet in the build.
-			return DialogResult.Cancel;
-#endif
 		}
 
 		/// <summary>

@@ -64,7 +64,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			FillColorListBox();
 
-			this.colorPicker.PaletteWindow.CommandSize = new Size(26, 26);
+			this.colorPicker.ColorPane.CommandSize = new Size(26, 26);
 
 			// Handlers are attached only after the controls are filled, so the initial values
 			// raise no palette changes.
@@ -77,7 +77,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			m_Palette.Reset();
 			InitializeFromPalette();
-			InvokePaletteChanged(m_Palette);
+			SetPaletteHelper(m_Palette);
 		}
 
 		protected internal override bool ShowSaveButton()
@@ -102,7 +102,7 @@ namespace Nevron.UI.WinForm.Controls
 			// palette does not write values back into it.
 			m_iSupressUpdateCount++;
 			InitializeFromPalette();
-			InvokePaletteChanged(m_Palette);
+			SetPaletteHelper(m_Palette);
 			m_iSupressUpdateCount--;
 		}
 		#endregion
@@ -155,15 +155,15 @@ namespace Nevron.UI.WinForm.Controls
 			m_iSupressUpdateCount++;
 
 			// Controls are filled from the palette with the counter raised, so their change
-			// handlers leave the palette untouched; the first list entry and the Element colour
+			// handlers leave the palette untouched; the first list entry (Border) and its colour
 			// are shown in the picker.
-			this.chUseThemes.Checked	= m_Palette.m_bUseThemes;
-			this.chUseThemes.Enabled	= m_Palette.m_eScheme == ColorScheme.WindowsDefault;
-			this.cmbSchemes.SelectedItem= m_Palette.m_eScheme;
-			this.cmb3DStyles.SelectedItem = m_Palette.m_e3DStyle;
+			this.chUseThemes.Checked	= m_Palette.m_UseThemes;
+			this.chUseThemes.Enabled	= m_Palette.m_Scheme == ColorScheme.WindowsDefault;
+			this.cmbSchemes.SelectedItem= m_Palette.m_Scheme;
+			this.cmb3DStyles.SelectedItem = m_Palette.m_Style3D;
 			this.lbColorTable.SelectedIndex		= 0;
-			this.colorPicker.SetColor(m_Palette.m_ColorTable.Element.Color);
-			this.panel.BackColor		= m_Palette.m_ColorTable.Element.Color;
+			this.colorPicker.SetColor(m_Palette.m_ColorTable.m_Border.Color);
+			this.panel.BackColor		= m_Palette.m_ColorTable.m_Border.Color;
 
 			m_iSupressUpdateCount--;
 		}
@@ -183,7 +183,7 @@ namespace Nevron.UI.WinForm.Controls
 			ColorScheme eScheme = (ColorScheme)item.ItemData;
 			this.chUseThemes.Enabled = (eScheme == ColorScheme.WindowsDefault);
 			m_Palette.Scheme = eScheme;
-			InvokePaletteChanged(m_Palette);
+			SetPaletteHelper(m_Palette);
 			// Refilling the list clears it and fires selection events; the index is read first and
 			// restored afterwards so the user keeps the same colour entry selected.
 			int selIndex = this.lbColorTable.SelectedIndex;
@@ -202,7 +202,7 @@ namespace Nevron.UI.WinForm.Controls
 			Style3D eStyle = (Style3D)item.ItemData;
 			m_Palette.Style3D = eStyle;
 
-			InvokePaletteChanged(m_Palette);
+			SetPaletteHelper(m_Palette);
 		}
 
 		private void OnUseThemesCheckChanged (object sender, EventArgs e)
@@ -210,7 +210,7 @@ namespace Nevron.UI.WinForm.Controls
 			// This handler does not check the counter, so setting Checked from the palette also
 			// writes UseThemes back and raises a change.
 			m_Palette.UseThemes = this.chUseThemes.Checked;
-			InvokePaletteChanged(m_Palette);
+			SetPaletteHelper(m_Palette);
 		}
 
 		private void OnColorTableSelectedIndexChanged (object sender, EventArgs e)
@@ -254,11 +254,11 @@ namespace Nevron.UI.WinForm.Controls
 			property.SetValue(m_Palette, color, null);
 			// Setting a colour can change the palette's scheme, so the scheme combo is synced
 			// again while updates are suppressed.
-			this.cmbSchemes.SelectedItem = m_Palette.m_eScheme;
+			this.cmbSchemes.SelectedItem = m_Palette.m_Scheme;
 			int iSelected = this.lbColorTable.SelectedIndex;
 			FillColorListBox();
 			this.lbColorTable.SelectedIndex = iSelected;
-			InvokePaletteChanged(m_Palette);
+			SetPaletteHelper(m_Palette);
 			
 			m_iSupressUpdateCount--;
 

@@ -128,7 +128,7 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 			m_Renderer = value as NPanelBarRenderer;
 			// The renderer draws against its ParentControl, so it must point at this panel bar
 			// before the refresh.
-			m_Renderer.ParentControl = this;
+			m_Renderer.m_Parent = this;
 
 			this.Refresh();
 		}
@@ -201,8 +201,8 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 		}
 
 		// update properties
-		this.BackColor = m_Renderer.Palette.ColorTable.Control.Color;
-		this.ForeColor = m_Renderer.Palette.ColorTable.ControlText.Color;
+		this.BackColor = m_Renderer.Palette.ColorTable.Control;
+		this.ForeColor = m_Renderer.Palette.ColorTable.ControlText;
 
 		// update all controls hosted by the panel bar using the palette provided
 		NUIManager.UpdateChildControls(this, m_Renderer.Palette);
@@ -261,14 +261,14 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 	{
 		get
 		{
-			if(m_Renderer.Palette.Appearance == Appearance.WindowsDefault)
+			if(m_Renderer.Palette.Scheme == ColorScheme.WindowsDefault)
 			{
 				// With the Windows default appearance the border is flat when themes are on and
 				// sunken when they are off.
-				return m_Renderer.Palette.ThemesEnabled?BorderStyle3D.Flat:BorderStyle3D.Sunken;
+				return m_Renderer.Palette.ThemeEnabled?BorderStyle3D.Flat:BorderStyle3D.Sunken;
 			}
 
-			Style3D style = m_Renderer.Palette.Style;
+			Style3D style = m_Renderer.Palette.Style3D;
 
 			switch(style)
 			{
@@ -292,7 +292,7 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 				return 0;
 			}
 			
-			BorderStyle3D border3DStyle = m_Border.BorderStyle3D;
+			BorderStyle3D border3DStyle = m_Border.Style;
 		
 			if(border3DStyle == BorderStyle3D.Default)
 			{
@@ -321,7 +321,7 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 	{
 		get
 		{
-			return m_Renderer.Palette.ColorTable.Control.Color;
+			return m_Renderer.Palette.ColorTable.Control;
 		}
 	}
 
@@ -408,7 +408,7 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 			}
 			else
 			{
-				currentBand.Height = currentBand.ButtonHeight;
+				currentBand.Height = currentBand.CaptionHeight;
 			}
 			
 			if(i == 0)
@@ -565,7 +565,7 @@ public class NPanelBar : System.Windows.Forms.UserControl, INRendererProvider, I
 
 			foreach(NBand band in Controls)
 			{
-				band.m_ButtonControl.ImageList = value;
+				band.m_CaptionButton.ImageList = value;
 			}
 
 			// Clearing the image list with null skips the redraw; only a non-null list triggers
@@ -644,6 +644,11 @@ public class NPanelBarRenderer : NControlRenderer
 	{
 	}
 
+	protected override void CreatePaletteCore()
+	{
+		m_Palette = new NPanelBarDefaultPalette();
+	}
+
 	#endregion
 
 	#region DrawParentBorder,DrawParentBackground
@@ -675,7 +680,7 @@ public class NPanelBarRenderer : NControlRenderer
 		}
 
 		// get the border style
-		BorderStyle3D borderStyle3D = panelBar.m_Border.BorderStyle3D;
+		BorderStyle3D borderStyle3D = panelBar.m_Border.Style;
 		
 		if(borderStyle3D == BorderStyle3D.Default)
 		{
@@ -686,8 +691,8 @@ public class NPanelBarRenderer : NControlRenderer
 		Color baseBorderColor = panelBar.m_Border.BaseColor;
 
 		// draw a border around the whole control
-		m_Pen.Color = (panelBar.m_Border.BorderColor == Color.Empty) ?
-			m_Palette.ColorTable.ControlBorder.Color : panelBar.m_Border.BorderColor;
+		m_Pen.Color = (panelBar.m_Border.m_BaseColor == Color.Empty) ?
+			m_Palette.ColorTable.ControlBorder : panelBar.m_Border.m_BaseColor;
 
 		NUIRenderer.DrawBorder3D(g, innerBounds, borderStyle3D, panelBar.m_Border.BaseColor, m_Pen.Color);
 	}
@@ -703,8 +708,8 @@ public class NPanelBarRenderer : NControlRenderer
 		}
 
 		LinearGradientBrush shadowBrush = new LinearGradientBrush(innerBounds,
-			m_Palette.ColorTable.PanelBarShadowStart.Color,
-			m_Palette.ColorTable.PanelBarShadowEnd.Color,
+			m_Palette.m_ColorTable.m_Control.Color,
+			m_Palette.m_ColorTable.m_ControlDark.Color,
 			90);
 		g.FillRectangle(shadowBrush, innerBounds);
 		shadowBrush.Dispose();
@@ -713,13 +718,13 @@ public class NPanelBarRenderer : NControlRenderer
 	#region DrawButton : Background, Border, Text, Image
 	protected internal virtual void DrawButtonBackground(Graphics g, NBand band)
 	{
-		if(m_Palette.Appearance == Appearance.WindowsDefault)
+		if(m_Palette.Scheme == ColorScheme.WindowsDefault)
 		{
 			this.DrawButtonBackgroundWinDef(g, band);
 			return;
 		}
 		
-		Rectangle bounds = band.m_ButtonControl.ClientRectangle;
+		Rectangle bounds = band.m_CaptionButton.ClientRectangle;
 		// LinearGradientBrush throws on an empty rectangle, so zero-sized buttons are skipped.
 		if(bounds.Width == 0 || bounds.Height == 0)
 		{
@@ -732,35 +737,35 @@ public class NPanelBarRenderer : NControlRenderer
 		switch(band.m_State)
 		{
 			case BandState.Expanded:
-				switch(band.m_ButtonControl.m_Info.State)
+				switch(band.m_CaptionButton.m_Info.m_OldState)
 				{
 					case InteractiveState.Default:
 					case InteractiveState.Pressed:
-						startColor = m_Palette.ColorTable.ExpandedStart.Color;
-						endColor = m_Palette.ColorTable.ExpandedEnd.Color;
+						startColor = m_Palette.m_ColorTable.m_CheckedLight.Color;
+						endColor = m_Palette.m_ColorTable.m_CheckedDark.Color;
 						break;
 					case InteractiveState.Hovered:
-						startColor = m_Palette.ColorTable.ExpandedHotStart.Color;
-						endColor = m_Palette.ColorTable.ExpandedHotEnd.Color;
+						startColor = m_Palette.m_ColorTable.m_PressedLight.Color;
+						endColor = m_Palette.m_ColorTable.m_PressedDark.Color;
 						break;
 				}
 				break;
 
 			case BandState.Collapsed:
-				switch(band.m_ButtonControl.m_Info.State)
+				switch(band.m_CaptionButton.m_Info.m_OldState)
 				{
 					case InteractiveState.Default:
-						startColor = m_Palette.ColorTable.PanelBarShadowStart.Color;
-						endColor = m_Palette.ColorTable.PanelBarShadowEnd.Color;
+						startColor = m_Palette.m_ColorTable.m_Control.Color;
+						endColor = m_Palette.m_ColorTable.m_ControlDark.Color;
 						break;
 					case InteractiveState.Hovered:
-						startColor = m_Palette.ColorTable.CollapsedHotStart.Color;
-						endColor = m_Palette.ColorTable.CollapsedHotEnd.Color;
+						startColor = m_Palette.m_ColorTable.m_HighlightLight.Color;
+						endColor = m_Palette.m_ColorTable.m_HighlightDark.Color;
 						break;
 
 					case InteractiveState.Pressed:
-						startColor = m_Palette.ColorTable.ExpandedHotStart.Color;
-						endColor = m_Palette.ColorTable.ExpandedHotEnd.Color;
+						startColor = m_Palette.m_ColorTable.m_PressedLight.Color;
+						endColor = m_Palette.m_ColorTable.m_PressedDark.Color;
 						break;
 				}
 				break;
@@ -773,12 +778,12 @@ public class NPanelBarRenderer : NControlRenderer
 
 	protected internal virtual void DrawButtonBackgroundWinDef(Graphics g, NBand band)
 	{
-		Rectangle bounds = band.m_ButtonControl.ClientRectangle;
+		Rectangle bounds = band.m_CaptionButton.ClientRectangle;
 
 		// Without themes the WinDef background is a plain fill with the control colour.
-		if(!m_Palette.ThemesEnabled)
+		if(!m_Palette.ThemeEnabled)
 		{
-			g.Clear(m_Palette.ColorTable.Control.Color);
+			g.Clear(m_Palette.ColorTable.Control);
 			return;
 		}
 
@@ -787,7 +792,7 @@ public class NPanelBarRenderer : NControlRenderer
 		switch(band.m_State)
 		{
 			case BandState.Expanded:
-				switch(band.m_ButtonControl.m_Info.State)
+				switch(band.m_CaptionButton.m_Info.m_OldState)
 				{
 					case InteractiveState.Default:
 					case InteractiveState.Pressed:
@@ -801,7 +806,7 @@ public class NPanelBarRenderer : NControlRenderer
 				break;
 
 			case BandState.Collapsed:
-				switch(band.m_ButtonControl.m_Info.State)
+				switch(band.m_CaptionButton.m_Info.m_OldState)
 				{
 					case InteractiveState.Default:
 						stateId = 1;	//PBS_NORMAL
@@ -823,7 +828,7 @@ public class NPanelBarRenderer : NControlRenderer
 
 	protected internal virtual void DrawButtonBorder(Graphics g, NBand band)
 	{
-		if(m_Palette.Appearance == Appearance.WindowsDefault)
+		if(m_Palette.Scheme == ColorScheme.WindowsDefault)
 		{
 			this.DrawButtonBorderWinDef(g, band);
 			return;
@@ -831,23 +836,23 @@ public class NPanelBarRenderer : NControlRenderer
 
 		NPanelBar panelBar = m_Parent as NPanelBar;
 
-		Rectangle bounds = band.m_ButtonControl.ClientRectangle;
+		Rectangle bounds = band.m_CaptionButton.ClientRectangle;
 		// Shrunk by one so DrawRectangle and DrawLine stay inside the client area.
 		bounds.Width -= 1;
 		bounds.Height -= 1;
 
-		BorderStyle3D border3DStyle = panelBar.m_Border.BorderStyle3D;
+		BorderStyle3D border3DStyle = panelBar.m_Border.Style;
 		if(border3DStyle == BorderStyle3D.Default)
 		{
 			border3DStyle = panelBar.DefaultBorderStyle;
 		}
 
 		BorderStyle3D buttonBorderStyle = GetButtonBorderStyle(border3DStyle, band, 
-			band.m_ButtonControl.m_Info.State);
+			band.m_CaptionButton.m_Info.m_OldState);
 
 		Color baseColor = panelBar.m_Border.BaseColor;
-		m_Pen.Color = (panelBar.m_Border.BorderColor == Color.Empty) ?
-			m_Palette.ColorTable.ControlBorder.Color : panelBar.m_Border.BorderColor;
+		m_Pen.Color = (panelBar.m_Border.m_BaseColor == Color.Empty) ?
+			m_Palette.ColorTable.ControlBorder : panelBar.m_Border.m_BaseColor;
 		BorderPart borderPart;
 
 		switch(buttonBorderStyle)
@@ -864,7 +869,7 @@ public class NPanelBarRenderer : NControlRenderer
 				}
 				else
 				{
-					borderPart = band.m_ButtonControl.GetBorderPart();
+					borderPart = band.m_CaptionButton.GetBorderParts();
 					if((borderPart &  BorderPart.Top) == BorderPart.Top)
 					{
 						g.DrawLine(m_Pen, 0, 0, bounds.Right, 0);
@@ -885,12 +890,12 @@ public class NPanelBarRenderer : NControlRenderer
 	{
 		// With themes on, the themed background already includes the button edge, so nothing more
 		// is drawn.
-		if(m_Palette.ThemesEnabled)
+		if(m_Palette.ThemeEnabled)
 		{
 			return;
 		}
 
-		Rectangle bounds = band.m_ButtonControl.ClientRectangle;
+		Rectangle bounds = band.m_CaptionButton.ClientRectangle;
 		Border3DStyle buttonBorderStyle = Border3DStyle.Flat;
 		switch(band.m_State)
 		{
@@ -899,7 +904,7 @@ public class NPanelBarRenderer : NControlRenderer
 				break;
 
 			case BandState.Collapsed:
-				switch(band.m_ButtonControl.m_Info.State)
+				switch(band.m_CaptionButton.m_Info.m_OldState)
 				{
 					case InteractiveState.Default:
 					case InteractiveState.Hovered:
@@ -918,27 +923,27 @@ public class NPanelBarRenderer : NControlRenderer
 	protected internal virtual void DrawButtonText(Graphics g, NBand band)
 	{
 		Rectangle bounds = GetButtonTextRect(band);
-		switch(band.m_ButtonControl.m_Info.State)
+		switch(band.m_CaptionButton.m_Info.m_OldState)
 		{
 			case InteractiveState.Default:
-				m_Brush.Color = m_Palette.ColorTable.ControlText.Color;
+				m_Brush.Color = m_Palette.ColorTable.ControlText;
 				break;
 			case InteractiveState.Hovered:
 			case InteractiveState.Pressed:
 				// The Windows default appearance keeps the normal text colour on hover and press.
-				m_Brush.Color = m_Palette.Appearance == Appearance.WindowsDefault ?
-					m_Palette.ColorTable.ControlText.Color :
-					m_Palette.ColorTable.PanelBarTextHot.Color;
+				m_Brush.Color = m_Palette.Scheme == ColorScheme.WindowsDefault ?
+					m_Palette.ColorTable.ControlText :
+					m_Palette.m_ColorTable.m_HighlightText.Color;
 				break;
 		}
 		   
 		g.DrawString(
-			band.m_ButtonControl.Text, band.Font, m_Brush, bounds, m_StringFormat);
+			band.m_CaptionButton.Text, band.Font, m_Brush, bounds, m_StringFormat);
 	}
 
 	protected internal virtual void DrawButtonImage(Graphics g, NBand band)
 	{
-		Image bandImage = band.m_ButtonControl.m_Info.GetImage();
+		Image bandImage = band.m_CaptionButton.m_Info.GetImage();
 		if(bandImage == null)
 		{
 			return;
@@ -951,10 +956,10 @@ public class NPanelBarRenderer : NControlRenderer
 
 	protected internal virtual Rectangle GetButtonTextRect(NBand band)
 	{
-		Rectangle bounds = band.m_ButtonControl.ClientRectangle;
+		Rectangle bounds = band.m_CaptionButton.ClientRectangle;
 
-		Size imageSize = band.m_ButtonControl.m_Info.ImageSize;
-		Size textSize = band.m_ButtonControl.m_Info.TextSize;
+		Size imageSize = band.m_CaptionButton.m_Info.ImageSize;
+		Size textSize = band.m_CaptionButton.m_Info.m_Dimension;
 		Size combinedSize = GetCombinedSize(band);
 		// i is the space taken by the image and its gap before the text. Example: button 200 wide,
 		// text 60, image 16 gives combined 80 and i 20; centered text starts at (200-80)/2+20 =
@@ -962,7 +967,7 @@ public class NPanelBarRenderer : NControlRenderer
 		int i = combinedSize.Width - textSize.Width;
 
 		int x = 0, y = 0;
-		switch(band.ButtonImageAlign)
+		switch(band.TextAlign)
 		{
 			case HorizontalAlignment.Center:
 				x = (bounds.Width - combinedSize.Width) / 2 + i;
@@ -982,16 +987,16 @@ public class NPanelBarRenderer : NControlRenderer
 
 	protected internal virtual Rectangle GetButtonImageRect(NBand band)
 	{
-		Rectangle bounds = band.m_ButtonControl.ClientRectangle;
+		Rectangle bounds = band.m_CaptionButton.ClientRectangle;
 
-		Size imageSize = band.m_ButtonControl.m_Info.ImageSize;
+		Size imageSize = band.m_CaptionButton.m_Info.ImageSize;
 		Size combinedSize = GetCombinedSize(band);
 
 		int x = 0;
 		// The image is centered vertically. Example: button 24 high and image 16 high gives y = 4.
 		int y = (bounds.Height - imageSize.Height) / 2;
 			
-		switch(band.ButtonImageAlign)
+		switch(band.TextAlign)
 		{
 			case HorizontalAlignment.Left:
 				x = 4;
@@ -1098,11 +1103,11 @@ public class NPanelBarRenderer : NControlRenderer
 
 	protected internal virtual Size GetCombinedSize(NBand band)
 	{
-		Image activeImage = band.m_ButtonControl.m_Info.GetImage();
+		Image activeImage = band.m_CaptionButton.m_Info.GetImage();
 		// ImageSize is counted only when an image is actually present, so a stale size never
 		// shifts the text.
-		Size imageSize = (activeImage == null) ? Size.Empty : band.m_ButtonControl.m_Info.ImageSize;
-		Size textSize = band.m_ButtonControl.m_Info.TextSize;
+		Size imageSize = (activeImage == null) ? Size.Empty : band.m_CaptionButton.m_Info.ImageSize;
+		Size textSize = band.m_CaptionButton.m_Info.m_Dimension;
 		textSize.Width += imageSize.Width;
 		if(activeImage != null)
 		{

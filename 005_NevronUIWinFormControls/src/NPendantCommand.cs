@@ -27,12 +27,12 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The pendant has no arrow, stays disabled as a command and is excluded from
 			// customization; it only opens its own menu.
-			m_CommandInfo.m_ArrowStyle = ShowArrowStyle.Never;
-			m_Kind = CommandKind.Pendant;
-			m_CommandInfo.m_bAutoClose = false;
-			m_CommandInfo.m_bEnabled = false;
+			m_Properties.m_ShowArrow = ShowArrowStyle.Never;
+			m_Kind = LoadType.Pendant;
+			m_Properties.m_bAutoClose = false;
+			m_Properties.m_bSelectable = false;
 			m_bSystemCommand = true;
-			m_bNoCustomize = true;
+			m_Properties.m_bCustomizable = false;
 			m_Path = new GraphicsPath();
 			Init();
         }
@@ -59,7 +59,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         protected internal override void OnPaint(Graphics g)
         {
-            m_Parent.m_Renderer.DrawPendant(g, this);
+            m_Parent.m_Renderer.DrawChevron(g, this);
         }
 
         /// <summary>
@@ -75,7 +75,7 @@ namespace Nevron.UI.WinForm.Controls
             {
                 // Customize is only active when a manager exists and allows customization; with no
                 // manager it keeps its previous state.
-                m_CustomizeCommand.m_bActive = m_Parent.m_Manager.m_bAllowCustomize;
+                m_CustomizeCommand.m_bEnabled = m_Parent.m_Manager.m_bAllowCustomize;
             }
 
             base.ShowMenu(animate);
@@ -137,7 +137,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         protected internal override void SetLocation(Point pt)
         {
-            m_Info.m_Bounds = GetBounds();
+            m_VisualState.m_Bounds = GetBounds();
         }
 
         #endregion
@@ -157,7 +157,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         internal void Update_Horizontal()
         {
-            ArrayList commands = m_Parent.m_Commands.GetCommands(CommandKind.Default, true);
+            ArrayList commands = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
             int i_CommandCount = commands.Count;
             m_bHasOverflow = false;
@@ -167,26 +167,26 @@ namespace Nevron.UI.WinForm.Controls
             int i_X = 1;
 
             if (m_Parent.m_bShowGripper)
-                i_X += m_Parent.m_GripperSize;
+                i_X += NCommandConstants.GRIPPER_SIZE;
 
 
             for (int i = 0; i < i_CommandCount; i++)
             {
                 command = commands[i] as NCommand;
 
-                if (command.m_Info.m_bSeparated == false || command.m_CommandInfo.m_bVisible == false)
+                if (command.m_Properties.m_bCustomizable == false || command.m_Properties.m_bVisible == false)
                     continue;
 
-                bounds = command.m_Info.m_Bounds;
+                bounds = command.m_VisualState.m_Bounds;
 
                 // A separator before a command takes 6 pixels, even when that command then
                 // overflows.
-                if (command.m_CommandInfo.m_bSeparator)
+                if (command.m_Properties.m_bBeginGroup)
                     i_X += 6;
 
-                if ((i_X + bounds.Width > m_Parent.Width - m_Info.m_Bounds.Width - 2))
+                if ((i_X + bounds.Width > m_Parent.Width - m_VisualState.m_Bounds.Width - 2))
                 {
-                    command.m_Info.m_bHiddenOverflow = true;
+                    command.m_VisualState.m_bHiddenOverflow = true;
                     command.SetVisibility(false, false);
                     m_bHasOverflow = true;
                     // The loop goes on after an overflow instead of stopping, so a later, narrower
@@ -194,11 +194,11 @@ namespace Nevron.UI.WinForm.Controls
                     continue;
                 }
 
-                command.m_Info.m_bHiddenOverflow = false;
-                command.SetVisibility(command.m_CommandInfo.m_bVisible, false);
+                command.m_VisualState.m_bHiddenOverflow = false;
+                command.SetVisibility(command.m_Properties.m_bVisible, false);
 
                 // Only commands that are really shown advance the position.
-                if (command.m_Info.m_bShown)
+                if (command.m_VisualState.m_bVisible)
                     i_X += bounds.Width;
             }
         }
@@ -209,7 +209,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         internal void Update_Vertical()
         {
-            ArrayList commands = m_Parent.m_Commands.GetCommands(CommandKind.Default, true);
+            ArrayList commands = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
             int i_CommandCount = commands.Count;
             m_bHasOverflow = false;
@@ -219,33 +219,33 @@ namespace Nevron.UI.WinForm.Controls
             int i_Y = 1;
 
             if (m_Parent.m_bShowGripper)
-                i_Y += m_Parent.m_GripperSize;
+                i_Y += NCommandConstants.GRIPPER_SIZE;
 
 
             for (int i = 0; i < i_CommandCount; i++)
             {
                 command = commands[i] as NCommand;
 
-                if (command.m_Info.m_bSeparated == false || command.m_CommandInfo.m_bVisible == false)
+                if (command.m_Properties.m_bCustomizable == false || command.m_Properties.m_bVisible == false)
                     continue;
 
-                bounds = command.m_Info.m_Bounds;
+                bounds = command.m_VisualState.m_Bounds;
 
-                if (command.m_CommandInfo.m_bSeparator)
+                if (command.m_Properties.m_bBeginGroup)
                     i_Y += 6;
 
-                if ((i_Y + bounds.Height > m_Parent.Height - m_Info.m_Bounds.Height - 2))
+                if ((i_Y + bounds.Height > m_Parent.Height - m_VisualState.m_Bounds.Height - 2))
                 {
-                    command.m_Info.m_bHiddenOverflow = true;
+                    command.m_VisualState.m_bHiddenOverflow = true;
                     command.SetVisibility(false, false);
                     m_bHasOverflow = true;
                     continue;
                 }
 
-                command.m_Info.m_bHiddenOverflow = false;
-                command.SetVisibility(command.m_CommandInfo.m_bVisible, false);
+                command.m_VisualState.m_bHiddenOverflow = false;
+                command.SetVisibility(command.m_Properties.m_bVisible, false);
 
-                if (command.m_Info.m_bShown)
+                if (command.m_VisualState.m_bVisible)
                     i_Y += bounds.Height;
             }
         }
@@ -256,7 +256,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         internal void Update()
         {
-            if (m_Parent.m_bLayoutSuspended)
+            if (m_Parent.m_nSuspendCount != 0)
                 return;
 
             switch (m_Parent.m_CommandLayout)
@@ -271,7 +271,7 @@ namespace Nevron.UI.WinForm.Controls
             }
 
             // Bounds must be set before UpdatePath, because the outline is built from
-            // m_Info.m_Bounds.
+            // m_VisualState.m_Bounds.
             SetLocation(Point.Empty);
             UpdatePath();
         }
@@ -283,20 +283,19 @@ namespace Nevron.UI.WinForm.Controls
         internal void Init()
         {
             m_AddRemoveCommand = new NCommand();
-            m_AddRemoveCommand.m_CommandInfo.m_sText = "&Add/Remove Commands";
-            m_AddRemoveCommand.m_CommandInfo.m_Behaviour.m_bStayOpen = true;
-            m_AddRemoveCommand.m_CommandInfo.m_bAutoClose = false;
+            m_AddRemoveCommand.m_Properties.m_sText = "&Add/Remove Commands";
+            m_AddRemoveCommand.m_Properties.m_bAutoClose = false;
             m_Commands.Add(m_AddRemoveCommand);
 
             m_HiddenCommand = new NCommand();
-            m_HiddenCommand.m_CommandInfo.m_sText = "&Hidden Commands";
-            m_HiddenCommand.m_CommandInfo.m_bAutoClose = false;
+            m_HiddenCommand.m_Properties.m_sText = "&Hidden Commands";
+            m_HiddenCommand.m_Properties.m_bAutoClose = false;
             m_Commands.Add(m_HiddenCommand);
 
             m_CustomizeCommand = new NCommand();
-            m_CustomizeCommand.m_CommandInfo.m_sText = "&Customize...";
-            m_CustomizeCommand.m_CommandInfo.m_bSeparator = true;
-            m_CustomizeCommand.m_CommandInfo.m_bAutoClose = false;
+            m_CustomizeCommand.m_Properties.m_sText = "&Customize...";
+            m_CustomizeCommand.m_Properties.m_bBeginGroup = true;
+            m_CustomizeCommand.m_Properties.m_bAutoClose = false;
             m_CustomizeCommand.Click += new CommandEventHandler(OnCustomize);
             m_Commands.Add(m_CustomizeCommand);
         }
@@ -307,7 +306,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         internal void Update_Context()
         {
-            ArrayList commands = m_Parent.m_Commands.GetCommands(CommandKind.Default, true);
+            ArrayList commands = m_Parent.m_Commands.GetCommands(LoadType.Default, true);
 
             int i_CommandCount = commands.Count;
 
@@ -317,28 +316,27 @@ namespace Nevron.UI.WinForm.Controls
             {
                 command = commands[i] as NCommand;
 
-                if (command.m_Info.m_bSeparated == false)
+                if (command.m_Properties.m_bCustomizable == false)
                     continue;
 
-                copy = new NCommand(command.m_CommandInfo);
+                copy = new NCommand(command.m_Properties);
 
-                copy.m_CommandInfo.m_bVisible = true;
-                copy.m_CommandInfo.m_sText = copy.m_CommandInfo.m_sText.Replace("&", "");
+                copy.m_Properties.m_bVisible = true;
+                copy.m_Properties.m_sText = copy.m_Properties.m_sText.Replace("&", "");
                 // The copy's own visibility flag records whether the source is currently visible;
                 // it drives the toggle.
-                copy.m_bVisible = command.m_CommandInfo.m_bVisible;
+                copy.m_bChecked = command.m_Properties.m_bVisible;
 
-                copy.m_CommandInfo.m_LinkedCommand = command;
-                copy.m_CommandInfo.m_Style = CommandStyle.ImageAndText;
-                copy.m_CommandInfo.m_DropDownStyle = DropDownBehaviour.NeverDropDown;
+                copy.m_Properties.m_Source = command;
+                copy.m_Properties.m_Style = CommandStyle.ImageAndText;
+                copy.m_Properties.m_DropDownBehaviour = DropDownBehaviour.NeverDropDown;
 
-                copy.m_CommandInfo.m_bUntitle = true;
-                copy.m_CommandInfo.m_bAutoClose = false;
+                copy.m_Properties.m_bAutoClose = false;
 
-                copy.m_CommandInfo.m_ArrowStyle = ShowArrowStyle.Default;
+                copy.m_Properties.m_ShowArrow = ShowArrowStyle.Default;
 
-                copy.m_Info.m_DefaultStyle = CommandStyle.ImageAndText;
-                copy.m_CommandInfo.m_bCustomizable = false;
+                copy.m_VisualState.m_Style = CommandStyle.ImageAndText;
+                copy.m_Properties.m_bCustomizable = false;
 
                 copy.Click += new CommandEventHandler(OnToggleVisibility);
 
@@ -347,8 +345,8 @@ namespace Nevron.UI.WinForm.Controls
             if (m_Parent.m_bAllowReset)
             {
                 copy = new NCommand();
-                copy.m_CommandInfo.m_bSeparator = true;
-                copy.m_CommandInfo.m_sText = "&Reset Toolbar";
+                copy.m_Properties.m_bBeginGroup = true;
+                copy.m_Properties.m_sText = "&Reset Toolbar";
                 copy.Click += new CommandEventHandler(OnReset);
                 m_AddRemoveCommand.m_Commands.Add(copy);
             }
@@ -391,15 +389,15 @@ namespace Nevron.UI.WinForm.Controls
                 command = commands[i] as NCommand;
 
                 copy = command.CloneForPendant(command);
-                copy.m_CommandInfo.m_Style = CommandStyle.ImageAndText;
-                copy.m_Info.m_DefaultStyle = CommandStyle.ImageAndText;
+                copy.m_Properties.m_Style = CommandStyle.ImageAndText;
+                copy.m_VisualState.m_Style = CommandStyle.ImageAndText;
                 copy.m_bDraggable = false;
                 // The index of each copy is its position in the hidden list.
-                copy.m_Info.m_Index = m_HiddenCommand.m_Commands.Add(copy);
+                m_HiddenCommand.m_Commands.Add(copy);
             }
 
             // An empty hidden list deactivates the Hidden Commands entry.
-            m_HiddenCommand.m_bActive = m_HiddenCommand.m_Commands.Count > 0;
+            m_HiddenCommand.m_bEnabled = m_HiddenCommand.m_Commands.Count > 0;
         }
 
         #endregion
@@ -415,10 +413,10 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0; i < i_Count; i++)
 			{
 				command = commands[i] as NCommand;	
-				command.m_Info.m_bHiddenOverflow = false;	
+				command.m_VisualState.m_bHiddenOverflow = false;	
 			}
 
-            m_CommandInfo.m_sText = "6";
+            m_Properties.m_sText = "6";
         }
 
 		// Rebuilds the list of hidden items
@@ -433,7 +431,7 @@ namespace Nevron.UI.WinForm.Controls
             m_HiddenCommand.m_Commands.Clear();
            
             UpdateHiddenCommands();
-            m_HiddenCommand.m_Parent.Invalidate(m_HiddenCommand.m_Info.m_Bounds);
+            m_HiddenCommand.m_Parent.Invalidate(m_HiddenCommand.m_VisualState.m_Bounds);
         }
 
         internal void CleanOuterContainer()
@@ -445,10 +443,10 @@ namespace Nevron.UI.WinForm.Controls
             for (int i = 0; i < i_Count; i++)
             {
                 command = m_Parent.m_Commands[i];
-                command.m_Info.m_bHiddenOverflow = false;
+                command.m_VisualState.m_bHiddenOverflow = false;
             }
 
-            m_HiddenCommand.m_bActive = false;
+            m_HiddenCommand.m_bEnabled = false;
         }
         
 		// Returns the Bounds of the Corner
@@ -472,13 +470,13 @@ namespace Nevron.UI.WinForm.Controls
                     return new Rectangle(0, clientRect.Height - 12, clientRect.Width, 12);
 
                 case DockStyle.None:
-                    int i_Width = m_Parent.m_CaptionHeight - 1;
+                    int i_Width = m_Parent.m_iCaptionHeight - 1;
                     int i_X = clientRect.Width - i_Width;
 
-                    NCommand caption = m_Parent.m_Commands[CommandKind.Caption];
+                    NCommand caption = m_Parent.m_Commands[LoadType.Caption];
 
                     if (caption != null)
-                        i_X -= caption.m_Info.m_Bounds.Width;
+                        i_X -= caption.m_VisualState.m_Bounds.Width;
                     else
                         i_X -= 1;
 
@@ -495,6 +493,19 @@ namespace Nevron.UI.WinForm.Controls
             NDockingToolbar dt = m_Parent as NDockingToolbar;
     		
     		return (dt.m_DockStyle == DockStyle.None);
+        }
+		// A floating toolbar draws the pendant as a simple drop-down button in its caption
+        internal bool IsSimple()
+        {
+            return IsFloating();
+        }
+		// Whether some commands did not fit and are listed in the pendant's menu
+        internal bool HasHiddenCommands
+        {
+            get
+            {
+                return m_bHasOverflow;
+            }
         }
 		// Checks if the Parent control is Vertical
         internal bool IsVertical()
@@ -516,7 +527,7 @@ namespace Nevron.UI.WinForm.Controls
 
             try
             {
-                Rectangle rect = m_Info.m_Bounds;
+                Rectangle rect = m_VisualState.m_Bounds;
 
                 bool vertical = IsVertical();
 
@@ -559,7 +570,7 @@ namespace Nevron.UI.WinForm.Controls
 
         private void OnLinkedClick(object sender, CommandEventArgs e)
         {
-            NCommand command = e.Command.m_CommandInfo.m_LinkedCommand as NCommand;
+            NCommand command = e.Command.m_Properties.m_Source as NCommand;
 
             command.PerformClick();
         }
@@ -572,22 +583,22 @@ namespace Nevron.UI.WinForm.Controls
         private void OnToggleVisibility(object sender, CommandEventArgs e)
         {
             NCommand copy = e.Command;
-            NCommand command = copy.m_CommandInfo.m_LinkedCommand as NCommand;
+            NCommand command = copy.m_Properties.m_Source as NCommand;
             
             if (command == null)
                 return;
             
             copy.Checked = !copy.Checked;
 
-            if (copy.m_bVisible)
-                command.m_CommandInfo.m_bVisible = true;
+            if (copy.m_bChecked)
+                command.m_Properties.m_bVisible = true;
             else
             {
-                command.m_CommandInfo.m_bVisible = false;
-                command.m_Info.m_bHiddenOverflow = false;
+                command.m_Properties.m_bVisible = false;
+                command.m_VisualState.m_bHiddenOverflow = false;
             }
 
-            command.SetVisibility(command.m_CommandInfo.m_bVisible, true);
+            command.SetVisibility(command.m_Properties.m_bVisible, true);
 
             m_Parent.UpdateCommands(true, true);
             OuterContainerHide();

@@ -29,5 +29,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// must keep the three consistent.
 		/// </summary>
 		public Size Difference;
+
+		public NResizeInfo(Size oldSize, Size newSize)
+		{
+			OldSize = oldSize;
+			NewSize = newSize;
+			Difference = new Size(newSize.Width - oldSize.Width, newSize.Height - oldSize.Height);
+			WidthSizeHint = Difference.Width > 0 ? SizeHint.Increase : (Difference.Width < 0 ? SizeHint.Decrease : SizeHint.None);
+			HeightSizeHint = Difference.Height > 0 ? SizeHint.Increase : (Difference.Height < 0 ? SizeHint.Decrease : SizeHint.None);
+		}
 	}
 }

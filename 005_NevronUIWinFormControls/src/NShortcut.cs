@@ -148,7 +148,8 @@ namespace Nevron.UI.WinForm.Controls
 
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			// Equal shortcuts must hash alike.
+			return (int)m_Key ^ (int)m_Modifier;
 		}
 		#endregion
 

@@ -60,12 +60,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		private void OnRemoveButtonClick(object sender, System.EventArgs e)
 		{
-			if(!(m_AssignedTo.Tag is NShortcut))
+			if(!(m_AssignedTo.Tag is INShortcutProvider))
 				return;
 
 			// The Tag holds the conflicting provider, so this clears that provider's binding in
 			// place.
-			NShortcut shortcut = m_AssignedTo.Tag as NShortcut;
+			NShortcut shortcut = (m_AssignedTo.Tag as INShortcutProvider).Shortcut;
 			shortcut.m_Key = Keys.None;
 			shortcut.m_Modifier = Keys.None;
 
@@ -109,6 +109,14 @@ namespace Nevron.UI.WinForm.Controls
 
 		private void m_AssignedTo_TextChanged(object sender, System.EventArgs e)
 		{
+		}
+
+		/// <summary>
+		/// OK in the hosting dialog assigns the typed combination, as the Assign button does.
+		/// </summary>
+		public override void OnEditCommited()
+		{
+			OnAssignButtonClick(null, EventArgs.Empty);
 		}
 		#endregion
 

@@ -30,11 +30,19 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized()]internal bool			m_bCloseHovered;
 		[NonSerialized()]internal bool			m_bClosePressed;
 		[NonSerialized()]internal int			m_iIndex;
+		[NonSerialized()]internal bool			m_bFirst;
+		[NonSerialized()]internal bool			m_bLast;
+		[NonSerialized()]internal bool			m_bPrevSelected;
+		[NonSerialized()]internal bool			m_bNextSelected;
+		[NonSerialized()]internal bool			m_bSelectable;
+		[NonSerialized()]internal bool			m_bOwnerDraw;
+		[NonSerialized()]internal bool			m_bSeparator;
 		
 		// Content
 		internal int			m_iImageIndex;
 		internal string			m_sText;
 		internal string			m_sPropertyBag;
+		internal string			m_sToolTipText;
 
 		// Layout
 		[NonSerialized()]internal Size			m_TextSize;
@@ -176,6 +184,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// State
 			m_bVisible	= true;
+			m_bSelectable	= true;
 			m_TextSize	= Size.Empty;
 
 			// Layout

@@ -16,7 +16,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	[ToolboxBitmap(typeof(Controls.NTabControl), "Resources.ToolboxBitmaps.NTabControl.bmp")]
 	[Designer(typeof(NTabControlDesigner))]
-	[LicenseProvider(typeof(NUILicenseProviderImpl))]
+	[LicenseProvider(typeof(NUILicenseProvider))]
 	[DefaultProperty("TabPages")]
 	[DefaultEvent("SelectedTabChanged")]
 	public class NTabControl : System.Windows.Forms.UserControl, INRendererProvider, INPaletteProvider, INImageListProvider, INUpdateable
@@ -33,7 +33,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// Private Members
 		/// The actual tab control that displays the tabs
 		/// </summary>
-		internal NTabStripHost			m_TabStripHost;
+		internal lIIIII1l			m_TabStripHost;
 
 		/// <summary>
 		/// Private members
@@ -65,7 +65,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The strip host must exist before Init, because Init sizes and positions it; the page
 			// collection is only created afterwards, so LayoutTabStrip treats a null collection as
 			// having no pages.
-			m_TabStripHost			= new NTabStripHost(this);
+			m_TabStripHost			= new lIIIII1l(this);
 			m_TabStripHost.m_TabStrip.SelectedTabChanged += new EventHandler(OnTabStripSelectedTabChanged);
 
 			Init();
@@ -207,7 +207,7 @@ namespace Nevron.UI.WinForm.Controls
 			Control ctrl			= e.Control;
 
 			// return if it is the tab strip host itself
-			if (ctrl is NTabStripHost)
+			if (ctrl is lIIIII1l)
 			{
 				// bye _
 				return;
@@ -394,7 +394,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
 		{
 			//apply the limitations
-			int th					= this.m_TabStripHost.m_TabStrip.m_TabHeight;
+			int th					= this.m_TabStripHost.m_TabStrip.m_iTabHeight;
 
 			// Neither side may shrink below the tab height plus 20 pixels; with the default tab
 			// height of 20 the control is at least 40 by 40.
@@ -434,7 +434,7 @@ namespace Nevron.UI.WinForm.Controls
 				// The new renderer takes a copy of the current palette values and the inheritance
 				// setting, so swapping renderers does not change the colours.
 				value.m_Palette.Copy(this.m_Renderer.m_Palette);				
-				value.m_Palette.m_PaletteInheritance	= this.m_Renderer.m_Palette.m_PaletteInheritance;
+				value.m_Palette.m_Inheritance	= this.m_Renderer.m_Palette.m_Inheritance;
 				
 				m_Renderer				= value as NTabControlRenderer;
 				m_Renderer.m_Parent		= this;
@@ -453,12 +453,12 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return this.Palette.m_PaletteInheritance;
+				return this.Palette.m_Inheritance;
 			}
 
 			set
 			{
-				this.Palette.m_PaletteInheritance		= value;
+				this.Palette.m_Inheritance		= value;
 			}
 		}
 
@@ -485,7 +485,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				// The inheritance setting stays with the control; the assigned palette is given
 				// the current value instead of keeping its own.
-				value.m_PaletteInheritance	= this.m_Renderer.m_Palette.m_PaletteInheritance;
+				value.m_Inheritance	= this.m_Renderer.m_Palette.m_Inheritance;
 
 				m_Renderer.m_Palette	= value;
 				
@@ -548,9 +548,9 @@ namespace Nevron.UI.WinForm.Controls
             NUISystem.CopyControlValues(source, this);
 
 			m_TabStripHost.m_TabStrip.m_TextOrientation		= source.TextOrientation;
-			m_TabStripHost.m_bHasArrows						= source.HasArrows;
-			m_TabStripHost.m_bHasClose						= source.HasClose;
-			m_TabStripHost.m_TabStrip.m_TabCurveWidth		= source.TabCurveWidth;
+			m_TabStripHost.m_ShowScrollButtons						= source.HasArrows;
+			m_TabStripHost.m_ShowCloseButton						= source.HasClose;
+			m_TabStripHost.m_TabStrip.m_iTabCurveWidth		= source.TabCurveWidth;
 			m_TabStripHost.m_TabStrip.m_bShowToolTips		= source.ShowToolTips;
 			m_TabStripHost.m_TabStrip.m_bAllowTabReorder	= source.AllowTabReorder;
 			m_TabStripHost.m_TabStrip.m_bHotTrack			= source.HotTrack;
@@ -604,11 +604,11 @@ namespace Nevron.UI.WinForm.Controls
 				NControlHelper.BeginUpdate(this);
 			}
 
-			NTabPage page			= tab.m_Owner as NTabPage;
+			NTabPage page			= tab.m_Param as NTabPage;
 
 			if (page != null)
 			{
-				m_TabPages.ActivatePage(page);
+				m_TabPages.HideAllExcept(page);
 				page.Visible		= true;			
 			}
 
@@ -655,7 +655,7 @@ namespace Nevron.UI.WinForm.Controls
 				NControlHelper.BeginUpdate(this);
 			}
 			
-			bool	xp				= m_Renderer.m_Palette.m_ColorScheme == XPColorScheme.Default && !m_Renderer.m_Palette.m_bXPTheme;
+			bool	xp				= m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault && !m_Renderer.m_Palette.m_ThemeEnabled;
 			// The plain default scheme without an XP theme uses a 2-pixel border, and every other
 			// scheme uses 1.
 			int		borderWidth		= xp ? 2 : 1;
@@ -753,7 +753,7 @@ namespace Nevron.UI.WinForm.Controls
 			//apply new back color
 			UpdateTabStripBackColor();
 
-			bool	xp						= m_Renderer.m_Palette.m_ColorScheme == XPColorScheme.Default && !m_Renderer.m_Palette.m_bXPTheme;
+			bool	xp						= m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault && !m_Renderer.m_Palette.m_ThemeEnabled;
 			bool	multiDoc				= (this.m_TabStripHost.m_TabStrip.m_TabStyle == TabStyle.MultiDocument);
 			// The strip is inset by the border width only in multi-document style; in the other
 			// styles it starts at the control's edge.
@@ -828,7 +828,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 			}
 			
-			m_TabStripHost.UpdateButtons();
+			m_TabStripHost.UpdateLayout();
 		}
 
 		internal void UpdateTabStripBackColor()
@@ -910,8 +910,8 @@ namespace Nevron.UI.WinForm.Controls
 				return rect;
 			}
 			
-			bool	xp			= pal.m_ColorScheme == XPColorScheme.Default && pal.m_bXPTheme;
-			bool	hasBorder	= pal.m_ColorScheme == XPColorScheme.Default && !pal.m_bXPTheme;
+			bool	xp			= pal.m_Scheme == ColorScheme.WindowsDefault && pal.m_ThemeEnabled;
+			bool	hasBorder	= pal.m_Scheme == ColorScheme.WindowsDefault && !pal.m_ThemeEnabled;
 			int		borderWidth	= xp ? m_BorderWidth : m_BorderWidth;
 
 			switch (m_TabStripHost.m_TabStrip.m_TabAlign)
@@ -967,7 +967,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void DetachTabPage(NTabPage page)
 		{
-			m_TabPages.RemoveTabPage(page);
+			m_TabPages.RemoveSilently(page);
 
 			// Get the tab of the removed page
 			NTab tab				= page.m_Tab;
@@ -990,13 +990,13 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The page is added to the collection before its tab is created, and the tab is added
 			// to the strip only after UpdateTab has copied the page's values onto it.
-			m_TabPages.AddTabPage(page);
+			m_TabPages.Add(page);
 
 			//create a tab
 			NTab tab = new Nevron.UI.WinForm.Controls.NTab(page);
 			page.m_Tab					= tab;
 			
-			page.UpdateTab();
+			page.SyncTab();
 		
 			m_TabStripHost.m_TabStrip.m_Tabs.Add(tab);
 			
@@ -1117,27 +1117,27 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_TabStripHost.m_bHasArrows;
+				return m_TabStripHost.m_ShowScrollButtons;
 			}
 
 			set
 			{
-				if (value == m_TabStripHost.m_bHasArrows)
+				if (value == m_TabStripHost.m_ShowScrollButtons)
 				{
 					return;
 				}
 
-				m_TabStripHost.m_bHasArrows		= value;
+				m_TabStripHost.m_ShowScrollButtons		= value;
 
 				// Switching the arrows or close button off also removes those buttons from the
-				// panel; switching them on leaves it to UpdateButtons to add them.
+				// panel; switching them on lets UpdateLayout add them again.
 				if (!value)
 				{
 					m_TabStripHost.m_ButtonPanel.Controls.Remove(m_TabStripHost.m_ScrollLeftButton);
 					m_TabStripHost.m_ButtonPanel.Controls.Remove(m_TabStripHost.m_ScrollRightButton);
 				}
 				
-				m_TabStripHost.UpdateButtons();
+				m_TabStripHost.UpdateLayout();
 			}
 		}
 
@@ -1154,24 +1154,24 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_TabStripHost.m_bHasClose;
+				return m_TabStripHost.m_ShowCloseButton;
 			}
 
 			set
 			{
-				if (value == m_TabStripHost.m_bHasClose)
+				if (value == m_TabStripHost.m_ShowCloseButton)
 				{
 					return;
 				}
 
-				m_TabStripHost.m_bHasClose	= value;
+				m_TabStripHost.m_ShowCloseButton	= value;
 
 				if (!value)
 				{
 					m_TabStripHost.m_ButtonPanel.Controls.Remove(m_TabStripHost.m_CloseButton);
 				}
 				
-				m_TabStripHost.UpdateButtons();
+				m_TabStripHost.UpdateLayout();
 			}
 		}
 
@@ -1188,7 +1188,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_TabStripHost.m_TabStrip.m_TabHeight;
+				return m_TabStripHost.m_TabStrip.m_iTabHeight;
 			}
 		}
 
@@ -1204,16 +1204,16 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_TabStripHost.m_TabStrip.m_TabCurveWidth;
+				return m_TabStripHost.m_TabStrip.m_iTabCurveWidth;
 			}
 			set
 			{
-				if (value == m_TabStripHost.m_TabStrip.m_TabCurveWidth)
+				if (value == m_TabStripHost.m_TabStrip.m_iTabCurveWidth)
 				{
 					return;
 				}
 				
-				m_TabStripHost.m_TabStrip.m_TabCurveWidth	= value;
+				m_TabStripHost.m_TabStrip.m_iTabCurveWidth	= value;
 
 				// The strip is only re-measured when it has tabs, but it is always repainted.
 				if (m_TabStripHost.m_TabStrip.m_Tabs.Count > 0)
@@ -1286,7 +1286,7 @@ namespace Nevron.UI.WinForm.Controls
 					return null;
 				}
 
-				return tab.m_Owner as NTabPage;
+				return tab.m_Param as NTabPage;
 			}
 			set
 			{

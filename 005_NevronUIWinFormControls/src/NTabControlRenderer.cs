@@ -11,20 +11,20 @@ public class NTabControlRenderer : NTabStripRenderer
 	protected internal override void DrawParentBorder(System.Drawing.Graphics g)
 	{
 		NTabControl tab = (NTabControl)m_Parent;
-		System.Drawing.Rectangle rect = tab.ParentBorderRect;
+		System.Drawing.Rectangle rect = tab.GetBorderRectangle();
 		// Clip to the client area so a border rectangle that reaches past the control is cut off
 		// at its edges.
 		g.SetClip(tab.ClientRectangle);
 		
-		if(m_Palette.CurrentTheme == ETheme.Xp)
+		if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 		{
-			if(!m_Palette.Runs1In1)
+			if(!m_Palette.m_ThemeEnabled)
 			{
-				NUIRenderer.DrawBorder3D(g, rect, BorderStyle3D.Raised, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_TopWindowBorder.Color);
+				NUIRenderer.DrawBorder3D(g, rect, BorderStyle3D.Raised, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 			}
 			else
 			{
-				m_Pen.Color = m_Palette.m_ColorTable.m_TopWindowBorder.Color;
+				m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
 				g.DrawRectangle(m_Pen, rect);
 			}
 		}
@@ -32,7 +32,7 @@ public class NTabControlRenderer : NTabStripRenderer
 		{
 			BorderStyle3D style = BorderStyle3D.Flat;
 			// Any 3D style other than Light3D keeps the flat border set above.
-			switch(m_Palette.s3DStyle)
+			switch(m_Palette.m_Style3D)
 			{
 				case Style3D.Flat:
 					style = BorderStyle3D.Flat;
@@ -44,24 +44,24 @@ public class NTabControlRenderer : NTabStripRenderer
 					break;
 			}
 
-			NUIRenderer.DrawBorder3D(g, rect, style, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_TopWindowBorder.Color);
+			NUIRenderer.DrawBorder3D(g, rect, style, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 		}
 	}
 	public System.Drawing.Rectangle ParentBorderRect
 	{
 		get
 		{
-			return ((NTabControl)m_Parent).ParentBorderRect;
+			return ((NTabControl)m_Parent).GetBorderRectangle();
 		}
 	}
-	internal void DrawDecrementButton(TabScrollButton btn, System.Drawing.Graphics g)
+	internal void DrawDecrementButton(NTabStripButton btn, System.Drawing.Graphics g)
 	{
 		// A disabled button gets no background or frame, only its dimmed arrow.
-		if(btn.m_Info.State == InteractiveState.Disabled)
+		if(!btn.Enabled)
 			return;
 
 		System.Drawing.Rectangle rc = btn.ClientRectangle;
-		if(m_Palette.CurrentTheme == ETheme.Xp && m_Palette.Runs1In1)
+		if(m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled)
 		{
 			int iState = 1;
 			int uiType = 0;
@@ -70,7 +70,7 @@ public class NTabControlRenderer : NTabStripRenderer
 			rc.Width -= 1;
 			rc.Height -= 1;
             
-			switch(btn.m_Info.State)
+			switch(btn.m_Info.m_OldState)
 			{
 				case InteractiveState.Hovered:
 					uiType = 2;
@@ -87,7 +87,7 @@ public class NTabControlRenderer : NTabStripRenderer
 		}
 		else
 		{
-			switch(btn.m_Info.State)
+			switch(btn.m_Info.m_OldState)
 			{
 				case InteractiveState.Hovered:
 					FillHover(g, rc, System.Drawing.Drawing2D.LinearGradientMode.Vertical);
@@ -102,22 +102,22 @@ public class NTabControlRenderer : NTabStripRenderer
 			}
 		}
 	}
-	internal void DrawIncrementButton(TabScrollButton btn, System.Drawing.Graphics g)
+	internal void DrawIncrementButton(NTabStripButton btn, System.Drawing.Graphics g)
 	{
-		if(btn.m_Info.State == InteractiveState.Disabled)
+		if(!btn.Enabled)
 			return;
 
 		System.Drawing.Rectangle rc = btn.ClientRectangle;
-		if(m_Palette.CurrentTheme == ETheme.Xp)
+		if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 		{
 			// With this palette setting under the Xp theme, the increment button draws no frame at
 			// all. Its arrow is still drawn separately.
-			if(m_Palette.Runs1In1)
+			if(m_Palette.m_ThemeEnabled)
 				return;
 
 			System.Windows.Forms.Border3DStyle style = System.Windows.Forms.Border3DStyle.Raised;
 
-			switch(btn.m_Info.State)
+			switch(btn.m_Info.m_OldState)
 			{
 				case InteractiveState.Hovered:
 					style = System.Windows.Forms.Border3DStyle.RaisedInner;
@@ -137,10 +137,10 @@ public class NTabControlRenderer : NTabStripRenderer
 			
 			BorderStyle3D uiStyle = BorderStyle3D.Flat;
 			
-			switch(m_Palette.s3DStyle)
+			switch(m_Palette.m_Style3D)
 			{
 				case Style3D.Light3D:
-					switch(btn.m_Info.State)
+					switch(btn.m_Info.m_OldState)
 					{
 						case InteractiveState.Hovered:
 							uiStyle = BorderStyle3D.RaisedInner;
@@ -154,11 +154,11 @@ public class NTabControlRenderer : NTabStripRenderer
 					break;
 			}
 
-			m_Pen.Color = m_Palette.m_ColorTable.m_TopWindowBorder.Color;
-			NUIRenderer.DrawBorder3D(g, rc, uiStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_TopWindowBorder.Color);
+			m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
+			NUIRenderer.DrawBorder3D(g, rc, uiStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 		}
 	}
-	internal void DrawArrow(TabScrollButton btn, System.Drawing.Graphics g)
+	internal void DrawArrow(NTabStripButton btn, System.Drawing.Graphics g)
 	{
 		NTabControl tabControl = (NTabControl)m_Parent;
 		Direction dir;
@@ -171,12 +171,12 @@ public class NTabControlRenderer : NTabStripRenderer
 		rcArrow.Height += rcArrow.Height % 2;
 		
 		//Decide on color
-		System.Drawing.Color clr = m_Palette.m_ColorTable.m_ButtonText.Color;
+		System.Drawing.Color clr = m_Palette.m_ColorTable.m_ControlText.Color;
 		// A disabled button draws its arrow in a colour 100 levels darker.
 		clr = btn.Enabled ? clr : NColorHelper.IncreaseBrightness(clr, -100);
 
 		//We have a close button
-		if(btn.Image == TabButtonType.Close)
+		if(btn.m_ButtonStyle == TabStripButton.Close)
 		{
 			// Shrink by one pixel so the X's far edges fall inside the inset box.
 			rcArrow.Width -= 1;
@@ -188,7 +188,7 @@ public class NTabControlRenderer : NTabStripRenderer
 		//Decide on direction
 		dir = Direction.None;
 
-		TabAlign align = tabControl.TabStrip.Layout.TabAlign;
+		TabAlign align = tabControl.m_TabStripHost.m_TabStrip.m_TabAlign;
 		switch(align)
 		{
 			case TabAlign.Left:
@@ -198,12 +198,12 @@ public class NTabControlRenderer : NTabStripRenderer
 				// 12-high box becomes rows 3 to 9.
 				rcArrow.Y = rcArrow.Top + rcArrow.Height / 4;
 
-				switch(btn.Image)
+				switch(btn.m_ButtonStyle)
 				{
-					case TabButtonType.LeftScroll:
+					case TabStripButton.LeftScroll:
 						dir = Direction.Top;
 						break;
-					case TabButtonType.RightScroll:
+					case TabStripButton.RightScroll:
 						dir = Direction.Bottom;
 						rcArrow.X += 1;
 						break;
@@ -216,12 +216,12 @@ public class NTabControlRenderer : NTabStripRenderer
 			case TabAlign.Top:
 			case TabAlign.Bottom:
 
-				switch(btn.Image)
+				switch(btn.m_ButtonStyle)
 				{
-					case TabButtonType.LeftScroll:
+					case TabStripButton.LeftScroll:
 						dir = Direction.Left;
 						break;
-					case TabButtonType.RightScroll:
+					case TabStripButton.RightScroll:
 						dir = Direction.Right;
 						break;
 					default:

@@ -8,6 +8,14 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	public struct NTabInfo
 	{
+		public NTabInfo(TabAlign align, TabStyle style, NPalette palette)
+		{
+			this = Default;
+			Align = align;
+			Style = style;
+			Palette = palette;
+		}
+
 		/// <summary>
 		/// A value type: copies are independent, so changing a copy does not change the strip's
 		/// settings.

@@ -13,11 +13,41 @@ namespace Nevron.UI.WinForm.Controls
 	/// A NTabStrip class represents a tab strip control
 	/// </summary>
 	[ToolboxBitmap(typeof(NTabStrip), "Resources.ToolboxBitmaps.NTabStrip.bmp")]
-	[Designer(typeof(l1l1I1lll))]
-	[LicenseProvider(typeof(l1I1ll1l))]
+	[Designer(typeof(NTabStripDesigner))]
+	[LicenseProvider(typeof(NUILicenseProvider))]
 	public partial class NTabStrip : System.Windows.Forms.Control, INRendererProvider, INPaletteProvider, INSuspendable
 	{
 		#region Constructor
+
+		public NTabStrip()
+		{
+			LicenseManager.IsValid(this.GetType());
+
+			this.SetStyle(ControlStyles.UserPaint | ControlStyles.AllPaintingInWmPaint | ControlStyles.DoubleBuffer | ControlStyles.ResizeRedraw, true);
+
+			this.m_Tabs = new NTabCollection(this);
+			this.m_Layout = new NTabLayout(this.m_Tabs);
+			this.m_iPendingSelectedIndex = -1;
+			this.m_iTabHeight = 20;
+			this.m_iTabSpace = 2;
+			this.m_iTabBorderPadding = 2;
+			this.m_iTabCurveWidth = DefaultTabCurveWidth;
+			this.m_iSelectedTabOffset = DefaultSelectedTabOffset;
+			this.m_ImageSize = new Size(16, 16);
+			this.m_bHotTrack = true;
+			this.m_bHasBorder = true;
+			this.m_bAutoSize = true;
+			this.m_bShowFocusRect = true;
+			this.m_bShowToolTips = true;
+			this.Selectable = true;
+
+			// The divider takes its renderer from its tab control, so it creates none.
+			this.m_Renderer = this.CreateRendererCore();
+			if (this.m_Renderer != null)
+				this.m_Renderer.m_Parent = this;
+
+			this.UpdateFirstTabOffset();
+		}
 
 		public NTabStrip(lIIIII1l ctrl)
 			: this()
@@ -53,6 +83,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bOptionFlag;
 		internal int m_iSuspendCount;
 		internal bool m_bShowFocusRect;
+		internal bool m_bShowToolTips;
+		internal bool m_bShowSizingGrip;
 		internal bool m_bAutoSize;
 		internal int m_iTabHeight;
 
@@ -66,6 +98,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal static int DefaultTabCurveWidth;
 		internal static int DefaultSelectedTabOffset;
 		internal static int MinStripSize;
+		internal const int TabPadding = 4;
+		internal const int ImageTextSpacing = 2;
 		#endregion
 
 		#region Static Constructor
@@ -107,7 +141,7 @@ namespace Nevron.UI.WinForm.Controls
 					// setting, so the look survives the change; the first assignment has nothing
 					// to copy.
 					value.m_Palette.Copy(m_Renderer.m_Palette);
-					value.m_Palette.lIIl111 = m_Renderer.m_Palette.lIIl111;
+					value.m_Palette.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
 				}
 
 				m_Renderer = value as NTabStripRenderer;
@@ -127,11 +161,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Renderer.m_Palette.lIIl111;
+				return m_Renderer.m_Palette.m_Inheritance;
 			}
 			set
 			{
-				m_Renderer.m_Palette.lIIl111 = value;
+				m_Renderer.m_Palette.m_Inheritance = value;
 			}
 		}
 
@@ -164,7 +198,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// The incoming palette takes the current inheritance setting, so assigning a
 				// palette never changes which values follow a higher level palette change.
-				value.lIIl111 = m_Renderer.m_Palette.lIIl111;
+				value.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
 
 				m_Renderer.m_Palette = value;
 
@@ -436,11 +470,11 @@ namespace Nevron.UI.WinForm.Controls
 			// select the clicked tab
 			Point point = new Point(e.X, e.Y);
 			NTab tab = this.m_Tabs.TabFromPoint(point);
-			if (tab == null || !tab.lI1l1l11I)
+			if (tab == null || !tab.m_bSelectable)
 				return;
 
 			// Enable capturing only if a tab is found
-			tab.lIll11ll = true;
+			tab.m_bPressed = true;
 
 			this.SetSelected(tab);
 		}
@@ -477,7 +511,7 @@ namespace Nevron.UI.WinForm.Controls
 			NTab tabUnderMouse = this.m_Tabs.TabFromPoint(point);
 
 			// if no tab return. This is critical for hot tracking
-			if (tabUnderMouse == null || !tabUnderMouse.lI1l1l11I)
+			if (tabUnderMouse == null || !tabUnderMouse.m_bSelectable)
 			{
 				// clear all hot tracked tabs
 				this.m_Tabs.ClearHovered();
@@ -514,16 +548,16 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Tab bounds are grown by one pixel so edge pixels drawn just outside a tab are
 				// repainted when the clip only touches them.
-				Rectangle bounds = nTab.l111111I1;
+				Rectangle bounds = nTab.m_Bounds;
 				bounds.Inflate(1, 1);
 
 				if (!bounds.IntersectsWith(r))
 					continue;
 				// The selected tab is skipped here and drawn after the border, so it overlaps its
 				// neighbours and the border line.
-				if (nTab.l11llll) // paint selected tab last
+				if (nTab.m_bSelected) // paint selected tab last
 					continue;
-				if (nTab.l11lIl1l) // tab paints itself
+				if (nTab.m_bOwnerDraw) // tab paints itself
 				{
 					nTab.OnPaint(g);
 				}
@@ -542,7 +576,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// paint selected tab last
-			if (this.m_SelectedTab.l11lIl1l)
+			if (this.m_SelectedTab.m_bOwnerDraw)
 			{
 				this.m_SelectedTab.OnPaint(g);
 			}
@@ -615,11 +649,11 @@ namespace Nevron.UI.WinForm.Controls
 					else
 						size.Width = currentSize.Width;
 
-					size.Height = this.m_Layout.lI1l1Il1l + padding;
+					size.Height = this.m_Layout.m_iTabHeight + padding;
 					break;
 				case TabAlign.Left:
 				case TabAlign.Right:
-					size.Width = this.m_Layout.l1lIIIlII + padding;
+					size.Width = this.m_Layout.m_iTabWidth + padding;
 
 					if (this.m_bAutoSize)
 						size.Height = this.m_Layout.GetPrefferedTabsSize().Height + this.m_iFirstTabOffset + padding;
@@ -636,11 +670,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Reselecting a selected tab only re-stores the reference, so no repaint and no
 			// SelectedTabChanged event are raised.
-			if (tab.l11llll) // if already selected do not Invalidate whole tabstrip
+			if (tab.m_bSelected) // if already selected do not Invalidate whole tabstrip
 			{
 				// Ensure that the tab selection cannot be lost
 				this.m_SelectedTab = tab;
-
+			this.m_Layout.UpdateTabs();
 				return;
 			}
 
@@ -649,13 +683,13 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (this.m_SelectedTab != null)
 			{
-				this.m_SelectedTab.l11llll = false;
+				this.m_SelectedTab.m_bSelected = false;
 				// necessary if using NTabCollection.Add(...) etc, this prevent lost sel.
 				this.m_SelectedTab.Update();
 
 				if (!onlyselecteddisp)
 				{
-					rect = this.m_SelectedTab.l111111I1;
+					rect = this.m_SelectedTab.m_Bounds;
 					// The old and new tab rectangles are grown by five pixels so curves, offsets
 					// and focus marks drawn outside the bounds are also repainted.
 					rect.Inflate(5, 5);
@@ -664,7 +698,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// set new selected tab
-			tab.l11llll = true;
+			tab.m_bSelected = true;
 			tab.Update();// added to fix lost sel. when sel. NTab set by methods like Add(..), Insert(..) etc.
 
 			this.m_SelectedTab = tab;
@@ -672,7 +706,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (!onlyselecteddisp)
 			{
-				rect = tab.l111111I1;
+				rect = tab.m_Bounds;
 				rect.Inflate(5, 5);
 				base.Invalidate(rect);
 			}
@@ -736,7 +770,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.m_Layout.Layout();
 
 			// Check if the change is valid
-			if (capturedTab.l111111I1.Contains(mousePosition))
+			if (capturedTab.m_Bounds.Contains(mousePosition))
 			{
 				// Everything is ok
 				this.Refresh();
@@ -810,7 +844,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="r">Rectangle used for drawing</param>
 		protected virtual void DrawBorder(Graphics g, NTabStripRenderer renderer, Rectangle r)
 		{
-			renderer.lI1I1III1(g, r, this.m_Layout.lIIl1llIl);
+			renderer.DrawClientBorder(g, r, this.m_Layout.m_Info);
 		}
 
 		protected virtual void FitSize(ref int width, ref int height)
@@ -835,7 +869,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
-					tabSize = this.m_Layout.lI1l1Il1l;
+					tabSize = this.m_Layout.m_iTabHeight;
 
 					height = tabSize + padding;
 					// The thickness never drops below MinStripSize, so a strip with no measured
@@ -845,7 +879,7 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				case TabAlign.Left:
 				case TabAlign.Right:
-					tabSize = this.m_Layout.l1lIIIlII;
+					tabSize = this.m_Layout.m_iTabWidth;
 
 					width = tabSize + padding;
 					width = Math.Max(width, NTabStrip.MinStripSize);
@@ -898,9 +932,9 @@ namespace Nevron.UI.WinForm.Controls
 				l1 += Math.Abs(this.Left);
 			}
 
-			int offset = parent.l1ll1l1IlI.Visible ? parent.l1ll1l1IlI.Width : 0;
+			int offset = parent.m_ButtonPanel.Visible ? parent.m_ButtonPanel.Width : 0;
 
-			int vOffset = parent.l1ll1l1IlI.Visible ? parent.l1ll1l1IlI.Height : 0;
+			int vOffset = parent.m_ButtonPanel.Visible ? parent.m_ButtonPanel.Height : 0;
 
 			switch (this.m_TabAlign)
 			{
@@ -966,7 +1000,7 @@ namespace Nevron.UI.WinForm.Controls
 			dc.Dispose();
 
 			if (this.m_TabFitMode == TabFitMode.Shrink)
-				this.m_Layout.l111IIIl1();
+				this.m_Layout.ShrinkTabs();
 
 			this.m_Layout.Layout();
 			this.Size = this.CalcSize();
@@ -992,7 +1026,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			lIIIII1l ctrl = this.Parent as lIIIII1l;
-			ctrl.l1l1IlI1();
+			ctrl.UpdateLayout();
 		}
 
 		/// <summary>
@@ -1037,8 +1071,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Grouped palettes ignore the tab space setting and use 0 or 1 from the palette
 				// flag.
-				if ( palette.lI1III1 == TabStylePaletteStyle.Grouped )
-					info.TabSpace = palette.l1IlIl1I1 ? 0 : 1;
+				if ( palette.m_Scheme == ColorScheme.WindowsDefault )
+					info.TabSpace = palette.m_ThemeEnabled ? 0 : 1;
 				else 
 					info.TabSpace = this.m_iTabSpace;
 			}
@@ -1060,7 +1094,7 @@ namespace Nevron.UI.WinForm.Controls
 			info.TextVisibility = m_TextVisibility;
 
 			this.m_Layout.SetTabInfo(info);
-			this.m_Layout.lI111lI1I.NewSize = this.Size;
+			this.m_Layout.m_ResizeInfo.NewSize = this.Size;
 		}
 
 		internal bool IsDesignTime()

@@ -3,7 +3,6 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 
-using Nevron.UI.WinForm.Docking;
 
 namespace Nevron.UI.WinForm.Controls
 {
@@ -67,7 +66,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				m_TabBounds = m_Tab.m_TabRect;
+				m_TabBounds = m_Tab.m_Bounds;
 			}
 
 			// udpate the text related data
@@ -109,6 +108,32 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 			}
 		}
+		/// <summary>
+		/// Vertical text is drawn upright into m_TextBounds and turned onto the tab's text rect:
+		/// bottom to top on left tabs, top to bottom elsewhere. Horizontal text needs no transform.
+		/// </summary>
+		protected virtual void UpdateTextTransform()
+		{
+			Rectangle r = m_Tab.m_TextRect;
+			m_TextTransform.Reset();
+			if ((m_StringFormat.FormatFlags & StringFormatFlags.DirectionVertical) == 0)
+			{
+				m_TextBounds = r;
+				return;
+			}
+
+			m_TextBounds = new Rectangle(0, 0, r.Height, r.Width);
+			if (m_Tab.m_Info.Align == TabAlign.Left)
+			{
+				m_TextTransform.Translate(r.Left, r.Bottom);
+				m_TextTransform.Rotate(-90f);
+			}
+			else
+			{
+				m_TextTransform.Translate(r.Right, r.Top);
+				m_TextTransform.Rotate(90f);
+			}
+		}
 		protected virtual void UpdateTextBrush()
 		{
 			if (m_Tab == null)
@@ -117,14 +142,14 @@ namespace Nevron.UI.WinForm.Controls
 			// A disabled strip overrides every state colour, including selection and hot tracking.
 			if (!m_Tab.m_Info.Parent.Enabled)
 			{
-				m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.GetGrayed(-100);
+				m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.GetGrayed(-100);
 			}
 			else
 			{
-				bool isWindowsDefault = m_Palette.m_ColorScheme == ColorScheme.WindowsDefault;
+				bool isWindowsDefault = m_Palette.m_Scheme == ColorScheme.WindowsDefault;
 
 				// The hot state counts only when hot tracking is turned on for the strip.
-				bool hold = m_Tab.m_bHot && m_Tab.m_Info.HotTrack;
+				bool hold = m_Tab.m_bHovered && m_Tab.m_Info.HotTrack;
 
 				if (m_Tab.m_bSelected)
 				{
@@ -132,11 +157,11 @@ namespace Nevron.UI.WinForm.Controls
 					{
 						case TabStyle.Standard:
 						case TabStyle.MultiDocument:
-							m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+							m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 							return;
 
 						case TabStyle.Buttons:
-							m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.DarkDark;
+							m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.DarkDark;
 							return;
 					}
 				}
@@ -145,22 +170,22 @@ namespace Nevron.UI.WinForm.Controls
 					switch (m_Tab.m_Info.Style)
 					{
 						case TabStyle.Standard:
-							m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+							m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 							return;
 						
 						// In the Windows-default scheme button text does not react to hovering.
 						case TabStyle.Buttons:
 							if (isWindowsDefault)
 							{
-								m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+								m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 								return;
 							}
 
-							m_Brush.Color = hold ? m_Palette.m_ColorTable.m_SystemHotTrackTextColor.Color : m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+							m_Brush.Color = hold ? m_Palette.m_ColorTable.m_Highlight.Color : m_Palette.m_ColorTable.m_ControlText.Color;
 							return;
 						
 						case TabStyle.MultiDocument:
-							m_Brush.Color = hold ? m_Palette.m_ColorTable.m_SystemWindowTextColor.Dark : m_Palette.m_ColorTable.m_SystemGrayTextColor.Light;
+							m_Brush.Color = hold ? m_Palette.m_ColorTable.m_WindowText.Dark : m_Palette.m_ColorTable.m_ControlText.Light;
 							return;
 					}
 				}
@@ -175,7 +200,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (rTextRect.Width < 2 || rTextRect.Height < 2)
 				return false;
 
-			Rectangle rTemp = m_Tab.m_TabRect;
+			Rectangle rTemp = m_Tab.m_Bounds;
 			rTemp.Inflate(-1, -1);
 
 			switch (m_Tab.m_Info.Align)
@@ -291,7 +316,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// draw the rect
 			m_Pen.DashStyle = DashStyle.Dot;
-			m_Pen.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 			g.DrawRectangle(m_Pen, rFocusRect);
 			// The pen is shared by all drawing, so the dash style is put back to solid before
 			// anything else uses it.
@@ -329,11 +354,11 @@ namespace Nevron.UI.WinForm.Controls
 
 			int nBottom, nRight;
 
-			switch (m_Palette.m_Style)
+			switch (m_Palette.m_Style3D)
 			{
 				case Style3D.Flat:
 
-					m_Pen.Color = m_Palette.m_ColorTable.m_SystemControlDarkDark.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_Control.DarkDark;
 					g.DrawPath(m_Pen, m_Tab.m_Path);
 
 					// An unselected bottom or right tab also gets a line along the edge facing the
@@ -417,20 +442,20 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawTabButtonsBorder(Graphics g)
 		{
 			// cache the rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 
 			// cache selected and hot info
 			bool isSelected = m_Tab.m_bSelected;
 			bool isNextSelected = m_Tab.m_bNextSelected;
-			bool isHot = m_Tab.m_bHot && m_Tab.m_Info.HotTrack;
+			bool isHot = m_Tab.m_bHovered && m_Tab.m_Info.HotTrack;
 
 			// The rect is reduced by one pixel so DrawRectangle's outline stays inside the tab.
 			rTabRect.Width -= 1;
 			rTabRect.Height -= 1;
 
-			m_Pen.Color = m_Palette.m_ColorTable.m_SystemControlDarkDark.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_Control.DarkDark;
 
-			switch (m_Palette.m_Style)
+			switch (m_Palette.m_Style3D)
 			{
 				case Style3D.Flat:
 
@@ -440,8 +465,8 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				case Style3D.Light3D:
 
-					BorderStyle3D border3D = (isSelected) ? BorderStyle3D.Pressed : BorderStyle3D.Hot;
-					NUIRenderer.DrawBorder3D(g, rTabRect, border3D, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_SystemControlDarkDark.Color);
+					BorderStyle3D border3D = (isSelected) ? BorderStyle3D.SunkenOuter : BorderStyle3D.RaisedInner;
+					NUIRenderer.DrawBorder3D(g, rTabRect, border3D, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Control.DarkDark);
 
 					break;
 			}
@@ -454,10 +479,10 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
-					switch (m_Palette.m_Style)
+					switch (m_Palette.m_Style3D)
 					{
 						case Style3D.Flat:
-							m_Pen.Color = m_Palette.m_ColorTable.m_SystemControlDarkDark.Color;
+							m_Pen.Color = m_Palette.m_ColorTable.m_Control.DarkDark;
 							g.DrawLine(
 								m_Pen, 
 								rTabRect.Right + 3, 
@@ -487,10 +512,10 @@ namespace Nevron.UI.WinForm.Controls
 
 				case TabAlign.Left:
 				case TabAlign.Right:
-					switch (m_Palette.m_Style)
+					switch (m_Palette.m_Style3D)
 					{
 						case Style3D.Flat:
-							m_Pen.Color = m_Palette.m_ColorTable.m_SystemControlDarkDark.Color;
+							m_Pen.Color = m_Palette.m_ColorTable.m_Control.DarkDark;
 							g.DrawLine(
 								m_Pen, 
 								rTabRect.Left + 2, 
@@ -523,13 +548,13 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawTabMultiDocBorder(Graphics g)
 		{
 			// cache the rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 			
 			// cache colors
 			Color baseColor = m_Palette.m_ColorTable.m_Control.Color;
 			Color light = NColorHelper.LightLight(baseColor);
 			Color dark = NColorHelper.DarkDark(baseColor);
-			Color lineColor = m_Palette.m_ColorTable.m_SystemControlDarkDark.Color;
+			Color lineColor = m_Palette.m_ColorTable.m_Control.DarkDark;
 
 			// cache selected info
 			bool isSelected = m_Tab.m_bSelected;
@@ -626,7 +651,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawTabWinDefBorder(Graphics g)
 		{
 			// Do not draw the normal border if the theme != off
-			if (m_Palette.m_Theme)
+			if (m_Palette.m_ThemeEnabled)
 				return;
 
 			switch (m_Tab.m_Info.Style)
@@ -750,7 +775,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawTabWinDefMultiDocBorder(Graphics g)
 		{
 			// cache the rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 
 			// Expand the tab rect, due to the fact that 
 			// the dark shadow was cut
@@ -774,7 +799,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawTabWinDefButtonsBorder(Graphics g)
 		{
 			// cache the rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 
 			// cache next selected info
 			bool isNextSelected = m_Tab.m_bNextSelected;
@@ -834,23 +859,23 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_Tab.m_bSelected)
 			{
 				lightColor = m_Palette.m_ColorTable.m_Control.Color;
-				darkColor = m_Palette.m_ColorTable.m_SystemWindow.Color;
+				darkColor = m_Palette.m_ColorTable.m_Window.Color;
 				
-				m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+				m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 			}
-			else if (m_Tab.m_Info.HotTrack && m_Tab.m_bHot)
+			else if (m_Tab.m_Info.HotTrack && m_Tab.m_bHovered)
 			{
-				lightColor = m_Palette.m_ColorTable.m_SystemControlLightLight.Color;
-				darkColor = m_Palette.m_ColorTable.m_SystemControlLight.Color;
+				lightColor = m_Palette.m_ColorTable.m_Control.LightLight;
+				darkColor = m_Palette.m_ColorTable.m_ControlLight.Color;
 
-				m_Brush.Color = m_Palette.m_ColorTable.m_SystemHotTrackTextColor.Color;
+				m_Brush.Color = m_Palette.m_ColorTable.m_Highlight.Color;
 			}
 			else
 			{
-				lightColor = m_Palette.m_ColorTable.m_SystemWindow.Color;
-				darkColor = m_Palette.m_ColorTable.m_SystemControlDark.Color;
+				lightColor = m_Palette.m_ColorTable.m_Window.Color;
+				darkColor = m_Palette.m_ColorTable.m_ControlDark.Color;
 
-				m_Brush.Color = m_Palette.m_ColorTable.m_SystemGrayTextColor.Color;
+				m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 			}
 
 			// cache the graphics clip
@@ -880,21 +905,21 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Color backColor = m_Tab.m_Info.Parent.BackColor;
 			// cache the tab rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 
 			if (m_Tab.m_bSelected)
 			{
 				// set the backColor as selected.
 				backColor = ControlPaint.LightLight(backColor);
 				m_Brush.Color = ControlPaint.LightLight(backColor);
-				g.FillRectangle(m_Brush, m_Tab.m_TabRect);
+				g.FillRectangle(m_Brush, m_Tab.m_Bounds);
 			}
 			else
 			{
 				m_Brush.Color = backColor;
 				g.FillRectangle(m_Brush, rTabRect);
 				
-				bool isHot = m_Tab.m_bHot && m_Tab.m_Info.HotTrack;
+				bool isHot = m_Tab.m_bHovered && m_Tab.m_Info.HotTrack;
 
 				if (!isHot)
 					return;
@@ -915,7 +940,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual void DrawTabMultiDocBackground(Graphics g)
 		{
 			// cache the tab rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 
 			// get the back color
 			Color backColorWindow = m_Tab.m_Info.Parent.BackColor;
@@ -932,7 +957,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// cache the tab rect
 			Rectangle rTabRect = (m_Tab.m_Info.Style == TabStyle.MultiDocument ) ? 
-				m_Tab.m_TabRect : m_TabBounds;
+				m_Tab.m_Bounds : m_TabBounds;
 
 			// TabRect can have negative values where it overlaps the left edge of the
 			// tab strip. The GDI+ draws in such a way that we have to adjust the
@@ -944,7 +969,7 @@ namespace Nevron.UI.WinForm.Controls
 			int nStateID;
 			if (m_Tab.m_bSelected)
 				nStateID = 3;
-			else if (m_Tab.m_bHot && m_Tab.m_Info.HotTrack)
+			else if (m_Tab.m_bHovered && m_Tab.m_Info.HotTrack)
 				nStateID = 2;
 			else
 				nStateID = 0;
@@ -1027,7 +1052,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual void DrawTabThemeButtonsBackground(Graphics g)
 		{
 			// cache the rect
-			Rectangle rTabRect = m_Tab.m_TabRect;
+			Rectangle rTabRect = m_Tab.m_Bounds;
 
 			rTabRect.Inflate(1, 1);
 			int nPartID = 1;
@@ -1036,7 +1061,7 @@ namespace Nevron.UI.WinForm.Controls
 			// is 1 and disabled is 5, while selected stays 3 and hot stays 2.
 			if (m_Tab.m_bSelected)
 				nStateID = 3;
-			else if (m_Tab.m_bHot && m_Tab.m_Info.HotTrack)
+			else if (m_Tab.m_bHovered && m_Tab.m_Info.HotTrack)
 				nStateID = 2;
 			else
 				nStateID = 1;
@@ -1081,7 +1106,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case TabStyle.Standard:
 				{
-					if (m_Palette.m_Theme)
+					if (m_Palette.m_ThemeEnabled)
 					{
 						DrawTabThemeBackground(g);
 						return;
@@ -1101,7 +1126,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				case TabStyle.Buttons:
 				{
-					if (m_Palette.m_Theme)
+					if (m_Palette.m_ThemeEnabled)
 					{
 						DrawTabThemeButtonsBackground(g);
 						return;
@@ -1112,7 +1137,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				case TabStyle.MultiDocument:
 				{
-					if (m_Palette.m_Theme)
+					if (m_Palette.m_ThemeEnabled)
 					{
 						DrawTabThemeBackground(g);
 						return;
@@ -1122,7 +1147,7 @@ namespace Nevron.UI.WinForm.Controls
 					
 					m_Brush.Color = (m_Tab.m_bSelected) ? baseColor : backColorWindow;
 					
-					Rectangle rTabRect = m_Tab.m_TabRect;
+					Rectangle rTabRect = m_Tab.m_Bounds;
 					g.FillRectangle(m_Brush, rTabRect);
 
 					break;
@@ -1178,7 +1203,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (tab == null)
 				return;
 
-			if (m_Palette.m_ColorScheme == ColorScheme.WindowsDefault)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				// The Windows-default path draws the parts in the same order but uses the classic
 				// or themed background and border methods.
@@ -1216,21 +1241,21 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void DrawClientBorder(Graphics g, Rectangle r, NTabInfo info)
 		{
-			bool isWindowsDefault = m_Palette.m_ColorScheme == ColorScheme.WindowsDefault;
+			bool isWindowsDefault = m_Palette.m_Scheme == ColorScheme.WindowsDefault;
 			// Windows-default with themes on falls through to the flat and 3D colour logic below
 			// and always uses the dark line colour.
-			bool isWindowsTheme   = isWindowsDefault && m_Palette.m_Theme;
+			bool isWindowsTheme   = isWindowsDefault && m_Palette.m_ThemeEnabled;
 
-			if (isWindowsDefault && !m_Palette.m_Theme)
+			if (isWindowsDefault && !m_Palette.m_ThemeEnabled)
 			{
 				this.DrawClientWinDefBorder(g, r, info);
 				return;
 			}
 
 			Color baseColor = m_Palette.m_ColorTable.m_Control.Color;
-			Color lineColor = m_Palette.m_ColorTable.m_SystemControlDarkDark.Color;
+			Color lineColor = m_Palette.m_ColorTable.m_Control.DarkDark;
 
-			Style3D style = m_Palette.m_Style;
+			Style3D style = m_Palette.m_Style3D;
 			switch (style)
 			{
 				case Style3D.Flat:

@@ -48,13 +48,14 @@ namespace Nevron.UI.WinForm.Controls
 			base.InitDefault ();
 
 			m_BackgroundType = BackgroundType.SolidColor;
-			m_bClientCaption = false;
+			m_bShowCaption = false;
 			m_bVertical = false;
 			m_bAutoSize = true;
-			m_Hook = new NToolbarHook(this);
+			m_Hook = new NCommandParentHook(this);
 
 			m_MessageLoopEntered = false;	
-			m_StandardCommandStyle = CommandStyle.Image;
+			m_CommandStyle = CommandStyle.Image;
+			m_iCaptionHeight = SystemInformation.ToolWindowCaptionHeight;
 		}
 		/// <summary>
 		/// Overriden. Performs cleanup.
@@ -92,10 +93,17 @@ namespace Nevron.UI.WinForm.Controls
 			return new NToolbarRenderer(this);
 		}
 		#endregion
-		#region CreateCommandCollection
-		internal override void CreateCommandCollection()
+		#region CreateCommandsCore
+		protected override NCommandCollection CreateCommandsCore()
 		{
-			m_Commands = new NToolbarCommandCollection(this);
+			return new NToolbarCommandCollection(this);
+		}
+		/// <summary>
+		/// A toolbar is walked with the arrow keys while its loop runs.
+		/// </summary>
+		internal override void CreateKeyTool()
+		{
+			m_kb = new NToolbarKeyboardTool(this);
 		}
 		#endregion
 
@@ -104,7 +112,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// Determines whether pendants are allowed.
 		/// </summary>
 		/// <returns>true if pendants are allowed, otherwise false</returns>
-		protected virtual bool CanHavePendant()
+		protected internal virtual bool CanHavePendant()
 		{
 			return true;
 		}
@@ -119,12 +127,12 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Example: with m_MinSize 20x20 and a caption height of 18, a captioned toolbar gets a
 			// minimum of 38 (2*18+2) by 38.
-			Size size = m_MinSize;
+			Size size = m_iMinCommandParentSize;
 
-			if(IsCaptioned == true)
+			if(m_bShowCaption == true)
 			{
-				size.Height += m_nCaptionHeight;
-				size.Width = (2 * m_nCaptionHeight) + 2;
+				size.Height += m_iCaptionHeight;
+				size.Width = (2 * m_iCaptionHeight) + 2;
 			}
 
 			return size;
@@ -151,7 +159,7 @@ namespace Nevron.UI.WinForm.Controls
 			size.Width = Math.Min(m_PreferedSize.Width, size.Width);
 			size.Height = Math.Min(m_PreferedSize.Height, size.Height);
 
-			if(m_bHasGripper == true)
+			if(m_bShowGripper == true)
 				nGap += NCommandConstants.GRIPPER_SIZE;
 
 			switch(m_CommandLayout)
@@ -187,7 +195,7 @@ namespace Nevron.UI.WinForm.Controls
 						// In vertical wrapping the height gets the border allowance, not nGap, and
 						// the gripper is added separately.
 						size.Height += nBorder;
-						if(m_bHasGripper == true)
+						if(m_bShowGripper == true)
 							size.Height += NCommandConstants.GRIPPER_SIZE;
 					}
 					else
@@ -199,12 +207,43 @@ namespace Nevron.UI.WinForm.Controls
 
 					size.Width += nBorder;
 					size.Height += nBorder;
-					if(m_bHasGripper == true)
+					if(m_bShowGripper == true)
 						size.Height += NCommandConstants.GRIPPER_SIZE;
 					break;
 			}	
 			
 			this.Size = size;
+		}
+		#endregion
+		#region MeasureCommand
+		/// <summary>
+		/// A toolbar command holds its image cell (the image size plus 4) and its text (plus a
+		/// margin of 8), whichever its style shows, and the arrow of a drop-down; it is at least
+		/// the image size plus 6 each way. In the vertical column and wrapping layouts the text runs
+		/// top to bottom, so the length goes along the height.
+		/// </summary>
+		protected internal override void MeasureCommand(MeasureCommandEventArgs args)
+		{
+			NCommand comm = args.m_Command;
+			CommandStyle style = comm.m_VisualState.m_Style;
+
+			Size text = Size.Empty;
+			if(style != CommandStyle.Image && !string.IsNullOrEmpty(comm.m_Properties.m_sText))
+				text = NUIRenderer.MeasureText(args.m_Graphics, comm.m_Properties.m_sText, Font, m_Renderer.m_SF);
+			comm.m_VisualState.m_TextSize = text;
+
+			Size image = Size.Empty;
+			if(style != CommandStyle.Text && comm.GetImage() != null)
+				image = new Size(m_iImageSize.Width + 4, m_iImageSize.Height + 4);
+
+			int length = Math.Max(m_iImageSize.Width + 6, image.Width + (text.Width > 0 ? text.Width + 8 : 0));
+			int thickness = Math.Max(m_iImageSize.Height + 6, Math.Max(image.Height, text.Height + 6));
+			int arrow = comm.ShouldShowArrow() ? m_iArrowWidth : 0;
+
+			if(m_CommandLayout == CommandLayout.VerticalSingleColumn || m_CommandLayout == CommandLayout.VerticalWrapping)
+				args.m_Size = new Size(thickness + arrow, length);
+			else
+				args.m_Size = new Size(length + arrow, thickness);
 		}
 		#endregion
 		#region SetDropped
@@ -221,17 +260,17 @@ namespace Nevron.UI.WinForm.Controls
 
 			// At most one command is dropped down at a time; the previous one is reset to Default
 			// and its menu closed before the new one is dropped.
-			NCommand hovered = (NCommand)InnerCommands[CommandState.DroppedDown];
+			NCommand hovered = (NCommand)m_Commands[CommandState.DroppedDown];
 			if(hovered != null)
 			{
 				bHMenu = false;
-				hovered.Layout.State = CommandState.Default;
+				hovered.m_VisualState.m_State = CommandState.Default;
 				hovered.CloseMenu();
-				m_MouseContext.m_bPendantStateChanged = false;
-				this.Invalidate(hovered.Layout.Bounds, true);
+				m_Mouse.m_CanClearDroppedOnMouseUp = false;
+				this.Invalidate(hovered.m_VisualState.m_Bounds, true);
 			}			
-			comm.Layout.State = CommandState.DroppedDown;
-			this.Invalidate(comm.Layout.Bounds, true);
+			comm.m_VisualState.m_State = CommandState.DroppedDown;
+			this.Invalidate(comm.m_VisualState.m_Bounds, true);
 			// Forces the dropped state to paint before ShowMenu, since the custom message loop
 			// that follows may delay normal painting.
 			this.Update();
@@ -264,26 +303,23 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="e"></param>
 		protected override void OnMouseDown(MouseEventArgs e)
 		{			
-			if(this.Parent is NFloatingToolbarForm)
-				NUser32.BringToFront(this.Parent.Handle, false);
+			if(this.Parent is FloatingForm)
+				this.Parent.BringToFront();
 
-			// The mouse context may consume the press entirely, in which case neither moving nor
-			// clicking is processed.
-			if(m_MouseContext.DoOnMouseDown() == false) 
+			// A disposing toolbar ignores the press.
+			if(m_bDisposing == true) 
 				return;
 
 			Point pit = new Point(e.X, e.Y);
-			if(m_MouseContext.IsOverCaption() == true)
+			if(IsOverCaption(pit) == true)
 			{				
-				// A caption press the floating context handles itself ends here; otherwise it
+				// A double click on the caption is left to OnDoubleClick; otherwise the press
 				// starts a move.
-				bool result = m_FloatingContext.OnMouseDown(e);
+				bool result = e.Clicks > 1;
 
 				if(result == true)
 					return;
 
-				if(this.DesignMode == true)				
-					m_FloatingContext.Initialize(this);
 		
 				BeginMove(pit);
 				base.OnMouseDown (e);
@@ -300,12 +336,12 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Only handle the message if a command is clicked
 			// note: dropped commands are removed from this list.				
-			NCommand comm = m_MouseContext.OnMouseDown(e);
+			NCommand comm = m_Mouse.OnMouseDown(e);
 			if(comm != null)
 			{
 				// A press on the already dropped command is ignored, so the open menu stays open
 				// instead of closing and reopening.
-				if(comm.Layout.State == CommandState.DroppedDown)
+				if(comm.m_VisualState.m_State == CommandState.DroppedDown)
 					return;
 
 				ExitLoop();
@@ -333,17 +369,17 @@ namespace Nevron.UI.WinForm.Controls
 			if(Control.ModifierKeys != Keys.Alt)
 				return false;
 
-			foreach(NCommand comm in InnerCommands)
+			foreach(NCommand comm in m_Commands)
 			{
                 // Image-only commands are skipped because they show no text and so have no visible
                 // mnemonic.
-                if(comm.Layout.Visible == true && comm.Text.Available == true && comm.Layout.Style != CommandStyle.Image)
+                if(comm.m_VisualState.m_bVisible == true && !string.IsNullOrEmpty(comm.m_Properties.m_sText) && comm.m_VisualState.m_Style != CommandStyle.Image)
                 {
-                    if(Control.IsMnemonic(charCode, comm.Text.m_sText) == true)
+                    if(Control.IsMnemonic(charCode, comm.m_Properties.m_sText) == true)
                     {
                         // The first matching command wins: a command with a menu is dropped down,
                         // any other is clicked.
-                        if(comm.ShouldShowMenu(Point.Empty, false) == true)
+                        if(comm.ShouldDropDown(Point.Empty, false) == true)
                         {
                             SetCommandState(comm, CommandState.DroppedDown);
                             return true;
@@ -371,7 +407,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// Commands marked to close popups end the menu loop before the click is passed on.
-			if(args.m_Command.Text.m_bClosePopup == true)
+			if(args.m_Command.m_Properties.m_bAutoClose == true)
 				this.ExitLoop();
 
 			base.OnCommandClick (args);
@@ -392,7 +428,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// Returns the hook used to track windows messages over this NToolbar instance.
 		/// </summary>
 		[Browsable(false)]
-		public NHookBase Hook
+		public NWindowHook Hook
 		{
 			get
 			{
@@ -447,15 +483,15 @@ namespace Nevron.UI.WinForm.Controls
 
 			// With a pendant open while a message box is active, the floating context confirms
 			// instead of clearing the dropped and hovered commands.
-			if((m_CurrentPendant != null) && (NCommandBarsManager.m_bMsgBoxActive == true))            
-				m_FloatingContext.DoConfirm();
+			if((m_Commands[CommandState.DroppedDown] is NPendantCommand) && (NCommandBarsManager.m_bMsgBoxActive == true))            
+				m_Mouse.m_CanClearDroppedOnMouseUp = false;
 			else
 			{
-				NCommand dropped = (NCommand)InnerCommands[CommandState.DroppedDown];
+				NCommand dropped = (NCommand)m_Commands[CommandState.DroppedDown];
 				if(dropped != null)
 					ClearDropped(dropped);
 
-				NCommand hovered = (NCommand)InnerCommands[CommandState.Hovered];
+				NCommand hovered = (NCommand)m_Commands[CommandState.Hovered];
 				if(hovered != null)
 					ClearHovered(hovered);	
 			}
@@ -498,7 +534,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Refreshes the default command list before arranging, so the wrapping uses current
 			// commands.
-			InnerCommands.GetCommands (CommandTarget.Default, false);
+			m_Commands.GetCommands (LoadType.Default, false);
 
 			switch(m_CommandLayout)
 			{
@@ -516,13 +552,13 @@ namespace Nevron.UI.WinForm.Controls
 				case CommandLayout.HorizontalWrapping: 					
 					// Example: without a gripper a wrapped horizontal layout 100 wide becomes 104
 					// (2+2), but never narrower than the width requested.
-					int cx = m_bHasGripper == true ? NCommandConstants.GRIPPER_SIZE : 2;
+					int cx = m_bShowGripper == true ? NCommandConstants.GRIPPER_SIZE : 2;
 					prefferedSize.Width += (cx + 2);		
 					prefferedSize.Width = Math.Max(prefferedSize.Width, newSize.Width);
 					prefferedSize.Height += 5;
 					break;
 				case CommandLayout.VerticalWrapping: 
-					int cy = m_bHasGripper == true ? NCommandConstants.GRIPPER_SIZE : 2;
+					int cy = m_bShowGripper == true ? NCommandConstants.GRIPPER_SIZE : 2;
 					prefferedSize.Height += (cy + 2);		
 					prefferedSize.Height = Math.Max(prefferedSize.Height, newSize.Height);
 					prefferedSize.Width += 5;
@@ -540,7 +576,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual bool ShouldUpdateOnResize()
 		{
 			// A nonzero lock count suspends resizing; then UpdateAfterResize only re-arranges.
-			if(m_nLockUpdate != 0)
+			if(m_nSuspendCount != 0)
 				return false;
 
 			if(m_bVertical == true)
@@ -658,11 +694,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_nCaptionHeight;
+				return m_iCaptionHeight;
 			}
 			set
 			{
-				if(m_nCaptionHeight == value)
+				if(m_iCaptionHeight == value)
 					return;
 
 				// Allowed range is the system tool window caption height through 50 pixels; values
@@ -673,11 +709,11 @@ namespace Nevron.UI.WinForm.Controls
 				if(value > 50)
 					throw(new ArgumentException("Caption height may not be higher than 50 pixels!"));
 
-				m_nCaptionHeight = value;
+				m_iCaptionHeight = value;
 
 				// Commands are re-laid out only when the caption is shown, since otherwise the
 				// height has no visible effect.
-				if(IsCaptioned == true)
+				if(m_bShowCaption == true)
 					UpdateCommands(true, true);
 			}
 		}
@@ -687,7 +723,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The system tool window caption height counts as the default, so only other heights
 			// are serialized.
-			return m_nCaptionHeight != SystemInformation.ToolWindowCaptionHeight;
+			return m_iCaptionHeight != SystemInformation.ToolWindowCaptionHeight;
 		}
 		#endregion
         #region HasGripper
@@ -701,22 +737,37 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_bHasGripper;
+				return m_bShowGripper;
 			}
 			set
 			{
-				if(m_bHasGripper == value)
+				if(m_bShowGripper == value)
 					return;
 
-				m_bHasGripper = value;
+				m_bShowGripper = value;
 				UpdateCommands(true, true);
 			}
 		}
 		#endregion
 
+		#region IsOverCaption
+		/// <summary>
+		/// Whether the point is on the gripper or the caption, the areas that move the toolbar.
+		/// </summary>
+		internal bool IsOverCaption(Point pt)
+		{
+			if(m_bShowGripper && m_Renderer.GetGripperRect().Contains(pt))
+				return true;
+
+			return m_bShowCaption && pt.Y < m_iCaptionHeight;
+		}
+		#endregion
+
 		#region Fields
 		[NonSerialized]
-		internal NToolbarHook				m_Hook;		
+		internal NCommandParentHook				m_Hook;		
+		internal bool						m_bContextPendantActive;
+		internal bool						m_bFixedLayout;
 		internal bool						m_MessageLoopEntered;
 		internal bool						m_bVertical;
 		internal bool						m_bAutoSize;

@@ -30,10 +30,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The change service is subscribed only in design mode, so Dispose must check the same
 			// condition before unsubscribing.
-			if(coll.m_Manager.DesignMode)
+			if(coll.m_CommandBarsManager.IsDesignMode)
 			{
 
-				IComponentChangeService changeService = (IComponentChangeService)coll.m_Manager.GetService(typeof(IComponentChangeService));
+				IComponentChangeService changeService = (IComponentChangeService)coll.m_CommandBarsManager.QueryService(typeof(IComponentChangeService));
                 changeService.ComponentChanged += new ComponentChangedEventHandler(this.OnComponentChanged);
 			}
 		}	
@@ -51,10 +51,10 @@ namespace Nevron.UI.WinForm.Controls
 
 				if(this.m_Collection != null)
 				{
-					if(this.m_Collection.m_Manager.DesignMode)
+					if(this.m_Collection.m_CommandBarsManager.IsDesignMode)
 					{
 				
-						IComponentChangeService changeService = (IComponentChangeService)this.m_Collection.m_Manager.GetService(typeof(IComponentChangeService));
+						IComponentChangeService changeService = (IComponentChangeService)this.m_Collection.m_CommandBarsManager.QueryService(typeof(IComponentChangeService));
 						// A new delegate over the same target and method compares equal, so this
 						// removes the handler added in the constructor.
 						changeService.ComponentChanged -= new ComponentChangedEventHandler(this.OnComponentChanged);
@@ -152,7 +152,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// A toolbar that may not be hidden has its check forced back on, and its Visible is
 			// left unchanged.
-			if (toolbar.m_AllowHide == false)
+			if (toolbar.m_bAllowHide == false)
 			{
 
 				e.Checked = true;
@@ -164,7 +164,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void SelectedIndexChanged(object sender, EventArgs e)
 		{
 
-			this.UpdateButtonsState(this.m_Collection.m_Manager.m_Palette);
+			this.UpdateButtonsState(this.m_Collection.m_CommandBarsManager.m_Palette);
 		}	
 		private void OnComponentChanged(object sender, ComponentChangedEventArgs e)
 		{
@@ -196,10 +196,21 @@ namespace Nevron.UI.WinForm.Controls
 		{
 
 			NListBoxItem   item  = this.m_ItemsList.SelectedItem as NListBoxItem;
-			NDockingToolbar toolbar = item.Item as NDockingToolbar;
+			NDockingToolbar toolbar = item == null ? null : item.Item as NDockingToolbar;
 
-			this.m_DeleteButton.Enabled = toolbar.AllowDelete;
-			this.m_RenameButton.Enabled = toolbar.AllowRename;
+			this.m_DeleteButton.Enabled = toolbar != null && toolbar.AllowDelete;
+			this.m_RenameButton.Enabled = toolbar != null && toolbar.AllowRename;
+			this.m_ResetButton.Enabled	= toolbar != null;
+		}	
+		/// <summary>
+		/// Sets the buttons from the selected toolbar and draws the page in the manager's palette.
+		/// </summary>
+		internal void UpdateButtonsState(NPalette palette)
+		{
+			this.ItemsSelectionChangedHandler(null, EventArgs.Empty);
+
+			if(palette != null)
+				NUIManager.ApplyPalette(this, palette);
 		}	
 		private void RenameClickHandler(object sender, EventArgs e)
 		{
@@ -282,10 +293,10 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized]
 		internal NListBox					m_ItemsList;
 		private  Panel						m_ItemsPanel;
-		private  NButton					m_RenameButton;
-		private  NButton					m_DeleteButton;
+		internal NButton					m_RenameButton;
+		internal NButton					m_DeleteButton;
 		private  NButton					m_ResetButton;
-		private  NButton					m_NewButton;
+		internal NButton					m_NewButton;
 		[NonSerialized]
 		internal ImageList					imageListToolbars;
 

@@ -10,9 +10,9 @@ using System.Windows.Forms.Design;
 namespace Nevron.UI.WinForm.Controls
 {
 	/// <summary>
-	/// Summary description for NToolbarDesigner.
+	/// Summary description for NDockingToolbarDesigner.
 	/// </summary>
-	internal class NToolbarDesigner : ControlDesigner
+	internal class NDockingToolbarDesigner : ControlDesigner
 	{
 		/// <summary>
 		/// Designer for NDockingToolbar. The toolbar cannot be moved or resized on the surface and
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 			{ 
 				if(m_Toolbar == null)
 					return base.AssociatedComponents;
-				return m_Toolbar.m_AssociatedComponents;
+				return m_Toolbar.m_Commands;
 			}
 		}
 		#endregion
@@ -143,7 +143,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			NCommand newCommand = host.CreateComponent(typeof(NCommand)) as NCommand;
 
-			m_Toolbar.m_AssociatedComponents.Add(newCommand);
+			m_Toolbar.m_Commands.Add(newCommand);
 
 			// Change notification
 			changeService.OnComponentChanged (m_Toolbar, null, null, null);
@@ -172,7 +172,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			NComboBoxCommand newCommand = host.CreateComponent(typeof(NComboBoxCommand)) as NComboBoxCommand;
 
-			m_Toolbar.m_AssociatedComponents.Add(newCommand);
+			m_Toolbar.m_Commands.Add(newCommand);
 
 			// Change notification
 			changeService.OnComponentChanged (m_Toolbar, null, null, null);

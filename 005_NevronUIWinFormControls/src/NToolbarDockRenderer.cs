@@ -46,10 +46,10 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// Paint the background.
-			if (m_Palette.m_eMode == PaletteMode.System)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				// In system mode without XP theming, the dock is a flat control color.
-				if (!m_Palette.m_bRunningUnderXP)
+				if (!m_Palette.m_XPThemesEnabled)
 				{
 					g.Clear(m_Palette.m_ColorTable.m_Control.Color);
 					return;
@@ -91,8 +91,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>The color that forms the begin of the gradient.</returns>
 		protected internal virtual Color GetGradientBeginColor(Graphics g)
 		{
-			if (m_Palette.m_eMode != PaletteMode.System)
-				return m_Palette.m_ColorTable.m_ColumnBackgroundEnd.Light;
+			if (m_Palette.m_Scheme != ColorScheme.WindowsDefault)
+				return m_Palette.m_ColorTable.m_ControlDark.Light;
 
 			// In system mode the begin color is interpolated between ControlLightLight and
 			// ControlDark with factor 0.2.
@@ -106,8 +106,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns>The color that forms the end of the gradient.</returns>
 		protected internal virtual Color GetGradientEndColor(Graphics g)
 		{
-			if (m_Palette.m_eMode != PaletteMode.System)
-				return m_Palette.m_ColorTable.m_ColumnBackgroundBegin.Light;
+			if (m_Palette.m_Scheme != ColorScheme.WindowsDefault)
+				return m_Palette.m_ColorTable.m_ControlLight.Light;
 
 			return SystemColors.Control;
 		}
@@ -128,19 +128,19 @@ namespace Nevron.UI.WinForm.Controls
 			NToolbarDock dock = (NToolbarDock)m_Parent;
 
 			// Paint the two edges in between toolbars.
-			NFloatingWindow pWindow;
-			int nCount = dock.m_arrWindows.Count;
+			NToolbarDockRow pWindow;
+			int nCount = dock.m_Rows.Count;
 			DockStyle dockStyle = dock.Dock;
 
 			// The last window is skipped, so edges appear only between toolbars; with fewer than
 			// two windows no edges are drawn.
 			for (int i = 0; i < nCount - 1; i++)
 			{
-				// Get the floating window.
-				pWindow = (NFloatingWindow) dock.m_arrWindows[i];
+				// Get the row.
+				pWindow = (NToolbarDockRow) dock.m_Rows[i];
 
 				// Get its rectangle.
-				r = pWindow.m_rRect;
+				r = pWindow.m_StopArea;
 
 				// Draw the two horizontal lines.
 				switch (dockStyle)
@@ -150,22 +150,22 @@ namespace Nevron.UI.WinForm.Controls
 					case DockStyle.Top:
 					case DockStyle.Bottom :
 					// Draw the line.
-					m_Pen.Color = m_Palette.m_ColorTable.m_ColumnBackgroundEnd.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_ControlDark.Color;
 					g.DrawLine (m_Pen, r.Left, r.Bottom - 2, r.Right - 1, r.Bottom - 2);
 
 					// Draw the line.
-					m_Pen.Color = m_Palette.m_ColorTable.m_ColumnBackgroundBegin.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_ControlLight.Color;
 					g.DrawLine (m_Pen, r.Left, r.Bottom - 1, r.Right - 1, r.Bottom - 1);
 
 					continue;
 					case DockStyle.Left:
 					case DockStyle.Right :
 					// Draw the line.
-					m_Pen.Color = m_Palette.m_ColorTable.m_ColumnBackgroundEnd.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_ControlDark.Color;
 					g.DrawLine (m_Pen, r.Right - 2, r.Top, r.Right - 2, r.Bottom - 1);
 
 					// Draw the line.
-					m_Pen.Color = m_Palette.m_ColorTable.m_ColumnBackgroundBegin.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_ControlLight.Color;
 					g.DrawLine (m_Pen, r.Right - 1, r.Top, r.Right - 1, r.Bottom - 1);
 					continue;
 				}

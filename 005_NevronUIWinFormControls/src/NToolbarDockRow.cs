@@ -17,9 +17,9 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized]
 		internal NToolbarDock Parent;
 		[NonSerialized]
-		internal NToolbarDockRowLayoutManager m_Layout;
+		internal NToolbarRowLayout m_Layout;
 		[NonSerialized]
-		internal NToolbarDockRowDragHelper m_DragHelper;
+		internal ToolbarDragInfo m_DragHelper;
 		[NonSerialized]
 		internal ArrayList m_Bars;
 		[NonSerialized]
@@ -44,8 +44,8 @@ namespace Nevron.UI.WinForm.Controls
 			Parent = parent;
 			m_Bars = new ArrayList();
 			m_StopArea = Rectangle.Empty;
-			m_Layout = new NToolbarDockRowLayoutManager(this);
-			m_DragHelper = new NToolbarDockRowDragHelper(this);
+			m_Layout = new NToolbarRowLayout(this);
+			m_DragHelper = new ToolbarDragInfo(this);
 
 			m_VisibleBars = -1;
 		}
@@ -87,7 +87,7 @@ namespace Nevron.UI.WinForm.Controls
 			// point and no new row is made.
 			if(m_IsMenu)
 			{
-				Parent.TransferCommandBar(this, Parent.GetRowFromPoint(m_DragHelper.DropPoint));
+				Parent.SwitchRows(this, Parent.GetRowFromPoint(m_DragHelper.DropPoint));
 				return;
 			}
 			
@@ -99,7 +99,7 @@ namespace Nevron.UI.WinForm.Controls
 			// new row's GetDropIndex sees the same point.
 			this.RemoveCommandBar(tb, false);
 			
-			row.m_Layout.DefaultSize = Parent.Size;
+			row.m_Layout.m_CachedSize = Parent.Size;
 			row.m_DragHelper.DropPoint = m_DragHelper.DropPoint;
 			row.m_DragHelper.OriginalDropPoint = m_DragHelper.DropPoint;
 			Parent.m_bNoAutoSize = true;
@@ -179,7 +179,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			m_Bars.Add(tb);
-			tb.MyRow = this;
+			tb.m_Row = this;
 			OnInvalidateHeight();
 			m_Layout.PerformLayout();
 		}
@@ -190,6 +190,8 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			
 			m_Bars.Remove(tb);
+			if(tb.m_Row == this)
+				tb.m_Row = null;
 
 			if(m_Bars.Count == 0)
 			{
@@ -215,11 +217,22 @@ namespace Nevron.UI.WinForm.Controls
 
 			//be sure that tb gets inserted at the correct position
 			m_Bars.Insert(GetDropIndex(), tb);
-			tb.MyRow = this;
+			tb.m_Row = this;
 			OnInvalidateHeight();
 
 			if(performLayout)
 				m_Layout.PerformLayout();
+		}
+	
+		/// <summary>
+		/// Puts the bar at the given place in the row (clamped), taking it out of its old place.
+		/// </summary>
+		internal void InsertToolbar(NDockingToolbar tb, int index)
+		{
+			m_Bars.Remove(tb);
+			m_Bars.Insert(Math.Max(0, Math.Min(index, m_Bars.Count)), tb);
+			tb.m_Row = this;
+			OnInvalidateHeight();
 		}
 	
 		/// <summary>
@@ -287,7 +300,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				NDockingToolbar current = m_Bars[i] as NDockingToolbar;
 
-				if(!current.Visible)
+				if(current.m_bHidden)
 					continue;
 
 				int halfWidth = current.Width/2, halfHeight = current.Height/2;
@@ -321,7 +334,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = index - 1; i >= 0; i--)
 			{
 				NDockingToolbar bar = m_Bars[i] as NDockingToolbar;
-				if(bar.Visible)
+				if(!bar.m_bHidden)
 					return bar;
 			}
 
@@ -396,7 +409,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_IsMenu)
 			{
 				NMenuBar menu = m_Bars[0] as NMenuBar;
-				if(!menu.Visible)
+				if(menu.m_bHidden)
 				{
 					m_StopArea = Rectangle.Empty;
 					return;
@@ -444,7 +457,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Only the cross-axis coordinate follows the row. The position along the row is
 				// kept.
-				Point toolbarLoc = tb.UnSnappedLocation;
+				Point toolbarLoc = tb.DefaultLocation;
 
 				switch(Parent.Dock)
 				{
@@ -459,7 +472,7 @@ namespace Nevron.UI.WinForm.Controls
 						toolbarLoc.X = tb.Left;
 						break;
 				}
-				tb.UnSnappedLocation = toolbarLoc;
+				tb.DefaultLocation = toolbarLoc;
 			}
 		}
 
@@ -468,11 +481,11 @@ namespace Nevron.UI.WinForm.Controls
 			m_Height = m_Width = 0;
 			foreach(NDockingToolbar tb in m_Bars)
 			{
-				if(!tb.Visible)
+				if(tb.m_bHidden)
 					continue;
 				// Only visible bars set the row thickness. If none is visible, the stop area is
 				// cleared and false is returned, so SetSize leaves the size unchanged.
-				Size size = tb.ElasticSize;
+				Size size = tb.m_PrefferedSize;
 				m_Width = Math.Max(m_Width, size.Width);
 				m_Height = Math.Max(m_Height, size.Height);
 			}

@@ -14,7 +14,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Fields
 
 		[NonSerialized]
-		internal NToolbarRow				m_Row;
+		internal NToolbarDockRow				m_Row;
 		[NonSerialized]
 		internal NToolbarDock			m_Dock;
 
@@ -50,10 +50,10 @@ namespace Nevron.UI.WinForm.Controls
 		#region Constructors
 
 		//constructors
-		internal NToolbarRowLayout(NToolbarRow row) 
+		internal NToolbarRowLayout(NToolbarDockRow row) 
 		{
 			m_Row = row;
-			m_Dock = row.m_Dock;
+			m_Dock = row.Parent;
 		}
 
 		#endregion
@@ -68,7 +68,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void MoveAroundHorizontal(NDockingToolbar start)
 		{
 			// return if there is only one toolbar in the row
-			if (m_Row.m_Toolbars.Count == 1)
+			if (m_Row.m_Bars.Count == 1)
 				return;
 
 			// define some variables that will be used in the move process
@@ -80,14 +80,14 @@ namespace Nevron.UI.WinForm.Controls
 			Point newLoc = new Point(0, start.Top);
 
 			// get the index of the passed toolbar
-			int startIndex = m_Row.m_Toolbars.IndexOf(start);
+			int startIndex = m_Row.m_Bars.IndexOf(start);
 
 			// Begin with the toolbar cto the left, and stop at the first one - index : 0
 			for (int i = startIndex - 1; i >= 0; i--)
 			{
 				// initialize the stuff
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-				loc = curr.RequestedLocation;
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
+				loc = curr.DefaultLocation;
 				next = m_Row.GetNext(curr);
 				prev = m_Row.GetPrevious(curr);
 
@@ -111,11 +111,11 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// Begin with the toolbar cto the right, and stop at the last one - Count - 1 
-			for (int i = startIndex + 1; i < m_Row.m_Toolbars.Count; i++)
+			for (int i = startIndex + 1; i < m_Row.m_Bars.Count; i++)
 			{
 				// initialize the stuff
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-				loc = curr.RequestedLocation;
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
+				loc = curr.DefaultLocation;
 				next = m_Row.GetNext(curr);
 				prev = m_Row.GetPrevious(curr);
 
@@ -145,7 +145,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void MoveAroundVertical(NDockingToolbar start)
 		{
 			// return if there is only one toolbar in the row
-			if (m_Row.m_Toolbars.Count == 1)
+			if (m_Row.m_Bars.Count == 1)
 				return;
 
 			// define some variables that will be used in the move process
@@ -157,14 +157,14 @@ namespace Nevron.UI.WinForm.Controls
 			Point newLoc = new Point(0, start.Top);
 
 			// get the index of the passed toolbar
-			int startIndex = m_Row.m_Toolbars.IndexOf(start);
+			int startIndex = m_Row.m_Bars.IndexOf(start);
 
 			// Begin with the toolbar cto the left, and stop at the first one - index : 0
 			for (int i = startIndex - 1; i >= 0; i--)
 			{
 				// initialize the stuff
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-				loc = curr.RequestedLocation;
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
+				loc = curr.DefaultLocation;
 				next = m_Row.GetNext(curr);
 				prev = m_Row.GetPrevious(curr);
 
@@ -188,11 +188,11 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// Begin with the toolbar cto the right, and stop at the last one - Count - 1 
-			for (int i = startIndex + 1; i < m_Row.m_Toolbars.Count; i++)
+			for (int i = startIndex + 1; i < m_Row.m_Bars.Count; i++)
 			{
 				// initialize the stuff
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-				loc = curr.RequestedLocation;
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
+				loc = curr.DefaultLocation;
 				next = m_Row.GetNext(curr);
 				prev = m_Row.GetPrevious(curr);
 
@@ -223,7 +223,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void LayoutHorizontal()
 		{
 			// loc accepts in which coordinates are based on the left
-			Point loc = new Point(0, m_Row.Bounds.Y);
+			Point loc = new Point(0, m_Row.m_StopArea.Y);
 
 			// Paren's width
 			int Width = m_Dock.Width;
@@ -233,15 +233,15 @@ namespace Nevron.UI.WinForm.Controls
 			NDockingToolbar curr;
 			Point currLoc;
 
-			for (int i = m_Row.m_Toolbars.Count - 1; i >= 0; i--)
+			for (int i = m_Row.m_Bars.Count - 1; i >= 0; i--)
 			{
 				// Take the current toolbar from the list and analize its distance from the left
 				// to the relative next toolbar's left minus this toolbar's width
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-				int myStart = m_Row.GetMinLeft(curr);
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
+				int myStart = m_Row.GetBeforeLength(curr);
 				
 				// cache the current stuff
-				currLoc = curr.RequestedLocation;
+				currLoc = curr.DefaultLocation;
 				
 				// This returns the next toolbar to the right of curr.
 				// Its left determines a measure, 
@@ -276,7 +276,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void LayoutVertical()
 		{
 			// loc accepts in which coordinates are based on the left
-			Point loc = new Point(m_Row.Bounds.Left, 0);
+			Point loc = new Point(m_Row.m_StopArea.Left, 0);
 			// Paren's width
 			int Width = m_Dock.Height;
 			
@@ -285,15 +285,15 @@ namespace Nevron.UI.WinForm.Controls
 			NDockingToolbar curr;
 			Point currLoc;
 			
-			for (int i = m_Row.m_Toolbars.Count - 1; i >= 0; i--)
+			for (int i = m_Row.m_Bars.Count - 1; i >= 0; i--)
 			{
 				// Take the current toolbar from the list and analize its distance from the left
 				// to the relative next toolbar's left minus this toolbar's width
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-				int myStart = m_Row.GetMinTop(curr);
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
+				int myStart = m_Row.GetBeforeHeight(curr);
 
 				// cache the current stuff
-				currLoc = curr.RequestedLocation;
+				currLoc = curr.DefaultLocation;
 
 				// This returns the next toolbar to the right of curr.
 				// Its left determines a measure, 
@@ -333,10 +333,10 @@ namespace Nevron.UI.WinForm.Controls
 				NDockingToolbar curr;
 				Size pref;
 				int newSize;
-				for (int i = 0; i < m_Row.m_Toolbars.Count && deltaX > 0; i++)
+				for (int i = 0; i < m_Row.m_Bars.Count && deltaX > 0; i++)
 				{
-					curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-					pref = curr.DesiredSize;
+					curr = m_Row.m_Bars[i] as NDockingToolbar;
+					pref = curr.m_PrefferedSize;
 					newSize = System.Math.Min(pref.Width, curr.Width + deltaX);
 					deltaX -= newSize - curr.Width;
 					curr.Width = newSize;
@@ -354,10 +354,10 @@ namespace Nevron.UI.WinForm.Controls
 				// On shortfall, or exactly zero, toolbars shrink from last to first to no less
 				// than their MinSize; the loop continues while deltaX is 0 and stops only when it
 				// turns positive or the toolbars run out.
-				for (int i = m_Row.m_Toolbars.Count - 1; deltaX <= 0 && i >= 0; i--)
+				for (int i = m_Row.m_Bars.Count - 1; deltaX <= 0 && i >= 0; i--)
 				{
-					curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-					min = curr.MinSize;
+					curr = m_Row.m_Bars[i] as NDockingToolbar;
+					min = curr.GetMinSize();
 					newSize = System.Math.Max(min.Width, curr.Width + deltaX);
 					deltaX += curr.Width - newSize;
 					curr.Width = newSize;
@@ -377,10 +377,10 @@ namespace Nevron.UI.WinForm.Controls
 				NDockingToolbar curr;
 				Size pref;
 				int newSize;
-				for (int i = 0; i < m_Row.m_Toolbars.Count; i++)
+				for (int i = 0; i < m_Row.m_Bars.Count; i++)
 				{
-					curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-					pref = curr.DesiredSize;
+					curr = m_Row.m_Bars[i] as NDockingToolbar;
+					pref = curr.m_PrefferedSize;
 					newSize = System.Math.Min(pref.Height, curr.Height + deltaY);
 					deltaY -= newSize - curr.Height;
 					curr.Height = newSize;
@@ -397,10 +397,10 @@ namespace Nevron.UI.WinForm.Controls
 				NDockingToolbar curr;
 				Size min;
 				int newSize;
-				for (int i = m_Row.m_Toolbars.Count - 1; i >= 0; i--)
+				for (int i = m_Row.m_Bars.Count - 1; i >= 0; i--)
 				{
-					curr = m_Row.m_Toolbars[i] as NDockingToolbar;
-					min = curr.MinSize;
+					curr = m_Row.m_Bars[i] as NDockingToolbar;
+					min = curr.GetMinSize();
 					newSize = System.Math.Max(min.Height, curr.Height + deltaY);
 					deltaY += curr.Height - newSize;
 					curr.Height = newSize;
@@ -418,7 +418,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void PerformLayout()
 		{
 			// if the layout is suspended - skip
-			if (m_Dock.LayoutSuspendCount > 0)
+			if (m_Dock.m_LayoutSuspendCount > 0)
 				return;
 
 			// update its contents
@@ -457,14 +457,14 @@ namespace Nevron.UI.WinForm.Controls
 			Size pref, min;
 			Point loc;
 
-			for (int i = 0; i < m_Row.m_Toolbars.Count; i++)
+			for (int i = 0; i < m_Row.m_Bars.Count; i++)
 			{
 				// retrieve the stuff
-				curr = m_Row.m_Toolbars[i] as NDockingToolbar;
+				curr = m_Row.m_Bars[i] as NDockingToolbar;
 				m_Row.GetNext(curr);
-				pref = curr.DesiredSize;
-				min = curr.MinSize;
-				loc = curr.RequestedLocation;
+				pref = curr.m_PrefferedSize;
+				min = curr.GetMinSize();
+				loc = curr.DefaultLocation;
 
 				// update the measures
 				m_TotalWidth += curr.Width;

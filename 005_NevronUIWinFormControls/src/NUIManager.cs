@@ -34,9 +34,7 @@ namespace Nevron.UI.WinForm.Controls
 			// thread.
 			m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
 
-#if SECOND_HALF
 			m_MenuOptions = new NGlobalMenuOptions();
-#endif
 
 			m_Components = new ArrayList();
 
@@ -66,10 +64,8 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// Keyboard messages are sent only to command-bar managers, so the filter is installed
 			// only when one is registered.
-#if SECOND_HALF
 			if (component is NCommandBarsManager)
 				AddFilter();
-#endif
 
 		}
 
@@ -89,12 +85,10 @@ namespace Nevron.UI.WinForm.Controls
 			try
 			{
 				m_Components.Remove(component);
-#if SECOND_HALF
 				ArrayList arr = GetComponents(typeof(NCommandBarsManager));
 				// The filter is removed once the last command-bar manager is gone.
 				if (arr.Count == 0)
 					RemoveFilter();
-#endif
 
 			}
 			catch (Exception ex)
@@ -597,7 +591,6 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		#endregion
 
-#if SECOND_HALF
 		#region public static NGlobalMenuOptions MenuOptions {get; set; }
 		/// <summary>
 		/// Get/set the menu options used by the commandbars manager
@@ -617,7 +610,6 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		}
 		#endregion
-#endif
 
 		#region public static bool ApplicationLoaded {get;}
 		/// <summary>
@@ -631,6 +623,25 @@ namespace Nevron.UI.WinForm.Controls
 				return m_ApplicationLoaded;
 			}
 		}
+		#endregion
+
+		#region public static bool LockParentUpdates {get; set;}
+		/// <summary>
+		/// Gets or sets whether a command bars manager freezes its parent control while it lays
+		/// out its docks.
+		/// </summary>
+		public static bool LockParentUpdates
+		{
+			get
+			{
+				return m_bLockParentUpdates;
+			}
+			set
+			{
+				m_bLockParentUpdates = value;
+			}
+		}
+		internal static bool m_bLockParentUpdates = true;
 		#endregion
 
 		#region public static bool ApplicationExitted {get;}
@@ -725,12 +736,10 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal static NPalette m_Palette;
 
-#if SECOND_HALF
 		/// <summary>
 		/// NGlobal menu options
 		/// </summary>
 		internal static NGlobalMenuOptions m_MenuOptions;
-#endif
 
 		/// <summary>
 		/// Flag that notifies whewther the application is loaded
@@ -779,7 +788,6 @@ namespace Nevron.UI.WinForm.Controls
 			for (int i = 0; i < count; i++)
 			{
 				object n = NUIManager.m_Components[i];
-#if SECOND_HALF
 				if (n is NCommandBarsManager)
 				{
 					// The first manager that handles the message stops it, so the others never see
@@ -787,7 +795,6 @@ namespace Nevron.UI.WinForm.Controls
 					if (((NCommandBarsManager)n).PreFilterMessage(ref m))
 						return true;
 				}
-#endif
 			}
 			
 			return false;
@@ -897,7 +904,6 @@ namespace Nevron.UI.WinForm.Controls
 	}
 	#endregion
 
-#if SECOND_HALF
 	#region public class CommandEventArgs : EventArgs
 	/// <summary>
 	/// Event data class used in conjunction with all command events.
@@ -991,10 +997,8 @@ namespace Nevron.UI.WinForm.Controls
 		
 	}
 	#endregion
-#endif
 	#region Events With EventArgs
 
-#if SECOND_HALF
 	#region public class CommandPropertyChangedEventArgs : CommandPropertyEventArgs
 	/// <summary>
 	/// Event data class used by PropertyChanged event.
@@ -1355,7 +1359,6 @@ namespace Nevron.UI.WinForm.Controls
 
 	}
 	#endregion
-#endif
 	#region public class PaletteChangeEventArgs : EventArgs
 	/// <summary>
 	/// Class used for palette events
@@ -1572,7 +1575,6 @@ namespace Nevron.UI.WinForm.Controls
 
 	}
 	#endregion
-#if SECOND_HALF
 	#region public class NBandEventArgs : EventArgs
 	/// <summary>
 	/// Event data class for band events.
@@ -1643,7 +1645,6 @@ namespace Nevron.UI.WinForm.Controls
 		#endregion
 	}
 	#endregion
-#endif
 	#endregion
 
 	#endregion

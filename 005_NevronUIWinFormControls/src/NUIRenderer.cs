@@ -528,6 +528,21 @@ namespace Nevron.UI.WinForm.Controls
 					r.Inflate(-2, -2);
 					DrawBorder3D(g, r, BorderStyle3D.Sunken, baseColor, border);
 					break;
+				// The soft styles use the two colours as given: border for the lit edges, baseColor for the shaded ones.
+				case BorderStyle3D.SoftRaisedOuter:
+				case BorderStyle3D.SoftBumpUp:
+					SharedPen.Color = border;
+					g.DrawLine(SharedPen, r.Left, r.Bottom, r.Left, r.Top);
+					g.DrawLine(SharedPen, r.Left, r.Top, r.Right, r.Top);
+					SharedPen.Color = baseColor;
+					g.DrawLine(SharedPen, r.Right, r.Top, r.Right, r.Bottom);
+					g.DrawLine(SharedPen, r.Left, r.Bottom, r.Right, r.Bottom);
+					if (style == BorderStyle3D.SoftBumpUp)
+					{
+						r.Inflate(-1, -1);
+						DrawBorder3D(g, r, BorderStyle3D.SoftRaisedOuter, border, baseColor);
+					}
+					break;
 			}
 		}
 		public static void DrawEllipseBorder3D(Graphics g, Rectangle r, BorderStyle3D style, Color baseColor, Color border)

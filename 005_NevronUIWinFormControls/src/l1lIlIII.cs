@@ -12,7 +12,7 @@ using System.Windows.Forms;
 internal class NTabStripButton : NButton
 {
   #region Construction
-  internal NTabStripButton(l1lll1l1 style) 
+  internal NTabStripButton(TabStripButton style) 
   {
     this.Selectable = false;
     m_Timer = new Timer();
@@ -51,12 +51,14 @@ internal class NTabStripButton : NButton
   {
     //clear the button background so the anti-aliased arrow part get cleared
     e.Graphics.Clear(this.BackColor); 
-    // The renderer is taken from the owning NTabControl three parents up; painting assumes that
-    // nesting is in place.
+    // The renderer is taken from the owning NTabControl three parents up; a button that is not
+    // (or no longer) in that nesting, such as a scroll button while HasArrows is off, paints nothing.
+    if(!(this.Parent != null && this.Parent.Parent != null && this.Parent.Parent.Parent is NTabControl))
+      return;
     NTabControlRenderer renderer = ((NTabControl)this.Parent.Parent.Parent).m_Renderer;
-    renderer.l1llIIll1(this, e.Graphics);    
-    renderer.lI1IlIlll(this, e.Graphics);    
-    renderer.l1I1ll1Il(this, e.Graphics);    
+    renderer.DrawDecrementButton(this, e.Graphics);    
+    renderer.DrawIncrementButton(this, e.Graphics);    
+    renderer.DrawArrow(this, e.Graphics);    
   }
   #endregion  //OnPaint (overrides Control)
 
@@ -67,7 +69,7 @@ internal class NTabStripButton : NButton
 
     // The close button fires once per press; other styles start the repeat timer so holding the
     // button keeps clicking.
-    if(m_ButtonStyle != l1lll1l1.Close)
+    if(m_ButtonStyle != TabStripButton.Close)
       m_Timer.Start();
 
   }
@@ -77,7 +79,7 @@ internal class NTabStripButton : NButton
   protected override void OnClick(EventArgs e)
   {
     base.OnClick(e);
-    m_Info.lIlIII1l = Control.MouseButtons == MouseButtons.Left;
+    m_Info.m_bMouseDown = Control.MouseButtons == MouseButtons.Left;
   }
   #endregion  //OnClick (overrides Control)
 
@@ -86,11 +88,11 @@ internal class NTabStripButton : NButton
   {
     base.OnMouseUp(e);
 
-    if(m_ButtonStyle != l1lll1l1.Close)
+    if(m_ButtonStyle != TabStripButton.Close)
       m_Timer.Stop();
   }
   #endregion  //OnMouseUp (overrides Control)
-  internal l1lll1l1 m_ButtonStyle;
+  internal TabStripButton m_ButtonStyle;
   internal Timer m_Timer;
   private void OnTimer(object sender, EventArgs e)
   {
@@ -103,7 +105,7 @@ internal class NTabStripButton : NButton
 
     // Repeat clicks fire only while the button is still shown as pressed, so sliding the pointer
     // off pauses the repeat without stopping the timer.
-    if(m_Info.lIlII1IlI != InteractiveState.Pressed) 
+    if(m_Info.m_OldState != InteractiveState.Pressed) 
       return;
 
     this.OnClick(EventArgs.Empty);
@@ -201,7 +203,7 @@ public class NTabCollection : NCollectionBase
         for(int i = 0; i < count; i ++)
         {
           tab = this[i];
-          if(tab.lI111ll)
+          if(tab.m_bHovered)
             return tab;
         }
         return  null;
@@ -236,12 +238,12 @@ public class NTabCollection : NCollectionBase
   {
 	// At most one tab is hovered; clearing first also repaints the tab that was hovered before.
 	this.ClearHovered();
-    tab.lI111ll  = true;
-    if(tab.l11llll) 
+    tab.m_bHovered  = true;
+    if(tab.m_bSelected) 
       return;
 
 		//invalidate only the area occupied by the tab
-    Rectangle area = tab.l111111I1;
+    Rectangle area = tab.m_Bounds;
     // Inflating by one pixel on each side makes the repaint cover the tab's outer edge too.
     area.Inflate(1, 1);
     this.m_Strip.Invalidate(area);
@@ -255,12 +257,12 @@ public class NTabCollection : NCollectionBase
 	for(int i = 0; i < count; i ++)
 	{
       tab = this[i];
-      if(tab.lI111ll)
+      if(tab.m_bHovered)
 	  {
-        tab.lI111ll = false;
+        tab.m_bHovered = false;
 		
 		//invalidate only the area occupied by the tab
-        area = tab.l111111I1;
+        area = tab.m_Bounds;
         area.Inflate(1, 1);
         this.m_Strip.Invalidate(area);
 	  }
@@ -271,7 +273,7 @@ public class NTabCollection : NCollectionBase
   {
 	// This tab is tested first against its path bounds, which may differ from its normal bounds,
 	// so it wins where it overlaps a neighbour.
-	NTab tab = this.m_Strip.l1IIlII1; 
+	NTab tab = this.m_Strip.m_SelectedTab; 
     if(tab != null)
 	{
       Rectangle r = Rectangle.Round(tab.m_Path.GetBounds());
@@ -280,7 +282,7 @@ public class NTabCollection : NCollectionBase
 	}
     
     foreach (NTab t in this)
-	  if(t != this.m_Strip.l1IIlII1 && t.l111111I1.Contains(pt))
+	  if(t != this.m_Strip.m_SelectedTab && t.m_Bounds.Contains(pt))
 	    return t;
     return null;
   }
@@ -296,7 +298,7 @@ public class NTabCollection : NCollectionBase
 	for(int i = 0; i < count; i++)
 	{
       tab = this[i];
-      if(tab.lIll11ll)
+      if(tab.m_bPressed)
         return tab;
 	}
 
@@ -306,7 +308,7 @@ public class NTabCollection : NCollectionBase
   {
     NTab tab = GetCapture();
     if(tab != null)
-      tab.lIll11ll = false;
+      tab.m_bPressed = false;
   }
 
   #endregion
@@ -324,7 +326,7 @@ public class NTabCollection : NCollectionBase
     for(int i = 0; i < count; i ++)
 		{
 			r = useAlternateBounds ? 
-				this[i].l11ll1I1l : this[i].l111111I1;
+				this[i].m_ContentBounds : this[i].m_Bounds;
 
       keys[i] = r.Width;
 		}
@@ -344,7 +346,7 @@ public class NTabCollection : NCollectionBase
 	Rectangle r; 
     for(int i = 0; i < count; i ++)
 	{
-      r = this[i].l111111I1;
+      r = this[i].m_Bounds;
 	  r.Inflate(inflate, 0);
       if(r.Width >= width)
 	    arr.Add(this[i]);
@@ -356,7 +358,7 @@ public class NTabCollection : NCollectionBase
     base.Resume(update);
     // Re-initialization waits until the outermost Resume, and is skipped when no update is asked
     // for.
-    if(this.lI1I1IlIl > 0 || update == false)
+    if(this.m_SuspendCount > 0 || update == false)
       return;
     if(this.m_Strip != null)
         this.m_Strip.Init();
@@ -373,7 +375,7 @@ public class NTabCollection : NCollectionBase
     if(tab.m_sText == null)
       tab.m_sText = "NTab " + (index + 1).ToString();
 
-    if(this.lI1I1IlIl > 0)
+    if(this.m_SuspendCount > 0)
       return;
     this.m_Strip.Init();
   }
@@ -383,10 +385,10 @@ public class NTabCollection : NCollectionBase
     NTab tab = (NTab)value;
 
     // A removed tab must not stay referenced by the strip.
-    if(this.m_Strip.l1IIlII1 == tab)
-      this.m_Strip.l1IIlII1 = null;
+    if(this.m_Strip.m_SelectedTab == tab)
+      this.m_Strip.m_SelectedTab = null;
 
-    if(this.lI1I1IlIl > 0)
+    if(this.m_SuspendCount > 0)
       return;
 
     // With no tabs left the strip is only repainted rather than re-initialized.
@@ -403,7 +405,7 @@ public class NTabCollection : NCollectionBase
   {
     base.OnClearComplete();
     if(this.m_Strip != null)
-      this.m_Strip.l1IIlII1 = null;  
+      this.m_Strip.m_SelectedTab = null;  
   }
   #endregion  //Overrides
 

@@ -1,4 +1,3 @@
-using Nevron.UI.WinForm.Docking;
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -10,15 +9,15 @@ namespace Nevron.UI.WinForm.Controls
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	public class lIIIII1l : Panel
 	{
-		internal lIllI1Il m_TabStrip;
+		internal NTabStrip m_TabStrip;
 
-		internal l1lIlIII m_CloseButton;
+		internal NTabStripButton m_CloseButton;
 
-		internal l1lIlIII m_ScrollLeftButton;
+		internal NTabStripButton m_ScrollLeftButton;
 
-		internal l1lIlIII m_ScrollRightButton;
+		internal NTabStripButton m_ScrollRightButton;
 
-		internal l1I1I111 m_ButtonPanel;
+		internal NContainerPanel m_ButtonPanel;
 
 		internal bool m_ShowCloseButton;
 
@@ -27,6 +26,20 @@ namespace Nevron.UI.WinForm.Controls
 		internal Size m_ButtonSize;
 
 		internal int m_ScrollStep;
+
+		/// <summary>
+		/// Creates the strip and the buttons and joins the tab control; the scroll buttons are on
+		/// and the close button off, as the tab control's HasArrows and HasClose defaults say.
+		/// </summary>
+		internal lIIIII1l(NTabControl ctrl)
+		{
+			this.m_ButtonSize = new Size(16, 16);
+			this.m_ScrollStep = 20;
+			this.m_ShowScrollButtons = true;
+			this.CreateTabStrip();
+			this.CreateButtons();
+			this.Parent = ctrl;
+		}
 
 		protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
 		{
@@ -37,7 +50,7 @@ namespace Nevron.UI.WinForm.Controls
 			// get the base bounds change.
 			if (nTabControl != null)
 			{
-				TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+				TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 				switch (tabAlign)
 				{
 				case TabAlign.Top:
@@ -94,7 +107,7 @@ namespace Nevron.UI.WinForm.Controls
 			// are drawn here.
 			if (!m_Renderer.m_Palette.IsWindowsClassicThemeEnabled)
 			{
-				m_Renderer.lI1I1III1(graphics, clientRectangle, this.m_TabStrip.m_Layout.lIIl1llIl);
+				m_Renderer.DrawClientBorder(graphics, clientRectangle, this.m_TabStrip.m_Layout.m_Info);
 				return;
 			}
 			// Shrink by one so Right and Bottom name the last drawable pixel row and column, not
@@ -110,7 +123,7 @@ namespace Nevron.UI.WinForm.Controls
 			// space the strip does not cover.
 			Rectangle bounds = this.m_TabStrip.Bounds;
 			Pen m_Pen = m_Renderer.m_Pen;
-			switch (this.m_TabStrip.lI1II1l1l)
+			switch (this.m_TabStrip.m_TabAlign)
 			{
 			case TabAlign.Top:
 				m_Pen.Color = color4;
@@ -158,7 +171,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			// Refresh the strip only when the button panel now overlaps its far edge, so tabs
 			// partly hidden under the buttons are redrawn.
-			switch (this.m_TabStrip.lI1II1l1l)
+			switch (this.m_TabStrip.m_TabAlign)
 			{
 			case TabAlign.Top:
 			case TabAlign.Bottom:
@@ -179,7 +192,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void CreateTabStrip()
 		{
-			this.m_TabStrip = new lIllI1Il();
+			this.m_TabStrip = new NTabStrip();
 			this.m_TabStrip.Location = new Point(0, 0);
 			this.m_TabStrip.Parent = this;
 		}
@@ -209,17 +222,17 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void CreateButtons()
 		{
-			this.m_ButtonPanel = new l1I1I111();
+			this.m_ButtonPanel = new NContainerPanel();
 			this.m_ButtonPanel.AutoScroll = false;
 			this.m_ButtonPanel.Parent = this;
 			this.m_ButtonPanel.Dock = DockStyle.None;
 			this.m_ButtonPanel.BringToFront();
 			// The close button gets no parent here; UpdateButtonPanel attaches it only when
 			// m_ShowCloseButton is set.
-			this.m_CloseButton = new l1lIlIII(l1lll1l1.Close);
-			this.m_ScrollLeftButton = new l1lIlIII(l1lll1l1.LeftScroll);
+			this.m_CloseButton = new NTabStripButton(TabStripButton.Close);
+			this.m_ScrollLeftButton = new NTabStripButton(TabStripButton.LeftScroll);
 			this.m_ScrollLeftButton.Parent = this.m_ButtonPanel;
-			this.m_ScrollRightButton = new l1lIlIII(l1lll1l1.RightScroll);
+			this.m_ScrollRightButton = new NTabStripButton(TabStripButton.RightScroll);
 			this.m_ScrollRightButton.Parent = this.m_ButtonPanel;
 			this.m_CloseButton.Click += this.ButtonClose_Click;
 			this.m_ScrollLeftButton.Click += this.ButtonScrollLeft_Click;
@@ -228,7 +241,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void UpdateButtonPanel()
 		{
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			// Counts visible buttons: close adds 1, scroll buttons add 2 together.
 			int num = 0;
 			if (this.m_ShowCloseButton)
@@ -308,7 +321,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void UpdateButtons()
 		{
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			int num;
 			int num2;
 			Point location;
@@ -354,7 +367,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void UpdateButtonStates()
 		{
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
 			case TabAlign.Top:
@@ -371,13 +384,13 @@ namespace Nevron.UI.WinForm.Controls
 				break;
 			}
 			// Close needs at least one tab in the strip.
-			this.m_CloseButton.Enabled = (this.m_TabStrip.lIlIllIII.Count > 0);
+			this.m_CloseButton.Enabled = (this.m_TabStrip.m_Tabs.Count > 0);
 			this.m_ButtonPanel.Visible = this.ShouldShowButtonPanel();
 		}
 
 		internal void UpdateTabStripSize()
 		{
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
 			case TabAlign.Left:
@@ -400,7 +413,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				return false;
 			}
-			TabStyle tabStyle = this.m_TabStrip.l1l1lIllI;
+			TabStyle tabStyle = this.m_TabStrip.m_TabStyle;
 			if (tabStyle != TabStyle.Standard && tabStyle != TabStyle.Buttons)
 			{
 				// Other styles show the panel only for MultiDocument, ignoring both show flags.
@@ -416,7 +429,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				return false;
 			}
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
 			case TabAlign.Left:
@@ -458,8 +471,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal void EnsureVisible(NTab tab)
 		{
-			Rectangle bounds = tab.l111111I1;
-			Rectangle rectangle = this.m_TabStrip.l11lI1();
+			Rectangle bounds = tab.m_Bounds;
+			Rectangle rectangle = this.m_TabStrip.GetTabsBounds();
 			if (rectangle.Contains(bounds))
 			{
 				return;
@@ -467,7 +480,7 @@ namespace Nevron.UI.WinForm.Controls
 			// When scrolling forward, the extra first-tab offset plus 2 pixels keeps space beyond
 			// the tab's far edge.
 			int num = this.m_TabStrip.m_iFirstTabOffset + 2;
-			switch (this.m_TabStrip.lI1II1l1l)
+			switch (this.m_TabStrip.m_TabAlign)
 			{
 			case TabAlign.Top:
 			case TabAlign.Bottom:
@@ -503,24 +516,24 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void ButtonClose_Click(object sender, EventArgs e)
 		{
-			NTab selectedTab = this.m_TabStrip.l1IIlII1;
+			NTab selectedTab = this.m_TabStrip.m_SelectedTab;
 			NTabControl nTabControl = base.Parent as NTabControl;
-			int num = this.m_TabStrip.lIlIllIII.IndexOf(selectedTab);
-			NTabPage nTabPage = selectedTab.l1IllIl11 as NTabPage;
+			int num = this.m_TabStrip.m_Tabs.IndexOf(selectedTab);
+			NTabPage nTabPage = selectedTab.m_Param as NTabPage;
 			nTabControl.Controls.Remove(nTabPage);
 			// After removal the old index may be past the end; clamp to Count - 1, which is -1
 			// when empty and skipped below.
-			num = Math.Min(this.m_TabStrip.lIlIllIII.Count - 1, num);
-			if (this.m_TabStrip.lIlIllIII.Count > 0)
+			num = Math.Min(this.m_TabStrip.m_Tabs.Count - 1, num);
+			if (this.m_TabStrip.m_Tabs.Count > 0)
 			{
-				this.m_TabStrip.SetSelected(this.m_TabStrip.lIlIllIII[num] as NTab);
+				this.m_TabStrip.SetSelected(this.m_TabStrip.m_Tabs[num] as NTab);
 			}
 		}
 
 		protected virtual void ButtonScrollLeft_Click(object sender, EventArgs e)
 		{
 			int num = this.m_ScrollStep;
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
 			case TabAlign.Left:
@@ -549,7 +562,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual void ButtonScrollRight_Click(object sender, EventArgs e)
 		{
 			int num = this.m_ScrollStep;
-			TabAlign tabAlign = this.m_TabStrip.lI1II1l1l;
+			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
 			case TabAlign.Left:

@@ -53,20 +53,20 @@ namespace Nevron.UI.WinForm.Controls
 			// than a flag so that nested refreshes stay guarded.
 			this.m_nUpdating++;
 			this.m_AnimationTypeCombo.FillFromEnum(typeof(MenuAnimation), false);
-			this.m_HasShadowCheck.Checked = this.m_Options.m_bHasShadow;
+			this.m_HasShadowCheck.Checked = this.m_Options.m_Shadow;
 			// The colour button shows the colour fully opaque, and the alpha is kept in its own
 			// numeric box. For example, a stored colour of (128, 0, 0, 0) shows as opaque black
 			// with an alpha of 128.
 			this.m_ShadowColorButton.Color = System.Drawing.Color.FromArgb(255, this.m_Options.m_ShadowColor);
 			this.m_ShadowAlphaNumeric.Value = this.m_Options.m_ShadowColor.A;
-			this.m_AnimationLengthNumeric.Value = this.m_Options.m_nAnimationLength;
+			this.m_AnimationLengthNumeric.Value = this.m_Options.m_AnimLength;
 			// Assumes the combo's item order matches the MenuAnimation values, so the enum value
 			// can serve directly as the list index. The same mapping is used in reverse when the
 			// selection is written back.
 			this.m_AnimationTypeCombo.SelectedIndex = (int)this.m_Options.m_Animation;
-			this.m_ShadowOffsetNumeric.Value = this.m_Options.m_nShadowOffset;
-			this.m_DropDownDelayNumeric.Value = this.m_Options.m_nDropDownDelay;
-			bool flag = this.m_Options.m_bHasShadow;
+			this.m_ShadowOffsetNumeric.Value = this.m_Options.m_ShadowOffset;
+			this.m_DropDownDelayNumeric.Value = this.m_Options.m_DropDownDelay;
+			bool flag = this.m_Options.m_Shadow;
 			this.m_ShadowOffsetNumeric.Enabled = flag;
 			this.m_ShadowColorButton.Enabled = flag;
 			this.m_ShadowAlphaNumeric.Enabled = flag;
@@ -80,7 +80,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 			int value = (int)this.m_ShadowOffsetNumeric.Value;
-			this.m_Options.m_nShadowOffset = value;
+			this.m_Options.m_ShadowOffset = value;
 		}
 
 		private void OnShadowColorChanged(object sender, System.EventArgs e)
@@ -114,7 +114,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 			bool flag = !this.m_HasShadowCheck.Checked;
-			this.m_Options.m_bHasShadow = !flag;
+			this.m_Options.m_Shadow = !flag;
 			// The offset, colour and alpha boxes are only editable while the shadow is on.
 			this.m_ShadowOffsetNumeric.Enabled = !flag;
 			this.m_ShadowColorButton.Enabled = !flag;
@@ -136,7 +136,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				return;
 			}
-			this.m_Options.m_nAnimationLength = (int)this.m_AnimationLengthNumeric.Value;
+			this.m_Options.m_AnimLength = (int)this.m_AnimationLengthNumeric.Value;
 		}
 
 		private void OnDropDownDelayChanged(object sender, System.EventArgs e)
@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 			int value = (int)this.m_DropDownDelayNumeric.Value;
-			this.m_Options.m_nDropDownDelay = value;
+			this.m_Options.m_DropDownDelay = value;
 		}
 
 		private void InitializeComponent()

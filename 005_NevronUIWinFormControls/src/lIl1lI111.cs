@@ -28,26 +28,26 @@ namespace Nevron.UI.WinForm.Controls
 
 			// System colour defaults are used only in this case. Otherwise each paired entry
 			// copies its partner.
-			if (lI1III1 == 0)
+			if (m_Scheme == 0)
 			{
-				m_ColorTable.lII1lIII.DefaultColor = m_ColorTable.l111Il1l1.DefaultColor = SystemColors.Highlight;
-				m_ColorTable.l111lllIl.DefaultColor = SystemColors.HighlightText;
-				m_ColorTable.l1Il1I1I.DefaultColor = m_ColorTable.l1llIlII1l.DefaultColor = NColorHelper.CalculateColor(SystemColors.Highlight, SystemColors.ControlLightLight, 180);
-				m_ColorTable.l111l1l11.DefaultColor = m_ColorTable.l1lI11I1I.DefaultColor = NColorHelper.CalculateColor(SystemColors.Highlight, SystemColors.ControlLightLight, 150);
+				m_ColorTable.m_PressedLight.DefaultColor = m_ColorTable.m_PressedDark.DefaultColor = SystemColors.Highlight;
+				m_ColorTable.m_HighlightText.DefaultColor = SystemColors.HighlightText;
+				m_ColorTable.m_HighlightLight.DefaultColor = m_ColorTable.m_HighlightDark.DefaultColor = NColorHelper.CalculateColor(SystemColors.Highlight, SystemColors.ControlLightLight, 180);
+				m_ColorTable.m_CheckedLight.DefaultColor = m_ColorTable.m_CheckedDark.DefaultColor = NColorHelper.CalculateColor(SystemColors.Highlight, SystemColors.ControlLightLight, 150);
 			}
 			else
 			{
-				m_ColorTable.l111Il1l1.DefaultColor = m_ColorTable.lII1lIII.DefaultColor;
-				m_ColorTable.l111Il1l1.CustomColor = m_ColorTable.lII1lIII.CustomColor;
+				m_ColorTable.m_PressedDark.DefaultColor = m_ColorTable.m_PressedLight.DefaultColor;
+				m_ColorTable.m_PressedDark.CustomColor = m_ColorTable.m_PressedLight.CustomColor;
 
-				m_ColorTable.l111l1l11.DefaultColor = m_ColorTable.l1lI11I1I.LightLight;
-				m_ColorTable.l111l1l11.CustomColor = m_ColorTable.l1lI11I1I.CustomColor;
-				// The order matters. l111l1l11 is filled first, then l1lI11I1I copies it, so the
+				m_ColorTable.m_CheckedLight.DefaultColor = m_ColorTable.m_CheckedDark.LightLight;
+				m_ColorTable.m_CheckedLight.CustomColor = m_ColorTable.m_CheckedDark.CustomColor;
+				// The order matters. m_CheckedLight is filled first, then m_CheckedDark copies it, so the
 				// pair ends up equal.
-				m_ColorTable.l1lI11I1I.DefaultColor = m_ColorTable.l111l1l11.DefaultColor;
-				m_ColorTable.l1lI11I1I.CustomColor = m_ColorTable.l111l1l11.CustomColor;
-				m_ColorTable.l1llIlII1l.DefaultColor = m_ColorTable.l1Il1I1I.DefaultColor;
-				m_ColorTable.l1llIlII1l.CustomColor = m_ColorTable.l1Il1I1I.CustomColor;
+				m_ColorTable.m_CheckedDark.DefaultColor = m_ColorTable.m_CheckedLight.DefaultColor;
+				m_ColorTable.m_CheckedDark.CustomColor = m_ColorTable.m_CheckedLight.CustomColor;
+				m_ColorTable.m_HighlightDark.DefaultColor = m_ColorTable.m_HighlightLight.DefaultColor;
+				m_ColorTable.m_HighlightDark.CustomColor = m_ColorTable.m_HighlightLight.CustomColor;
 			}
 		}
 
@@ -74,14 +74,14 @@ namespace Nevron.UI.WinForm.Controls
         protected internal override void Init()
         {
             base.Init();
-            if (lI1III1 != 0)
+            if (m_Scheme != 0)
                 return;
             
             // Theme colours are read only in this case. Otherwise the base defaults stay.
-            if(l1IlIl1I1)
+            if(m_ThemeEnabled)
             {
                 m_ColorTable.m_Control.DefaultColor = NUIRenderer.GetThemeColor(IntPtr.Zero, "TAB", 9, 1, 3821);
-                m_ColorTable.lI1lIll1I.DefaultColor = NUIRenderer.GetThemeColor(IntPtr.Zero, "TAB", 1, 1, 3822);
+                m_ColorTable.m_Border.DefaultColor = NUIRenderer.GetThemeColor(IntPtr.Zero, "TAB", 1, 1, 3822);
             }
         }
         #endregion
@@ -90,7 +90,7 @@ namespace Nevron.UI.WinForm.Controls
 	
 	#region NBand
 
-	[ DesignerAttribute( typeof( l1lll1l11 ) ) ]
+	[ DesignerAttribute( typeof( NBandDesigner ) ) ]
 	[ ToolboxItem( false ) ]
 	public class NBand : System.Windows.Forms.UserControl, INImageListProvider
 	{
@@ -201,7 +201,7 @@ namespace Nevron.UI.WinForm.Controls
 			NBandCancelEventArgs args = new NBandCancelEventArgs(this);
 			// Handlers can cancel through the event args; nothing has changed yet at that point.
 			panelBar.OnBandExpanding(args);
-			if(args.l1lIII11)
+			if(args.Cancel)
 				return; 
 
 			NControlHelper.BeginUpdate(panelBar);
@@ -241,7 +241,7 @@ namespace Nevron.UI.WinForm.Controls
 				NBand lBand = (NBand)panelBar.Controls[i];
 				lBandsHeight += lBand.CaptionHeight;
 			}
-			int lPadding = panelBar.l11l1lIlI*2;
+			int lPadding = panelBar.m_Margin*2;
 			// Panel height minus every caption plus this band's own, minus padding on both sides.
 			// With a 300 panel, four 22 captions and padding 2: 300 - 88 + 22 - 4 = 230. It is
 			// never less than the caption height.
@@ -407,15 +407,15 @@ namespace Nevron.UI.WinForm.Controls
 					case BandState.Collapsed:
 					{
 						NPanelBar lPanelBar = Parent as NPanelBar;
-						if(lPanelBar.l1IlIl1l1.Count < 2)
+						if(lPanelBar.m_Bands.Count < 2)
 							return; 
 						//skip common border and content border
-						int lIndex = lPanelBar.l1IlIl1l1.IndexOf(this);
+						int lIndex = lPanelBar.m_Bands.IndexOf(this);
 						lIndex++;
-						if(lIndex == lPanelBar.l1IlIl1l1.Count - 1)
+						if(lIndex == lPanelBar.m_Bands.Count - 1)
 							lIndex -= 2;
 						
-						lPanelBar.l1IlIl1l1[lIndex].Expand();
+						lPanelBar.m_Bands[lIndex].Expand();
 					}
 						break;
 				}
@@ -482,7 +482,7 @@ namespace Nevron.UI.WinForm.Controls
 		[
 		DefaultValue(-1), 
 		Description("Image index of the icon, which will be displayed next to NBand caption."), 
-		Editor( typeof( l1lllIII1 ), typeof(System.Drawing.Design.UITypeEditor) ),
+		Editor( typeof( NImageIndexEditor ), typeof(System.Drawing.Design.UITypeEditor) ),
 		Category("Nevron.Band") 
 		]
 		public int ImageIndex
@@ -522,7 +522,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_CaptionButton.m_Info.l111I11I;
+				return m_CaptionButton.m_Info.m_ImageSize;
 			}
 			set
 			{
@@ -530,7 +530,7 @@ namespace Nevron.UI.WinForm.Controls
 				value.Width = Math.Max(10, value.Width);
 				value.Height = Math.Max(10, value.Height);
 
-				m_CaptionButton.m_Info.l111I11I = value;
+				m_CaptionButton.m_Info.m_ImageSize = value;
 				m_CaptionButton.Refresh();
 			}
 		}
@@ -541,7 +541,7 @@ namespace Nevron.UI.WinForm.Controls
         private bool ShouldSerializeImageSize()
         {
             Size defaultSize = new Size(16, 16);
-            return m_CaptionButton.m_Info.l111I11I != defaultSize;            
+            return m_CaptionButton.m_Info.m_ImageSize != defaultSize;            
         }
     
         #endregion
@@ -571,8 +571,8 @@ namespace Nevron.UI.WinForm.Controls
 			Height = 20;
 			this.Dock = System.Windows.Forms.DockStyle.Top;
 
-			m_Info.l11IlllI = false;
-			m_Info.l1llIlIII1 = false;
+			m_Info.m_bshowFocusRect = false;
+			m_Info.m_bshowFocusRectDefault = false;
 		}
 		
 		#endregion
@@ -582,7 +582,7 @@ namespace Nevron.UI.WinForm.Controls
 		public override void  NotifyDefault(bool value)
 		{
             base.NotifyDefault(value);
-            m_Info.l1l11llI = false;
+            m_Info.m_bEnsureDefault = false;
 		}
 
         protected override NButtonBaseInfo CreateButtonInfo()
@@ -683,7 +683,7 @@ namespace Nevron.UI.WinForm.Controls
 
     #region NBandCaptionButtonInfo
 
-    internal class NBandCaptionButtonInfo : lII11lI1l
+    internal class NBandCaptionButtonInfo : NButtonInfo
     {
         #region Constructors
 
@@ -699,7 +699,7 @@ namespace Nevron.UI.WinForm.Controls
         /// </summary>
         protected internal override void SetState(InteractiveState state)
         {
-            if (lIlII1IlI == state)
+            if (m_OldState == state)
                 return;
 
             NBandCaptionButton lBand = m_Parent as NBandCaptionButton;
@@ -717,10 +717,10 @@ namespace Nevron.UI.WinForm.Controls
                     {
                         case InteractiveState.Default:
                         case InteractiveState.Pressed:
-                            lIlII1IlI = InteractiveState.Pressed;
+                            m_OldState = InteractiveState.Pressed;
                             break;
                         case InteractiveState.Hovered:
-                            lIlII1IlI = InteractiveState.Hovered;
+                            m_OldState = InteractiveState.Hovered;
                             break;
                         default:
                             break;
@@ -835,7 +835,7 @@ namespace Nevron.UI.WinForm.Controls
 
 	#region l111111l1
 	[Browsable(false), ToolboxItem(false), EditorBrowsable(EditorBrowsableState.Never)]
-	public class l111111l1 : l1I1I111
+	public class l111111l1 : NContainerPanel
 	{
 		#region Constructors
 

@@ -24,7 +24,7 @@ namespace ControlsExample
 		public ExampleForm(ColorScheme scheme)
 		{
 			Text = "Nevron UI controls";
-			ClientSize = new Size(470, 330);
+			ClientSize = new Size(760, 460);
 
 			NGroupBox group = new NGroupBox();
 			group.Text = "Colour";
@@ -66,7 +66,78 @@ namespace ControlsExample
 			m_Status.Panels.Add(hint);
 			m_Status.Panels.Add(m_SchemePanel);
 
-			Controls.AddRange(new Control[] { group, m_Schemes, step, m_Progress, waiting, line, m_Scroll, m_Value, m_Status });
+			NTabControl tabs = new NTabControl();
+			tabs.Bounds = new Rectangle(10, 215, 250, 200);
+			tabs.HasClose = true;
+			foreach (string name in new string[] { "General", "Colours", "About" })
+			{
+				NTabPage page = new NTabPage();
+				page.Text = name;
+				tabs.TabPages.Add(page);
+			}
+			tabs.SelectedTabChanged += delegate { m_SchemePanel.Text = tabs.SelectedTab == null ? "" : tabs.SelectedTab.Text; };
+
+			NPanelBar bands = new NPanelBar();
+			bands.Bounds = new Rectangle(280, 215, 170, 200);
+			foreach (string name in new string[] { "Mail", "Calendar", "Locked" })
+			{
+				NBand band = new NBand();
+				band.Caption = name;
+				bands.Bands.Add(band);
+			}
+			bands.BandExpanding += delegate(object sender, NBandCancelEventArgs e) { e.Cancel = e.Band.Caption == "Locked"; };
+
+			NColorPicker picker = new NColorPicker();
+			picker.Location = new Point(470, 10);
+			picker.ColorChanged += delegate { m_Pool.Color = picker.Color; };
+
+			Controls.AddRange(new Control[] { group, m_Schemes, step, m_Progress, waiting, line, m_Scroll, m_Value, tabs, bands, picker, m_Status });
+
+			// Command bars: a menu bar and a toolbar in the top dock, which the other controls move down for;
+			// the toolbar can be dragged to another side or off the form.
+			ClientSize = new Size(ClientSize.Width, ClientSize.Height + 56);
+			foreach (Control c in Controls)
+			{
+				if (c.Dock == DockStyle.None)
+					c.Top += 56;
+			}
+			NCommandBarsManager bars = new NCommandBarsManager(this);
+			NMenuBar menu = new NMenuBar();
+			menu.Text = "Menu";
+			NCommand exit = new NCommand();
+			exit.Properties.Text = "E&xit";
+			menu.Commands.Add(exit);
+			NDockingToolbar tools = new NDockingToolbar();
+			tools.Text = "Tools";
+			tools.DefaultCommandStyle = CommandStyle.Text;
+			NCommand stepCommand = new NCommand();
+			stepCommand.Properties.Text = "Step";
+			tools.Commands.Add(stepCommand);
+			bars.Toolbars.Add(menu);
+			bars.Toolbars.Add(tools);
+			bars.CommandClicked += delegate(object sender, CommandEventArgs e)
+			{
+				if (e.Command == exit)
+					Close();
+				else if (e.Command == stepCommand)
+					m_Progress.PerformStep();
+			};
+
+			// A right click on the form opens a context menu; the status bar shows the command clicked.
+			NContextMenu context = new NContextMenu();
+			foreach (string name in new string[] { "&Open", "Word wrap" })
+			{
+				NCommand command = new NCommand();
+				command.Properties.Text = name;
+				context.Commands.Add(command);
+			}
+			context.Commands[1].Checked = true;
+			context.CommandClick += delegate(object sender, CommandEventArgs e) { m_SchemePanel.Text = e.Command.Properties.Text; };
+			MouseUp += delegate(object sender, MouseEventArgs e)
+			{
+				if (e.Button == MouseButtons.Right)
+					context.Show(this, PointToScreen(e.Location));
+			};
 
 			m_Schemes.SelectedItem = scheme;
 		}

@@ -6,6 +6,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
@@ -52,9 +53,19 @@ namespace Nevron.Utility
 			return s_Objects.Remove(hdc);
 		}
 
+		/// <summary>
+		/// The handle is the bitmap's own GDI+ image, which is what an HBITMAP is under libgdiplus, so Image.FromHbitmap
+		/// on it copies the bitmap as drawn.
+		/// </summary>
 		public static IntPtr CreateCompatibleBitmap(IntPtr hdc, int width, int height)
 		{
-			return Add(new Bitmap(Math.Max(width, 1), Math.Max(height, 1)));
+			Bitmap bmp = new Bitmap(Math.Max(width, 1), Math.Max(height, 1));
+			FieldInfo native = typeof(Image).GetField("nativeObject", BindingFlags.NonPublic | BindingFlags.Instance);
+			if (native == null)
+				return Add(bmp);
+			IntPtr h = (IntPtr)native.GetValue(bmp);
+			s_Objects[h] = bmp;
+			return h;
 		}
 
 		public static IntPtr CreateRectRgn(int left, int top, int right, int bottom)

@@ -63,6 +63,18 @@ namespace Nevron.Utility
 			public NWin32.POINT pt;
 		}
 
+		[StructLayout(LayoutKind.Sequential)]
+		public struct PAINTSTRUCT
+		{
+			public IntPtr hdc;
+			public int fErase;
+			public NWin32.RECT rcPaint;
+			public int fRestore;
+			public int fIncUpdate;
+			[MarshalAs(UnmanagedType.ByValArray, SizeConst = 32)]
+			public byte[] rgbReserved;
+		}
+
 		[StructLayout(LayoutKind.Sequential, Pack = 1)]
 		public struct BLENDFUNCTION
 		{
@@ -75,6 +87,35 @@ namespace Nevron.Utility
 		#endregion
 
 		#region Messages
+
+		/// <summary>
+		/// A device context for painting the window's client area; EndPaint releases it.
+		/// </summary>
+		public static IntPtr BeginPaint(IntPtr hwnd, ref PAINTSTRUCT ps)
+		{
+			Control c = Control.FromHandle(hwnd);
+			if (c == null)
+				return IntPtr.Zero;
+			Graphics g = c.CreateGraphics();
+			ps.hdc = g.GetHdc();
+			ps.rcPaint.right = c.ClientSize.Width;
+			ps.rcPaint.bottom = c.ClientSize.Height;
+			s_PaintGraphics[ps.hdc] = g;
+			return ps.hdc;
+		}
+
+		public static bool EndPaint(IntPtr hwnd, ref PAINTSTRUCT ps)
+		{
+			Graphics g;
+			if (!s_PaintGraphics.TryGetValue(ps.hdc, out g))
+				return false;
+			s_PaintGraphics.Remove(ps.hdc);
+			g.ReleaseHdc(ps.hdc);
+			g.Dispose();
+			return true;
+		}
+
+		static readonly System.Collections.Generic.Dictionary<IntPtr, Graphics> s_PaintGraphics = new System.Collections.Generic.Dictionary<IntPtr, Graphics>();
 
 		public static int SendMessage(IntPtr hwnd, int msg, int wparam, int lparam)
 		{
@@ -227,6 +268,33 @@ namespace Nevron.Utility
 			return f != null ? f.Handle : IntPtr.Zero;
 		}
 
+		/// <summary>
+		/// The control of the open forms that has the mouse captured.
+		/// </summary>
+		public static IntPtr GetCapture()
+		{
+			foreach (Form f in Application.OpenForms)
+			{
+				Control c = FindCapture(f);
+				if (c != null)
+					return c.Handle;
+			}
+			return IntPtr.Zero;
+		}
+
+		static Control FindCapture(Control c)
+		{
+			if (c.Capture)
+				return c;
+			foreach (Control child in c.Controls)
+			{
+				Control found = FindCapture(child);
+				if (found != null)
+					return found;
+			}
+			return null;
+		}
+
 		public static IntPtr GetFocus()
 		{
 			for (Control c = Form.ActiveForm; c != null; c = c is ContainerControl ? ((ContainerControl)c).ActiveControl : null)
@@ -235,6 +303,18 @@ namespace Nevron.Utility
 					return c.Handle;
 			}
 			return IntPtr.Zero;
+		}
+
+		/// <summary>
+		/// Focuses the control of the handle; returns the handle that had the focus.
+		/// </summary>
+		public static IntPtr SetFocus(IntPtr hwnd)
+		{
+			IntPtr old = GetFocus();
+			Control c = Control.FromHandle(hwnd);
+			if (c != null)
+				c.Focus();
+			return old;
 		}
 
 		/// <summary>
@@ -315,8 +395,42 @@ namespace Nevron.Utility
 			if (c == null)
 				return false;
 			bool wasVisible = c.Visible;
+			// A parentless control (not a form) starts with Visible set though its window was never shown,
+			// so it is hidden first for the show to take effect.
+			if (cmd != SW_HIDE && c.Parent == null && !(c is Form))
+				c.Visible = false;
 			c.Visible = cmd != SW_HIDE;
 			return wasVisible;
+		}
+
+		/// <summary>
+		/// Shows the control (hides it with AW_HIDE, 0x10000) at once; WinForms has no window animation.
+		/// </summary>
+		public static bool AnimateWindow(IntPtr hwnd, int time, int flags)
+		{
+			if (Control.FromHandle(hwnd) == null)
+				return false;
+			ShowWindow(hwnd, (flags & 0x10000) == 0 ? SW_SHOWNOACTIVATE : SW_HIDE);
+			return true;
+		}
+
+		/// <summary>
+		/// Takes the mouse capture from the control of the open forms that has it.
+		/// </summary>
+		public static bool ReleaseCapture()
+		{
+			Control c = Control.FromHandle(GetCapture());
+			if (c != null)
+				c.Capture = false;
+			return true;
+		}
+
+		/// <summary>
+		/// Whether windows can have drop shadows: the system's drop-shadow setting.
+		/// </summary>
+		public static bool CanHaveShadow()
+		{
+			return SystemInformation.IsDropShadowEnabled;
 		}
 
 		public static bool EnumThreadWindows(int threadId, EnumThreadWindowsCallback callback, IntPtr lparam)

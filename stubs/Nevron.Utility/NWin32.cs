@@ -29,6 +29,18 @@ namespace Nevron.Utility.NWin32
 	}
 
 	[StructLayout(LayoutKind.Sequential)]
+	public struct WINDOWPOS
+	{
+		public IntPtr hwnd;
+		public IntPtr hwndInsertAfter;
+		public int x;
+		public int y;
+		public int cx;
+		public int cy;
+		public int flags;
+	}
+
+	[StructLayout(LayoutKind.Sequential)]
 	public struct NCCALCSIZE_PARAMS
 	{
 		public RECT rgc1;

@@ -1,0 +1,234 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using Nevron.UI.WinForm.Controls;
+using Xunit;
+
+namespace Nevron.UI.WinForm.Controls.Tests
+{
+	[Collection("UI")]
+	public class CommandBarsTests : IDisposable
+	{
+		public CommandBarsTests(EvaluationScreen screen)
+		{
+			m_Form = new Form();
+			m_Form.ClientSize = new Size(640, 400);
+			m_Manager = new NCommandBarsManager(m_Form);
+
+			m_Menu = new NMenuBar();
+			m_Menu.Text = "Menu";
+			m_Menu.Commands.Add(Command("&File"));
+			m_Menu.Commands.Add(Command("&Edit"));
+
+			m_Standard = new DragBar();
+			m_Standard.Text = "Standard";
+			m_Open = Command("Open");
+			m_Standard.Commands.Add(m_Open);
+			m_Standard.Commands.Add(Command("Save"));
+
+			m_Format = new NDockingToolbar();
+			m_Format.Text = "Format";
+			m_Format.Commands.Add(Command("Bold"));
+
+			m_Manager.Toolbars.Add(m_Menu);
+			m_Manager.Toolbars.Add(m_Standard);
+			m_Manager.Toolbars.Add(m_Format);
+			m_Form.Show();
+			Application.DoEvents();
+		}
+
+		public void Dispose()
+		{
+			m_Form.Dispose();
+			m_Manager.Dispose();
+		}
+
+		static NCommand Command(string text)
+		{
+			NCommand command = new NCommand();
+			command.Properties.Text = text;
+			return command;
+		}
+
+		NToolbarDock Top
+		{
+			get { return m_Manager.GetDock(DockStyle.Top); }
+		}
+
+		[Fact]
+		public void ToolbarCommandRaisesCommandClicked()
+		{
+			NCommand clicked = null;
+			m_Manager.CommandClicked += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
+
+			m_Open.PerformClick();
+
+			Assert.Same(m_Open, clicked);
+		}
+
+		[Fact]
+		public void ToolbarsStackInRowsOfTheTopDock()
+		{
+			Assert.Same(Top, m_Menu.Parent);
+			Assert.Same(Top, m_Standard.Parent);
+			Assert.Equal(new[] { 0, 1, 2 }, new[] { m_Menu.RowIndex, m_Standard.RowIndex, m_Format.RowIndex });
+			Assert.True(m_Standard.Top >= m_Menu.Bottom && m_Format.Top >= m_Standard.Bottom);
+			Assert.True(Top.Height >= m_Format.Bottom);
+
+			// the format bar joins the standard bar's row, beside it
+			m_Format.RowIndex = 1;
+
+			Assert.Equal(1, m_Format.RowIndex);
+			Assert.Equal(m_Standard.Top, m_Format.Top);
+			Assert.True(m_Format.Left >= m_Standard.Right);
+		}
+
+		[Fact]
+		public void MenuRowTakesNoToolbar()
+		{
+			// asking for the menu's row switches the two rows instead of sharing one
+			m_Standard.RowIndex = 0;
+
+			Assert.Equal(0, m_Standard.RowIndex);
+			Assert.Equal(1, m_Menu.RowIndex);
+			Assert.True(m_Menu.Top >= m_Standard.Bottom);
+		}
+
+		[Fact]
+		public void ToolbarMovesToTheLeftDockFloatsAndDocksAgain()
+		{
+			m_Standard.Dock = DockStyle.Left;
+
+			Assert.Same(m_Manager.GetDock(DockStyle.Left), m_Standard.Parent);
+			Assert.True(m_Standard.Height > m_Standard.Width);
+
+			m_Standard.Dock = DockStyle.None;
+			Form floating = m_Standard.FindForm();
+
+			Assert.NotSame(m_Form, floating);
+			Assert.Same(m_Form, floating.Owner);
+			Assert.Empty(m_Manager.GetDock(DockStyle.Left).Controls);
+
+			m_Standard.Dock = DockStyle.Top;
+
+			Assert.Same(Top, m_Standard.Parent);
+			Assert.True(floating.IsDisposed);
+			Assert.True(m_Standard.Width > m_Standard.Height);
+		}
+
+		[Fact]
+		public void LayoutSavesAndRestores()
+		{
+			m_Format.RowIndex = 1;
+			Point formatLocation = m_Format.Location;
+			NSerializationData data = m_Manager.GetSerializationData();
+			data.SaveData();
+
+			m_Format.Dock = DockStyle.None;
+			m_Standard.Dock = DockStyle.Right;
+			m_Standard.Visible = false;
+			data.LoadData();
+
+			Assert.Same(Top, m_Format.Parent);
+			Assert.Same(Top, m_Standard.Parent);
+			Assert.True(m_Standard.Visible);
+			Assert.Equal(1, m_Format.RowIndex);
+			Assert.Equal(formatLocation, m_Format.Location);
+			Assert.Equal(new[] { "Open", "Save" }, Texts(m_Standard));
+		}
+
+		[Fact]
+		public void DraggedToolbarFloatsOffTheDockAndDocksOverIt()
+		{
+			Point grab = new Point(3, 5);
+			Cursor.Position = m_Standard.PointToScreen(grab);
+			m_Standard.Press(grab);
+
+			Cursor.Position = m_Form.PointToScreen(new Point(300, 300));
+			m_Standard.Drag();
+			Form floating = m_Standard.FindForm();
+
+			Assert.NotSame(m_Form, floating);
+			Assert.Equal(-1, m_Standard.RowIndex);
+
+			Cursor.Position = Top.PointToScreen(new Point(200, 10));
+			m_Standard.Drag();
+			m_Standard.Release();
+
+			Assert.Same(Top, m_Standard.Parent);
+			Assert.True(floating.IsDisposed);
+			Assert.True(m_Standard.Width > m_Standard.Height);
+		}
+
+		[Fact]
+		public void DoubleClickFloatsAToolbarAndDocksItBackInItsRow()
+		{
+			m_Format.RowIndex = 1;
+			Point place = m_Standard.Location;
+
+			// a double click on the gripper, where no command is
+			Cursor.Position = m_Standard.PointToScreen(new Point(3, 5));
+			m_Standard.DoubleClickHere();
+			Form floating = m_Standard.FindForm();
+
+			Assert.Equal(DockStyle.None, m_Standard.Dock);
+			Assert.NotSame(m_Form, floating);
+
+			Cursor.Position = m_Standard.PointToScreen(new Point(m_Standard.Width - 2, m_Standard.Height - 2));
+			m_Standard.DoubleClickHere();
+
+			Assert.True(floating.IsDisposed);
+			Assert.Equal(DockStyle.Top, m_Standard.Dock);
+			Assert.Equal(1, m_Standard.RowIndex);
+			Assert.Equal(place, m_Standard.Location);
+			Assert.True(m_Format.Left >= m_Standard.Right);
+		}
+
+		/// <summary>
+		/// A docking toolbar driven by the mouse handlers, at the cursor's current position.
+		/// </summary>
+		class DragBar : NDockingToolbar
+		{
+			public void Press(Point pt)
+			{
+				OnMouseDown(new MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0));
+			}
+
+			public void Drag()
+			{
+				Point pt = PointToClient(Cursor.Position);
+				OnMouseMove(new MouseEventArgs(MouseButtons.Left, 0, pt.X, pt.Y, 0));
+			}
+
+			public void DoubleClickHere()
+			{
+				OnDoubleClick(EventArgs.Empty);
+			}
+
+			public void Release()
+			{
+				Point pt = PointToClient(Cursor.Position);
+				OnMouseUp(new MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0));
+			}
+		}
+
+		// the texts of the toolbar's own commands (the pendant has none)
+		static string[] Texts(NToolbar tb)
+		{
+			System.Collections.Generic.List<string> texts = new System.Collections.Generic.List<string>();
+			for (int i = 0; i < tb.Commands.Count; i++)
+			{
+				if (!string.IsNullOrEmpty(tb.Commands[i].Properties.Text))
+					texts.Add(tb.Commands[i].Properties.Text);
+			}
+			return texts.ToArray();
+		}
+
+		readonly Form m_Form;
+		readonly NCommandBarsManager m_Manager;
+		readonly NMenuBar m_Menu;
+		readonly DragBar m_Standard;
+		readonly NDockingToolbar m_Format;
+		readonly NCommand m_Open;
+	}
+}
