@@ -94,7 +94,12 @@ namespace Nevron.UI.WinForm.Controls
 					return;
 				m_bChecked = value;
 				if (m_List != null)
-					m_List.OnCheckedChanged(new NListBoxItemCheckEventArgs(this, value));
+				{
+					// a handler may refuse the change by setting the event's Checked back
+					NListBoxItemCheckEventArgs e = new NListBoxItemCheckEventArgs(this, value);
+					m_List.OnCheckedChanged(e);
+					m_bChecked = e.Checked;
+				}
 				Invalidate();
 			}
 		}

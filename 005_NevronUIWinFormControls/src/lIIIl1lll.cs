@@ -52,7 +52,7 @@ namespace Nevron.UI.WinForm.Controls
 			// controls here does not write values back into the options. A counter is used rather
 			// than a flag so that nested refreshes stay guarded.
 			this.m_nUpdating++;
-			this.m_AnimationTypeCombo.FillFromEnum(typeof(MenuAnimation), false);
+			this.m_AnimationTypeCombo.FillFromEnum(typeof(MenuAnimation), true);
 			this.m_HasShadowCheck.Checked = this.m_Options.m_Shadow;
 			// The colour button shows the colour fully opaque, and the alpha is kept in its own
 			// numeric box. For example, a stored colour of (128, 0, 0, 0) shows as opaque black

@@ -107,6 +107,9 @@ namespace ControlsExample
 			NCommand exit = new NCommand();
 			exit.Properties.Text = "E&xit";
 			menu.Commands.Add(exit);
+			NCommand customize = new NCommand();
+			customize.Properties.Text = "&Customize...";
+			menu.Commands.Add(customize);
 			NDockingToolbar tools = new NDockingToolbar();
 			tools.Text = "Tools";
 			tools.DefaultCommandStyle = CommandStyle.Text;
@@ -121,6 +124,8 @@ namespace ControlsExample
 					Close();
 				else if (e.Command == stepCommand)
 					m_Progress.PerformStep();
+				else if (e.Command == customize)
+					bars.ShowEditor();
 			};
 
 			// A right click on the form opens a context menu; the status bar shows the command clicked.

@@ -52,6 +52,38 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void MenuOptionsDialogOfTheCommandPageCommitsOnOk()
+		{
+			NCommand command = new NCommand();
+			command.Commands.Add(new NCommand());
+			bool imageSpace = command.Properties.MenuOptions.ImageSpace;
+
+			using (Form form = new Form())
+			using (Timer dialog = new Timer())
+			{
+				NPropertyPage page = command.PropertyPage;
+				form.Controls.Add(page);
+				form.Show();
+
+				// in the options dialog: flip Image Space, then OK
+				dialog.Interval = 50;
+				dialog.Tick += delegate
+				{
+					Form options = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.GetType().Name == "TemplateForm");
+					if (options == null)
+						return;
+					dialog.Stop();
+					Find<NCheckBox>(options, "m_ImageSpaceCheckBox").Checked = !imageSpace;
+					All(options).OfType<Button>().First(b => b.Text == "OK").PerformClick();
+				};
+				dialog.Start();
+				Find<NButton>(page, "menuOptionsButton").PerformClick();
+
+				Assert.Equal(!imageSpace, command.Properties.MenuOptions.ImageSpace);
+			}
+		}
+
+		[Fact]
 		public void HostedControlPageEditsTheCommandsSize()
 		{
 			NControlHostCommand command = new NControlHostCommand();
@@ -97,27 +129,9 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				page.SetDefaults();
 				Assert.Equal(MenuAnimation.Fade, options.Animation);
 				Assert.Equal((int)MenuAnimation.Fade, animation.SelectedIndex);
+				// reloading lists each animation once
+				Assert.Equal(Enum.GetValues(typeof(MenuAnimation)).Length, animation.Items.Count);
 			}
-		}
-
-		[Fact]
-		public void ShortcutPageTakesTheTypedKeysAndAssignsThem()
-		{
-			NShortcut shortcut = new NShortcut(Keys.A, Keys.Control);
-			NPropertyPage page = shortcut.PropertyPage;
-			TextBox keys = page.Controls.OfType<TextBox>().Single(t => t.Name != "m_AssignedTo");
-			Assert.Equal("Ctrl+A", keys.Text);
-
-			// Ctrl+Shift+B typed into the shortcut box
-			typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic)
-				.Invoke(keys, new object[] { new KeyEventArgs(Keys.B | Keys.Control | Keys.Shift) });
-			Assert.Equal("Ctrl+Shift+B", keys.Text);
-			Assert.Equal(Keys.A, shortcut.Key);
-
-			// OK in the dialog assigns, as the Assign button does
-			page.OnEditCommited();
-			Assert.Equal(Keys.B, shortcut.Key);
-			Assert.Equal(Keys.Control | Keys.Shift, shortcut.Modifiers);
 		}
 
 		[Fact]
@@ -149,9 +163,100 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		[Fact]
+		public void ToolbarsPageHidesOnlyToolbarsThatMayBeHidden()
+		{
+			using (Form host = new Form())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(host);
+				NDockingToolbar standard = new NDockingToolbar();
+				standard.Text = "Standard";
+				NDockingToolbar fixedBar = new NDockingToolbar();
+				fixedBar.Text = "Fixed";
+				fixedBar.AllowHide = false;
+				manager.Toolbars.Add(standard);
+				manager.Toolbars.Add(fixedBar);
+				host.Show();
+
+				NPropertyPage page = manager.Toolbars.PropertyPage;
+				form.Controls.Add(page);
+				form.Show();
+				NListBox list = Find<NListBox>(page, "m_ItemsList");
+				NListBoxItem fixedItem = list.Items.Cast<NListBoxItem>().Single(i => i.Item == fixedBar);
+				NListBoxItem standardItem = list.Items.Cast<NListBoxItem>().Single(i => i.Item == standard);
+				Assert.True(standardItem.Checked);
+
+				standardItem.Checked = false;
+				Assert.False(standard.Visible);
+
+				fixedItem.Checked = false;
+				Assert.True(fixedItem.Checked);
+				Assert.True(fixedBar.Visible);
+				manager.Dispose();
+			}
+		}
+
+		static System.Collections.Generic.IEnumerable<Control> All(Control parent)
+		{
+			return parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
+		}
+
 		static string[] Texts(ListBox list)
 		{
 			return list.Items.Cast<object>().Select(i => i.ToString()).ToArray();
+		}
+
+		[Fact]
+		public void ShortcutEditorFindsAndRemovesAClashingShortcut()
+		{
+			using (NCommandBarsManager manager = new NCommandBarsManager())
+			using (Timer dialog = new Timer())
+			{
+				NCommandContext open = NCommandContext.CreateContext("Open", 10, null, -1, -1, new NShortcut(Keys.O, Keys.Control), false);
+				NCommandContext save = NCommandContext.CreateContext("Save", 11, null, -1, -1, new NShortcut(Keys.S, Keys.Control), false);
+				manager.Contexts.Add(open);
+				manager.Contexts.Add(save);
+				string assignedTo = null;
+
+				// in the dialog: type Ctrl+S, remove it from Save, then OK
+				dialog.Interval = 50;
+				dialog.Tick += delegate
+				{
+					Form form = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.GetType().Name == "TemplateForm");
+					if (form == null)
+						return;
+					dialog.Stop();
+					TextBox keys = All(form).OfType<TextBox>().Single(t => t.GetType().Name == "NShortcutTextBox");
+					typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic)
+						.Invoke(keys, new object[] { new KeyEventArgs(Keys.S | Keys.Control) });
+					assignedTo = Find<TextBox>(form, "m_AssignedTo").Text;
+					Find<NButton>(form, "m_Remove").PerformClick();
+					All(form).OfType<Button>().First(b => b.Text == "OK").PerformClick();
+				};
+				dialog.Start();
+				NShortcut result = (NShortcut)new NShortcutVisualEditor().EditValue(new EditContext(open), null, open.Shortcut);
+
+				Assert.Equal("Context: Save", assignedTo);
+				Assert.True(save.Shortcut.IsEmpty());
+				Assert.Equal(new NShortcut(Keys.S, Keys.Control), result);
+				Assert.Equal(new NShortcut(Keys.O, Keys.Control), open.Shortcut);
+			}
+		}
+
+		class EditContext : System.ComponentModel.ITypeDescriptorContext
+		{
+			public EditContext(object instance)
+			{
+				Instance = instance;
+			}
+
+			public object Instance { get; private set; }
+			public System.ComponentModel.IContainer Container { get { return null; } }
+			public System.ComponentModel.PropertyDescriptor PropertyDescriptor { get { return null; } }
+			public bool OnComponentChanging() { return true; }
+			public void OnComponentChanged() { }
+			public object GetService(Type serviceType) { return null; }
 		}
 
 		[Fact]
