@@ -498,13 +498,13 @@ namespace Nevron.Editors
             NMeasurementSystemManager measurementSystemManager,
             NMeasurementUnit measurementUnit)
         {
-            // Each call builds a new drop-down editor and adds another CloseDropDown handler.
-            // Calling it more than once makes MeasurementUnitChanged fire once per call.
+            // Each call builds a new drop-down editor; the CloseDropDown handler is attached once.
             this.m_MeasurementUnit = measurementUnit;
             this.Text = this.m_MeasurementUnit.Name;
             this.MeasurementUnitEditorUC = new NMeasurementUnitEditorUC(measurementSystemManager);
             this.MeasurementUnitEditorUC.MeasurementUnit = this.m_MeasurementUnit;
             this.DropDownControl = this.MeasurementUnitEditorUC;
+            this.CloseDropDown -= new System.EventHandler(this.NMeasurementUnitButton_CloseDropDown);
             this.CloseDropDown += new System.EventHandler(
                 this.NMeasurementUnitButton_CloseDropDown);
         }
@@ -522,6 +522,8 @@ namespace Nevron.Editors
         }
     }
 
+    // A second, modal copy of NMeasurementUnitTypeEditor: the drop-down one in NMeasurementUnitEditorUC.cs is built.
+#if MODAL_MEASUREMENT_UNIT_EDITOR
     [System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
     public class NMeasurementUnitTypeEditor : System.Drawing.Design.UITypeEditor
     {
@@ -565,6 +567,7 @@ namespace Nevron.Editors
             return nObjectForm.m_ObjectOut;
         }
     }
+#endif
 
     [System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
     [System.ComponentModel.ToolboxItem(false)]
@@ -576,8 +579,8 @@ namespace Nevron.Editors
         public bool m_bAllowUserControl;
         public Nevron.Utility.INReferenceProvider m_ExplicitParent;
         private bool m_bTopLevel;
-        public NUserControl m_UserControl;
-        public NUserControl m_ExplicitUserControl;
+        public NUserControlBase m_UserControl;
+        public NUserControlBase m_ExplicitUserControl;
 
         private System.Windows.Forms.PropertyGrid PropertyGrid;
         private NButton ButtonOK;
@@ -586,7 +589,7 @@ namespace Nevron.Editors
         private System.Windows.Forms.Panel panelButtons;
 
         private System.ComponentModel.Container components = null;
-        public NObjectForm(bool bTopLevel, NUserControl explicitUserControl)
+        public NObjectForm(bool bTopLevel, NUserControlBase explicitUserControl)
         {
             this.SetTopLevel(bTopLevel);
             this.m_ExplicitUserControl = explicitUserControl;
@@ -679,7 +682,7 @@ namespace Nevron.Editors
             this.ResumeLayout(false);
         }
 
-        public void SetUserControl(NUserControl userControl)
+        public void SetUserControl(NUserControlBase userControl)
         {
             this.m_UserControl = userControl;
             this.m_UserControl.Dock = System.Windows.Forms.DockStyle.Fill;
@@ -727,11 +730,11 @@ namespace Nevron.Editors
                 this.ObjectPanel.Controls.Clear();
                 // A control supplied by the object takes priority over m_ExplicitUserControl.
                 // Setting m_bAllowUserControl to false forces the property grid for both.
-                if ((this.m_Object as NUserControlObject != null || this.m_ExplicitUserControl != null) && this.m_bAllowUserControl)
+                if ((this.m_Object as INUserControlProvider != null || this.m_ExplicitUserControl != null) && this.m_bAllowUserControl)
                 {
-                    if (this.m_Object as NUserControlObject != null)
+                    if (this.m_Object as INUserControlProvider != null)
                     {
-                        this.m_UserControl = (this.m_Object as NUserControlObject).GetUserControl();
+                        this.m_UserControl = (this.m_Object as INUserControlProvider).GetUserControl();
                     }
                     else
                     {
@@ -770,7 +773,7 @@ namespace Nevron.Editors
             // Only objects that supply their own user control write back through it. When an
             // explicit user control was shown for a plain object, UpdateObject is not called, so
             // any edits held in that control are not written back.
-            if ((this.m_Object as NUserControlObject != null) && this.m_bAllowUserControl)
+            if ((this.m_Object as INUserControlProvider != null) && this.m_bAllowUserControl)
             {
                 this.m_UserControl.UpdateObject(ref this.m_Object);
             }

@@ -77,10 +77,9 @@ namespace Nevron.Editors
 
 				for(int i=0; i<this.m_arrPanels.Count; i++)
 				{
-					// This cast requires every tile to be an ImageFilePanel, so a BitmapPanel
-					// added through BitmapSrc makes it throw.
-					ImageFilePanel panel = (ImageFilePanel)m_arrPanels[i];
-					if(panel.FileName == value)
+					// Tiles added through BitmapSrc have no file and are skipped.
+					ImageFilePanel panel = m_arrPanels[i] as ImageFilePanel;
+					if(panel != null && panel.FileName == value)
 					{
 						this.SelectedPanelIndex = i;
 						return;

@@ -23,7 +23,7 @@ namespace Nevron.Editors
 		/// </summary>
 		protected int           m_nColCount;
 		protected bool          m_bAcceptDeleteButton;
-		protected ArrayList		m_arrPanels;	// holds ImageSelectorPanel
+		protected ArrayList		m_arrPanels;	// holds NPanel
 		protected Size			m_panelSize;	   // in pixels
 		protected Size			m_panelDistance;   // in pixels
 		/// <summary>
@@ -159,10 +159,10 @@ namespace Nevron.Editors
 		{
 			get
 			{
-				ImageSelectorPanel panel;
+				NPanel panel;
 				for(int i=0; i<m_arrPanels.Count; i++)
 				{
-					panel = (ImageSelectorPanel)m_arrPanels[i];
+					panel = (NPanel)m_arrPanels[i];
 					if(panel.PanelState == PanelState.psSelected ||
 						panel.PanelState == PanelState.psTrackSelected)
 					{
@@ -178,19 +178,19 @@ namespace Nevron.Editors
 				this.ResetSelectedState(null);
 				if(value >= 0 && value < m_arrPanels.Count)
 				{
-					ImageSelectorPanel panel = (ImageSelectorPanel)m_arrPanels[value];
+					NPanel panel = (NPanel)m_arrPanels[value];
 					panel.PanelState = PanelState.psSelected;
 				}
 			}
 		}
-		public ImageSelectorPanel SelectedPanel
+		public NPanel SelectedPanel
 		{
 			get
 			{
-				ImageSelectorPanel panel;
+				NPanel panel;
 				for(int i=0; i<m_arrPanels.Count; i++)
 				{
-					panel = (ImageSelectorPanel)m_arrPanels[i];
+					panel = (NPanel)m_arrPanels[i];
 					if(panel.PanelState == PanelState.psSelected ||
 						panel.PanelState == PanelState.psTrackSelected)
 					{
@@ -205,10 +205,10 @@ namespace Nevron.Editors
 				// returns null afterwards. A null value or one that is not in the list clears the
 				// selection.
 				this.ResetSelectedState(null);
-				ImageSelectorPanel panel;
+				NPanel panel;
 				for(int i=0; i<m_arrPanels.Count; i++)
 				{
-					panel = (ImageSelectorPanel)m_arrPanels[i];
+					panel = (NPanel)m_arrPanels[i];
 					if(panel == value)
 					{
 						panel.PanelState = PanelState.psTrack;
@@ -226,7 +226,7 @@ namespace Nevron.Editors
 			base.SetStyle(flag, value); 
 			this.UpdateStyles();
         } 
-		public void AddPanel(ImageSelectorPanel panel)
+		public void AddPanel(NPanel panel)
 		{
 			m_arrPanels.Add(panel);
 			// Each newly added tile becomes the selection.
@@ -239,10 +239,10 @@ namespace Nevron.Editors
 			int nMaxRight = 0;
 			int nMaxBottom = 0;
 
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0;i<m_arrPanels.Count;i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.Position.Bottom > nMaxBottom)
 					nMaxBottom = panel.Position.Bottom;
 				if(panel.Position.Right > nMaxRight)
@@ -275,12 +275,12 @@ namespace Nevron.Editors
 		/// Single selection resets every tile except currentSelection to psNormal. Multiple
 		/// selection keeps selected tiles and only strips the tracking highlight.
 		/// </summary>
-		public void ResetSelectedState(ImageSelectorPanel currentSelection)
+		public void ResetSelectedState(NPanel currentSelection)
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(m_bAllowMultipleSelection)
 				{
 					switch(panel.PanelState)
@@ -352,10 +352,10 @@ namespace Nevron.Editors
 			// create panel bitmap
 			Bitmap buffer = new Bitmap(this.m_panelSize.Width, this.m_panelSize.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
 			Graphics g = Graphics.FromImage(buffer);
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 
 				// ask panel to paint itself on the bitmap 
 				panel.PanelPaint(g);
@@ -403,13 +403,13 @@ namespace Nevron.Editors
 		/// </summary>
 		protected void RearrageVertical()
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			Size pos = this.m_panelDistance;
 			m_nColCount = 1;
 			m_nRowCount = 0;
 			for(int i=0;i<m_arrPanels.Count;i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				panel.Position = new Rectangle( pos.Width,
 											    pos.Height,
 											    m_panelSize.Width,
@@ -427,7 +427,7 @@ namespace Nevron.Editors
 		/// </summary>
 		protected void RearrageHorizontalMaxCol()
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			Size pos = new Size(m_panelDistance.Width,
 								m_panelDistance.Height);
 
@@ -436,7 +436,7 @@ namespace Nevron.Editors
 			int nColTmp = 0;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 		
 				// horizontal overflow
 				if( ((pos.Width + m_panelDistance.Width + m_panelSize.Width) > base.Width) ||
@@ -471,7 +471,7 @@ namespace Nevron.Editors
 		/// </summary>
 		protected void RearrageHorizontalOverflow()
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			Size pos = new Size(m_panelDistance.Width,
 								m_panelDistance.Height);
 
@@ -480,7 +480,7 @@ namespace Nevron.Editors
 			int nColTmp = 0;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 		
 				// horizontal overflow
 				if( ((pos.Width + m_panelDistance.Width + m_panelSize.Width) > base.Width) &&
@@ -518,7 +518,7 @@ namespace Nevron.Editors
 				nIndex--;
             if(nIndex >= 0)
 			{
-				ImageSelectorPanel panel = (ImageSelectorPanel)m_arrPanels[nIndex];
+				NPanel panel = (NPanel)m_arrPanels[nIndex];
 				this.ResetSelectedState(null);
 				panel.PanelState = PanelState.psSelected;
 			}
@@ -546,10 +546,10 @@ namespace Nevron.Editors
 			if(!m_bRespondToMouseEvents)
 				return;
 
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.PanelState != PanelState.psSelected &&
 				   panel.PanelState != PanelState.psTrackSelected)
 					panel.PanelState	= PanelState.psNormal;
@@ -563,10 +563,10 @@ namespace Nevron.Editors
 			if(!m_bRespondToMouseEvents)
 				return;
 
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.IsPointInPanel( new Point(e.X, e.Y)))
 				{
 					if(panel.PanelState == PanelState.psNormal)
@@ -593,7 +593,7 @@ namespace Nevron.Editors
 		{
             if(true != m_bRespondToKeyboardEvents)
 				return base.ProcessDialogKey(KeyCode); 
-			ImageSelectorPanel trackPanel = this.GetTrackPanel();
+			NPanel trackPanel = this.GetTrackPanel();
 			PanelState trackState = PanelState.psTrack;
 			bool bRepaint		= false;
 			bool bSmartRepaint  = true;
@@ -604,7 +604,7 @@ namespace Nevron.Editors
 			if(trackPanel == null)
 			{
 				if(m_arrPanels.Count > 0)
-					((ImageSelectorPanel)m_arrPanels[0]).PanelState = PanelState.psTrack;
+					((NPanel)m_arrPanels[0]).PanelState = PanelState.psTrack;
 				SmartInvalidate();
 				return false;
 			}
@@ -670,7 +670,7 @@ namespace Nevron.Editors
 						nIndex--;
 					if(nIndex >= 0)
 					{
-						trackPanel = (ImageSelectorPanel)m_arrPanels[nIndex];
+						trackPanel = (NPanel)m_arrPanels[nIndex];
 						bRepaint = true;
 					}
 					else
@@ -729,7 +729,7 @@ namespace Nevron.Editors
 			// Returning false for handled keys lets Windows Forms keep processing the message.
 			return ((bRepaint) ? false : base.ProcessDialogKey(KeyCode));
 		}
-		public ImageSelectorPanel MoveTrackPanelUp(ImageSelectorPanel currentTrackPanel)
+		public NPanel MoveTrackPanelUp(NPanel currentTrackPanel)
 		{
 			int nIndex = GetPanelIndex(currentTrackPanel);
 
@@ -742,9 +742,9 @@ namespace Nevron.Editors
 				r = m_nRowCount;
 			
 			nIndex = GetPanelIndexFromRowCol(r,c);
-			return (ImageSelectorPanel)m_arrPanels[nIndex];
+			return (NPanel)m_arrPanels[nIndex];
 		}
-		public ImageSelectorPanel MoveTrackPanelDown(ImageSelectorPanel currentTrackPanel)
+		public NPanel MoveTrackPanelDown(NPanel currentTrackPanel)
 		{
 			int nIndex = GetPanelIndex(currentTrackPanel);
 
@@ -755,9 +755,9 @@ namespace Nevron.Editors
 				r = 0;
 			
 			nIndex = GetPanelIndexFromRowCol(r,c);
-			return (ImageSelectorPanel)m_arrPanels[nIndex];
+			return (NPanel)m_arrPanels[nIndex];
 		}
-		public ImageSelectorPanel MoveTrackPanelLeft(ImageSelectorPanel currentTrackPanel)
+		public NPanel MoveTrackPanelLeft(NPanel currentTrackPanel)
 		{
 			int nIndex = GetPanelIndex(currentTrackPanel);
 
@@ -773,9 +773,9 @@ namespace Nevron.Editors
 			}
 
 			nIndex = GetPanelIndexFromRowCol(r,c);
-			return (ImageSelectorPanel)m_arrPanels[nIndex];
+			return (NPanel)m_arrPanels[nIndex];
 		}
-		public ImageSelectorPanel MoveTrackPanelRight(ImageSelectorPanel currentTrackPanel)
+		public NPanel MoveTrackPanelRight(NPanel currentTrackPanel)
 		{
 			int nIndex = GetPanelIndex(currentTrackPanel);
 
@@ -790,14 +790,14 @@ namespace Nevron.Editors
 				r++;
 			}
 			nIndex = GetPanelIndexFromRowCol(r,c);
-			return (ImageSelectorPanel)m_arrPanels[nIndex];
+			return (NPanel)m_arrPanels[nIndex];
 		}
 		protected void RemoveTrackState()
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.PanelState == PanelState.psTrackSelected)
 					panel.PanelState = PanelState.psSelected;
 			}
@@ -806,7 +806,7 @@ namespace Nevron.Editors
 		/// With multiple selection on, a select request toggles a selected tile back to psTrack.
 		/// Any other state is simply assigned.
 		/// </summary>
-		protected void SetPanelState(ImageSelectorPanel panel, PanelState nPanelState)
+		protected void SetPanelState(NPanel panel, PanelState nPanelState)
 		{
 			if(!m_bAllowMultipleSelection)
 			{
@@ -843,11 +843,11 @@ namespace Nevron.Editors
 		{
 			if(!m_bRespondToMouseEvents)
 				return;
-			ImageSelectorPanel panel;
+			NPanel panel;
 			bool bSelChanged = false;
 			for(int i=0; i<m_arrPanels.Count; i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.IsPointInPanel( new Point(e.X, e.Y)))
 				{
 					this.ResetSelectedState(panel);
@@ -894,12 +894,12 @@ namespace Nevron.Editors
 				nIndex = 0;
 			return nIndex;
 		}
-		protected int GetPanelIndex(ImageSelectorPanel searchPanel)
+		protected int GetPanelIndex(NPanel searchPanel)
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0;i<m_arrPanels.Count;i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(searchPanel == panel)
 					return i;
 			}
@@ -909,12 +909,12 @@ namespace Nevron.Editors
 		/// A tracked tile is preferred. When none is tracked, the first selected tile is used, and
 		/// otherwise null is returned.
 		/// </summary>
-		protected ImageSelectorPanel GetTrackPanel()
+		protected NPanel GetTrackPanel()
 		{
-			ImageSelectorPanel panel;
+			NPanel panel;
 			for(int i=0;i<m_arrPanels.Count;i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.PanelState == PanelState.psTrack ||
 					panel.PanelState == PanelState.psTrackSelected)
 					return panel;
@@ -922,7 +922,7 @@ namespace Nevron.Editors
 
 			for(int i=0;i<m_arrPanels.Count;i++)
 			{
-				panel = (ImageSelectorPanel)m_arrPanels[i];
+				panel = (NPanel)m_arrPanels[i];
 				if(panel.PanelState == PanelState.psSelected)
 					return panel;
 			}

@@ -59,7 +59,7 @@ namespace Nevron.Editors
         /// </summary>
         public override void SaveRegistryInformation()
         {
-            this.gradientSelector.SaveCustomGradients();
+            this.gradientSelector.SaveGallery();
             base.SaveRegistryInformation();
         }
 
@@ -197,7 +197,7 @@ namespace Nevron.Editors
         private void OnAliasTextChanged(object sender, EventArgs e)
         {
             // Renaming edits the selected panel directly, so typing changes its alias at once.
-            NAdvancedGradientPanel selectedPanel = (NAdvancedGradientPanel)this.gradientSelector.SelectedPanel;
+            NAdvancedGradientImagePanel selectedPanel = (NAdvancedGradientImagePanel)this.gradientSelector.SelectedPanel;
             if (selectedPanel != null)
             {
                 selectedPanel.Alias = this.aliasTextBox.Text;
@@ -232,10 +232,10 @@ namespace Nevron.Editors
                 // is showing the scheme.
                 if (this.predefinedComboBox.SelectedIndex != 0)
                 {
-                    NAdvancedGradientPanel selectedPanel = (NAdvancedGradientPanel)this.gradientSelector.SelectedPanel;
+                    NAdvancedGradientImagePanel selectedPanel = (NAdvancedGradientImagePanel)this.gradientSelector.SelectedPanel;
                     if (selectedPanel != null)
                     {
-                        NAdvancedGradientPanel index = new NAdvancedGradientPanel(this.gradientSelector, 4, selectedPanel.AdvancedGradientDescription);
+                        NAdvancedGradientImagePanel index = new NAdvancedGradientImagePanel(this.gradientSelector, 4, selectedPanel.AdvancedGradientDescription);
                         index.StoreInGallery = true;
                         this.gradientSelector.CustomAdvancedGradients.Add(index);
                     }
@@ -244,7 +244,7 @@ namespace Nevron.Editors
                 {
                     // In the custom view a new default gradient is added to both lists, selected
                     // as the last panel, and the alias box and style are refreshed.
-                    NAdvancedGradientPanel index2 = new NAdvancedGradientPanel(this.gradientSelector, 4, new NAdvancedGradientFillStyle());
+                    NAdvancedGradientImagePanel index2 = new NAdvancedGradientImagePanel(this.gradientSelector, 4, new NAdvancedGradientFillStyle());
                     index2.StoreInGallery = true;
                     this.gradientSelector.CustomAdvancedGradients.Add(index2);
                     this.gradientSelector.Panels.Add(index2);
@@ -256,8 +256,8 @@ namespace Nevron.Editors
             }
             if (e.Command == this.editCommand)
             {
-                NAdvancedGradientEditorForm editorForm = new NAdvancedGradientEditorForm();
-                NAdvancedGradientPanel panel = (NAdvancedGradientPanel)this.gradientSelector.SelectedPanel;
+                NAdvancedGradientEditor editorForm = new NAdvancedGradientEditor();
+                NAdvancedGradientImagePanel panel = (NAdvancedGradientImagePanel)this.gradientSelector.SelectedPanel;
                 // The dialog edits a clone, so Cancel leaves the panel unchanged; only OK copies
                 // the result back.
                 editorForm.AdvancedGradientDescription = (NAdvancedGradientFillStyle)panel.AdvancedGradientDescription.Clone();
@@ -305,7 +305,7 @@ namespace Nevron.Editors
         {
             // Also called directly with null arguments after programmatic changes, so it must not
             // depend on sender or e.
-            NAdvancedGradientPanel selectedPanel = (NAdvancedGradientPanel)this.gradientSelector.SelectedPanel;
+            NAdvancedGradientImagePanel selectedPanel = (NAdvancedGradientImagePanel)this.gradientSelector.SelectedPanel;
             if (selectedPanel != null)
             {
                 this.aliasTextBox.Enabled = true;
@@ -330,14 +330,14 @@ namespace Nevron.Editors
             if (selectedIndex == 0)
             {
                 this.gradientSelector.LoadGradientsInSelector(true, 0);
-                this.newCommand.Properties.TooltipText = "New";
+                this.newCommand.Properties.Tooltip = "New";
             }
             else
             {
                 // Combo index 1 maps to scheme value 0, matching the item order set in the
                 // constructor.
                 this.gradientSelector.LoadGradientsInSelector(false, (AdvancedGradientScheme)(selectedIndex - 1));
-                this.newCommand.Properties.TooltipText = "Add to Custom";
+                this.newCommand.Properties.Tooltip = "Add to Custom";
             }
             if (selectedPanelIndex >= this.gradientSelector.Panels.Count)
             {
@@ -384,19 +384,19 @@ namespace Nevron.Editors
             this.managerToolbar.ImageList = NImageProvider.CreateImageList(new string[] { "Framework.New.ico", "Framework.Edit.ico", "Framework.Delete.ico", "Framework.ZoomIn.ico", "Framework.ZoomOut.ico" }, new Size(0x10, 0x10));
             this.newCommand = new NCommand();
             this.newCommand.Properties.ImageIndex = 0;
-            this.newCommand.Properties.TooltipText = "New";
+            this.newCommand.Properties.Tooltip = "New";
             this.editCommand = new NCommand();
             this.editCommand.Properties.ImageIndex = 1;
-            this.editCommand.Properties.TooltipText = "Edit";
+            this.editCommand.Properties.Tooltip = "Edit";
             this.deleteCommand = new NCommand();
             this.deleteCommand.Properties.ImageIndex = 2;
-            this.deleteCommand.Properties.TooltipText = "Delete";
+            this.deleteCommand.Properties.Tooltip = "Delete";
             this.zoomInCommand = new NCommand();
             this.zoomInCommand.Properties.ImageIndex = 3;
-            this.zoomInCommand.Properties.TooltipText = "Zoom in";
+            this.zoomInCommand.Properties.Tooltip = "Zoom in";
             this.zoomOutCommand = new NCommand();
             this.zoomOutCommand.Properties.ImageIndex = 4;
-            this.zoomOutCommand.Properties.TooltipText = "Zoom out";
+            this.zoomOutCommand.Properties.Tooltip = "Zoom out";
             this.managerToolbar.Commands.AddRange(new NCommand[] { this.newCommand, this.deleteCommand, this.editCommand, this.zoomInCommand, this.zoomOutCommand });
             this.managerToolbar.Parent = this.previewGroupBox;
             // Height is the preferred size plus a 4-pixel margin, because AutoSize is off.

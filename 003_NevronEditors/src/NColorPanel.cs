@@ -16,7 +16,7 @@ namespace Nevron.Editors
 		///////////////////////////////////
 		// Constructors
 		//
-		public NColorPanel(l1l1IIII1 imageSelector, Color color, int nDistanceFromBorder) : base(imageSelector, nDistanceFromBorder)
+		public NColorPanel(ImageSelector imageSelector, Color color, int nDistanceFromBorder) : base(imageSelector, nDistanceFromBorder)
 		{
 			m_Color = color;
 		}

@@ -71,7 +71,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Derived editors return true to leave an attribute out of the tab pages.
 		/// </summary>
-		internal virtual bool l1ll1IIlII(INAttribute style)
+		internal virtual bool IsCompatibleStyle(INAttribute style)
 		{
 			return false;
 		}
@@ -81,7 +81,7 @@ namespace Nevron.Editors
 		/// stores the attribute's index in the container's array.
 		/// </summary>
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public override void lI1llI11(INAttribute style)
+		public override void UpdateStyle(INAttribute style)
 		{
 			INAttributeContainer container = style as INAttributeContainer;
 
@@ -119,7 +119,7 @@ namespace Nevron.Editors
 		/// index is reused but still added again to the tab control.
 		/// </summary>
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public override void l1ll1ll1II(INAttribute style)
+		public override void CheckAndAssignStyle(INAttribute style)
 		{
 			INAttributeContainer container = style as INAttributeContainer;
 
@@ -132,7 +132,7 @@ namespace Nevron.Editors
 			
 			for (int i = 0; i < attributes.Length; i++)
 			{
-				if (l1ll1IIlII(attributes[i]))
+				if (IsCompatibleStyle(attributes[i]))
 				{
 					continue;
 				}
@@ -154,7 +154,7 @@ namespace Nevron.Editors
 					// The handler is attached before the style is set, so a change raised by
 					// setting the style reaches the listeners.
 					control.Style = attributes[i];
-					tabPage.Text = lIIlII1I.TypeNameToName(attributes[i].AttributeName, true, true);
+					tabPage.Text = NNameConverter.TypeNameToName(attributes[i].AttributeName, true, true);
 					
 					// Grows this control so the tab area fits the new editor before it is added.
 					AcommodateControl(control);
@@ -164,7 +164,7 @@ namespace Nevron.Editors
 					tabPage.Tag = i;
 					StylePropertiesTabControl.TabPages.Add(tabPage);
 
-					control.l1ll1ll1II(attributes[i]);
+					control.CheckAndAssignStyle(attributes[i]);
 				}
 			}
 		}

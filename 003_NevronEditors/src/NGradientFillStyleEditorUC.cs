@@ -17,7 +17,7 @@ namespace Nevron.Editors
 		#region Fields
 
 		private System.Windows.Forms.Label DelayLabel;
-		private NGradientImageSelector ImageSelector;
+		private GradientSelector ImageSelector;
 		
 		private Nevron.UI.WinForm.Controls.NRadioButton FromCenterRadioButton;
 		private Nevron.UI.WinForm.Controls.NRadioButton FromCornerRadioButton;
@@ -204,7 +204,7 @@ namespace Nevron.Editors
 			this.EndColorLabel = new System.Windows.Forms.Label();
 			this.EndColorButton = new Nevron.UI.WinForm.Controls.NColorButton();
 			this.VariantsGroupBox = new Nevron.UI.WinForm.Controls.NGroupBox();
-			this.ImageSelector = new NGradientImageSelector();
+			this.ImageSelector = new GradientSelector();
 			this.GradientStylesGroupBox = new Nevron.UI.WinForm.Controls.NGroupBox();
 			this.FromCenterRadioButton = new Nevron.UI.WinForm.Controls.NRadioButton();
 			this.FromCornerRadioButton = new Nevron.UI.WinForm.Controls.NRadioButton();

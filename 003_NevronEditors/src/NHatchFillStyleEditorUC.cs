@@ -165,7 +165,7 @@ namespace Nevron.Editors
 			this.nPatternImageSelector1.BeginColor = System.Drawing.Color.White;
 			this.nPatternImageSelector1.Dock = System.Windows.Forms.DockStyle.Fill;
 			this.nPatternImageSelector1.EndColor = System.Drawing.Color.Black;
-			this.nPatternImageSelector1.LayoutStrategy = Nevron.UI.WinForm.Controls.NPanelView.LayoutStrategy.lsHorizontalOverflow;
+			this.nPatternImageSelector1.LayoutStrategy = LayoutStrategy.lsHorizontalOverflow;
 			this.nPatternImageSelector1.Location = new System.Drawing.Point(3, 16);
 			this.nPatternImageSelector1.LockInvalidate = false;
 			this.nPatternImageSelector1.MaxColCount = 8;
@@ -274,7 +274,7 @@ namespace Nevron.Editors
 		{
 			// These settings replace the designer's 8×8 overflow layout, once the control's client
 			// size is known.
-			nPatternImageSelector1.LayoutStrategy = NPanelView.LayoutStrategy.lsHorizontalMaxCol;
+			nPatternImageSelector1.LayoutStrategy = LayoutStrategy.lsHorizontalMaxCol;
 			nPatternImageSelector1.MaxColCount = 9;
 			int litleDist = 1;
 			int width = nPatternImageSelector1.ClientRectangle.Width;

@@ -25,7 +25,7 @@ namespace Nevron.Editors
 			InitializeComponent();
 
 			// Create the image manager
-            m_ImageManager = new NImageManager();
+            m_ImageManager = new ImageGallerySelector();
 		}
 
 		#endregion
@@ -38,7 +38,7 @@ namespace Nevron.Editors
 		public override void SaveRegistryInformation()
 		{
 			// Save the Image Manager's settings
-            m_ImageManager.SaveRegistryInformation();
+            m_ImageManager.UpdateRegistry();
 
             // Call base class's method
             base.SaveRegistryInformation();
@@ -59,10 +59,10 @@ namespace Nevron.Editors
             {
                 // Create the image fill style
                 NImageFillStyle fillStyle;
-                if (m_ImageManager.FileName.Length > 0)
-                    fillStyle = new NImageFillStyle(m_ImageManager.FileName);
-                else if (m_ImageManager.Image != null)
-                    fillStyle = new NImageFillStyle(m_ImageManager.Image);
+                if (m_ImageManager.FilePath.Length > 0)
+                    fillStyle = new NImageFillStyle(m_ImageManager.FilePath);
+                else if (m_ImageManager.BitmapSrc != null)
+                    fillStyle = new NImageFillStyle(m_ImageManager.BitmapSrc);
                 else
                     fillStyle = new NImageFillStyle();
 
@@ -82,9 +82,9 @@ namespace Nevron.Editors
 
                 // Set the file name and image
                 if ((fillStyle.FileName != null) && (fillStyle.FileName.Length > 0))
-                    m_ImageManager.FileName = fillStyle.FileName;
+                    m_ImageManager.FilePath = fillStyle.FileName;
                 else if (fillStyle.Bitmap != null)
-                    m_ImageManager.Image = fillStyle.Bitmap;
+                    m_ImageManager.BitmapSrc = fillStyle.Bitmap;
 
                 // Call base class's DecomposeFillStyle
                 base.DecomposeFillStyle(fillStyle);
@@ -130,7 +130,7 @@ namespace Nevron.Editors
             this.SelectImageButton = new Nevron.UI.WinForm.Controls.NButton();
             this.ImageFileNameTextBox = new Nevron.UI.WinForm.Controls.NTextBox();
             this.ImagePreviewGroup = new Nevron.UI.WinForm.Controls.NGroupBox();
-            this.scollableImageSelector = new Nevron.Editors.NScollableImageSelector();
+            this.scollableImageSelector = new Nevron.Editors.NScrollableImageSelector();
             this.label1 = new System.Windows.Forms.Label();
             this.TransparencyScrollBar = new Nevron.UI.WinForm.Controls.NHScrollBar();
             this.TransparencyLabel = new System.Windows.Forms.Label();
@@ -326,18 +326,18 @@ namespace Nevron.Editors
             m_ZoomOutCommand = new Nevron.UI.WinForm.Controls.NCommand();
 
             m_ZoomInCommand.Properties.ImageIndex = 2;
-            m_ZoomInCommand.Properties.TooltipText = "Zoom in";
+            m_ZoomInCommand.Properties.Tooltip = "Zoom in";
 
             m_ZoomOutCommand.Enabled = false;
             m_ZoomOutCommand.Properties.ImageIndex = 3;
-            m_ZoomOutCommand.Properties.TooltipText = "Zoom out";
+            m_ZoomOutCommand.Properties.Tooltip = "Zoom out";
 
             m_RemoveCommand.Enabled = false;
             m_RemoveCommand.Properties.ImageIndex = 1;
-            m_RemoveCommand.Properties.TooltipText = "Delete";
+            m_RemoveCommand.Properties.Tooltip = "Delete";
 
             m_AddCommand.Properties.ImageIndex = 0;
-            m_AddCommand.Properties.TooltipText = "Add";
+            m_AddCommand.Properties.Tooltip = "Add";
 
             // Add commands
             m_ManagerToolBar.Commands.AddRange(new Nevron.UI.WinForm.Controls.NCommand[] {
@@ -393,7 +393,7 @@ namespace Nevron.Editors
         /// </summary>
         private void OnManagerSelectedItemChanged(object sender, System.EventArgs e)
         {
-			NImageManagerItem item = m_ImageManager.SelectedPanel as NImageManagerItem;
+			ImageFilePanel item = m_ImageManager.SelectedPanel as ImageFilePanel;
 			if(item == null)
 			{
 				// Reset all controls
@@ -430,7 +430,7 @@ namespace Nevron.Editors
 
 				if(dlg.ShowDialog() == DialogResult.OK)
 				{
-                    m_ImageManager.AddPanel(new NImageManagerItem(m_ImageManager, 4, dlg.FileName, "", true));
+                    m_ImageManager.AddPanel(new ImageFilePanel(m_ImageManager, 4, dlg.FileName, "", true));
 					OnManagerSelectedItemChanged(null, null);
 				}
 
@@ -467,7 +467,7 @@ namespace Nevron.Editors
         /// </summary>
         private void OnManagerToolBarOpenClicked(object sender, System.EventArgs e)
         {
-			NImageManagerItem item = (NImageManagerItem) m_ImageManager.SelectedPanel;
+			ImageFilePanel item = (ImageFilePanel) m_ImageManager.SelectedPanel;
 			if(item == null)
 				return;
 
@@ -504,7 +504,7 @@ namespace Nevron.Editors
         /// </summary>
         private void OnStoreInGalleryCheckBoxCheckedChanged(object sender, System.EventArgs e)
         {
-			NImageManagerItem item = (NImageManagerItem)m_ImageManager.SelectedPanel;
+			ImageFilePanel item = (ImageFilePanel)m_ImageManager.SelectedPanel;
 			if(item != null)
 				item.StoreInGallery = StoreInGalleryCheckBox.Checked;
         }
@@ -549,7 +549,7 @@ namespace Nevron.Editors
         private Nevron.UI.WinForm.Controls.NButton SelectImageButton;
         private Nevron.UI.WinForm.Controls.NTextBox ImageFileNameTextBox;
         private Nevron.UI.WinForm.Controls.NGroupBox ImagePreviewGroup;
-        private NScollableImageSelector scollableImageSelector;
+        private NScrollableImageSelector scollableImageSelector;
 
         // Specific components
         private Label label1;
@@ -558,7 +558,7 @@ namespace Nevron.Editors
         private Label label2;
         private Label label4;
         private Nevron.UI.WinForm.Controls.NToolbar m_ManagerToolBar;
-        private NImageManager m_ImageManager;
+        private ImageGallerySelector m_ImageManager;
         private Nevron.UI.WinForm.Controls.NButton TextureFillStyleButton;
         private Nevron.UI.WinForm.Controls.NButton MaterialButton;
         private Nevron.UI.WinForm.Controls.NButton ImageFiltersButton;

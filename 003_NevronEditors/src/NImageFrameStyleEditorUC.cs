@@ -96,7 +96,7 @@ namespace Nevron.Editors
 				
 				// Every read of Style builds a new style object and raises the create
 				// notification, so reading it inside a change handler repeats both.
-				FireCreateStyle(lvStyle);
+				UpdateStyle(lvStyle);
 
 				return lvStyle;
 			}
@@ -130,7 +130,7 @@ namespace Nevron.Editors
 
 				// The edit notification is raised while m_bUpdating is still true, so listeners
 				// see the controls already filled from the new style.
-				FireEditStyle(lvStyle);
+				CheckAndAssignStyle(lvStyle);
 			
 				m_bUpdating = false;
 			}

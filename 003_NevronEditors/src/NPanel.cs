@@ -19,7 +19,7 @@ namespace Nevron.Editors
 		protected PanelState	m_nPanelState			= PanelState.psNormal;
 
 		// specifies the image selector instance
-		protected l1l1IIII1		m_imageSelector;
+		protected ImageSelector		m_imageSelector;
 
 		// specifies the panel position
 		protected Rectangle		m_Position;		

@@ -5,6 +5,7 @@ using System.Drawing;
 using System.Drawing.Imaging;
 
 using Nevron.GraphicsCore;
+using Nevron.Utility;
 using Nevron.UI.WinForm.Controls;
 
 namespace Nevron.Editors

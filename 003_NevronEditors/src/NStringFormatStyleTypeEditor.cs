@@ -18,7 +18,7 @@ namespace Nevron.Editors
 		/// Uses the plain style editor without a preview.
 		/// </summary>
 		public NStringFormatStyleTypeEditor() 
-			: base(typeof(NStyleEditor), typeof(NStringFormatStyle))
+			: base(typeof(NStringFormatStyle), typeof(NStyleEditor))
 		{
 		}
 		#endregion

@@ -97,10 +97,10 @@ namespace Nevron.Editors
 
 		#region Style Editing
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public virtual void lI1llI11(INAttribute style) {}
+		public virtual void UpdateStyle(INAttribute style) {}
 
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public virtual void l1ll1ll1II(INAttribute style) {}
+		public virtual void CheckAndAssignStyle(INAttribute style) {}
 
 		#endregion
 

@@ -216,6 +216,18 @@ namespace Nevron.Editors
 				typeof(NTextStyleEditorUC),
 				typeof(NTextStylePreviewRenderer)));
 
+			// The font and string format of a text style, which the text style editor edits in place, can also
+			// be edited on their own.
+			Add(new NAttributeStyleInfo(
+				typeof(Nevron.GraphicsCore.NFontStyle),
+				"Font Style Editor",
+				"Font Style",
+				typeof(NFontStyleEditorUC)));
+			Add(new NAttributeStyleInfo(
+				typeof(Nevron.GraphicsCore.NStringFormatStyle),
+				"String Format Style Editor",
+				"String Format Style",
+				typeof(NStringFormatStyleEditorUC)));
 			Add(new NAttributeStyleInfo(
 				typeof(Nevron.Utility.NValueFormatter), 
 				"Value Formatter Editor",

@@ -52,7 +52,7 @@ namespace Nevron.Editors
 				textStyle.ReplaceTabsWithSpaces = this.ReplaceTabsWithSpacesCheckBox.Checked;
 				textStyle.TabSizeInSpaces = (int)this.TabSizeInSpacesNumericUpDown.Value;
         
-				this.SetFillStyle(textStyle);
+				this.UpdateStyle(textStyle);
         
 				return textStyle;
 			}
@@ -76,7 +76,7 @@ namespace Nevron.Editors
 				// Same range rule applies: a tab size outside the control's range throws.
 				this.TabSizeInSpacesNumericUpDown.Value = (decimal)textStyle.TabSizeInSpaces;
         
-				this.GetFillStyle(textStyle);
+				this.CheckAndAssignStyle(textStyle);
 
 				// Not reset if any assignment above throws, leaving the flag set.
 				m_bUpdating = false;

@@ -27,7 +27,7 @@ namespace Nevron.Editors
 		public ToolBarButton AddButton;
 		private bool m_bEditorShown;
 		private bool m_bUsingUserControl;
-		private l1I1llllI m_UserControl;
+		private NUserControlBase m_UserControl;
 		private Label EmptyCollectionLabel;
 		private NButton ButtonOK;
 		private NButton ButtonCancel;
@@ -725,6 +725,6 @@ namespace Nevron.Editors
 	[EditorBrowsableAttribute(EditorBrowsableState.Never)]
 	public interface INUserControlProvider
 	{
-		l1I1llllI GetUserControl();
+		NUserControlBase GetUserControl();
 	}
 }

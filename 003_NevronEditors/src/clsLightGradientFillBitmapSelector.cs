@@ -14,14 +14,14 @@ namespace Nevron.Editors
 
 	
 	#region Class NAdvancedGradientImagePanel
-	internal class NAdvancedGradientImagePanel : NImagePanel
+	internal class NAdvancedGradientImagePanel : BitmapPanel
 	{
 		// Variables
 		protected NAdvancedGradientFillStyle 	m_AdvancedGradientDescription;
 		protected bool 							m_bStoreInGallery;
 		protected string 						m_sAlias;
 		
-		public NAdvancedGradientImagePanel(NImageSelector imageSelector, int nDistanceFromBorder, NAdvancedGradientFillStyle advancedGradientDescription) : base(imageSelector, nDistanceFromBorder)
+		public NAdvancedGradientImagePanel(ImageSelector imageSelector, int nDistanceFromBorder, NAdvancedGradientFillStyle advancedGradientDescription) : base(imageSelector, nDistanceFromBorder)
 		{
 			m_AdvancedGradientDescription = advancedGradientDescription;
 			m_bStoreInGallery = false;
@@ -101,7 +101,7 @@ namespace Nevron.Editors
 
 
 	#region Class NAdvancedGradientSelector
-	internal class NAdvancedGradientSelector : NImageSelector
+	internal class NAdvancedGradientSelector : ImageSelector
 	{
 		// Variables
 		protected bool			m_bUseCustomGradients;
@@ -736,7 +736,7 @@ namespace Nevron.Editors
 	#endregion
 
 	#region Class NAdvancedGradientGalleryItem
-	internal class NAdvancedGradientGalleryItem : NGalleryItem
+	internal class NAdvancedGradientGalleryItem : GalleryItem
 	{
 		// Variables
 		protected NAdvancedGradientFillStyle m_AdvancedGradientDescription;

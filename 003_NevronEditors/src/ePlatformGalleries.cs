@@ -32,7 +32,7 @@ namespace Nevron.Editors
 		private Nevron.UI.WinForm.Controls.NNumericUpDown PointYNumericUpDown;
 		
 		private Nevron.GraphicsCore.NAdvancedGradientFillStyle m_AdvancedGradientDescription;
-		private l11lIllI1 nAGEditorUC;
+		private NAGEditorUC nAGEditorUC;
 		private Nevron.UI.WinForm.Controls.NNumericUpDown CurrentPointNumericUpDown;
 		private Nevron.UI.WinForm.Controls.NNumericUpDown IntensityNumericUpDown;
 		private bool m_bUpdating;
@@ -325,7 +325,7 @@ namespace Nevron.Editors
 			this.ButtonCancel = new Nevron.UI.WinForm.Controls.NButton();
 			this.groupBox1 = new Nevron.UI.WinForm.Controls.NGroupBox();
 			this.nBackgroundColorButton = new Nevron.UI.WinForm.Controls.NColorButton();
-			this.nAGEditorUC = new Nevron.Editors.l11lIllI1();
+			this.nAGEditorUC = new Nevron.Editors.NAGEditorUC();
 			this.label8 = new System.Windows.Forms.Label();
 			this.PointPropertiesGroupBox = new Nevron.UI.WinForm.Controls.NGroupBox();
 			this.nPointColorButton = new Nevron.UI.WinForm.Controls.NColorButton();
@@ -649,16 +649,16 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Gallery of saved advanced gradients, stored under the name "AdvancedGradientGallery".
 	/// </summary>
-	internal class NAdvancedGradientGallery : lIIllll1I
+	internal class NAdvancedGradientGallery : GalleryList
 	{
 		public NAdvancedGradientGallery() : 
 			base("AdvancedGradientGallery")
 		{
 		}
 
-		protected override lIlII11ll CreateNewGalleryItem()
+		protected override GalleryItem CreateNewGalleryItem()
 		{
-			return new lIlIllI();
+			return new NAdvancedGradientGalleryItem();
 		}
 	}
 	#endregion

@@ -6,13 +6,13 @@ using System.Drawing.Drawing2D;
 namespace Nevron.Editors
 {
 	//A class that provides predefined hatch styles
-	internal class l1I1II11I: l1l1IIII1
+	internal class NPatternImageSelector: ImageSelector
 	{
 		#region Constructors
 		/// <summary>
 		/// Colors must be set before Init, which builds every panel from them.
 		/// </summary>
-		public l1I1II11I(Size panelSize, 
+		public NPatternImageSelector(Size panelSize, 
 			Size panelDistance,
 			LayoutStrategy layoutStrategy,
 			Color startColor,
@@ -27,7 +27,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Default: 40x40 panels, 2 pixels apart, white on black.
 		/// </summary>
-		public l1I1II11I(): base(new Size(40, 40), new Size(2, 2), LayoutStrategy.lsHorizontalOverflow)
+		public NPatternImageSelector(): base(new Size(40, 40), new Size(2, 2), LayoutStrategy.lsHorizontalOverflow)
 		{
 			m_BeginColor = Color.White;
 			m_EndColor = Color.Black;

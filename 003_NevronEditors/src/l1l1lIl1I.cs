@@ -10,11 +10,11 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Contains a style selector and has zooming capabilities
 	/// </summary>
-	internal class l1l1lIl1I : Panel
+	internal class NScrollableImageSelector : Panel
 	{
 		#region Constructors
 
-		public l1l1lIl1I()
+		public NScrollableImageSelector()
 		{
 		}
 
@@ -26,7 +26,7 @@ namespace Nevron.Editors
 		/// Moves the event subscription from the old selector to the new one so a replaced selector
 		/// no longer resizes this panel.
 		/// </summary>
-		public l1l1IIII1 ImageSelector
+		public ImageSelector ImageSelector
 		{
 			get
 			{
@@ -137,7 +137,7 @@ namespace Nevron.Editors
 		#endregion
 
 		#region Data
-		protected l1l1IIII1 m_ImageSelector;
+		protected ImageSelector m_ImageSelector;
 		#endregion
 	}
 }

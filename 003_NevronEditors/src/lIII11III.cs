@@ -8,11 +8,11 @@ using Nevron.GraphicsCore;
 namespace Nevron.Editors
 {
 	//Panel that displays a hatch brush
-	internal class lIII11III : lI1IIlll
+	internal class lIII11III : BitmapPanel
 	{
         #region Constructors
         
-        public lIII11III(l1l1IIII1 imageSelector,
+        public lIII11III(ImageSelector imageSelector,
             int nDistanceFromBorder,
             HatchStyle nPatternType,
             Color beginColor, 

@@ -1,13 +1,13 @@
 namespace Nevron.Editors
 {
 	//A named image entry that also stores the file name of the image
-	internal class lIIIIlI1 : lIlII11ll
+	internal class ImageGalleryItem : GalleryItem
 	{
 		#region Constructors
-		public lIIIIlI1()
+		public ImageGalleryItem()
 		{
 		}
-		public lIIIIlI1(string sFileName, string sAlias)
+		public ImageGalleryItem(string sFileName, string sAlias)
             : base(sAlias)
 		{
 			m_sFileName = sFileName;
@@ -33,15 +33,15 @@ namespace Nevron.Editors
 		/// Serialized form is the file name, a semicolon, then the base data, e.g. "a.png;"
 		/// followed by whatever the base writes.
 		/// </summary>
-		internal override string l11IIl()
+		internal override string SaveToString()
 		{
-			return m_sFileName + ";" + base.l11IIl();
+			return m_sFileName + ";" + base.SaveToString();
 		}
 		/// <summary>
 		/// Splits at the first semicolon, so a file name containing one is cut short; data with no
 		/// semicolon is rejected and leaves the file name unchanged.
 		/// </summary>
-		internal override bool l11Il1IlI(string sData)
+		internal override bool LoadFromString(string sData)
 		{
 			int nIndex = sData.IndexOf(";");
             
@@ -51,7 +51,7 @@ namespace Nevron.Editors
             }
 	
 			m_sFileName = sData.Substring(0, nIndex);
-			return base.l11Il1IlI(sData.Substring(nIndex + 1));
+			return base.LoadFromString(sData.Substring(nIndex + 1));
 		}
 		#endregion
 

@@ -10,11 +10,11 @@ namespace Nevron.Editors
     /// <summary>
     /// Panel that displays an image loaded from a file
     /// </summary>
-    internal class lIIl1IlI1 : lI1IIlll
+    internal class ImageFilePanel : BitmapPanel
     {
         #region Constructors
 
-        public lIIl1IlI1(l1l1IIII1 imageSelector,
+        public ImageFilePanel(ImageSelector imageSelector,
             int nDistanceFromBorder,
             string sFileName,
             string sAlias,
@@ -116,7 +116,7 @@ namespace Nevron.Editors
         /// </summary>
         public override object Clone()
         {
-            lIIl1IlI1 id = (lIIl1IlI1)this.MemberwiseClone();
+            ImageFilePanel id = (ImageFilePanel)this.MemberwiseClone();
 
             id.m_Bitmap = null;
             id.m_OriginalBitmap = null;

@@ -8,14 +8,14 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Panel that displays 2 colors
 	/// </summary>
-	internal class lIl1lIlll : l1l1I1Il1
+	internal class lIl1lIlll : NColorPanel
 	{
 		#region Constructors
 		/// <summary>
 		/// The base is given the checked color; the color actually drawn is picked per paint from
 		/// the panel state.
 		/// </summary>
-		public lIl1lIlll(l1l1IIII1 imageSelector, 
+		public lIl1lIlll(ImageSelector imageSelector, 
 			Color colorChecked,
 			Color colorUnchecked,
 			int nDistanceFromBorder)

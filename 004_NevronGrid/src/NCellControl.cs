@@ -8,6 +8,7 @@ using System.ComponentModel;
 using Nevron.Utility;
 using Nevron.GraphicsCore;
 using Nevron.Graphics2D;
+using Nevron.Editors;
 
 #endregion
 
@@ -197,7 +198,7 @@ namespace Nevron.Grid
         /// <summary>
         /// Gets/sets NTextStyle object that determine the appearance of the text that will be drawn by this control.
         /// </summary>
-        [Editor("Nevron.Editors.NTextStyleTypeEditorNoAutomatic, Nevron.Editors", typeof(System.Drawing.Design.UITypeEditor))]
+        [Editor(typeof(NTextStyleTypeEditorNoAutomatic), typeof(System.Drawing.Design.UITypeEditor))]
         public NTextStyle TextStyle
 		{
 			get

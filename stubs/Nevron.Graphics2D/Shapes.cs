@@ -1,6 +1,7 @@
 // Stands in for the rectangle and line shapes of the outside Nevron.Graphics2D library: they draw
 // with the device's active fill and stroke.
 using System.Drawing;
+using Nevron.GraphicsCore;
 
 namespace Nevron.Graphics2D.Shapes
 {
@@ -16,7 +17,8 @@ namespace Nevron.Graphics2D.Shapes
 		/// </summary>
 		public void Render()
 		{
-			using (Brush brush = l1lII1lll.CreateBrush(m_Device.m_ActiveBrush.m_FillStyle))
+			NBrush activeBrush = m_Device.m_ActiveBrush;
+			using (Brush brush = l1lII1lll.CreateBrush(activeBrush.m_FillStyle, activeBrush.m_bUseCalibrationRectangle ? activeBrush.m_rcCalibrationRectangle : m_Rect))
 			using (Pen pen = m_Device.CreatePen())
 			{
 				if (brush != null)
@@ -27,6 +29,18 @@ namespace Nevron.Graphics2D.Shapes
 				{
 					m_Device.m_Graphics.DrawRectangle(pen, m_Rect.X, m_Rect.Y, m_Rect.Width, m_Rect.Height);
 				}
+			}
+		}
+
+		/// <summary>
+		/// Paints the shadow of m_Rect with the device's active shadow style; nothing without one.
+		/// </summary>
+		public void RenderShadow()
+		{
+			NShadowStyle shadowStyle = m_Device.m_ShadowStyle;
+			if (shadowStyle != null)
+			{
+				shadowStyle.Paint(m_Device.m_Graphics, m_Rect, m_Device.m_LengthConverter);
 			}
 		}
 

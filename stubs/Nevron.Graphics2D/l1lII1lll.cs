@@ -12,10 +12,17 @@ namespace Nevron.Graphics2D
 	/// </summary>
 	public class l1lII1lll : lIlI1llll
 	{
-		public l1lII1lll(Graphics graphics)
+		public l1lII1lll(Graphics graphics) : this(graphics.DpiY)
 		{
 			m_Graphics = graphics;
-			m_LengthConverter = new lIll1l1I(graphics.DpiY);
+		}
+
+		/// <summary>
+		/// A device that is given its Graphics later.
+		/// </summary>
+		protected l1lII1lll(float dpi)
+		{
+			m_LengthConverter = new lIll1l1I(dpi);
 			m_ActiveBrush = new NBrush();
 			m_Rectangle = new NRectShape(this);
 			m_Line = new NLineShape(this);
@@ -61,6 +68,14 @@ namespace Nevron.Graphics2D
 			m_StrokeStyle = strokeStyle;
 		}
 
+		/// <summary>
+		/// Null turns shadows off.
+		/// </summary>
+		public void ActivateShadowStyle(NShadowStyle shadowStyle)
+		{
+			m_ShadowStyle = shadowStyle;
+		}
+
 		public GraphicsState BeginTransform()
 		{
 			return m_Graphics.Save();
@@ -73,17 +88,26 @@ namespace Nevron.Graphics2D
 
 		internal Pen CreatePen()
 		{
-			return m_StrokeStyle == null ? null : new Pen(m_StrokeStyle.m_Color, m_LengthConverter.ConvertNLengthToLength(ref m_StrokeStyle.m_Width));
+			return m_StrokeStyle == null ? null : m_StrokeStyle.CreatePen(m_LengthConverter);
 		}
 
 		internal static Brush CreateBrush(NFillStyle fillStyle)
 		{
-			return fillStyle == null || fillStyle.IsTransparent() ? null : new SolidBrush(((NColorFillStyle)fillStyle).Color);
+			return CreateBrush(fillStyle, RectangleF.Empty);
+		}
+
+		/// <summary>
+		/// A brush of the fill laid out over the bounds; null when the fill is off or transparent.
+		/// </summary>
+		internal static Brush CreateBrush(NFillStyle fillStyle, RectangleF bounds)
+		{
+			return fillStyle == null || fillStyle.IsTransparent() ? null : fillStyle.CreateBrush(bounds);
 		}
 
 		public NBrush m_ActiveBrush;
-		internal readonly Graphics m_Graphics;
+		internal Graphics m_Graphics;
 		NStrokeStyle m_StrokeStyle;
+		internal NShadowStyle m_ShadowStyle;
 		readonly NRectShape m_Rectangle;
 		readonly NLineShape m_Line;
 		readonly NTextStyleRenderer m_TextStyleRenderer;
@@ -137,6 +161,21 @@ namespace Nevron.Graphics2D
 				graphics.DrawString(text, font, brush, new RectangleF(-bounds.Width / 2, -bounds.Height / 2, bounds.Width, bounds.Height), format);
 				graphics.Restore(state);
 			}
+		}
+
+		/// <summary>
+		/// Centres the text on the point, turned by angle degrees counter-clockwise, over the style's backplane.
+		/// </summary>
+		public void Render(NTextStyle textStyle, PointF location, float angle, string text)
+		{
+			SizeF size = MeasureString(textStyle, text);
+			RectangleF bounds = new RectangleF(location.X - size.Width / 2, location.Y - size.Height / 2, size.Width, size.Height);
+			GraphicsDeviceGDI device = m_Device as GraphicsDeviceGDI;
+			if (device != null)
+			{
+				device.BackplaneStyleRenderer.Render(textStyle.BackplaneStyle, bounds, angle, false);
+			}
+			Render(textStyle, bounds, angle, text);
 		}
 
 		Font CreateFont(NTextStyle textStyle)

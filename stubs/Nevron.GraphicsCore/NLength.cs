@@ -1,13 +1,17 @@
 // Stands in for the length types of the outside Nevron.GraphicsCore library: NGraphicsUnit, NLength,
-// the length converter lIll1l1I (part 003 names it NLengthConverter) and the device base lIlI1llll.
+// the length converter NLengthConverter (part 004 names it lIll1l1I) and the device base lIlI1llll.
 using System;
+using System.Drawing;
 
 namespace Nevron.GraphicsCore
 {
 	public enum NGraphicsUnit
 	{
 		Pixel,
-		Point
+		Point,
+		Inch,
+		Millimeter,
+		Centimeter
 	}
 
 	/// <summary>
@@ -39,20 +43,60 @@ namespace Nevron.GraphicsCore
 	/// <summary>
 	/// The length converter: turns lengths into device pixels at the device's resolution.
 	/// </summary>
-	public class lIll1l1I
+	public class NLengthConverter
 	{
-		public lIll1l1I(float dpi)
+		public NLengthConverter(NResolution resolution)
 		{
-			m_fDpi = dpi;
+			Init(resolution.DpiX, resolution.DpiY);
+		}
+
+		public void Init(float dpiX, float dpiY)
+		{
+			m_fDpiX = dpiX;
+			m_fDpi = dpiY;
+		}
+
+		/// <summary>
+		/// The size of the area being drawn.
+		/// </summary>
+		public void SetControlSizeF(SizeF size)
+		{
+			m_ControlSize = size;
+		}
+
+		public SizeF ControlSize
+		{
+			get { return m_ControlSize; }
 		}
 
 		public float ConvertNLengthToLength(ref NLength length)
 		{
-			// A point is 1/72 inch.
-			return length.Unit == NGraphicsUnit.Point ? length.Value * m_fDpi / 72f : length.Value;
+			switch (length.Unit)
+			{
+				case NGraphicsUnit.Point:
+					// A point is 1/72 inch.
+					return length.Value * m_fDpi / 72f;
+				case NGraphicsUnit.Inch:
+					return length.Value * m_fDpi;
+				case NGraphicsUnit.Millimeter:
+					return length.Value * m_fDpi / 25.4f;
+				case NGraphicsUnit.Centimeter:
+					return length.Value * m_fDpi / 2.54f;
+				default:
+					return length.Value;
+			}
 		}
 
+		float m_fDpiX;
 		float m_fDpi;
+		SizeF m_ControlSize;
+	}
+
+	public class lIll1l1I : NLengthConverter
+	{
+		public lIll1l1I(float dpi) : base(new NResolution(dpi, dpi))
+		{
+		}
 	}
 
 	/// <summary>
