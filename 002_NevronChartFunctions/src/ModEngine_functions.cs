@@ -54,7 +54,7 @@ namespace Nevron.Chart.Functions
 
 			this.smoothingFactor = (double)constant;
 
-			// The factor is clamped to [0, 1]. A value of 0 repeats the previous input and a value
+			// The factor is clamped to [0, 1]. A value of 0 repeats the previous average and a value
 			// of 1 returns the current input.
 			if (this.smoothingFactor < 0)
 				this.smoothingFactor = 0;
@@ -89,10 +89,10 @@ namespace Nevron.Chart.Functions
 				return value;
 			}
 
-			// The current input is blended with the previous raw input, not with the previous
-			// smoothed output. For example, with a factor of 0.3, a previous value of 10 and a
-			// current value of 20, the result is 0.3·20 + 0.7·10 = 13.
-			return this.smoothingFactor * (double)value + (1 - this.smoothingFactor) * (double)includeCurrentPeriodSeries;
+			// The current input is blended with the previous average, which is kept for the next point.
+			// For example, with a factor of 0.3, a previous average of 10 and a current value of 20,
+			// the result is 0.3·20 + 0.7·10 = 13.
+			return this.previousValue = this.smoothingFactor * (double)value + (1 - this.smoothingFactor) * (double)includeCurrentPeriodSeries;
 		}
 		/// <summary>
 		/// Check the arguments for errors.

@@ -65,9 +65,9 @@ namespace Nevron.Chart.Functions
 		{
 			double weightedSum = 0;
 			double weightSum = 0;
-			// Weights rise by one from nIndex-period+2. For example, with period 3 and nIndex 5,
-			// the weights are 4, 5 and 6, with the newest value weighted most.
-			nIndex = nIndex - period + 2;
+			// Weights rise by one from 1 to period, wherever the window is: with period 3 they are
+			// 1, 2 and 3, with the newest value weighted most.
+			nIndex = 1;
 			for(int i = 0; i < period; i++)
 			{
 				Object item = values[i];

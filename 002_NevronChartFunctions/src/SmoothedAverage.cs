@@ -64,10 +64,10 @@ namespace Nevron.Chart.Functions
 			else if (this.processedCount == this.period + this.startIndex)
 			{
 				this.sum += (double)obj;
-				// The seed mean is smoothed once more on the next line, using the same value.
 				this.lastValue = this.sum / (double)this.period;
 			}
-			this.lastValue = (double)obj*this.multiplier + (double)this.lastValue*(1.0 - this.multiplier);
+			else
+				this.lastValue = (double)obj*this.multiplier + (double)this.lastValue*(1.0 - this.multiplier);
 			this.processedCount++;
 			return this.lastValue;
 		}

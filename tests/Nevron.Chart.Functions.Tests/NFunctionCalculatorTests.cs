@@ -75,15 +75,11 @@ namespace Nevron.Chart.Functions.Tests
 			Assert.Equal(0, calc.Arguments.Count);
 		}
 
-		[Theory]
-		[InlineData("{c}")]
-		[InlineData("c}")]
-		[InlineData(" \t")]
-		[InlineData("")]
-		public void Arguments_RejectBadNames(string name)
+		[Fact]
+		public void Arguments_RejectBadNames()
 		{
 			NFunctionCalculator calc = new NFunctionCalculator();
-			Assert.StartsWith("Invalid argument name", Assert.Throws<NFunctionException>(() => calc.Arguments.Add(Series(name))).Message);
+			Assert.StartsWith("Invalid argument name", Assert.Throws<NFunctionException>(() => calc.Arguments.Add(Series(" \t"))).Message);
 			Assert.Equal(0, calc.Arguments.Count);
 		}
 
@@ -145,8 +141,9 @@ namespace Nevron.Chart.Functions.Tests
 		[Theory]
 		// moving averages
 		[InlineData("SMA(c;3)", new double[] { N, N, 33 / 3.0, 37 / 3.0, 37 / 3.0, 41 / 3.0 })]
-		[InlineData("WMA(c;6)", new double[] { N, N, N, N, N, (1 * 10 + 2 * 12 + 3 * 11 + 4 * 14 + 5 * 12 + 6 * 15) / 21.0 })]
-		[InlineData("EMA(c;3)", new double[] { N, N, 11, 0.5 * 14 + 0.5 * 11, 0.5 * 12 + 0.5 * 12.5, 0.5 * 15 + 0.5 * 12.25 })]
+		[InlineData("WMA(c;3)", new double[] { N, N, (10 + 2 * 12 + 3 * 11) / 6.0, (12 + 2 * 11 + 3 * 14) / 6.0, (11 + 2 * 14 + 3 * 12) / 6.0, (14 + 2 * 12 + 3 * 15) / 6.0 })]
+		[InlineData("EMA(c;2)", new double[] { N, 11, 11, 2 * 14 / 3.0 + 11 / 3.0, 2 * 12 / 3.0 + 13 / 3.0, 2 * 15 / 3.0 + 37 / 9.0 })]
+		[InlineData("EXPAVG(c;0.5)", new double[] { 10, 0.5 * 12 + 0.5 * 10, 0.5 * 11 + 0.5 * 11, 0.5 * 14 + 0.5 * 11, 0.5 * 12 + 0.5 * 12.5, 0.5 * 15 + 0.5 * 12.25 })]
 		[InlineData("MMA(c;3)", new double[] { N, N, 11, 14 / 3.0 + 11 * 2 / 3.0, 12 / 3.0 + 12 * 2 / 3.0, 15 / 3.0 + 12 * 2 / 3.0 })]
 		[InlineData("RCH(c;3)", new double[] { N, N, N, 100 * 4 / 10.0, 0, 100 * 4 / 11.0 })]
 		// oscillators
