@@ -31,11 +31,11 @@ class Program
 	{
 		NFunctionCalculator calculator = new NFunctionCalculator();
 		calculator.Arguments.Add(Series("close", 10, 11, 12, 11, 13, 14, 13, 15, 16, 15, 17, 18, 17, 19, 20, 19));
-		calculator.Arguments.Add(Series("high", 11, 12, 13, 12, 14, 15, 14, 16, 17, 16, 18, 19, 18, 20, 21, 20));
+		calculator.Arguments.Add(Series("open", 10.5, 10, 11.5, 12.5, 12, 13.5, 14, 14, 15.5, 16, 16, 17.5, 18, 18, 19.5, 20));
 		calculator.Arguments.Add(Series("a", 1, 2, 3, 4, 5));
 		calculator.Arguments.Add(Series("b", 2, 4, 5, 4, 5));
 
-		foreach (string formula in new string[] { "SMA(close;3)", "RSI(close;high;14)", "COVARIANCE(a;b)", "CORRELATION(a;b)", "FOO(close)" })
+		foreach (string formula in new string[] { "SMA(close;3)", "RSI(close;open;5)", "COVARIANCE(a;b)", "CORRELATION(a;b)", "FOO(close)" })
 		{
 			calculator.Expression = formula;
 			try
