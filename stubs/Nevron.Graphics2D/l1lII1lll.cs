@@ -140,7 +140,7 @@ namespace Nevron.Graphics2D
 		}
 
 		/// <summary>
-		/// Centres the text in the bounds, turned by angle degrees counter-clockwise about their centre.
+		/// Centres the text in the bounds on one line, turned by angle degrees counter-clockwise about their centre.
 		/// </summary>
 		public void Render(NTextStyle textStyle, RectangleF bounds, float angle, string text)
 		{
@@ -155,6 +155,7 @@ namespace Nevron.Graphics2D
 				}
 				format.Alignment = StringAlignment.Center;
 				format.LineAlignment = StringAlignment.Center;
+				format.FormatFlags = StringFormatFlags.NoWrap;
 				GraphicsState state = graphics.Save();
 				graphics.TranslateTransform(bounds.X + bounds.Width / 2, bounds.Y + bounds.Height / 2);
 				graphics.RotateTransform(-angle);
