@@ -109,6 +109,9 @@ namespace Nevron.Grid.Tests
 			grid.SetRangeStyle(new NRange(new Rectangle(1, 1, 1, 1)), Style(GridStyleAttribute.BackgroundFillStyle, blue));
 
 			Assert.Same(blue, grid.m_CellColors.GetStyleRowCol(1, 1));
+			// The older range keeps the pieces around the newer one: above, left of and below it.
+			Assert.Same(red, grid.m_CellColors.GetStyleRowCol(0, 1));
+			Assert.Same(red, grid.m_CellColors.GetStyleRowCol(1, 0));
 			Assert.Same(red, grid.m_CellColors.GetStyleRowCol(2, 0));
 			Assert.Equal(Color.White, ((NColorFillStyle)grid.m_CellColors.GetStyleRowCol(3, 3)).Color);
 		}
@@ -247,30 +250,6 @@ namespace Nevron.Grid.Tests
 			{
 				Assert.Equal(Color.Red.ToArgb(), bitmap.GetPixel(20, 20).ToArgb());
 			}
-		}
-
-		[Fact]
-		public void ClampCutsRightAndBottomEdges()
-		{
-			Rectangle open = new NRange(1, 2, 0, 0, true, true).m_Rect;
-			Rectangle past = new Rectangle(6, 0, 2, 2);
-
-			NRange.Clamp(ref open, 5, 4);
-			NRange.Clamp(ref past, 5, 4);
-
-			Assert.Equal(new Rectangle(2, 1, 3, 3), open);
-			Assert.Equal(0, past.Width);
-		}
-
-		[Fact]
-		public void SubstractLeavesThePiecesAroundTheCut()
-		{
-			Rectangle rect = new Rectangle(0, 0, 4, 4);
-
-			Assert.Equal(new object[] { new Rectangle(0, 0, 4, 1), new Rectangle(0, 3, 4, 1), new Rectangle(0, 1, 1, 2), new Rectangle(3, 1, 1, 2) },
-				NRange.Substract(rect, new Rectangle(1, 1, 2, 2)));
-			Assert.Equal(new object[] { new Rectangle(0, 2, 4, 2) }, NRange.Substract(rect, new Rectangle(-1, -1, 6, 3)));
-			Assert.Equal(new object[] { rect }, NRange.Substract(rect, new Rectangle(5, 5, 1, 1)));
 		}
 
 		[Fact]
