@@ -9,8 +9,12 @@ Partial Public Class Form1
 #Region "Form, keys and list"
 
     Private Sub Form1_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        Dim barAnalysis As DevComponents.DotNetBar.Bar = DotNetBarManager1.Bars("bar1")
-        Dim barPhrases As DevComponents.DotNetBar.Bar = DotNetBarManager1.Bars("bar3")
+        ' The two left bars are found by an item that each holds: Analyse and the phrases' label.
+        Dim barAnalysis As DevComponents.DotNetBar.Bar = Nothing
+        Dim barPhrases As DevComponents.DotNetBar.Bar = PhraseBar()
+        For Each oBar As DevComponents.DotNetBar.Bar In DotNetBarManager1.Bars
+            If oBar.GetItem("ButtonItem1") IsNot Nothing Then barAnalysis = oBar
+        Next
         If Not IsNothing(barAnalysis) AndAlso Not IsNothing(barPhrases) Then
             barPhrases.DockLine = 0
             barPhrases.Refresh()
@@ -110,7 +114,8 @@ Partial Public Class Form1
             FileHandler1.FileSaveAs()
             If Not FileHandler1.DocumentDirty Then
                 bEdited = False
-                Me.Text = FileHandler1.DocumentFileName
+                sFilename = IO.Path.GetFileNameWithoutExtension(FileHandler1.DocumentFileName)
+                Me.Text = "Families: " & sFilename
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -201,7 +206,7 @@ Partial Public Class Form1
 
             If IsNothing(field) = False Then
                 '//ask for the new name of the target
-                Dim key As String = InputBox("Enter a new name for this target:", "Edit Target", field.Name)
+                Dim key As String = InputBox(mnuEdit_Target.Text, "", field.Name)
 
                 If key <> "" Then
                     '//commit the new value
@@ -365,7 +370,7 @@ Partial Public Class Form1
     Private Sub mnuInsert_Target_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_Target.Click
         Try
             '//get the Name value for the new target
-            Dim key As String = InputBox("Target name:", "Insert Target", "")
+            Dim key As String = InputBox(mnuInsert_Target.Text, "", "")
 
             If key <> "" Then
                 '//create a new DocumentTarget object

@@ -16,32 +16,20 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Adds one button to the phrase bar for each line of the phrase file in sAppPath; its Tag is
-    ''' the line, which DotNetBar_ItemClick inserts. Lines 1 to 10 are captioned with Alt and the
-    ''' digits 0 to 9, lines 11 to 20 with Ctrl, lines 21 to 30 with Ctrl + Alt; later lines have no key.
+    ''' Adds one button to the phrase bar for each line of the phrase file in sAppPath, captioned
+    ''' with the line; its Tag is the line, which DotNetBar_ItemClick inserts.
     ''' </summary>
     Public Sub LoadMenuItems()
-        Dim lineCount As Integer
         Dim oBar As Bar = PhraseBar()
         If oBar IsNot Nothing AndAlso File.Exists(sAppPath & sPhraseFile) Then
             Dim fileNumber As Short = CShort(FreeFile())
             FileOpen(fileNumber, sAppPath & sPhraseFile, OpenMode.Input)
             Do While Not EOF(fileNumber)
-                lineCount = lineCount + 1
                 Dim line As String = LineInput(fileNumber)
                 Dim item As New ButtonItem
                 item.Tag = line
                 item.ButtonStyle = eButtonStyle.TextOnlyAlways
-                Select Case lineCount
-                    Case 1 To 10
-                        item.Text = "Alt + " & (lineCount - 1).ToString() & " " & line
-                    Case 11 To 20
-                        item.Text = "Ctrl + " & (lineCount - 11).ToString() & " " & line
-                    Case 21 To 30
-                        item.Text = "Ctrl + Alt + " & (lineCount - 21).ToString() & " " & line
-                    Case Else
-                        item.Text = line
-                End Select
+                item.Text = line
                 oBar.Items.Add(item)
             Loop
             oBar.Stretch = True
@@ -51,27 +39,18 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Alt, Ctrl or Ctrl + Alt with a digit key clicks the phrase button captioned with that key.
+    ''' Alt, Ctrl or Ctrl + Alt with a digit key clicks the phrase button of that digit, plus 10 with
+    ''' Ctrl and 20 with Ctrl + Alt: the buttons follow LabelItem1 in the phrase file's order.
     ''' </summary>
     Friend Sub PhraseKeyDown(ByVal e As KeyEventArgs)
-        Dim sPrefix As String
-        If e.KeyCode < Keys.D0 Or e.KeyCode > Keys.D9 Or PhraseBar() Is Nothing Then Exit Sub
-        If e.Alt And e.Control Then
-            sPrefix = "Ctrl + Alt + "
-        ElseIf e.Alt Then
-            sPrefix = "Alt + "
-        ElseIf e.Control Then
-            sPrefix = "Ctrl + "
-        Else
-            Exit Sub
+        Dim oBar As Bar = PhraseBar()
+        If e.KeyCode < Keys.D0 Or e.KeyCode > Keys.D9 Or oBar Is Nothing Then Exit Sub
+        Dim nItem As Integer = oBar.Items.IndexOf(oBar.GetItem("LabelItem1")) + 1 + (e.KeyCode - Keys.D0)
+        If e.Control Then nItem += If(e.Alt, 20, 10)
+        If nItem < oBar.Items.Count Then
+            DotNetBar_ItemClick(oBar.Items(nItem), New EventArgs)
+            e.Handled = True
         End If
-        For Each bi As BaseItem In PhraseBar().Items
-            If bi.Text.StartsWith(sPrefix & (e.KeyCode - Keys.D0).ToString & " ") Then
-                DotNetBar_ItemClick(bi, New EventArgs)
-                e.Handled = True
-                Exit For
-            End If
-        Next
     End Sub
 
 End Class

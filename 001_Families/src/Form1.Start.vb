@@ -49,14 +49,14 @@ Partial Public Class Form1
 
         ListView1.Clear()
         ListView1.GridLines = True
-        ListView1.Columns.Add("Word", CInt(ListView1.Width * 0.25), HorizontalAlignment.Left)
-        ListView1.Columns.Add("Count", CInt(ListView1.Width * 0.2), HorizontalAlignment.Right)
-        ListView1.Columns.Add("Families", CInt(ListView1.Width * 0.2), HorizontalAlignment.Right)
-        ListView1.Columns.Add("Miasms", CInt(ListView1.Width * 0.2), HorizontalAlignment.Right)
+        ListView1.Columns.Add("", CInt(ListView1.Width * 0.25), HorizontalAlignment.Left)
+        ListView1.Columns.Add("", CInt(ListView1.Width * 0.2), HorizontalAlignment.Right)
+        ListView1.Columns.Add("", CInt(ListView1.Width * 0.2), HorizontalAlignment.Right)
+        ListView1.Columns.Add("", CInt(ListView1.Width * 0.2), HorizontalAlignment.Right)
         ListView2.Clear()
         ListView2.GridLines = True
-        ListView2.Columns.Add("Family", CInt(ListView1.Width * 0.45), HorizontalAlignment.Left)
-        ListView2.Columns.Add("Count", CInt(ListView1.Width * 0.45), HorizontalAlignment.Right)
+        ListView2.Columns.Add("", CInt(ListView1.Width * 0.45), HorizontalAlignment.Left)
+        ListView2.Columns.Add("", CInt(ListView1.Width * 0.45), HorizontalAlignment.Right)
 
         ' The search list holds each reference expression once (field 1 of the word records).
         ListBox1.Sorted = True

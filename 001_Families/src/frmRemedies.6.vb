@@ -378,12 +378,12 @@ FoundFinishP:
         'Changing options for display of leading remedies - must reload data 
         If sender.checked Then
             ' ProgBar.exe runs as a separate process that shows the message while the panels
-            ' switch. It is killed as soon as Panel8 has repainted. A missing executable is
-            ' skipped.
+            ' switch. It is killed as soon as Panel8 has repainted. Process.Start throws if the
+            ' executable is not in the application folder.
             Dim p1 As Process = New Process
             p1.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
             p1.StartInfo.Arguments = "Reloading display ..."
-            Try : p1.Start() : Catch : End Try
+            p1.Start()
 
             ' Exactly one of the three panels is left visible: Panel2 in this mode.
             Panel2.Visible = sender.checked
@@ -392,7 +392,7 @@ FoundFinishP:
             ' Panel8 is repainted so its caption follows the newly selected mode.
             Panel8.Refresh()
 
-            Try : p1.Kill() : Catch : End Try
+            p1.Kill()
             ' Button5 is enabled only in the Leading Remedies mode.
             Button5.Enabled = False
         End If
@@ -404,7 +404,7 @@ FoundFinishP:
             Dim p1 As Process = New Process
             p1.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
             p1.StartInfo.Arguments = "Reloading display ..."
-            Try : p1.Start() : Catch : End Try
+            p1.Start()
 
             ' Only pnlLeadingRems stays visible in this mode.
             Panel2.Visible = Not sender.checked
@@ -412,7 +412,7 @@ FoundFinishP:
             pnlLeadingRems.Visible = sender.checked
             Panel8.Refresh()
 
-            Try : p1.Kill() : Catch : End Try
+            p1.Kill()
             Button5.Enabled = True
         End If
     End Sub
@@ -423,7 +423,7 @@ FoundFinishP:
             Dim p1 As Process = New Process
             p1.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
             p1.StartInfo.Arguments = "Reloading display ..."
-            Try : p1.Start() : Catch : End Try
+            p1.Start()
 
             ' Only pnlByRemedyFreq stays visible in this mode.
             Panel2.Visible = Not sender.checked
@@ -431,7 +431,7 @@ FoundFinishP:
             pnlLeadingRems.Visible = Not sender.checked
             Panel8.Refresh()
 
-            Try : p1.Kill() : Catch : End Try
+            p1.Kill()
             Button5.Enabled = False
         End If
     End Sub

@@ -149,7 +149,7 @@ Partial Public Class frmRemedies
         aProcess.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
         aProcess.StartInfo.Arguments = "Analysing remedies, miasms and families........"
 
-        Try : aProcess.Start() : Catch : End Try
+        aProcess.Start()
         ' Cleared first because AddRange appends, so without it both variants would pile up in one
         ' list.
         aRemList.Clear()
@@ -182,7 +182,7 @@ Partial Public Class frmRemedies
         If pnlByRemedyFreq.Visible Then
             pnlByRemedyFreq.Refresh()
         End If
-        Try : aProcess.Kill() : Catch : End Try
+        aProcess.Kill()
     End Sub
     Public Sub LoadFLPs()
         Cursor.Current = Cursors.WaitCursor

@@ -72,7 +72,7 @@ Partial Public Class frmRemedies
         Dim sp As New Process
         sp.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
         sp.StartInfo.Arguments = "Analysing remedies, miasms and families........"
-        Try : sp.Start() : Catch : End Try
+        sp.Start()
         Cursor.Current = Cursors.WaitCursor
         '............................................................................
         NumericUpDown1.Value = GetDefaultSng("Settings", "RPlants", 1)
@@ -477,7 +477,7 @@ Partial Public Class frmRemedies
         ' 70 \ 7 + 5 = 15. Below 100 px the integer division by zero throws.
         vscLRems.Maximum = aRemList.Count \ (pnlLeadingRems.Height \ 50 - 1) + 5
         LoadFLPs()
-        Try : sp.Kill() : Catch : End Try
+        sp.Kill()
         Cursor = Cursors.Default
     End Sub
 End Class

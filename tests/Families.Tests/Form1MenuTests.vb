@@ -95,7 +95,7 @@ Public Class Form1MenuTests
             fm1.TextControl1.Selection.Text = " and anxious"
             AnswerFileDialog(sSaved)
             fm1.mnuFile_SaveAs.PerformClick()
-            Assert.Equal(sSaved, fm1.Text)
+            Assert.Equal("Families: " & Path.GetFileNameWithoutExtension(sSaved), fm1.Text)
 
             fm1.mnuFile_New.PerformClick()
             Assert.Equal("", fm1.TextControl1.Text)

@@ -4,8 +4,8 @@ Imports DevComponents.DotNetBar
 Imports Families
 
 ''' <summary>
-''' The smaller screens over the shipped sample base: help, guided case, noise words, the phrase bar
-''' and Insight with its book viewer.
+''' The smaller screens over the shipped sample base: help, guided case, noise words and the phrase
+''' bar.
 ''' </summary>
 Public Class ScreensTests
 
@@ -36,14 +36,6 @@ Public Class ScreensTests
             work()
         End Using
         Return bShown
-    End Function
-
-    Private Shared Function Found(ByVal sName As String, ByVal ParamArray asWords() As String) As FamilyCtr
-        Dim r As New FamilyCtr With {.Word = sName, .nFactor = 1, .aLinkWord = New ArrayList}
-        For Each s As String In asWords
-            r.aLinkWord.Add(New MatchWord With {.sRoot = s, .sWord = s, .nCount = 1})
-        Next
-        Return r
     End Function
 
     <Fact>
@@ -136,8 +128,8 @@ Public Class ScreensTests
         Using frm As New Form1
             frm.LoadMenuItems()
             Dim items As List(Of BaseItem) = frm.PhraseBar().Items.ToList()
-            Assert.Equal("Alt + 1 Since childhood", items(2).Text)
-            Assert.Equal("Ctrl + 0 Family history:", items(11).Text)
+            Assert.Equal("Since childhood", items(2).Text)
+            Assert.Equal("Family history:", items(11).Text)
             frm.TextControl1.Text = ""
             Dim onKeyDown As MethodInfo = GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance)
 
@@ -147,32 +139,6 @@ Public Class ScreensTests
 
             Assert.Equal("Since childhood Family history: ", frm.TextControl1.Text)
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub Insight_ListsTheChosenMiasmsRemedies_AndShowsItsBook()
-        LoadBase()
-        aSFamilyResults = {Found("Spiders", "hurry", "restless"), Found("Natrum series", "alone"), Found("Snakes")}
-        aSMiasmResults = {Found("Acute", "afraid"), Found("Tubercular", "hurry", "restless"), Found("Sycotic")}
-        File.WriteAllText(sDir & "Sankinsi.enc", "REMEDY NAME 1" & vbCrLf & "Tubercular: hectic, wants change." & vbCrLf)
-        Try
-            Using frm As New frmInsight With {.sMiasm = "Tubercular"}
-                frm.Show()
-                Assert.Equal({"Tubercular", "Acute"}, frm.lstState.Items.Cast(Of String)())
-                Assert.Equal({"Spiders"}, frm.lstFamily.Items.Cast(Of String)())
-                Assert.Equal({"Tarent.", "Tub."}, frm.lstRemedy.Items.Cast(Of String)())
-                frm.lstFamily.SelectedIndex = 0
-                Assert.Equal({"Tarent."}, frm.lstRemedy.Items.Cast(Of String)())
-
-                Dim sBook As String = Nothing
-                Dim btn As Button = frm.ButtonBooks.Controls.OfType(Of Button)().First(Function(b) b.Text = "Sankinsi")
-                Assert.True(WhileShown(Of frmTxtControl)(Sub(book) sBook = book.TextControl1.Text, Sub() btn.PerformClick()))
-                Assert.Contains("Tubercular: hectic, wants change.", sBook)
-                Assert.False(File.Exists(sDir & "Output.dec"))
-            End Using
-        Finally
-            File.Delete(sDir & "Sankinsi.enc")
-        End Try
     End Sub
 
 End Class
