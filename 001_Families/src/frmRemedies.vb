@@ -361,6 +361,13 @@ Partial Public Class frmRemedies
                             If nSizeWds > -1 Then lvB.ni1 = nSizeWds * nFSc
                             aRemData(Idx).nMiasmAveScore = nFSc
                         End If
+                        ' The kingdom's weight from the settings: RPlants 2 doubles a plant remedy's score.
+                        Select Case Km.ToLower
+                            Case "p" : lvB.ni1 *= nPA
+                            Case "m" : lvB.ni1 *= nMA
+                            Case "a" : lvB.ni1 *= nAA
+                            Case "o" : lvB.ni1 *= nOA
+                        End Select
                         ' ni2 keeps a copy of the final score.
                         lvB.ni2 = lvB.ni1
                         lvB.ob = aRemData(Idx)
@@ -459,6 +466,10 @@ Partial Public Class frmRemedies
         ' building.
         aARem.Sort(LVSor2) : aMRem.Sort(LVSor2) : aORem.Sort(LVSor2) : aPRem.Sort(LVSor2)
         aARemM.Sort(LVSor2) : aMRemM.Sort(LVSor2) : aORemM.Sort(LVSor2) : aPRemM.Sort(LVSor2)
+        ' RFilter keeps that many leading remedies of each kingdom; 0 keeps them all.
+        For Each al As ArrayList In {aARem, aMRem, aORem, aPRem, aARemM, aMRemM, aORemM, aPRemM}
+            If NumericUpDown6.Value > 0 And al.Count > NumericUpDown6.Value Then al.RemoveRange(CInt(NumericUpDown6.Value), al.Count - CInt(NumericUpDown6.Value))
+        Next
         '.....................................adjust the scroll bar
         VScrollBar2.Maximum = aARemM.Count
         If VScrollBar2.Maximum < aMRemM.Count Then VScrollBar2.Maximum = aMRemM.Count

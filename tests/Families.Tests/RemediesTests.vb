@@ -84,6 +84,23 @@ Public Class RemediesTests
     End Sub
 
     <Fact>
+    Public Sub SettingsInTheIni_FilterEachKingdom_AndWeighItsRemedies()
+        Dim sIni As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar & "Families.ini"
+        IO.File.WriteAllText(sIni, "[Settings]" & vbCrLf & "RFilter=1" & vbCrLf & "RPlants=2" & vbCrLf)
+        Try
+            Using frm As frmRemedies = OpenRanking("")
+                Assert.Equal({"Bell."}, Names(frm, "aPRem"))
+                Assert.Equal({"Tarent."}, Names(frm, "aARemM"))
+                ' Bell. 3 x 2 family and miasm words, doubled; Tarent. 2 x 2 stays.
+                Assert.Equal({"Bell.", "Stram.", "Col-r.", "Arn.", "Tarent."}, Names(frm, "aRemList").Take(5))
+                Assert.Equal(12.0F, CType(CType(Field(frm, "aRemList"), ArrayList)(0), LVBuilder).ni1)
+            End Using
+        Finally
+            IO.File.Delete(sIni)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ByRemedyFrequency_GroupsTheRankingBySize()
         Using frm As frmRemedies = OpenRanking("")
             frm.RadioButton3.Checked = True
