@@ -69,7 +69,7 @@ Public Class AnalyseTests
             ' "angered" counts for anger through its stem.
             Assert.Equal({"anger", "2", "2", "0"}, rows("anger").SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
             Assert.Equal("Solanaceae, Snakes;", rows("anger").Tag)
-            Assert.Equal("Compositae, Natrum series;Sycotic", rows("alone").Tag)
+            Assert.Equal("Compositae, Natrum series;Sycotic, Leprosy", rows("alone").Tag)
 
             Assert.Equal({"Solanaceae 3", "Compositae 2", "Natrum series 1", "Snakes 1"}, Ranking(frm))
             Assert.Equal({"afraid", "anger", "sudden"}, Words("Solanaceae", aSFamilyResults))
@@ -179,7 +179,7 @@ Public Class AnalyseTests
                     Sub() GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cht, {New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)}))
                 Assert.Contains("Sudden violence and terror", sText)
                 Assert.Contains("anger (2)", sText)
-                Assert.Equal({"Remedies in family", "Bell.  Belladonna", "Col-r.  Color ruber", "Stram.  Stramonium"}, asList)
+                Assert.Equal({"Remedies in family", "Bell.  Belladonna", "Caps.  Capsicum annuum", "Col-r.  Color ruber", "Stram.  Stramonium"}, asList)
 
                 WhileShown(Of frmKingdomAnalysis)(Sub(f) asList = f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(si) si.Text))).ToArray,
                     Sub() fKingdoms.LoadPopup("Plant"))
@@ -195,6 +195,7 @@ Public Class AnalyseTests
     Public Sub AnalyseClick_ShowsTheKingdoms_ThenTheMiasms_AndBackToTheCase()
         Dim asSeen As New List(Of String)
         Dim aMiasmBars() As String = Nothing
+        Dim aMiasmButtons() As String = Nothing
         Using frm As Form1 = NewCase(CASE_TEXT)
             Dim fLast As Form = Nothing
             Using closer As New Timer With {.Interval = 50}
@@ -208,6 +209,7 @@ Public Class AnalyseTests
                                             ElseIf TypeOf f Is frmMiasms Then
                                                 Dim fMiasms As frmMiasms = CType(f, frmMiasms)
                                                 aMiasmBars = fMiasms.Chart1.Series(0).Points.Select(Function(p, i) Labels(fMiasms.Chart1)(i) & " " & p.YValues(0)).ToArray
+                                                aMiasmButtons = Enumerable.Range(1, 10).Select(Function(n) fMiasms.Controls.Find("RadioButton" & n, True)(0).Text).ToArray
                                                 fMiasms.Button2.PerformClick()
                                             Else
                                                 CType(f, frmKingdomDisplay).Button2.PerformClick()
@@ -218,6 +220,8 @@ Public Class AnalyseTests
             End Using
         End Using
         Assert.Equal({"frmKingdomDisplay", "frmMiasms", "frmKingdomDisplay"}, asSeen)
-        Assert.Equal({"Acute 2", "Cancer 0", "Sycotic 1", "Syphilitic 0", "Tubercular 0", "Typhoid 1"}, aMiasmBars)
+        Assert.Equal({"Acute 2", "Cancer 0", "Leprosy 1", "Malaria 0", "Psoric 0", "Ringworm 0", "Sycotic 1", "Syphilitic 0", "Tubercular 0", "Typhoid 1"}, aMiasmBars)
+        ' Each of the ten radio buttons stands for one miasm.
+        Assert.Equal(aMiasmBars.Select(Function(s) s.Split(" "c)(0)), aMiasmButtons)
     End Sub
 End Class

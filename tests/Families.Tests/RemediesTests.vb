@@ -54,9 +54,9 @@ Public Class RemediesTests
             Assert.True(frm.pnlLeadingRems.Visible)
             Assert.Equal(-1, CInt(Field(frm, "nSearch")))
             ' Family words times the words of the remedy's miasm: Bell. 3 x 2, Tarent. 2 x 2, ...
-            Assert.Equal({"Bell.", "Stram.", "Tarent.", "Col-r.", "Arn.", "Lach.", "Ferr.", "Nat-m.", "Tub."}, Names(frm, "aRemList"))
+            Assert.Equal({"Bell.", "Stram.", "Tarent.", "Col-r.", "Arn.", "Lach.", "Calen.", "Caps.", "Ferr.", "Naja", "Nat-m.", "Psor.", "Tub."}, Names(frm, "aRemList"))
             frm.CheckBox6.Checked = True
-            Assert.Equal({"Bell.", "Col-r.", "Stram.", "Arn.", "Tarent.", "Lach.", "Nat-m.", "Ferr.", "Tub."}, Names(frm, "aRemList"))
+            Assert.Equal({"Bell.", "Caps.", "Col-r.", "Stram.", "Arn.", "Calen.", "Tarent.", "Lach.", "Naja", "Nat-m.", "Ferr.", "Psor.", "Tub."}, Names(frm, "aRemList"))
         End Using
     End Sub
 
@@ -76,10 +76,10 @@ Public Class RemediesTests
             frm.RadioButton2.Checked = True
             Assert.True(frm.Panel2.Visible)
             Assert.False(frm.pnlLeadingRems.Visible)
-            Assert.Equal({"Bell.", "Stram.", "Col-r.", "Arn."}, Names(frm, "aPRem"))
+            Assert.Equal({"Bell.", "Stram.", "Col-r.", "Arn.", "Calen.", "Caps."}, Names(frm, "aPRem"))
             Assert.Equal({"Ferr.", "Nat-m."}, Names(frm, "aMRem"))
-            Assert.Equal({"Tarent.", "Lach."}, Names(frm, "aARemM"))
-            Assert.Equal({"Col-r.", "Tub."}, Names(frm, "aORemM"))
+            Assert.Equal({"Tarent.", "Lach.", "Naja"}, Names(frm, "aARemM"))
+            Assert.Equal({"Col-r.", "Psor.", "Tub."}, Names(frm, "aORemM"))
         End Using
     End Sub
 
@@ -106,8 +106,8 @@ Public Class RemediesTests
             frm.RadioButton3.Checked = True
             Assert.True(frm.pnlByRemedyFreq.Visible)
             Assert.Equal({"Bell.", "Arn.", "Lach.", "Nat-m."}, Names(frm, "alPoly"))
-            Assert.Equal({"Stram.", "Tarent.", "Ferr.", "Tub."}, Names(frm, "alFreq"))
-            Assert.Empty(Names(frm, "alInfreq"))
+            Assert.Equal({"Stram.", "Tarent.", "Caps.", "Ferr.", "Tub."}, Names(frm, "alFreq"))
+            Assert.Equal({"Calen.", "Naja", "Psor."}, Names(frm, "alInfreq"))
             Assert.Equal({"Col-r."}, Names(frm, "alRare"))
         End Using
     End Sub
@@ -115,7 +115,7 @@ Public Class RemediesTests
     <Fact>
     Public Sub Find_FramesTheRemedyAndScrollsToIt()
         Using frm As frmRemedies = OpenRanking("")
-            ' Three tiles a column, so the ninth remedy is in the third column.
+            ' Three tiles a column, so the thirteenth remedy is in the fifth column.
             frm.ClientSize = New Size(1000, 280)
             ' Answers the Find dialog as a user would, once it is up.
             Dim answer As EventHandler = Sub(s, e)
@@ -131,8 +131,8 @@ Public Class RemediesTests
                 RemoveHandler Application.Idle, answer
             End Try
             Assert.Equal("tub.", sFindRx)
-            Assert.Equal(8, CInt(Field(frm, "nSearch")))
-            Assert.Equal(2, frm.vscLRems.Value)
+            Assert.Equal(12, CInt(Field(frm, "nSearch")))
+            Assert.Equal(4, frm.vscLRems.Value)
             Assert.True(frm.Timer1.Enabled)
         End Using
     End Sub

@@ -42,12 +42,12 @@ Public Class StartTests
         Assert.Equal("13:red", Module1.aSWord(13))
         Assert.Equal(19, Module1.aSLink.Length)
 
-        Assert.Equal({0, 2, 4, 6, 7, 9}, Module1.aSMiasm.Select(Function(m) m.MiasmID).OrderBy(Function(n) n))
+        Assert.Equal(Enumerable.Range(0, 10), Module1.aSMiasm.Select(Function(m) m.MiasmID).OrderBy(Function(n) n))
         Assert.Equal(2, Module1.aSMiasm.Single(Function(m) m.MiasmName = "Tubercular").nWordCount)
         Assert.Equal(14, Module1.aSMWord.Length)
-        Assert.Equal(9, Module1.aSMLink.Length)
+        Assert.Equal(17, Module1.aSMLink.Length)
 
-        Assert.Equal(9, Module1.aSRemedy.Length)
+        Assert.Equal(13, Module1.aSRemedy.Length)
         Dim colour As Module1.RemedyTable = Module1.aSRemedy.Single(Function(r) r.Abbrev = "Col-r.")
         Assert.Equal(2, colour.Statetype)
         Assert.Equal({6001, 1001, 0}, {colour.FamilyTheme, colour.FamilyTheme2, colour.FamilyTheme9})
