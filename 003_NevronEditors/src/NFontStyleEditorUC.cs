@@ -104,8 +104,11 @@ namespace Nevron.Editors
 
                 NListBoxItemCollection items = fontNameComboBox.Items;
 
-                // Selecting the right font.
-                string fontName = style.Name.ToLower();
+                // Selecting the right font: the family that the style's font name draws with, which for a
+                // font that is not installed is the one the system puts in its place.
+                string fontName;
+                using (Font font = new Font(style.Name, 9f))
+                    fontName = font.FontFamily.Name.ToLower();
 
                 string listBoxItem;
                 int i = 0;

@@ -44,9 +44,6 @@ namespace Nevron.Editors
 			m_TextStyle.Offset = new NPoint(0, 0);
 			m_TextStyle.TextFormat = TextFormat.None;
 
-			// The sample always uses a 12 point font, whatever size the edited style has.
-			m_TextStyle.FontStyle.EmSize = new NLength(12, NGraphicsUnit.Point);
-			
 			device.TextStyleRenderer.Render(m_TextStyle, new PointF(m_ShapeBounds.Left + (float)m_ShapeBounds.Width / 2, m_ShapeBounds.Top + (float)m_ShapeBounds.Height / 2), 0, m_sPreviewText);
 
 			device.DisposeUnusedObjects();

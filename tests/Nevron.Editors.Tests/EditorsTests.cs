@@ -1,10 +1,14 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Linq;
 using System.Windows.Forms;
+using Microsoft.Win32;
 using Nevron.Editors;
 using Nevron.GraphicsCore;
 using Nevron.Utility;
+using Nevron.UI.WinForm.Controls;
 using Xunit;
 
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
@@ -390,6 +394,29 @@ namespace Nevron.Editors.Tests
 			{
 				new NFillStyleTypeEditor().PaintValue(new System.Drawing.Design.PaintValueEventArgs(null, hatch, graphics, new Rectangle(0, 0, 40, 20)));
 				Assert.Equal(Color.Red.ToArgb(), bitmap.GetPixel(20, 10).ToArgb());
+			}
+		}
+
+		[Fact]
+		public void TextStyleEditorShowsTheFontNameAndPreviewsTheSize()
+		{
+			NTextStyle style = new NTextStyle();
+			style.FontStyle.EmSize = new NLength(36, NGraphicsUnit.Point);
+			using (NTextStyleEditorUC editor = new NTextStyleEditorUC())
+			{
+				editor.Style = style;
+				Assert.NotEqual(-1, ((NComboBox)editor.Controls.Find("FontNameComboBox", true)[0]).SelectedIndex);
+			}
+
+			using (NTextStylePreviewRenderer renderer = new NTextStylePreviewRenderer())
+			using (Bitmap bitmap = new Bitmap(200, 200))
+			using (Graphics graphics = Graphics.FromImage(bitmap))
+			{
+				renderer.Style = style;
+				renderer.Render(graphics, new RectangleF(0, 0, 200, 200));
+				// The rows with ink between the preview's frame lines: about 34 pixels for 36 points.
+				int nInkRows = Enumerable.Range(20, 160).Count(y => Enumerable.Range(20, 160).Any(x => bitmap.GetPixel(x, y).R < 128));
+				Assert.InRange(nInkRows, 28, 48);
 			}
 		}
 
