@@ -156,13 +156,15 @@ namespace Nevron.Editors
 					control.Style = attributes[i];
 					tabPage.Text = NNameConverter.TypeNameToName(attributes[i].AttributeName, true, true);
 					
-					// Grows this control so the tab area fits the new editor before it is added.
-					AcommodateControl(control);
-					
 					tabPage.Controls.Clear();
-					tabPage.Controls.Add(control);
 					tabPage.Tag = i;
 					StylePropertiesTabControl.TabPages.Add(tabPage);
+
+					// Grows this control so the tab area fits the new editor before it is put in its page, once
+					// the tab is added: the tab strip takes its full height with its first tab.
+					AcommodateControl(control);
+					
+					tabPage.Controls.Add(control);
 
 					control.CheckAndAssignStyle(attributes[i]);
 				}

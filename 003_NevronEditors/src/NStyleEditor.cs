@@ -10,7 +10,7 @@ namespace Nevron.Editors
 	/// Dialog that edits an attribute with the editor control registered for its type in NStyleInfoCollection.
 	/// With AllowAutomatic an Automatic check box is shown; while it is checked the dialog hands back null.
 	/// </summary>
-	public class NStyleEditor : Form, INAttributeEditor
+	public class NStyleEditor : Form, INAttributeEditor, INStyleInfoFilter
 	{
 		#region Constructors
 		public NStyleEditor()
@@ -48,6 +48,7 @@ namespace Nevron.Editors
 					value = (INAttribute)((ICloneable)value).Clone();
 				}
 				m_StyleEditor.Style = value;
+				ArrangeControls();
 				OnStyleEditorStyleChanged(this, EventArgs.Empty);
 			}
 		}
@@ -68,22 +69,37 @@ namespace Nevron.Editors
 			}
 		}
 		/// <summary>
-		/// Creates the editor control for the type and sizes the dialog around it.
+		/// Creates the editor control for the type, the one registered for the type itself before one of a base
+		/// type registered earlier, and sizes the dialog around it.
 		/// </summary>
 		public void PrepareToEditType(Type attributeType)
 		{
-			NStyleInfo styleInfo = NStyleInfoCollection.Instance.FindStyleInfoForType(attributeType, null);
-			if (styleInfo == null)
+			m_AttributeType = attributeType;
+			m_StyleInfo = NStyleInfoCollection.Instance.FindStyleInfoForType(attributeType, this) ?? NStyleInfoCollection.Instance.FindStyleInfoForType(attributeType, null);
+			if (m_StyleInfo == null)
 			{
 				throw new ArgumentException("No editor is registered for " + attributeType.Name + ".");
 			}
-			m_AttributeType = attributeType;
-			this.Text = styleInfo.EditorCaption;
-			m_StyleEditor = styleInfo.CreateStyleUserControl();
+			this.Text = m_StyleInfo.EditorCaption;
+			m_StyleEditor = m_StyleInfo.CreateStyleUserControl();
 			m_StyleEditor.Location = new Point(8, 8);
 			m_StyleEditor.StyleChanged += new EventHandler(OnStyleEditorStyleChanged);
 			this.Controls.Add(m_StyleEditor);
-			Size szContent = OnStyleEditorCreated(styleInfo, m_StyleEditor.Bounds);
+			ArrangeControls();
+		}
+		/// <summary>
+		/// Rejects the entries of other types than the edited one.
+		/// </summary>
+		public bool FilterStyleInfo(NStyleInfo styleInfo)
+		{
+			return styleInfo.Type != m_AttributeType;
+		}
+		/// <summary>
+		/// Sizes the dialog around the editor control, which grows as the tabs of a composite style are added.
+		/// </summary>
+		private void ArrangeControls()
+		{
+			Size szContent = OnArrangeStyleEditor(m_StyleInfo, m_StyleEditor.Bounds);
 			int nButtonsTop = szContent.Height + 16;
 			AutomaticCheckBox.Location = new Point(8, nButtonsTop);
 			CloseButton.Location = new Point(Math.Max(szContent.Width, 248) + 8 - CloseButton.Width, nButtonsTop);
@@ -103,9 +119,10 @@ namespace Nevron.Editors
 
 		#region Overridables
 		/// <summary>
-		/// Lays out what goes beside the editor control; returns the size of the content area.
+		/// Lays out what goes beside the editor control, each time it is sized; returns the size of the content
+		/// area.
 		/// </summary>
-		protected virtual Size OnStyleEditorCreated(NStyleInfo styleInfo, Rectangle editorBounds)
+		protected virtual Size OnArrangeStyleEditor(NStyleInfo styleInfo, Rectangle editorBounds)
 		{
 			return new Size(editorBounds.Right - 8, editorBounds.Bottom - 8);
 		}
@@ -181,6 +198,7 @@ namespace Nevron.Editors
 		private NButton OKButton;
 		private NButton CloseButton;
 		private NStyleEditorUC m_StyleEditor;
+		private NStyleInfo m_StyleInfo;
 		private Type m_AttributeType;
 		private bool m_bAllowAutomatic;
 		#endregion

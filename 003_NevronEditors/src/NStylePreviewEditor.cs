@@ -12,20 +12,23 @@ namespace Nevron.Editors
 	public class NStylePreviewEditor : NStyleEditor
 	{
 		#region Overrides
-		protected override Size OnStyleEditorCreated(NStyleInfo styleInfo, Rectangle editorBounds)
+		protected override Size OnArrangeStyleEditor(NStyleInfo styleInfo, Rectangle editorBounds)
 		{
 			if (styleInfo.PreviewControlType == null)
 			{
-				return base.OnStyleEditorCreated(styleInfo, editorBounds);
+				return base.OnArrangeStyleEditor(styleInfo, editorBounds);
 			}
-			NGroupBox previewGroupBox = new NGroupBox();
-			previewGroupBox.Text = "Preview";
-			previewGroupBox.Bounds = new Rectangle(editorBounds.Right + 8, editorBounds.Top, 160, 176);
-			m_PreviewControl = styleInfo.CreatePreviewControl();
-			m_PreviewControl.Bounds = new Rectangle(8, 20, 144, 148);
-			previewGroupBox.Controls.Add(m_PreviewControl);
-			this.Controls.Add(previewGroupBox);
-			return new Size(previewGroupBox.Right - 8, Math.Max(editorBounds.Bottom, previewGroupBox.Bottom) - 8);
+			if (m_PreviewGroupBox == null)
+			{
+				m_PreviewGroupBox = new NGroupBox();
+				m_PreviewGroupBox.Text = "Preview";
+				m_PreviewControl = styleInfo.CreatePreviewControl();
+				m_PreviewControl.Bounds = new Rectangle(8, 20, 144, 148);
+				m_PreviewGroupBox.Controls.Add(m_PreviewControl);
+				this.Controls.Add(m_PreviewGroupBox);
+			}
+			m_PreviewGroupBox.Bounds = new Rectangle(editorBounds.Right + 8, editorBounds.Top, 160, 176);
+			return new Size(m_PreviewGroupBox.Right - 8, Math.Max(editorBounds.Bottom, m_PreviewGroupBox.Bottom) - 8);
 		}
 		/// <summary>
 		/// The preview follows every change of the style.
@@ -45,6 +48,7 @@ namespace Nevron.Editors
 		#endregion
 
 		#region Fields
+		private NGroupBox m_PreviewGroupBox;
 		private NStylePreviewUC m_PreviewControl;
 		#endregion
 	}

@@ -421,6 +421,42 @@ namespace Nevron.Editors.Tests
 		}
 
 		[Fact]
+		public void ImageFrameDialogOpensTheImageFrameEditor()
+		{
+			using (NStylePreviewEditor dialog = new NStylePreviewEditor())
+			{
+				dialog.PrepareToEditType(typeof(NImageFrameStyle));
+
+				Assert.Single(dialog.Controls.OfType<NImageFrameStyleEditorUC>());
+			}
+		}
+
+		[Fact]
+		public void BackplaneDialogFitsTheEditorOnceTheStyleIsSet()
+		{
+			using (NStylePreviewEditor dialog = new NStylePreviewEditor())
+			{
+				dialog.PrepareToEditType(typeof(NBackplaneStyle));
+				dialog.Attribute = new NBackplaneStyle();
+
+				NStyleEditorUC editor = dialog.Controls.OfType<NStyleEditorUC>().Single();
+				Assert.True(dialog.Controls.Find("OKButton", false)[0].Top > editor.Bottom);
+			}
+		}
+
+		[Fact]
+		public void BackgroundEditorShowsItsFillPageWhole()
+		{
+			int nFillEditorHeight = new NFillStyleEditorUC().Height;
+			using (NBackgroundStyleEditorUC editor = new NBackgroundStyleEditorUC())
+			{
+				editor.Style = new NBackgroundStyle();
+
+				Assert.True(editor.Controls.Find("NFillStyleEditorUC", true)[0].Height >= nFillEditorHeight);
+			}
+		}
+
+		[Fact]
 		public void ObjectFormReturnsAnEditedClone()
 		{
 			NBlurImageFilter blur = new NBlurImageFilter();
