@@ -160,6 +160,7 @@ namespace Nevron.Editors
             this.AliasTextBox.Size = new System.Drawing.Size(192, 20);
             this.AliasTextBox.TabIndex = 8;
             this.AliasTextBox.Text = "";
+            this.AliasTextBox.TextChanged += new System.EventHandler(this.OnAliasTextBoxTextChanged);
             // 
             // SelectImageButton
             // 
@@ -497,6 +498,16 @@ namespace Nevron.Editors
             m_RemoveCommand.Enabled = enable;
 			m_ZoomInCommand.Enabled = enable;
 			m_ZoomOutCommand.Enabled = enable;
+        }
+
+        /// <summary>
+        /// On alias change: the selected image takes the typed alias
+        /// </summary>
+        private void OnAliasTextBoxTextChanged(object sender, System.EventArgs e)
+        {
+			ImageFilePanel item = m_ImageManager.SelectedPanel as ImageFilePanel;
+			if(item != null)
+				item.Alias = AliasTextBox.Text;
         }
 
         /// <summary>

@@ -128,7 +128,9 @@ namespace Nevron.Editors
 			}
 		}
 		/// <summary>
-		/// The page whose prototype has exactly the type, else the first whose prototype type it derives from.
+		/// The page whose prototype has exactly the type, else the first whose prototype type it derives from,
+		/// else the first whose prototype's base type it derives from: a page takes the family of its prototype,
+		/// as the raster page, shown with a bitmap format, takes every raster format.
 		/// </summary>
 		private int FindInfoIndex(Type type)
 		{
@@ -142,6 +144,13 @@ namespace Nevron.Editors
 			for (int i = 0; i < m_TypeSelectorInfos.Count; i++)
 			{
 				if (((NTypeSelectorInfo)m_TypeSelectorInfos[i]).Prototype.GetType().IsAssignableFrom(type))
+				{
+					return i;
+				}
+			}
+			for (int i = 0; i < m_TypeSelectorInfos.Count; i++)
+			{
+				if (((NTypeSelectorInfo)m_TypeSelectorInfos[i]).Prototype.GetType().BaseType.IsAssignableFrom(type))
 				{
 					return i;
 				}

@@ -782,8 +782,8 @@ namespace Nevron.Editors
 				stringBuilder.Append(gradientPoint.Y.ToString() + ";");
 			}
 
-			// The extra ";" leaves an empty field before the base part, which LoadFromString
-			// relies on when it reads the base text at the index after the points.
+			// The extra ";" leaves an empty field between the points and the base part, which
+			// LoadFromString skips.
 			return stringBuilder.ToString() + ";" + base.SaveToString();
 		}
 
@@ -824,9 +824,9 @@ namespace Nevron.Editors
 					m_AdvancedGradientDescription.Points.Add(gradientPoint);
 				}
 				
-				// Only the single field after the points goes to the base class; base text
-				// containing ";" would be cut at its first separator.
-				return base.LoadFromString(aParameters[nIndex]);
+				// The field after the empty one that follows the points goes to the base class;
+				// base text containing ";" would be cut at its first separator.
+				return base.LoadFromString(aParameters[nIndex + 1]);
 			}
 			catch(System.Exception)
 			{

@@ -397,6 +397,39 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
+		// Lets the action write the gallery of the name, returns what it stored and puts the user's gallery back.
+		static string[] StoredGalleryAfter(string sName, Action action)
+		{
+			string sKey = @"Software\Nevron.Editors\" + sName;
+			Dictionary<string, object> saved = new Dictionary<string, object>();
+			using (RegistryKey key = Registry.CurrentUser.CreateSubKey(sKey))
+			{
+				foreach (string sValue in key.GetValueNames())
+				{
+					saved[sValue] = key.GetValue(sValue);
+				}
+			}
+			try
+			{
+				action();
+				using (RegistryKey key = Registry.CurrentUser.OpenSubKey(sKey))
+				{
+					return Enumerable.Range(0, (int)key.GetValue("Count")).Select(i => (string)key.GetValue("Item" + i)).ToArray();
+				}
+			}
+			finally
+			{
+				Registry.CurrentUser.DeleteSubKeyTree(sKey, false);
+				using (RegistryKey key = Registry.CurrentUser.CreateSubKey(sKey))
+				{
+					foreach (KeyValuePair<string, object> value in saved)
+					{
+						key.SetValue(value.Key, value.Value);
+					}
+				}
+			}
+		}
+
 		[Fact]
 		public void TextStyleEditorShowsTheFontNameAndPreviewsTheSize()
 		{
@@ -453,6 +486,86 @@ namespace Nevron.Editors.Tests
 				editor.Style = new NBackgroundStyle();
 
 				Assert.True(editor.Controls.Find("NFillStyleEditorUC", true)[0].Height >= nFillEditorHeight);
+			}
+		}
+
+		[Fact]
+		public void AdvancedGradientGalleryKeepsTheAliasOnReload()
+		{
+			string[] items = StoredGalleryAfter("AdvancedGradientGallery", delegate
+			{
+				using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\Nevron.Editors\AdvancedGradientGallery"))
+				{
+					key.SetValue("Count", 1);
+					key.SetValue("Item0", "FF000000;1;FFFFFFFF;0;0;50;50;50;;Glow");
+				}
+				using (NAdvancedGradientFillStyleUC editor = new NAdvancedGradientFillStyleUC())
+				{
+					editor.SaveRegistryInformation();
+				}
+			});
+
+			Assert.Equal(new string[] { "FF000000;1;FFFFFFFF;0;0;50;50;50;;Glow" }, items);
+		}
+
+		[Fact]
+		public void ImageFillEditorStoresTheTypedAlias()
+		{
+			string path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid() + ".png");
+			using (Bitmap picture = new Bitmap(8, 8))
+			{
+				picture.Save(path, System.Drawing.Imaging.ImageFormat.Png);
+			}
+			try
+			{
+				string[] items = StoredGalleryAfter("ImageGallery", delegate
+				{
+					using (Form form = new Form())
+					using (NImageFillStyleEditorUC editor = new NImageFillStyleEditorUC())
+					{
+						editor.Style = new NImageFillStyle(path);
+						form.Controls.Add(editor);
+						form.Show();
+						((CheckBox)editor.Controls.Find("StoreInGalleryCheckBox", true)[0]).Checked = true;
+						editor.Controls.Find("AliasTextBox", true)[0].Text = "Sun";
+						editor.SaveRegistryInformation();
+					}
+				});
+
+				Assert.Contains(path + ";Sun", items);
+			}
+			finally
+			{
+				System.IO.File.Delete(path);
+			}
+		}
+
+		[Fact]
+		public void ImageFormatEditorTakesAJpegWithItsQuality()
+		{
+			NJpegImageFormat jpeg = new NJpegImageFormat();
+			jpeg.Quality = 70;
+			using (NImageFormatEditorUC editor = new NImageFormatEditorUC())
+			{
+				editor.Style = jpeg;
+
+				Assert.Equal(70, Assert.IsType<NJpegImageFormat>(editor.Style).Quality);
+			}
+		}
+
+		[Fact]
+		public void EditorToolbarIconsCanBeSeen()
+		{
+			string[] names = { "New", "Edit", "Delete", "ZoomIn", "ZoomOut", "UpArrow", "DownArrow", "BlurFilter", "GlowFilter", "LightFilter", "BevelAndEmbossFilter" };
+			ImageList icons = NImageProvider.CreateImageList(names.Select(n => "Framework." + n + ".ico").ToArray(), new Size(16, 16));
+
+			Assert.Equal(names.Length, icons.Images.Count);
+			Bitmap icon = (Bitmap)icons.Images[0];
+			Assert.Equal(255, icon.GetPixel(8, 8).A);
+			Assert.NotEqual(icon.GetPixel(0, 0).ToArgb(), icon.GetPixel(8, 8).ToArgb());
+			using (FilterCollectionForm form = new FilterCollectionForm())
+			{
+				Assert.Equal(2, ((ToolBar)form.Controls.Find("ToolBar", true)[0]).ImageList.Images.Count);
 			}
 		}
 
