@@ -1,10 +1,14 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Linq;
 using System.Windows.Forms;
+using Microsoft.Win32;
 using Nevron.Editors;
 using Nevron.GraphicsCore;
 using Nevron.Utility;
+using Nevron.UI.WinForm.Controls;
 using Xunit;
 
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
@@ -390,6 +394,178 @@ namespace Nevron.Editors.Tests
 			{
 				new NFillStyleTypeEditor().PaintValue(new System.Drawing.Design.PaintValueEventArgs(null, hatch, graphics, new Rectangle(0, 0, 40, 20)));
 				Assert.Equal(Color.Red.ToArgb(), bitmap.GetPixel(20, 10).ToArgb());
+			}
+		}
+
+		// Lets the action write the gallery of the name, returns what it stored and puts the user's gallery back.
+		static string[] StoredGalleryAfter(string sName, Action action)
+		{
+			string sKey = @"Software\Nevron.Editors\" + sName;
+			Dictionary<string, object> saved = new Dictionary<string, object>();
+			using (RegistryKey key = Registry.CurrentUser.CreateSubKey(sKey))
+			{
+				foreach (string sValue in key.GetValueNames())
+				{
+					saved[sValue] = key.GetValue(sValue);
+				}
+			}
+			try
+			{
+				action();
+				using (RegistryKey key = Registry.CurrentUser.OpenSubKey(sKey))
+				{
+					return Enumerable.Range(0, (int)key.GetValue("Count")).Select(i => (string)key.GetValue("Item" + i)).ToArray();
+				}
+			}
+			finally
+			{
+				Registry.CurrentUser.DeleteSubKeyTree(sKey, false);
+				using (RegistryKey key = Registry.CurrentUser.CreateSubKey(sKey))
+				{
+					foreach (KeyValuePair<string, object> value in saved)
+					{
+						key.SetValue(value.Key, value.Value);
+					}
+				}
+			}
+		}
+
+		[Fact]
+		public void TextStyleEditorShowsTheFontNameAndPreviewsTheSize()
+		{
+			NTextStyle style = new NTextStyle();
+			style.FontStyle.EmSize = new NLength(36, NGraphicsUnit.Point);
+			using (NTextStyleEditorUC editor = new NTextStyleEditorUC())
+			{
+				editor.Style = style;
+				Assert.NotEqual(-1, ((NComboBox)editor.Controls.Find("FontNameComboBox", true)[0]).SelectedIndex);
+			}
+
+			using (NTextStylePreviewRenderer renderer = new NTextStylePreviewRenderer())
+			using (Bitmap bitmap = new Bitmap(200, 200))
+			using (Graphics graphics = Graphics.FromImage(bitmap))
+			{
+				renderer.Style = style;
+				renderer.Render(graphics, new RectangleF(0, 0, 200, 200));
+				// The rows with ink between the preview's frame lines: about 34 pixels for 36 points.
+				int nInkRows = Enumerable.Range(20, 160).Count(y => Enumerable.Range(20, 160).Any(x => bitmap.GetPixel(x, y).R < 128));
+				Assert.InRange(nInkRows, 28, 48);
+			}
+		}
+
+		[Fact]
+		public void ImageFrameDialogOpensTheImageFrameEditor()
+		{
+			using (NStylePreviewEditor dialog = new NStylePreviewEditor())
+			{
+				dialog.PrepareToEditType(typeof(NImageFrameStyle));
+
+				Assert.Single(dialog.Controls.OfType<NImageFrameStyleEditorUC>());
+			}
+		}
+
+		[Fact]
+		public void BackplaneDialogFitsTheEditorOnceTheStyleIsSet()
+		{
+			using (NStylePreviewEditor dialog = new NStylePreviewEditor())
+			{
+				dialog.PrepareToEditType(typeof(NBackplaneStyle));
+				dialog.Attribute = new NBackplaneStyle();
+
+				NStyleEditorUC editor = dialog.Controls.OfType<NStyleEditorUC>().Single();
+				Assert.True(dialog.Controls.Find("OKButton", false)[0].Top > editor.Bottom);
+			}
+		}
+
+		[Fact]
+		public void BackgroundEditorShowsItsFillPageWhole()
+		{
+			int nFillEditorHeight = new NFillStyleEditorUC().Height;
+			using (NBackgroundStyleEditorUC editor = new NBackgroundStyleEditorUC())
+			{
+				editor.Style = new NBackgroundStyle();
+
+				Assert.True(editor.Controls.Find("NFillStyleEditorUC", true)[0].Height >= nFillEditorHeight);
+			}
+		}
+
+		[Fact]
+		public void AdvancedGradientGalleryKeepsTheAliasOnReload()
+		{
+			string[] items = StoredGalleryAfter("AdvancedGradientGallery", delegate
+			{
+				using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\Nevron.Editors\AdvancedGradientGallery"))
+				{
+					key.SetValue("Count", 1);
+					key.SetValue("Item0", "FF000000;1;FFFFFFFF;0;0;50;50;50;;Glow");
+				}
+				using (NAdvancedGradientFillStyleUC editor = new NAdvancedGradientFillStyleUC())
+				{
+					editor.SaveRegistryInformation();
+				}
+			});
+
+			Assert.Equal(new string[] { "FF000000;1;FFFFFFFF;0;0;50;50;50;;Glow" }, items);
+		}
+
+		[Fact]
+		public void ImageFillEditorStoresTheTypedAlias()
+		{
+			string path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid() + ".png");
+			using (Bitmap picture = new Bitmap(8, 8))
+			{
+				picture.Save(path, System.Drawing.Imaging.ImageFormat.Png);
+			}
+			try
+			{
+				string[] items = StoredGalleryAfter("ImageGallery", delegate
+				{
+					using (Form form = new Form())
+					using (NImageFillStyleEditorUC editor = new NImageFillStyleEditorUC())
+					{
+						editor.Style = new NImageFillStyle(path);
+						form.Controls.Add(editor);
+						form.Show();
+						((CheckBox)editor.Controls.Find("StoreInGalleryCheckBox", true)[0]).Checked = true;
+						editor.Controls.Find("AliasTextBox", true)[0].Text = "Sun";
+						editor.SaveRegistryInformation();
+					}
+				});
+
+				Assert.Contains(path + ";Sun", items);
+			}
+			finally
+			{
+				System.IO.File.Delete(path);
+			}
+		}
+
+		[Fact]
+		public void ImageFormatEditorTakesAJpegWithItsQuality()
+		{
+			NJpegImageFormat jpeg = new NJpegImageFormat();
+			jpeg.Quality = 70;
+			using (NImageFormatEditorUC editor = new NImageFormatEditorUC())
+			{
+				editor.Style = jpeg;
+
+				Assert.Equal(70, Assert.IsType<NJpegImageFormat>(editor.Style).Quality);
+			}
+		}
+
+		[Fact]
+		public void EditorToolbarIconsCanBeSeen()
+		{
+			string[] names = { "New", "Edit", "Delete", "ZoomIn", "ZoomOut", "UpArrow", "DownArrow", "BlurFilter", "GlowFilter", "LightFilter", "BevelAndEmbossFilter" };
+			ImageList icons = NImageProvider.CreateImageList(names.Select(n => "Framework." + n + ".ico").ToArray(), new Size(16, 16));
+
+			Assert.Equal(names.Length, icons.Images.Count);
+			Bitmap icon = (Bitmap)icons.Images[0];
+			Assert.Equal(255, icon.GetPixel(8, 8).A);
+			Assert.NotEqual(icon.GetPixel(0, 0).ToArgb(), icon.GetPixel(8, 8).ToArgb());
+			using (FilterCollectionForm form = new FilterCollectionForm())
+			{
+				Assert.Equal(2, ((ToolBar)form.Controls.Find("ToolBar", true)[0]).ImageList.Images.Count);
 			}
 		}
 
