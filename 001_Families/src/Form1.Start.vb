@@ -20,6 +20,7 @@ Partial Public Class Form1
         For Each oBar As Bar In DotNetBarManager1.Bars
             If oBar.GetItem("ButtonItem15") IsNot Nothing Then theToolBarHandler.MainFormToolbar = oBar
         Next
+        TextControl1.RulerBar = TxRulerBar1
         TextControl1.RulerBar = TxRulerBar2
         TextControl1.ButtonBar = TxButtonBar1
         FileHandler1.TextControl = TextControl1

@@ -14,16 +14,11 @@ Public Class PageSetup
             TXPageSetup.PageSettings = New PageSettings()
             TXPageSetup.PageSettings.PaperSize = GetTxPaperSize(tx.PageSize, bLandscape)
             TXPageSetup.PageSettings.Landscape = bLandscape
-            If System.Globalization.RegionInfo.CurrentRegion.IsMetric Then
-                'inches to cm
-                TXPageSetup.PageSettings.Margins = _
-                   New Margins(CInt(tx.PageMargins.Left * 2.54), CInt(tx.PageMargins.Right * 2.54), _
-                               CInt(tx.PageMargins.Top * 2.54), CInt((tx.PageMargins.Bottom) * 2.54))
-            Else
-                TXPageSetup.PageSettings.Margins = _
-                   New Margins(CInt(tx.PageMargins.Left), CInt(tx.PageMargins.Right), _
-                               CInt(tx.PageMargins.Top), CInt((tx.PageMargins.Bottom)))
-            End If
+            ' The dialog shows the margins in the region's unit and returns them in hundredths of an inch.
+            TXPageSetup.EnableMetric = True
+            TXPageSetup.PageSettings.Margins = _
+               New Margins(CInt(tx.PageMargins.Left), CInt(tx.PageMargins.Right), _
+                           CInt(tx.PageMargins.Top), CInt((tx.PageMargins.Bottom)))
 
             If TXPageSetup.ShowDialog() = DialogResult.OK Then
                 bLandscape = TXPageSetup.PageSettings.Landscape

@@ -332,8 +332,6 @@ Partial Public Class frmRemedies
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim prtDialog As New PrintDialog
-        ' Without an installed printer (Mono with no CUPS printer) the page is shown as a preview.
-        If System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then ShowPagePreview() : Exit Sub
         ' The document is set before the dialog opens, so the printer chosen there is the one
         ' Print uses.
         prtDialog.Document = Me.PrintDocument1
@@ -343,33 +341,6 @@ Partial Public Class frmRemedies
         If prtDialog.ShowDialog = DialogResult.OK Then
             Me.PrintDocument1.Print()
         End If
-    End Sub
-
-    ''' <summary>
-    ''' Draws the printed page onto a letter-size bitmap at 100 dpi with one-inch margins.
-    ''' </summary>
-    Friend Function PrintPageImage() As Bitmap
-        Dim bmp As New Bitmap(850, 1100)
-        bmp.SetResolution(100, 100)
-        Using g As Graphics = Graphics.FromImage(bmp)
-            g.Clear(Color.White)
-            PrintDocument1_PrintPage(PrintDocument1, New System.Drawing.Printing.PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing))
-        End Using
-        Return bmp
-    End Function
-
-    Private Sub ShowPagePreview()
-        Dim frm As New Form
-        Dim pic As New PictureBox
-        pic.SizeMode = PictureBoxSizeMode.AutoSize
-        pic.Image = PrintPageImage()
-        frm.AutoScroll = True
-        frm.ClientSize = New Size(870, 700)
-        frm.StartPosition = FormStartPosition.CenterParent
-        frm.Text = "Print Preview - " & PrintDocument1.DocumentName
-        frm.Controls.Add(pic)
-        frm.ShowDialog(Me)
-        frm.Dispose()
     End Sub
 
 

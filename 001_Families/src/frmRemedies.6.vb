@@ -34,7 +34,7 @@ Partial Public Class frmRemedies
         'Remedy tab holder
         Dim rt As New clsWdCompare.RemTabFinder
 
-        Dim stFormat As New StringFormat
+        Dim stFormat As New StringFormat(StringFormatFlags.NoClip)
         Dim clrBrush As SolidBrush
         Dim lefMargin As Integer
         Dim topMargin As Integer

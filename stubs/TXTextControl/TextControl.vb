@@ -6,6 +6,7 @@
 Imports System.Drawing.Printing
 Imports System.IO
 Imports System.Net
+Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 Namespace TXTextControl
@@ -25,7 +26,7 @@ Namespace TXTextControl
         Private m_ZoomFactor As Integer = 100
         Private m_ViewMode As ViewMode
         Private m_EditMode As EditMode
-        Private m_RulerBar As RulerBar
+        Private ReadOnly m_RulerBars As New List(Of RulerBar)
         Private m_Search As SearchDialog
         Private m_Tables As TableCollection
         Private m_Images As ImageCollection
@@ -113,6 +114,31 @@ Namespace TXTextControl
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono's RichTextBox keeps one selection back colour and draws none, while its document
+        ''' draws the back colour of a range formatted with one; so the selected range is formatted
+        ''' there too (the .NET control has no such document and draws the colour itself).
+        ''' </summary>
+        Public Shadows Property SelectionBackColor As Color
+            Get
+                Return MyBase.SelectionBackColor
+            End Get
+            Set(ByVal value As Color)
+                MyBase.SelectionBackColor = value
+                Dim flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
+                Dim document As FieldInfo = GetType(TextBoxBase).GetField("document", flags)
+                If document Is Nothing Then Exit Property
+                Dim doc As Object = document.GetValue(Me)
+                Dim first() As Object = {SelectionStart, Nothing, Nothing, 0}
+                Dim last() As Object = {SelectionStart + SelectionLength, Nothing, Nothing, 0}
+                doc.GetType().GetMethod("CharIndexToLineTag", flags).Invoke(doc, first)
+                doc.GetType().GetMethod("CharIndexToLineTag", flags).Invoke(doc, last)
+                Dim backOnly As Object = [Enum].Parse(doc.GetType().Assembly.GetType("System.Windows.Forms.FormatSpecified"), "BackColor")
+                doc.GetType().GetMethod("FormatText", flags).Invoke(doc, New Object() {first(1), CInt(first(3)) + 1, last(1), CInt(last(3)) + 1, Nothing, Color.Empty, value, backOnly})
+                Invalidate()
+            End Set
+        End Property
+
         ''' <summary>Setting the text replaces the whole document, kept objects included.</summary>
         Public Overrides Property Text As String
             Get
@@ -196,10 +222,12 @@ Namespace TXTextControl
             End Set
         End Property
 
+        ''' <summary>Each ruler set is kept, so the top and the left ruler both follow the zoom.</summary>
         Public WriteOnly Property RulerBar As RulerBar
             Set(ByVal value As RulerBar)
-                m_RulerBar = value
-                If value IsNot Nothing Then value.TextControl = Me
+                If value Is Nothing Then Exit Property
+                m_RulerBars.Add(value)
+                value.TextControl = Me
             End Set
         End Property
 
@@ -215,7 +243,7 @@ Namespace TXTextControl
             Else
                 RightMargin = 0
             End If
-            If m_RulerBar IsNot Nothing Then m_RulerBar.Invalidate()
+            m_RulerBars.ForEach(Sub(r) r.Invalidate())
         End Sub
 
         ''' <summary>Empties the document and drops every kept object and the undo history.</summary>
@@ -487,7 +515,6 @@ Namespace TXTextControl
 #Region "Print"
 
         Public Sub Print(ByVal documentName As String)
-            If Not PrinterReady() Then Exit Sub
             Using dlg As New PrintDialog()
                 dlg.Document = CreatePrintDocument(documentName)
                 If dlg.ShowDialog(FindForm()) = DialogResult.OK Then dlg.Document.Print()
@@ -495,19 +522,11 @@ Namespace TXTextControl
         End Sub
 
         Public Sub PrintPreview(ByVal documentName As String)
-            If Not PrinterReady() Then Exit Sub
             Using dlg As New PrintPreviewDialog()
                 dlg.Document = CreatePrintDocument(documentName)
                 dlg.ShowDialog(FindForm())
             End Using
         End Sub
-
-        ''' <summary>Printing and its preview need a printer; without one the user is told so.</summary>
-        Private Function PrinterReady() As Boolean
-            If PrinterSettings.InstalledPrinters.Count > 0 Then Return True
-            MessageBox.Show(FindForm(), "No printers are installed.", "Print", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return False
-        End Function
 
         ''' <summary>Prints the text page by page within the page size and margins.</summary>
         Private Function CreatePrintDocument(ByVal documentName As String) As PrintDocument

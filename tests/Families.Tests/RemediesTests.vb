@@ -123,15 +123,19 @@ Public Class RemediesTests
     <Fact>
     Public Sub PrintPage_DrawsTheRankingByKingdom()
         Using frm As frmRemedies = OpenRanking("")
-            Using bmp As Bitmap = frm.PrintPageImage()
-                ' The four kingdom columns of both halves (without and with miasms), each marking its
-                ' leading remedies in the kingdom's colour, on a page with one-inch margins.
-                Dim aMark() As Color = {Color.FromArgb(132, 255, 136), Color.FromArgb(152, 213, 255), Color.FromArgb(255, 167, 167), Color.FromArgb(215, 216, 255)}
-                For nCol As Integer = 0 To 7
-                    Dim x As Integer = 100 + (nCol \ 4) * 325 + (nCol Mod 4) * 81 + 5
-                    Assert.True(Enumerable.Range(100, 900).Any(Function(y) bmp.GetPixel(x, y).ToArgb = aMark(nCol Mod 4).ToArgb), "column " & nCol)
-                Next
-            End Using
+            ' The page as the printer would get it, drawn by PrintDocument1's own PrintPage handler.
+            Dim preview As New Printing.PreviewPrintController
+            frm.PrintDocument1.PrintController = preview
+            frm.PrintDocument1.Print()
+            Dim bmp As Bitmap = CType(preview.GetPreviewPageInfo()(0).Image, Bitmap)
+            ' The four kingdom columns of both halves (without and with miasms), each marking its
+            ' leading remedies in the kingdom's colour, on a page with one-inch margins.
+            Dim aMark() As Color = {Color.FromArgb(132, 255, 136), Color.FromArgb(152, 213, 255), Color.FromArgb(255, 167, 167), Color.FromArgb(215, 216, 255)}
+            Dim nHalf As Single = (bmp.Width - 200) / 2.0F
+            For nCol As Integer = 0 To 7
+                Dim x As Integer = CInt(100 + (nCol \ 4) * nHalf + (nCol Mod 4) * nHalf / 4 + 5)
+                Assert.True(Enumerable.Range(100, bmp.Height - 200).Any(Function(y) bmp.GetPixel(x, y).ToArgb = aMark(nCol Mod 4).ToArgb), "column " & nCol)
+            Next
         End Using
     End Sub
 
