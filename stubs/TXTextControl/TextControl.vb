@@ -541,10 +541,15 @@ Namespace TXTextControl
                 End Sub
             AddHandler doc.PrintPage, _
                 Sub(s, e)
+                    ' Mono's print surface places text in points whatever the page unit, so a printed
+                    ' page is laid out in points (hundredths of an inch times 0.72); a preview is not.
+                    Dim scale As Single = If(doc.PrintController.IsPreview, 1.0F, 0.72F)
+                    If scale <> 1.0F Then e.Graphics.PageUnit = GraphicsUnit.Point
+                    Dim bounds As New RectangleF(e.MarginBounds.X * scale, e.MarginBounds.Y * scale, e.MarginBounds.Width * scale, e.MarginBounds.Height * scale)
                     Dim page As String = rest.Split(ControlChars.FormFeed)(0)
                     Dim chars, lines As Integer
-                    e.Graphics.MeasureString(page, Font, e.MarginBounds.Size, StringFormat.GenericTypographic, chars, lines)
-                    e.Graphics.DrawString(page.Substring(0, chars), Font, Brushes.Black, e.MarginBounds, StringFormat.GenericTypographic)
+                    e.Graphics.MeasureString(page, Font, bounds.Size, StringFormat.GenericTypographic, chars, lines)
+                    e.Graphics.DrawString(page.Substring(0, chars), Font, Brushes.Black, bounds, StringFormat.GenericTypographic)
                     ' A form feed is a page break: the next page starts after it.
                     If chars = page.Length AndAlso chars < rest.Length Then chars += 1
                     rest = rest.Substring(chars)
