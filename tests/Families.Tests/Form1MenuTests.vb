@@ -116,6 +116,19 @@ Public Class Form1MenuTests
     End Sub
 
     <Fact>
+    Public Sub PageSetupKeepsTheMarginsWhenOKIsPressedAgain()
+        Dim aMargins As New List(Of String)
+        For i As Integer = 1 To 2
+            AnswerDialog(Sub(dlg) dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
+            fm1.mnuFile_PageSetup.PerformClick()
+            With fm1.TextControl1.PageMargins
+                aMargins.Add(String.Join(",", .Left, .Top, .Right, .Bottom))
+            End With
+        Next
+        Assert.Equal(aMargins(0), aMargins(1))
+    End Sub
+
+    <Fact>
     Public Sub TableMenuInsertsATableAndChangesItsRowsAndColumns()
         Popup(fm1.mnuTable_Insert)
         Assert.True(fm1.mnuTable_Insert_Table.Enabled)
