@@ -165,7 +165,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			Rectangle text = Rectangle.FromLTRB(glyph.Right + 4, 0, button.Width, button.Height);
 			TextRenderer.DrawText(g, button.Text, button.Font, text,
-				button.Enabled ? button.ForeColor : palette.m_ColorTable.m_ControlDark.Color,
+				button.Enabled ? button.ForeColor : NColorHelper.ToGrayScale(palette.m_ColorTable.m_ControlText.Color, 0.5f),
 				TextFormatFlags.Left | TextFormatFlags.VerticalCenter | TextFormatFlags.WordBreak);
 
 			if (button.Focused)

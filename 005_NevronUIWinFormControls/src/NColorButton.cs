@@ -151,10 +151,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if (m_Mode == OptionButtonMode.Modal)
 			{
-				using (ColorDialog dialog = new ColorDialog())
+				using (NColorDialog dialog = new NColorDialog(m_Color))
 				{
-					dialog.Color = m_Color;
-					dialog.FullOpen = true;
+					NUIManager.ApplyPalette(dialog, Palette);
 					if (dialog.ShowDialog(this) == DialogResult.OK)
 						Color = dialog.Color;
 				}

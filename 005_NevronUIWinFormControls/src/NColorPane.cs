@@ -598,11 +598,13 @@ namespace Nevron.UI.WinForm.Controls
 
 		/// <summary>
 		/// Raises the MouseLeave event.
-		/// We ignore the event
+		/// We ignore the event, but for the tooltip, which goes
 		/// </summary>
 		/// <param name="e"></param>
 		protected override void OnMouseLeave(System.EventArgs e)
 		{
+			m_Mouse.m_TooltipCommand = null;
+			m_TooltipManager.RemoveTooltip();
 		}
 
 		/// <summary>

@@ -212,8 +212,9 @@ namespace Nevron.UI.WinForm.Controls
 		internal void Create ()
 		{
 			m_Border = new NColorInfo ();
-			m_Caption = new NColorInfo ();
-			m_CaptionText = new NColorInfo ();
+			// no scheme sets the caption colours: they keep those that Reset gives
+			m_Caption = new NColorInfo (SystemColors.ControlDarkDark);
+			m_CaptionText = new NColorInfo (SystemColors.ControlLightLight);
 
 			m_CheckedDark = new NColorInfo ();
 			m_CheckedLight = new NColorInfo ();

@@ -253,7 +253,7 @@ namespace Nevron.UI.WinForm.Controls
 				g.FillRectangle(brush, r);
 			using (SolidBrush brush = new SolidBrush(m_bEnterLoop ? table.m_PressedLight.Color : table.m_Control.Color))
 				g.FillRectangle(brush, button);
-			NUIRenderer.DrawArrow(g, button, Direction.Bottom, Enabled ? table.m_ControlText.Color : table.m_ControlDark.Color);
+			NUIRenderer.DrawArrow(g, button, Direction.Bottom, Enabled ? table.m_ControlText.Color : NColorHelper.ToGrayScale(table.m_ControlText.Color, 0.5f));
 
 			Rectangle text = Rectangle.FromLTRB(r.Left + 3, r.Top, button.Left - 1, r.Bottom);
 			if (m_SelectedItem != null && m_List.m_bColumnOnLeft && m_List.m_ImageList != null)
@@ -265,7 +265,7 @@ namespace Nevron.UI.WinForm.Controls
 				text.X += images.ImageSize.Width + 3;
 				text.Width -= images.ImageSize.Width + 3;
 			}
-			TextRenderer.DrawText(g, Text, Font, text, Enabled ? table.m_WindowText.Color : table.m_ControlDark.Color,
+			TextRenderer.DrawText(g, Text, Font, text, Enabled ? table.m_WindowText.Color : NColorHelper.ToGrayScale(table.m_ControlText.Color, 0.5f),
 				TextFormatFlags.Left | TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
 
 			if (Focused && ShowFocusCues)

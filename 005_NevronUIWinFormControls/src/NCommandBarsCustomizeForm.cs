@@ -36,7 +36,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			Panel buttons = new Panel();
 			buttons.Dock = DockStyle.Bottom;
-			buttons.Height = 36;
+			buttons.Size = new Size(ClientSize.Width, 36);
 			Button close = new Button();
 			close.Text = "Close";
 			close.DialogResult = DialogResult.Cancel;

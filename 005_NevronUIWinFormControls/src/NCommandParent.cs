@@ -171,10 +171,9 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i = 0 ; i < count ; i++)
 			{
 				comm = m_Commands[i];
-				// Only commands that are enabled, shown (m_bHidden true) and style-enabled take
-				// part at the top level. Nested commands found by the private overload are not
-				// checked for these flags.
-				if(!comm.m_bEnabled || !comm.m_VisualState.m_bVisible || !comm.m_bEnabled)
+				// Only commands that are enabled and visible take part at the top level. Nested
+				// commands found by the private overload are not checked for these flags.
+				if(!comm.m_bEnabled || !comm.m_VisualState.m_bVisible)
 					continue;
 				// A shortcut matches only when both the key and the modifier set are equal; the
 				// first match in collection order wins and is clicked.

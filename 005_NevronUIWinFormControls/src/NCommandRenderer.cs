@@ -502,7 +502,9 @@ namespace Nevron.UI.WinForm.Controls
 			SmoothingMode old_smoothing = g.SmoothingMode;
 			g.SmoothingMode = SmoothingMode.AntiAlias;
 			StringAlignment saved_alignment = m_SF.Alignment;
+			StringFormatFlags saved_flags = m_SF.FormatFlags;
 			m_SF.Alignment = StringAlignment.Near;
+			m_SF.FormatFlags &= ~StringFormatFlags.NoClip;
 			rect.Width = m_Parent.Width - indent - 1;
 			m_Brush.Color = m_Palette.m_ColorTable.m_CaptionText.Color ;
 			try
@@ -520,6 +522,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The shared string format and smoothing mode are restored, because other drawing
 			// methods reuse them.
 			m_SF.Alignment = saved_alignment;
+			m_SF.FormatFlags = saved_flags;
 			g.SmoothingMode = old_smoothing;
 		}
 

@@ -157,6 +157,8 @@ namespace Nevron.UI.WinForm.Controls
 				m_Location.Y += NCommandConstants.GRIPPER_SIZE;
 			else if(parent.m_bShowGripper)
 				m_Location.X += NCommandConstants.GRIPPER_SIZE;
+			if(parent.m_bShowCaption)
+				m_Location.Y += parent.m_iCaptionHeight;
 			int index = m_Layout.m_RowLayout.m_Rows.IndexOf(this);
 			if(index <= 0)
 				return;

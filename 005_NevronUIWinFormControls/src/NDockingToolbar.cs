@@ -51,6 +51,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bHidden;
 		internal bool m_bDropDownArrow;
 		internal int m_nDropDownSpace;
+		private DragFilter m_DragFilter;
 		
 		#endregion
 		
@@ -281,6 +282,42 @@ namespace Nevron.UI.WinForm.Controls
 			// the row's drag starts from the press point
 			if(m_Row != null)
 				m_Row.m_DragHelper.OriginalDropPoint = m_Row.Parent.PointToClient(Control.MousePosition);
+
+			if(m_DragFilter == null)
+			{
+				m_DragFilter = new DragFilter(this);
+				Application.AddMessageFilter(m_DragFilter);
+			}
+		}
+
+		/// <summary>
+		/// The toolbar's window loses the mouse when it changes parent (floating or docking), so
+		/// during a drag the mouse moves and the release that reach another window of the
+		/// application go to the toolbar instead.
+		/// </summary>
+		private class DragFilter : IMessageFilter
+		{
+			internal DragFilter(NDockingToolbar tb)
+			{
+				m_Toolbar = tb;
+			}
+
+			public bool PreFilterMessage(ref Message m)
+			{
+				// WM_MOUSEMOVE and WM_LBUTTONUP; the toolbar's own go the usual way
+				if((m.Msg != 0x0200 && m.Msg != 0x0202) || m.HWnd == m_Toolbar.Handle)
+					return false;
+
+				Point pt = m_Toolbar.PointToClient(Control.MousePosition);
+				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 0, pt.X, pt.Y, 0);
+				if(m.Msg == 0x0200 && (Control.MouseButtons & MouseButtons.Left) != 0)
+					m_Toolbar.OnMouseMove(e);
+				else
+					m_Toolbar.OnMouseUp(e);
+				return true;
+			}
+
+			private NDockingToolbar m_Toolbar;
 		}
 
 		/// <summary>
@@ -399,6 +436,12 @@ namespace Nevron.UI.WinForm.Controls
 			// A dock that kept its size during the drag fits its rows again.
 			if(m_bMoving && m_Row != null)
 				m_Row.Parent.UpdateRows(true);
+
+			if(m_DragFilter != null)
+			{
+				Application.RemoveMessageFilter(m_DragFilter);
+				m_DragFilter = null;
+			}
 			
 			m_bMoving = false;
 			base.OnMouseUp (e);
@@ -674,6 +717,9 @@ namespace Nevron.UI.WinForm.Controls
 			
 			m_bShowGripper = false;
 			m_bDropDownArrow = true;
+			// the caption row above the commands holds the drop-down arrow and the close command
+			m_bShowCaption = true;
+			m_nDropDownSpace = m_iCaptionHeight;
 			
 			InitPendantCommand();
 			SetCommandKinds(false);
@@ -728,6 +774,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// back to row
 			m_bDropDownArrow = false;
+			m_bShowCaption = false;
 			m_bShowGripper = true;
 			m_DockStore.Restore(restoreRow);
 			
@@ -975,6 +1022,11 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal virtual void LocatePendant()
 		{
+			// the close command goes first, since the pendant is placed left of it
+			NCommand close = m_Commands[LoadType.Caption];
+			if(close != null)
+				close.SetLocation(Point.Empty);
+
 			if(m_PendantCommand == null || !m_Commands.Contains(m_PendantCommand))
 				return;
 

@@ -53,11 +53,14 @@ namespace Nevron.UI.WinForm.Controls
 			set { m_Tag = value; }
 		}
 
+		/// <summary>
+		/// Any object the caller keeps with the item; it is not shown.
+		/// </summary>
 		[Browsable(false)]
 		public object Tag
 		{
-			get { return m_Tag; }
-			set { m_Tag = value; }
+			get { return m_UserTag; }
+			set { m_UserTag = value; }
 		}
 
 		public string Text
@@ -112,6 +115,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal NListBox m_List;
 		internal object m_Tag;
+		internal object m_UserTag;
 		internal string m_sText;
 		internal int m_nImageIndex;
 		internal bool m_bChecked;

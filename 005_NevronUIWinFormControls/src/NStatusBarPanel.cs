@@ -283,7 +283,10 @@ namespace Nevron.UI.WinForm.Controls
 					base.Text = value;
 
 					if (Parent != null)
+					{
 						Parent.MeasurePanel(this);
+						Parent.Invalidate(m_Bounds);
+					}
                 }
 				catch
 				{}

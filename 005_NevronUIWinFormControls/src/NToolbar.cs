@@ -752,14 +752,14 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region IsOverCaption
 		/// <summary>
-		/// Whether the point is on the gripper or the caption, the areas that move the toolbar.
+		/// Whether the point is on the gripper or the caption, but for its commands: the areas that move the toolbar.
 		/// </summary>
 		internal bool IsOverCaption(Point pt)
 		{
 			if(m_bShowGripper && m_Renderer.GetGripperRect().Contains(pt))
 				return true;
 
-			return m_bShowCaption && pt.Y < m_iCaptionHeight;
+			return m_bShowCaption && pt.Y < m_iCaptionHeight && m_Commands[pt] == null;
 		}
 		#endregion
 
