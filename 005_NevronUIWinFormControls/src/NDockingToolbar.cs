@@ -310,7 +310,8 @@ namespace Nevron.UI.WinForm.Controls
 
 				Point pt = m_Toolbar.PointToClient(Control.MousePosition);
 				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 0, pt.X, pt.Y, 0);
-				if(m.Msg == 0x0200 && (Control.MouseButtons & MouseButtons.Left) != 0)
+				// a move without the left button (MK_LBUTTON) ends the drag as its release does
+				if(m.Msg == 0x0200 && ((int)m.WParam & 0x0001) != 0)
 					m_Toolbar.OnMouseMove(e);
 				else
 					m_Toolbar.OnMouseUp(e);

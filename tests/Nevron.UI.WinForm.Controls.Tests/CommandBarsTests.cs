@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.Reflection;
 using System.Windows.Forms;
 using Nevron.UI.WinForm.Controls;
 using Xunit;
@@ -151,13 +152,41 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			Assert.NotSame(m_Form, floating);
 			Assert.Equal(-1, m_Standard.RowIndex);
 
+			// the floating toolbar's window no longer has the mouse: moves over the form still carry it
+			Cursor.Position = m_Form.PointToScreen(new Point(420, 340));
+			Assert.True(m_Standard.DragOver(m_Form, 0x0200));
+			Assert.True(floating.Bounds.Contains(Cursor.Position));
+
 			Cursor.Position = Top.PointToScreen(new Point(200, 10));
-			m_Standard.Drag();
-			m_Standard.Release();
+			m_Standard.DragOver(m_Form, 0x0200);
+			m_Standard.DragOver(m_Form, 0x0202);
 
 			Assert.Same(Top, m_Standard.Parent);
 			Assert.True(floating.IsDisposed);
 			Assert.True(m_Standard.Width > m_Standard.Height);
+		}
+
+		[Fact]
+		public void FloatingToolbarMovesByItsCaptionAndClosesByItsCloseCommand()
+		{
+			m_Standard.Dock = DockStyle.None;
+			Form floating = m_Standard.FindForm();
+			Point start = floating.Location;
+
+			// the caption's text, left of the drop-down arrow and the close command
+			Cursor.Position = m_Standard.PointToScreen(new Point(3, 5));
+			m_Standard.Press(new Point(3, 5));
+			Cursor.Position = new Point(Cursor.Position.X + 40, Cursor.Position.Y + 30);
+			m_Standard.Drag();
+			m_Standard.Release();
+			Assert.Equal(new Point(start.X + 40, start.Y + 30), floating.Location);
+
+			Point close = new Point(m_Standard.Width - 8, 8);
+			Cursor.Position = m_Standard.PointToScreen(close);
+			m_Standard.Press(close);
+			m_Standard.Release();
+			Assert.False(m_Standard.Visible);
+			Assert.False(floating.Visible);
 		}
 
 		[Fact]
@@ -209,6 +238,14 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			{
 				Point pt = PointToClient(Cursor.Position);
 				OnMouseUp(new MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0));
+			}
+
+			// a move with the left button down, or the release, that reaches another window during the drag
+			public bool DragOver(Control other, int msg)
+			{
+				IMessageFilter filter = (IMessageFilter)typeof(NDockingToolbar).GetField("m_DragFilter", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(this);
+				Message m = Message.Create(other.Handle, msg, (IntPtr)1, IntPtr.Zero);
+				return filter.PreFilterMessage(ref m);
 			}
 		}
 

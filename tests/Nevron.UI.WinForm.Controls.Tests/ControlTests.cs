@@ -98,6 +98,129 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void StatusPanelRepaintsAsItsTextChanges()
+		{
+			using (Form form = new Form())
+			{
+				PaintedStatusBar bar = new PaintedStatusBar();
+				NStatusBarPanel panel = new NStatusBarPanel("Ready");
+				panel.Width = 100;
+				bar.Panels.Add(panel);
+				form.Controls.Add(bar);
+				form.Show();
+				Application.DoEvents();
+				bar.Painted = Rectangle.Empty;
+
+				panel.Text = "Saved";
+				Application.DoEvents();
+
+				Assert.True(bar.Painted.IntersectsWith(panel.Bounds));
+			}
+		}
+
+		[Fact]
+		public void DisabledCheckBoxAndComboBoxStillShowTheirText()
+		{
+			NCheckBox check = new NCheckBox();
+			check.Text = "Word wrap";
+			check.Size = new Size(120, 20);
+			check.Enabled = false;
+			NComboBox combo = new NComboBox();
+			combo.Items.Add(new NListBoxItem("Metric"));
+			combo.SelectedIndex = 0;
+			combo.Enabled = false;
+
+			// the text stands beside the check glyph and left of the combo's button
+			Assert.True(Inked(check, Rectangle.FromLTRB(17, 0, check.Width, check.Height)));
+			Assert.True(Inked(combo, Rectangle.FromLTRB(3, 2, combo.Width - 20, combo.Height - 2)));
+		}
+
+		// whether any pixel of the area differs from its top left one, the background
+		static bool Inked(Control c, Rectangle area)
+		{
+			using (Bitmap b = new Bitmap(c.Width, c.Height))
+			{
+				c.DrawToBitmap(b, new Rectangle(Point.Empty, c.Size));
+				Color back = b.GetPixel(area.Left, area.Top);
+				for (int x = area.Left; x < area.Right; x++)
+					for (int y = area.Top; y < area.Bottom; y++)
+						if (b.GetPixel(x, y) != back)
+							return true;
+				return false;
+			}
+		}
+
+		[Fact]
+		public void DropDownClosesOnEscapeAnOutsideClickAndItsOwnerHiding()
+		{
+			using (Form form = new Form())
+			{
+				NControlDropDownButton button = new NControlDropDownButton();
+				button.ArrowClickOptions = false;
+				button.DropDownControl = new ListBox();
+				int closed = 0;
+				button.CloseDropDown += delegate { closed++; };
+				form.Controls.Add(button);
+				form.Show();
+
+				button.PerformClick();
+				Form popup = form.OwnedForms[0];
+				Assert.True(popup.Visible);
+				typeof(Form).GetMethod("ProcessDialogKey", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+					.Invoke(popup, new object[] { Keys.Escape });
+				Assert.False(popup.Visible);
+
+				// a press outside is let through, but on the button, which would open it again
+				button.PerformClick();
+				Message press = Message.Create(form.Handle, 0x0201, IntPtr.Zero, IntPtr.Zero);
+				Assert.False(((IMessageFilter)popup).PreFilterMessage(ref press));
+				Assert.False(popup.Visible);
+				button.PerformClick();
+				press = Message.Create(button.Handle, 0x0201, IntPtr.Zero, IntPtr.Zero);
+				Assert.True(((IMessageFilter)popup).PreFilterMessage(ref press));
+				Assert.False(popup.Visible);
+
+				button.PerformClick();
+				form.Hide();
+				Assert.False(popup.Visible);
+				Assert.Equal(4, closed);
+			}
+		}
+
+		[Fact]
+		public void ModalColorButtonTakesTheColorOfThePartsColorDialog()
+		{
+			using (Form form = new Form())
+			using (Timer answer = new Timer())
+			{
+				NColorButton button = new NColorButton();
+				button.Mode = OptionButtonMode.Modal;
+				button.ArrowClickOptions = false;
+				form.Controls.Add(button);
+				form.Show();
+				answer.Interval = 100;
+				answer.Tick += delegate
+				{
+					foreach (Form f in Application.OpenForms)
+					{
+						NColorDialog dialog = f as NColorDialog;
+						if (dialog == null)
+							continue;
+						answer.Stop();
+						dialog.Color = Color.SeaGreen;
+						dialog.DialogResult = DialogResult.OK;
+						return;
+					}
+				};
+				answer.Start();
+
+				button.PerformClick();
+
+				Assert.Equal(Color.SeaGreen.ToArgb(), button.Color.ToArgb());
+			}
+		}
+
+		[Fact]
 		public void ScrollBarArrowsAndTrackChangeTheValue()
 		{
 			HBar bar = new HBar();
@@ -192,6 +315,11 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			Assert.Equal("Light3D", combo.Text);
 			Assert.Equal(1, changes);
 
+			// an item's Tag is the caller's: its text and value stay
+			combo.SelectedListBoxItem.Tag = typeof(Style3D);
+			Assert.Equal("Light3D", combo.SelectedListBoxItem.Text);
+			Assert.Equal(Style3D.Light3D, combo.SelectedItem);
+
 			combo.Items.Clear();
 			Assert.Null(combo.SelectedItem);
 			Assert.Equal(-1, combo.SelectedIndex);
@@ -253,6 +381,17 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, x, y, 0);
 				OnMouseDown(e);
 				OnMouseUp(e);
+			}
+		}
+
+		class PaintedStatusBar : NStatusBar
+		{
+			public Rectangle Painted;
+
+			protected override void OnPaint(PaintEventArgs e)
+			{
+				Painted = Rectangle.Union(Painted, e.ClipRectangle);
+				base.OnPaint(e);
 			}
 		}
 

@@ -280,7 +280,10 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				manager.ShowEditor();
 				Assert.Single(host.OwnedForms);
 
-				editor.Close();
+				// the Close button sits on the dialog and closes it
+				Button close = (Button)editor.CancelButton;
+				Assert.True(editor.ClientRectangle.Contains(editor.RectangleToClient(close.RectangleToScreen(close.ClientRectangle))));
+				close.PerformClick();
 				Assert.False(NCommandBarsManager.Customizing);
 				Assert.False(standard.AllowDrop);
 				manager.Dispose();
