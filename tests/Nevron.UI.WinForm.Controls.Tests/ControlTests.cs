@@ -103,18 +103,25 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (Form form = new Form())
 			{
 				PaintedStatusBar bar = new PaintedStatusBar();
-				NStatusBarPanel panel = new NStatusBarPanel("Ready");
-				panel.Width = 100;
-				bar.Panels.Add(panel);
+				NStatusBarPanel first = new NStatusBarPanel("Ready");
+				first.Width = 150;
+				NStatusBarPanel second = new NStatusBarPanel("Colours");
+				second.Width = 100;
+				bar.Panels.Add(first);
+				bar.Panels.Add(second);
 				form.Controls.Add(bar);
 				form.Show();
-				Application.DoEvents();
-				bar.Painted = Rectangle.Empty;
+				for (int i = 0; i < 10; i++)
+				{
+					System.Threading.Thread.Sleep(20);
+					Application.DoEvents();
+				}
+				bar.Watched = second.Bounds;
 
-				panel.Text = "Saved";
-				Application.DoEvents();
+				second.Text = "About";
+				bar.Update();
 
-				Assert.True(bar.Painted.IntersectsWith(panel.Bounds));
+				Assert.True(bar.Painted);
 			}
 		}
 
@@ -201,14 +208,15 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				answer.Interval = 100;
 				answer.Tick += delegate
 				{
+					// the dialog that opened takes a colour and OK; any other is closed
 					foreach (Form f in Application.OpenForms)
 					{
-						NColorDialog dialog = f as NColorDialog;
-						if (dialog == null)
+						if (f == form || !f.Modal)
 							continue;
 						answer.Stop();
-						dialog.Color = Color.SeaGreen;
-						dialog.DialogResult = DialogResult.OK;
+						if (f is NColorDialog)
+							((NColorDialog)f).Color = Color.SeaGreen;
+						f.DialogResult = DialogResult.OK;
 						return;
 					}
 				};
@@ -386,11 +394,12 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 		class PaintedStatusBar : NStatusBar
 		{
-			public Rectangle Painted;
+			public Rectangle Watched;
+			public bool Painted;
 
 			protected override void OnPaint(PaintEventArgs e)
 			{
-				Painted = Rectangle.Union(Painted, e.ClipRectangle);
+				Painted |= e.ClipRectangle.IntersectsWith(Watched);
 				base.OnPaint(e);
 			}
 		}
