@@ -43,10 +43,7 @@ namespace Nevron.UI.WinForm.Controls
 			get { return m_Palette; }
 			set
 			{
-				if (value == null)
-					throw new ArgumentException("You may not assign null as Palette.");
-				value.m_Inheritance = m_Palette.m_Inheritance;
-				m_Palette = value;
+				m_Palette = NControlPalette.Replace(m_Palette, value);
 				ApplyPalette(null);
 			}
 		}
@@ -60,9 +57,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public virtual void ApplyPalette(NPalette palette)
 		{
-			if (palette != null)
-				m_Palette.Copy(palette);
-			NToggleButtonPainter.ApplyColors(this, m_Palette, m_bTransparentBackground);
+			NToggleButtonPainter.ApplyColors(this, m_Palette, palette, m_bTransparentBackground);
 		}
 
 		#endregion
@@ -108,10 +103,7 @@ namespace Nevron.UI.WinForm.Controls
 			get { return m_Palette; }
 			set
 			{
-				if (value == null)
-					throw new ArgumentException("You may not assign null as Palette.");
-				value.m_Inheritance = m_Palette.m_Inheritance;
-				m_Palette = value;
+				m_Palette = NControlPalette.Replace(m_Palette, value);
 				ApplyPalette(null);
 			}
 		}
@@ -125,9 +117,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public virtual void ApplyPalette(NPalette palette)
 		{
-			if (palette != null)
-				m_Palette.Copy(palette);
-			NToggleButtonPainter.ApplyColors(this, m_Palette, m_bTransparentBackground);
+			NToggleButtonPainter.ApplyColors(this, m_Palette, palette, m_bTransparentBackground);
 		}
 
 		#endregion
@@ -141,10 +131,15 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	internal static class NToggleButtonPainter
 	{
-		internal static void ApplyColors(ButtonBase button, NPalette palette, bool transparent)
+		/// <summary>
+		/// Copies the given palette, if any, into the button's own and colours the button from it.
+		/// </summary>
+		internal static void ApplyColors(ButtonBase button, NPalette own, NPalette palette, bool transparent)
 		{
-			button.BackColor = transparent ? Color.Transparent : palette.m_ColorTable.m_Control.Color;
-			button.ForeColor = palette.m_ColorTable.m_ControlText.Color;
+			if (palette != null)
+				own.Copy(palette);
+			button.BackColor = transparent ? Color.Transparent : own.m_ColorTable.m_Control.Color;
+			button.ForeColor = own.m_ColorTable.m_ControlText.Color;
 			button.Invalidate();
 		}
 
@@ -170,6 +165,35 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (button.Focused)
 				ControlPaint.DrawFocusRectangle(g, text);
+		}
+	}
+
+	/// <summary>
+	/// The palette handling that the part's standard controls (NCheckBox, NRadioButton, NTextBox, NListBox)
+	/// share; each keeps a palette of its own.
+	/// </summary>
+	internal static class NControlPalette
+	{
+		/// <summary>
+		/// The palette assigned in place of the current one keeps the current one's inheritance.
+		/// </summary>
+		internal static NPalette Replace(NPalette current, NPalette value)
+		{
+			if (value == null)
+				throw new ArgumentException("You may not assign null as Palette.");
+			value.m_Inheritance = current.m_Inheritance;
+			return value;
+		}
+
+		/// <summary>
+		/// Copies the given palette, if any, into the control's own and gives the control its window colours.
+		/// </summary>
+		internal static void ApplyWindowColors(Control c, NPalette own, NPalette palette)
+		{
+			if (palette != null)
+				own.Copy(palette);
+			c.BackColor = own.m_ColorTable.m_Window.Color;
+			c.ForeColor = own.m_ColorTable.m_WindowText.Color;
 		}
 	}
 }

@@ -73,4 +73,62 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bDisposed;
 		#endregion
 	}
+
+	/// <summary>
+	/// A collection of one item type that tells of each item inserted and removed, a clear included.
+	/// </summary>
+	[Serializable]
+	public abstract class NNotifyingCollection : NCollectionBase
+	{
+		protected NNotifyingCollection(Type itemType)
+		{
+			m_ItemType = itemType;
+		}
+
+		#region Events
+		/// <summary>
+		/// Fired after an item is inserted; the sender is the item.
+		/// </summary>
+		public event EventHandler AfterInsert;
+		/// <summary>
+		/// Fired after an item is removed; the sender is the item.
+		/// </summary>
+		public event EventHandler AfterRemove;
+		#endregion
+
+		#region Overrides
+		protected override void OnInsertComplete(int index, object value)
+		{
+			if(AfterInsert != null)
+				AfterInsert(value, EventArgs.Empty);
+		}
+		protected override void OnRemoveComplete(int index, object value)
+		{
+			if(AfterRemove != null)
+				AfterRemove(value, EventArgs.Empty);
+		}
+		protected override void OnClear()
+		{
+			m_Cleared = InnerList.ToArray();
+		}
+		protected override void OnClearComplete()
+		{
+			object[] cleared = m_Cleared;
+			m_Cleared = null;
+			foreach(object item in cleared)
+				OnRemoveComplete(-1, item);
+		}
+		protected override void OnValidate(object value)
+		{
+			if(!m_ItemType.IsInstanceOfType(value))
+				throw new ArgumentException("Only " + m_ItemType.Name + " objects can be added to an " + GetType().Name + ".");
+		}
+		#endregion
+
+		#region Fields
+		private Type m_ItemType;
+		[NonSerialized]
+		private object[] m_Cleared;
+		#endregion
+	}
 }

@@ -18,7 +18,6 @@ namespace Nevron.UI.WinForm.Controls
 			SetStyle(ControlStyles.UserPaint | ControlStyles.AllPaintingInWmPaint | ControlStyles.DoubleBuffer
 				| ControlStyles.ResizeRedraw | ControlStyles.Selectable, true);
 
-			m_Palette = new NUIPalette();
 			m_List = new NComboBoxList(this);
 			m_List.IntegralHeight = false;
 			m_Properties = new NListBoxProperties(m_List);
@@ -209,32 +208,30 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region INPaletteProvider
 
+		/// <summary>
+		/// The combo box and its list share the list's palette.
+		/// </summary>
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public NPalette Palette
 		{
-			get { return m_Palette; }
+			get { return m_List.Palette; }
 			set
 			{
-				if (value == null)
-					throw new ArgumentException("You may not assign null as Palette.");
-				value.m_Inheritance = m_Palette.m_Inheritance;
-				m_Palette = value;
-				ApplyPalette(null);
+				m_List.Palette = value;
+				Invalidate();
 			}
 		}
 
 		[DefaultValue(PaletteInheritance.All)]
 		public PaletteInheritance PaletteInheritance
 		{
-			get { return m_Palette.m_Inheritance; }
-			set { m_Palette.m_Inheritance = value; }
+			get { return m_List.PaletteInheritance; }
+			set { m_List.PaletteInheritance = value; }
 		}
 
 		public virtual void ApplyPalette(NPalette palette)
 		{
-			if (palette != null)
-				m_Palette.Copy(palette);
-			m_List.ApplyPalette(m_Palette);
+			m_List.ApplyPalette(palette);
 			Invalidate();
 		}
 
@@ -245,7 +242,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			Graphics g = e.Graphics;
-			NColorTable table = m_Palette.m_ColorTable;
+			NColorTable table = m_List.m_Palette.m_ColorTable;
 			Rectangle r = ClientRectangle;
 			Rectangle button = GetButtonBounds();
 
@@ -357,7 +354,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal NComboBoxList m_List;
 		internal NListBoxProperties m_Properties;
 		internal NListBoxItem m_SelectedItem;
-		internal NPalette m_Palette;
 		internal bool m_bEnterLoop;
 		internal bool m_bEditable;
 		internal bool m_bAutoEnterLoop = true;

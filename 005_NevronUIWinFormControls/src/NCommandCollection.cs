@@ -8,34 +8,23 @@ namespace Nevron.UI.WinForm.Controls
 	/// Represents the commands of a command parent or the child commands of a command.
 	/// </summary>
 	[Serializable]
-	public class NCommandCollection : NCollectionBase
+	public class NCommandCollection : NNotifyingCollection
 	{
 		#region Constructors
 		/// <summary>
 		/// Constructs the child collection of a command.
 		/// </summary>
-		public NCommandCollection(NCommand owner)
+		public NCommandCollection(NCommand owner) : base(typeof(NCommand))
 		{
 			m_OwnerCommand = owner;
 		}
 		/// <summary>
 		/// Constructs the command collection of a command parent.
 		/// </summary>
-		public NCommandCollection(NCommandParent parent)
+		public NCommandCollection(NCommandParent parent) : base(typeof(NCommand))
 		{
 			m_Parent = parent;
 		}
-		#endregion
-
-		#region Events
-		/// <summary>
-		/// Fired after a command is inserted; the sender is the command.
-		/// </summary>
-		public event EventHandler AfterInsert;
-		/// <summary>
-		/// Fired after a command is removed; the sender is the command.
-		/// </summary>
-		public event EventHandler AfterRemove;
 		#endregion
 
 		#region Public methods
@@ -143,31 +132,12 @@ namespace Nevron.UI.WinForm.Controls
 			command.m_ParentCollection = this;
 			if(m_Parent != null)
 				command.m_Parent = m_Parent;
-			if(AfterInsert != null)
-				AfterInsert(command, EventArgs.Empty);
+			base.OnInsertComplete(index, value);
 		}
 		protected override void OnRemoveComplete(int index, object value)
 		{
-			NCommand command = (NCommand)value;
-			Detach(command);
-			if(AfterRemove != null)
-				AfterRemove(command, EventArgs.Empty);
-		}
-		protected override void OnClear()
-		{
-			m_Cleared = InnerList.ToArray();
-		}
-		protected override void OnClearComplete()
-		{
-			object[] cleared = m_Cleared;
-			m_Cleared = null;
-			foreach(NCommand command in cleared)
-				OnRemoveComplete(-1, command);
-		}
-		protected override void OnValidate(object value)
-		{
-			if(!(value is NCommand))
-				throw new ArgumentException("Only NCommand objects can be added to an NCommandCollection.");
+			Detach((NCommand)value);
+			base.OnRemoveComplete(index, value);
 		}
 		#endregion
 
@@ -260,8 +230,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal NCommand m_OwnerCommand;
 		[NonSerialized]
 		internal NCommandParent m_Parent;
-		[NonSerialized]
-		private object[] m_Cleared;
 		#endregion
 	}
 }

@@ -6,28 +6,17 @@ namespace Nevron.UI.WinForm.Controls
 	/// Represents the contexts of a command manager or the nested contexts of a context.
 	/// </summary>
 	[Serializable]
-	public class NCommandContextCollection : NCollectionBase
+	public class NCommandContextCollection : NNotifyingCollection
 	{
 		#region Constructors
 		/// <summary>
 		/// Constructs the collection; owner is the context holding it, or null for the command
 		/// manager's top-level collection.
 		/// </summary>
-		public NCommandContextCollection(NCommandContext owner)
+		public NCommandContextCollection(NCommandContext owner) : base(typeof(NCommandContext))
 		{
 			m_Owner = owner;
 		}
-		#endregion
-
-		#region Events
-		/// <summary>
-		/// Fired after a context is inserted; the sender is the context.
-		/// </summary>
-		public event EventHandler AfterInsert;
-		/// <summary>
-		/// Fired after a context is removed; the sender is the context.
-		/// </summary>
-		public event EventHandler AfterRemove;
 		#endregion
 
 		#region Public methods
@@ -53,34 +42,15 @@ namespace Nevron.UI.WinForm.Controls
 		#region Overrides
 		protected override void OnInsertComplete(int index, object value)
 		{
-			NCommandContext context = (NCommandContext)value;
-			context.m_ParentCollection = this;
-			if(AfterInsert != null)
-				AfterInsert(context, EventArgs.Empty);
+			((NCommandContext)value).m_ParentCollection = this;
+			base.OnInsertComplete(index, value);
 		}
 		protected override void OnRemoveComplete(int index, object value)
 		{
 			NCommandContext context = (NCommandContext)value;
 			if(context.m_ParentCollection == this)
 				context.m_ParentCollection = null;
-			if(AfterRemove != null)
-				AfterRemove(context, EventArgs.Empty);
-		}
-		protected override void OnClear()
-		{
-			m_Cleared = InnerList.ToArray();
-		}
-		protected override void OnClearComplete()
-		{
-			object[] cleared = m_Cleared;
-			m_Cleared = null;
-			foreach(NCommandContext context in cleared)
-				OnRemoveComplete(-1, context);
-		}
-		protected override void OnValidate(object value)
-		{
-			if(!(value is NCommandContext))
-				throw new ArgumentException("Only NCommandContext objects can be added to an NCommandContextCollection.");
+			base.OnRemoveComplete(index, value);
 		}
 		#endregion
 
@@ -113,8 +83,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal NCommandContext m_Owner;
 		[NonSerialized]
 		internal NCommandManager m_CommandBarsManager;
-		[NonSerialized]
-		private object[] m_Cleared;
 		#endregion
 	}
 }

@@ -59,10 +59,7 @@ namespace Nevron.UI.WinForm.Controls
 			get { return m_Palette; }
 			set
 			{
-				if (value == null)
-					throw new ArgumentException("You may not assign null as Palette.");
-				value.m_Inheritance = m_Palette.m_Inheritance;
-				m_Palette = value;
+				m_Palette = NControlPalette.Replace(m_Palette, value);
 				ApplyPalette(null);
 			}
 		}
@@ -76,10 +73,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public virtual void ApplyPalette(NPalette palette)
 		{
-			if (palette != null)
-				m_Palette.Copy(palette);
-			BackColor = m_Palette.m_ColorTable.m_Window.Color;
-			ForeColor = m_Palette.m_ColorTable.m_WindowText.Color;
+			NControlPalette.ApplyWindowColors(this, m_Palette, palette);
 		}
 
 		#endregion

@@ -1,5 +1,4 @@
 using System;
-using System.Drawing;
 using System.Windows.Forms;
 
 namespace Nevron.UI.WinForm.Controls
@@ -7,45 +6,21 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// Renames a toolbar; for a docking toolbar it also sets whether the user may close (hide) it.
 	/// </summary>
-	internal class RenameClosableForm : Form
+	internal class RenameClosableForm : ToolbarNameForm
 	{
-		internal RenameClosableForm(NToolbar toolbar)
+		internal RenameClosableForm(NToolbar toolbar) : base("Rename Toolbar", toolbar.Text, 24)
 		{
 			m_Toolbar = toolbar;
 			NDockingToolbar docking = toolbar as NDockingToolbar;
-			Text = "Rename Toolbar";
-			FormBorderStyle = FormBorderStyle.FixedDialog;
-			StartPosition = FormStartPosition.CenterParent;
-			MinimizeBox = MaximizeBox = ShowInTaskbar = false;
-			ClientSize = new Size(260, 116);
-
-			Label label = new Label();
-			label.Text = "Toolbar &name:";
-			label.SetBounds(8, 8, 244, 16);
-			m_NameTextBox = new NTextBox();
-			m_NameTextBox.SetBounds(8, 26, 244, 20);
-			m_NameTextBox.Text = toolbar.Text;
 			m_ClosableCheckBox = new CheckBox();
 			m_ClosableCheckBox.Text = "&Closable";
 			m_ClosableCheckBox.SetBounds(8, 52, 244, 20);
 			m_ClosableCheckBox.Enabled = docking != null;
 			m_ClosableCheckBox.Checked = docking == null || docking.AllowHide;
-
-			Button ok = new Button();
-			ok.Text = "OK";
-			ok.SetBounds(96, 84, 75, 24);
-			ok.Click += new EventHandler(OnOkClick);
-			Button cancel = new Button();
-			cancel.Text = "Cancel";
-			cancel.DialogResult = DialogResult.Cancel;
-			cancel.SetBounds(177, 84, 75, 24);
-
-			Controls.AddRange(new Control[] { label, m_NameTextBox, m_ClosableCheckBox, ok, cancel });
-			AcceptButton = ok;
-			CancelButton = cancel;
+			Controls.Add(m_ClosableCheckBox);
 		}
 
-		void OnOkClick(object sender, EventArgs e)
+		protected override void OnOk()
 		{
 			if (m_NameTextBox.Text.Trim().Length == 0)
 				return;
@@ -57,7 +32,6 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		internal NToolbar m_Toolbar;
-		internal NTextBox m_NameTextBox;
 		internal CheckBox m_ClosableCheckBox;
 	}
 }
