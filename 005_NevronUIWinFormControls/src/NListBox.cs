@@ -53,11 +53,14 @@ namespace Nevron.UI.WinForm.Controls
 			set { m_Tag = value; }
 		}
 
+		/// <summary>
+		/// Any object the caller keeps with the item; it is not shown.
+		/// </summary>
 		[Browsable(false)]
 		public object Tag
 		{
-			get { return m_Tag; }
-			set { m_Tag = value; }
+			get { return m_UserTag; }
+			set { m_UserTag = value; }
 		}
 
 		public string Text
@@ -112,6 +115,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal NListBox m_List;
 		internal object m_Tag;
+		internal object m_UserTag;
 		internal string m_sText;
 		internal int m_nImageIndex;
 		internal bool m_bChecked;
@@ -226,10 +230,7 @@ namespace Nevron.UI.WinForm.Controls
 			get { return m_Palette; }
 			set
 			{
-				if (value == null)
-					throw new ArgumentException("You may not assign null as Palette.");
-				value.m_Inheritance = m_Palette.m_Inheritance;
-				m_Palette = value;
+				m_Palette = NControlPalette.Replace(m_Palette, value);
 				ApplyPalette(null);
 			}
 		}
@@ -243,10 +244,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public virtual void ApplyPalette(NPalette palette)
 		{
-			if (palette != null)
-				m_Palette.Copy(palette);
-			BackColor = m_Palette.m_ColorTable.m_Window.Color;
-			ForeColor = m_Palette.m_ColorTable.m_WindowText.Color;
+			NControlPalette.ApplyWindowColors(this, m_Palette, palette);
 			Invalidate();
 		}
 
