@@ -94,6 +94,7 @@ namespace Nevron.Editors
                     advancedGradientDescription = (NAdvancedGradientFillStyle)value;
                 }
                 this.gradientSelector.SelectedAdvancedGradientDescription = advancedGradientDescription;
+                this.OnSelectedItemChanged(null, null);
                 base.DecomposeFillStyle(advancedGradientDescription);
             }
         }

@@ -741,8 +741,12 @@ namespace Nevron.UI.WinForm.Controls
 			// This runs after the form is shown, so the mouse-down offset is rescaled to the
 			// floating size.
 			CalcPercentDistance(prevSize);
+			// the new parent unmapped the window, which ended its grab: take it again
 			if(m_bMoving)
+			{
+				Capture = false;
 				Capture = true;
+			}
 
 			// The floating toolbar is as long as it was docked, or as wide as when it last
 			// floated, and wraps its commands within that width.
@@ -847,8 +851,12 @@ namespace Nevron.UI.WinForm.Controls
 			UpdateCommands(true, true);
 			DefaultLocation = new Point(pt.X - m_StartMousePt.X, pt.Y - m_StartMousePt.Y);
 			parentDock.UpdateRows(true);
+			// as in MakeFloating, the new parent ended the grab
 			if(m_bMoving)
+			{
+				Capture = false;
 				Capture = true;
+			}
 		}
 
 		/// <summary>

@@ -454,13 +454,13 @@ namespace Nevron.GraphicsCore
 		public override bool Equals(object obj)
 		{
 			NAdvancedGradientPoint point = obj as NAdvancedGradientPoint;
-			return point != null && point.Color == Color && point.X == X && point.Y == Y && point.Angle == Angle
+			return point != null && point.Color.ToArgb() == Color.ToArgb() && point.X == X && point.Y == Y && point.Angle == Angle
 				&& point.Intensity == Intensity && point.Shape == Shape;
 		}
 
 		public override int GetHashCode()
 		{
-			return Color.GetHashCode() ^ X.GetHashCode() ^ Y.GetHashCode();
+			return Color.ToArgb() ^ X.GetHashCode() ^ Y.GetHashCode();
 		}
 	}
 
@@ -564,7 +564,7 @@ namespace Nevron.GraphicsCore
 		public override bool Equals(object obj)
 		{
 			NAdvancedGradientFillStyle style = obj as NAdvancedGradientFillStyle;
-			if (style == null || style.m_BackgroundColor != m_BackgroundColor || style.m_Points.Count != m_Points.Count)
+			if (style == null || style.m_BackgroundColor.ToArgb() != m_BackgroundColor.ToArgb() || style.m_Points.Count != m_Points.Count)
 			{
 				return false;
 			}
@@ -580,7 +580,7 @@ namespace Nevron.GraphicsCore
 
 		public override int GetHashCode()
 		{
-			return m_BackgroundColor.GetHashCode() ^ m_Points.Count;
+			return m_BackgroundColor.ToArgb() ^ m_Points.Count;
 		}
 
 		static Color[] SchemeColors(AdvancedGradientScheme scheme)

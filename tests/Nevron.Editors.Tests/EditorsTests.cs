@@ -509,6 +509,28 @@ namespace Nevron.Editors.Tests
 		}
 
 		[Fact]
+		public void AdvancedGradientEditorSelectsTheStoredGradientOfAPredefinedOne()
+		{
+			string sAlias = null;
+			StoredGalleryAfter("AdvancedGradientGallery", delegate
+			{
+				using (RegistryKey key = Registry.CurrentUser.CreateSubKey(@"Software\Nevron.Editors\AdvancedGradientGallery"))
+				{
+					key.SetValue("Count", 1);
+					key.SetValue("Item0", "FF8B0000;3;FFFFFFFF;48;0;60;18;50;FFFFFFFF;48;0;60;59;79;FFFFFFFF;48;0;60;29;37;;Dusk");
+				}
+				using (NAdvancedGradientFillStyleUC editor = new NAdvancedGradientFillStyleUC())
+				{
+					// the predefined gradient holds named colours, the stored one their values
+					editor.Style = new NAdvancedGradientFillStyle(AdvancedGradientScheme.WhiteOnRed, 2);
+					sAlias = editor.Controls.Find("AGAliasTextBox", true)[0].Text;
+				}
+			});
+
+			Assert.Equal("Dusk", sAlias);
+		}
+
+		[Fact]
 		public void ImageFillEditorStoresTheTypedAlias()
 		{
 			string path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid() + ".png");

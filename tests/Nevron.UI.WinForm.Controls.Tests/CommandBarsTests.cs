@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Reflection;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Nevron.UI.WinForm.Controls;
 using Xunit;
@@ -144,6 +145,8 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			Point grab = new Point(3, 5);
 			Cursor.Position = m_Standard.PointToScreen(grab);
 			m_Standard.Press(grab);
+			// the press holds the mouse, as a real one does
+			m_Standard.Capture = true;
 
 			Cursor.Position = m_Form.PointToScreen(new Point(300, 300));
 			m_Standard.Drag();
@@ -151,6 +154,8 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 			Assert.NotSame(m_Form, floating);
 			Assert.Equal(-1, m_Standard.RowIndex);
+			// the floating toolbar holds the pointer, so moves and the release off the program reach it
+			Assert.True(PointerGrabbed());
 
 			// the floating toolbar's window no longer has the mouse: moves over the form still carry it
 			Cursor.Position = m_Form.PointToScreen(new Point(420, 340));
@@ -159,6 +164,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 			Cursor.Position = Top.PointToScreen(new Point(200, 10));
 			m_Standard.DragOver(m_Form, 0x0200);
+			Assert.True(PointerGrabbed());
 			m_Standard.DragOver(m_Form, 0x0202);
 
 			Assert.Same(Top, m_Standard.Parent);
@@ -248,6 +254,20 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				return filter.PreFilterMessage(ref m);
 			}
 		}
+
+		// whether a client of the display holds the pointer: another client's grab is then refused (AlreadyGrabbed)
+		static bool PointerGrabbed()
+		{
+			IntPtr display = XOpenDisplay(IntPtr.Zero);
+			int status = XGrabPointer(display, XDefaultRootWindow(display), false, 0, 1, 1, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero);
+			XCloseDisplay(display);
+			return status == 1;
+		}
+
+		[DllImport("libX11")] static extern IntPtr XOpenDisplay(IntPtr name);
+		[DllImport("libX11")] static extern IntPtr XDefaultRootWindow(IntPtr display);
+		[DllImport("libX11")] static extern int XGrabPointer(IntPtr display, IntPtr window, bool ownerEvents, uint eventMask, int pointerMode, int keyboardMode, IntPtr confineTo, IntPtr cursor, IntPtr time);
+		[DllImport("libX11")] static extern int XCloseDisplay(IntPtr display);
 
 		// the texts of the toolbar's own commands (the pendant has none)
 		static string[] Texts(NToolbar tb)
