@@ -145,6 +145,8 @@ namespace Nevron.Chart.Functions
 				NDataSeries ds = m_DataSeries[i] as NDataSeries;
  				if(IsDuplicateName( ds.Name, i ))
 				{
+					// leave this entry unsynced so the next call checks the names again
+					m_Names[i] = null;
 					NFunctionException.ThrowDuplicateArgumentName( ds.Name );
 				}
 			}
