@@ -201,9 +201,8 @@ namespace Nevron.Editors
 			}
 			set
 			{
-				// This marks the matching tile as psTrack, not as selected, so the getter still
-				// returns null afterwards. A null value or one that is not in the list clears the
-				// selection.
+				// This marks the matching tile as psSelected. A null value or one that is not in
+				// the list clears the selection.
 				this.ResetSelectedState(null);
 				NPanel panel;
 				for(int i=0; i<m_arrPanels.Count; i++)
@@ -211,7 +210,7 @@ namespace Nevron.Editors
 					panel = (NPanel)m_arrPanels[i];
 					if(panel == value)
 					{
-						panel.PanelState = PanelState.psTrack;
+						panel.PanelState = PanelState.psSelected;
 					}
 				}
 			}
