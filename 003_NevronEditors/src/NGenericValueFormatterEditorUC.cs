@@ -126,7 +126,7 @@ namespace Nevron.Editors
 		{
 			int selectedIndex = (int)this.FormatClendarComboBox.SelectedIndex;
 			int index = (int)selectedIndex - 1;
-			if(index == -1)
+			if(index < 0)
 				return System.Globalization.CultureInfo.CurrentCulture;
 
 			return m_Cultures[index];
