@@ -94,6 +94,7 @@ namespace Nevron.Editors
 				// gives 37. Truncation drops fractions, so a round trip through GetSecondColor can
 				// shift lightness by up to 0.01.
 				this.SecondColorIntensityScrollBar.Value = (int)(L2 * 100);
+				this.EndColorButton.Color = gradientFillStyle.EndColor;
 
 				// SecondColor
 				Color tmpColor2 = Nevron.UI.WinForm.Controls.NColorHelper.HLStoRGB(H1, L2, S1);
