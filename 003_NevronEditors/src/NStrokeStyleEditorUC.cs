@@ -92,13 +92,13 @@ namespace Nevron.Editors
 				strokeStyle.m_lFactor = (ushort)m_FactorUpDown.Value;
 
 				// Update the line join
-				if (((string)m_LineJoinComboBox.SelectedItem).Length > 0)
+				if (m_LineJoinComboBox.SelectedItem != null && ((string)m_LineJoinComboBox.SelectedItem).Length > 0)
 				{
 					strokeStyle.m_LineJoin = (LineJoin)NSystem.EnumStringToValue(typeof(LineJoin), (string)m_LineJoinComboBox.SelectedItem);
 				}
 				
 				// Update the dash cap
-				if (((string)m_DashCapComboBox.SelectedItem).Length > 0)
+				if (m_DashCapComboBox.SelectedItem != null && ((string)m_DashCapComboBox.SelectedItem).Length > 0)
 				{
 					strokeStyle.m_DashCap = (DashCap)NSystem.EnumStringToValue(typeof(DashCap), (string)m_DashCapComboBox.SelectedItem);
 				}
