@@ -80,9 +80,11 @@ namespace Nevron.Editors
 			// The last point starts active; with no points this is -1, which disables deletion and
 			// point selection below.
 			nAGEditorUC.ActivePointIndex			= nAGEditorUC.AdvancedGradientDescription.Points.Count - 1;
-			// With no points the maximum becomes -1 here.
-			CurrentPointNumericUpDown.Maximum		= nAGEditorUC.AdvancedGradientDescription.Points.Count - 1;
+			// With no points the maximum stays 0 here.
+			CurrentPointNumericUpDown.Maximum		= Math.Max(0, nAGEditorUC.AdvancedGradientDescription.Points.Count - 1);
 			CurrentPointNumericUpDown.Minimum		= 0;
+			if(nAGEditorUC.ActivePointIndex != -1)
+				CurrentPointNumericUpDown.Value		= nAGEditorUC.ActivePointIndex;
 
 			// Loads the active point into the controls before the preview is drawn.
 			UpdatePointProperties(false);			
