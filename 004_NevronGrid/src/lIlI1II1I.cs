@@ -442,8 +442,8 @@ namespace Nevron.Grid
 
 		public Rectangle GetClippedRegion(Rectangle region)
 		{
-			int right = region.Width;
-			int bottom = region.Height;
+			int right = region.Right;
+			int bottom = region.Bottom;
 
 			if(right > m_nCols)
 			{
@@ -454,7 +454,7 @@ namespace Nevron.Grid
 				bottom = m_nRows;
 			}
 
-			return new Rectangle(region.Left, region.Top, right, bottom);
+			return new Rectangle(region.Left, region.Top, right - region.Left, bottom - region.Top);
 		}
 		
 		/// <summary>
