@@ -37,7 +37,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Create rows
 			Rectangle rc;
-			int k = 0, right = 0;
+			int k = 0, right = 0, prev = -1;
 			for(int i = 0; i < m_Parent.m_Commands.Count; i++)
 			{
 				NCommand comm = m_Parent.m_Commands[i];
@@ -54,9 +54,8 @@ namespace Nevron.UI.WinForm.Controls
 
 					if(k > 0)
 					{
-						// The new row starts at the bottom of the command at index k - 1, k
-						// counting shown commands.
-						NCommand com = m_Parent.m_Commands[k - 1];
+						// The new row starts at the bottom of the previous shown command.
+						NCommand com = m_Parent.m_Commands[prev];
 						y = com.m_VisualState.m_Bounds.Bottom;
 						comm.m_VisualState.m_bRowBreak = true;
 					}
@@ -69,6 +68,7 @@ namespace Nevron.UI.WinForm.Controls
 				comm.SetLocation(new Point (x, y));
 				x += rc.Width;
 				k++;
+				prev = i;
 			}
 		}
 
