@@ -407,6 +407,12 @@ namespace Nevron.UI.WinForm.Controls
 				return true;
 			}
 
+			// border offset
+			if(ShouldSerializeBorderOffset())
+			{
+				return true;
+			}
+
 			// nothing here
 			return false;
 		}
