@@ -466,7 +466,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get 
 			{
-				return m_SetColorState == 0;
+				return m_SetColorState != 0;
 			}
 			set
 			{
