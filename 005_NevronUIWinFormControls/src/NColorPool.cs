@@ -264,14 +264,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="fireColorChanged"></param>
 		internal void SetColor(Color c,bool fireColorChanged)
 		{
-			// Hue, saturation and luminance are recomputed only when the colour differs, so a
-			// colour built from the stored values keeps them as set instead of round-tripping
-			// through RGB.
-			if (c != m_Color)
+			// Hue, saturation and luminance are recomputed only when the colour differs from the
+			// one built from the stored values, so such a colour keeps them as set instead of
+			// round-tripping through RGB.
+			if (c != NColorHelper.HLStoRGB(m_Hue,m_Luminance,m_Saturation))
 			{
 				NColorHelper.ColorToHSL (c,ref m_Hue, ref m_Saturation, ref m_Luminance);
-				m_Color = c;
 			}
+			m_Color = c;
 
 			float width = ClientRectangle.Width;
 			float height = ClientRectangle.Height;
