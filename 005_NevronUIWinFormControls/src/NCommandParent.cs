@@ -1525,8 +1525,8 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			set
 			{
-				// Once the style is Default it cannot be changed through this property.
-				if(m_CommandStyle == value || m_CommandStyle == CommandStyle.Default)
+				// Default is not accepted as the default command style.
+				if(m_CommandStyle == value || value == CommandStyle.Default)
 					return;
 				m_CommandStyle = value;
                 this.RefreshDefaultCommands();
@@ -1690,9 +1690,9 @@ namespace Nevron.UI.WinForm.Controls
         [NObfuscatorVisible(false)]
         protected virtual bool ShouldSerializeHasBorder()
         {
-            // This serializes HasBorder when it equals true.
+            // This serializes HasBorder when it differs from true.
             bool defValue = true;
-            return (m_bHasBorder == defValue);
+            return (m_bHasBorder != defValue);
         }
 		#endregion
 		#endregion
