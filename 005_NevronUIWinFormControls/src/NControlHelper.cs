@@ -248,8 +248,8 @@ namespace Nevron.UI.WinForm.Controls
 			rect.top = r.Y;
 			rect.right = rect.left + r.Width;
 			rect.bottom = rect.top + r.Height;
-			// Maps both corners of the RECT from the control's window to screen coordinates.
-			NUser32.MapWindowPoints(c.Handle, IntPtr.Zero, ref rect, 2);
+			// Maps both corners of the RECT from the parent's window to screen coordinates.
+			NUser32.MapWindowPoints(c.Parent != null ? c.Parent.Handle : IntPtr.Zero, IntPtr.Zero, ref rect, 2);
 
 			return Rectangle.FromLTRB(rect.left, rect.top, rect.right, rect.bottom);
 		}
