@@ -54,7 +54,7 @@ namespace Nevron.UI.WinForm.Controls
 				return nIndex;
 			else
 			{
-				if (nIndex >= ((ComboBox)m_Control).Items.Count)
+				if (nIndex < 0 || nIndex >= ((ComboBox)m_Control).Items.Count)
 					return null;				
 				else
 					return ((ComboBox)m_Control).Items[nIndex];
@@ -71,7 +71,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (obj is IConvertible )
 			{	
 				if (m_bStoreIndex)
-					((ComboBox)m_Control).SelectedIndex = ((IConvertible)obj).ToInt32(CultureInfo.CurrentCulture);				
+					((ComboBox)m_Control).SelectedIndex = (obj is DBNull) ? -1 : ((IConvertible)obj).ToInt32(CultureInfo.CurrentCulture);				
 				else
 				{
 					// FindString matches the first item that starts with the text, ignoring case.
