@@ -22,6 +22,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected Control m_Control;
 		protected int m_nXMargin = 1;
 		protected int m_nYMargin = 1;
+		private bool m_bEditReadOnly;
 		#endregion
 		
 		#region Construction
@@ -80,7 +81,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Get the value from the control object
 				object newVal = GetControlObject();				
-				SetColumnValueAtRow(DataSource, RowNum, newVal);
+				if (!m_bEditReadOnly)
+					SetColumnValueAtRow(DataSource, RowNum, newVal);
 			} 
 			catch 
 			{
@@ -108,6 +110,10 @@ namespace Nevron.UI.WinForm.Controls
 			// Starting an edit while another is open commits the previous row first.
 			if (m_bIsEditing)
 				Commit(Source, m_nEditingRow);
+
+			// A read-only cell is shown but cannot be changed or written back.
+			m_bEditReadOnly = ReadOnly;
+			m_Control.Enabled = !ReadOnly;
 
 			// Get the edit value
 			object val = GetColumnValueAtRow(Source, Rownum);			
