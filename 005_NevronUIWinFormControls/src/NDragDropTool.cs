@@ -293,12 +293,12 @@ namespace Nevron.UI.WinForm.Controls
 				command.m_ParentCollection.Remove(command);
 
 				// After removing, indices above the old slot shift down by one. Moving index 1 to
-				// before index 4 gives 4 - 1 + 1 = 4 after the shift, which lands it just before
+				// before index 4 gives 4 - 1 = 3 after the shift, which lands it just before
 				// the former item 4.
 				if(oldIndex >= m_DropIndex)
 					m_DropIndex = m_DropAfter ? (m_DropIndex + 1) : m_DropIndex;
 				else
-					m_DropIndex = m_DropAfter ? m_DropIndex : (m_DropIndex + 1);
+					m_DropIndex = m_DropAfter ? m_DropIndex : (m_DropIndex - 1);
 
 				m_Parent.m_Commands.Insert(m_DropIndex, command);
 
@@ -466,6 +466,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Draw the drag mark
 			m_Parent.Invalidate(m_DragRect, true);
 			m_DragRect = DragMark;
+			m_Parent.Invalidate(m_DragRect, true);
 		}
 		internal bool IsValidDropPosition(NCommand command)
 		{
@@ -632,7 +633,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				m_DropIndex = n;
 
-				if(rect.Bottom >= pt.Y)
+				if(rect.Right >= pt.X)
 				{
 					FindDropIndexInColumn(Command, pt);
 					return;
