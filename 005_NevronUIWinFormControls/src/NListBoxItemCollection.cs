@@ -77,7 +77,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			for(int i = 0; i < objects.Length; i++)
 			{							
-				item1 = new NListBoxItem(objects[i]);
+				item1 = objects[i] is NListBoxItem ? (NListBoxItem)objects[i] : new NListBoxItem(objects[i]);
 
 				Add(item1);
 			}			
@@ -111,14 +111,14 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// Non-item arguments are matched against each item's m_Tag, meaning the object that
-			// was wrapped. An item whose m_Tag is null throws here.
+			// was wrapped. An item whose m_Tag is null matches only a null argument.
 			NListBoxItem item = null;
 
 			for(int i = 0; i < base.Count; i++)
 			{
 				NListBoxItem candidate = this[i];
 
-				if(candidate.m_Tag.Equals(o)
+				if((candidate.m_Tag != null && candidate.m_Tag.Equals(o))
 					|| candidate.m_Tag == o)
 				{
 					item = candidate;
@@ -176,7 +176,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			foreach(NListBoxItem item in this)
 			{
-				if(item.m_Tag.Equals(o)
+				if((item.m_Tag != null && item.m_Tag.Equals(o))
 					|| item.m_Tag == o)
 						return true;
 			}
