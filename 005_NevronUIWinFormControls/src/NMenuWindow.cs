@@ -783,7 +783,7 @@ namespace Nevron.UI.WinForm.Controls
                 }
                 else 
                 {
-                    comm.SetVisibility(true, false);
+                    comm.SetVisibility(comm.m_Properties.m_bVisible, false);
                 }	    
             }
         }
