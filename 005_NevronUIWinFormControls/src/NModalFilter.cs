@@ -364,10 +364,14 @@ namespace Nevron.UI.WinForm.Controls
 
 			// WM_DESTROY
 			if (msg == 0x0002)
-				return 0;
+			{
+				// The saved procedure is put back so it handles this and every later message.
+				NUser32.SetWindowLong(hwnd, -4, m_ActiveFormWindowProcOld); // GWL_WNDPROC
+				m_ActiveForm = null;
+				m_bActiveFormHooked = false;
+			}
 
-			// Every other message goes to the procedure saved in ProvideForActiveForm. WM_DESTROY
-			// never reaches it while this procedure is installed.
+			// Every message goes to the procedure saved in ProvideForActiveForm.
 			return NUser32.CallWindowProc(m_ActiveFormWindowProcOld, hwnd, msg, wparam, lparam);
 		}
 
@@ -486,7 +490,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_KbrdHook = NUser32.SetWindowsHookEx
 				(
 					2, // WH_KEYBOARD
-					m_ShellHandler,
+					m_KeyboardHandler,
 					IntPtr.Zero,
 					NUIManager.ThreadID
 				);
@@ -673,6 +677,11 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			catch(Exception)
 			{
+				// As on WM_QUIT, hooks and the form's window procedure are restored here; the
+				// caller's EndMessageLoop still lowers the loop count.
+				m_bQuitLoop = true;
+				UnhookAll();
+				ResetActiveForm();
 			}
 		}
 		/// <summary>
