@@ -65,9 +65,9 @@ namespace Nevron.UI.WinForm.Controls
 				if (value == m_iTop)
 					return;
 
-				// All is reset to 0 only when Top already differed from All. The Left, Bottom and
-				// Right setters never touch All.
-				if (m_iTop != m_iAll)
+				// All is reset to 0 when the new Top differs from All. The Left, Bottom and
+				// Right setters do the same.
+				if (value != m_iAll)
 					m_iAll = 0;
 
 				m_iTop = value;
@@ -98,6 +98,9 @@ namespace Nevron.UI.WinForm.Controls
 				if (value == m_iLeft)
 					return;
 
+				if (value != m_iAll)
+					m_iAll = 0;
+
 				m_iLeft = value;
 
 				if (m_Parent != null)
@@ -126,6 +129,9 @@ namespace Nevron.UI.WinForm.Controls
 				if (value == m_iBottom)
 					return;
 
+				if (value != m_iAll)
+					m_iAll = 0;
+
 				m_iBottom = value;
 
 				if (m_Parent != null)
@@ -153,6 +159,9 @@ namespace Nevron.UI.WinForm.Controls
 
 				if (value == m_iRight)
 					return;
+
+				if (value != m_iAll)
+					m_iAll = 0;
 
 				m_iRight = value;
 
