@@ -786,7 +786,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_SuspendEvents == 0; 
+				return m_SuspendEvents != 0; 
 			}
 			set 
 			{ 
