@@ -244,6 +244,10 @@ namespace Nevron.UI.WinForm.Controls
 			if(image == null)
 				return Rectangle.Empty;
 
+			// Dispose
+			if(panel.Icon != null)
+				image.Dispose();
+
 			// Calculate the image rect
 			Rectangle rectPanel = panel.m_Inner;
 			Size	  sizeText = panel.m_iTextSize;
