@@ -325,8 +325,8 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			NTab currentTab = this.m_SelectedTab;
-			// The selected tab may be null here, giving index -1; Left then moves to -2 and Right
-			// to 0.
+			// The selected tab may be null here, giving index -1; Left then moves to the last tab
+			// and Right to 0.
 			int currentTabIndex = this.m_Tabs.IndexOf(currentTab);
 
 			switch (keyData)
@@ -335,7 +335,7 @@ namespace Nevron.UI.WinForm.Controls
 				{ 
 					// Arrow keys wrap: Left on the first tab goes to the last and Right on the
 					// last goes to the first.
-					if (currentTabIndex == 0)
+					if (currentTabIndex <= 0)
 					{
 						currentTabIndex = this.m_Tabs.Count - 1;
 					}
