@@ -154,10 +154,13 @@ namespace Nevron.UI.WinForm.Controls
 			int nGap = 4;
 
 			Size size = m_Layout.GetPrefferedSize();
-			// The content size is capped by m_PreferedSize, so auto-sizing never grows the toolbar
-			// beyond the stored preferred size.
-			size.Width = Math.Min(m_PreferedSize.Width, size.Width);
-			size.Height = Math.Min(m_PreferedSize.Height, size.Height);
+			// The content size is capped by m_PreferedSize only when auto-sizing is off, so
+			// auto-sizing lets the toolbar grow to fit its commands.
+			if(m_bAutoSize == false)
+			{
+				size.Width = Math.Min(m_PreferedSize.Width, size.Width);
+				size.Height = Math.Min(m_PreferedSize.Height, size.Height);
+			}
 
 			if(m_bShowGripper == true)
 				nGap += NCommandConstants.GRIPPER_SIZE;
