@@ -24,6 +24,9 @@ namespace Nevron.UI.WinForm.Controls
 		{    
 			// On exit every registered component is disposed.
 			System.Windows.Forms.Application.ApplicationExit += new EventHandler(OnApplicationExit);
+
+			// The first idle marks the application as loaded; the handler then detaches itself.
+			System.Windows.Forms.Application.Idle += new EventHandler(OnApplicationIdle);
 			
 			// A change in system preferences reloads the palette and updates every component and
 			// window.
