@@ -169,6 +169,8 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		public virtual void FillPush(Graphics g, Rectangle r, LinearGradientMode mode)
 		{
+			if(r.Width == 0 || r.Height == 0)
+				return;
 			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.m_PressedLight.Color, m_Palette.m_ColorTable.m_PressedDark.Color, mode );
 			g.FillRectangle(brush, r);
 			brush.Dispose();
@@ -1943,7 +1945,10 @@ namespace Nevron.UI.WinForm.Controls
 				if(value == null)
 					throw(new ArgumentException("You may not set null as a Palette."));
 
+				if(m_Palette != null)
+					m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
 				m_Palette = value;
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
 				Update();
 			}
 		}
