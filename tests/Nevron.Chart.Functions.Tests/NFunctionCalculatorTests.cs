@@ -65,6 +65,8 @@ namespace Nevron.Chart.Functions.Tests
 			calc.Arguments.Add(renamed);
 			renamed.Name = "h";
 			Assert.StartsWith("Duplicate argument name: h", Assert.Throws<NFunctionException>(() => calc.Validate()).Message);
+			// the clash is reported again on the next call, not skipped as already checked
+			Assert.StartsWith("Duplicate argument name: h", Assert.Throws<NFunctionException>(() => calc.Calculate()).Message);
 			renamed.Name = "{w}";
 			Assert.StartsWith("Invalid argument name: {w}", Assert.Throws<NFunctionException>(() => calc.Calculate()).Message);
 

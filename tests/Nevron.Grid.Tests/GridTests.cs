@@ -170,6 +170,20 @@ namespace Nevron.Grid.Tests
 		}
 
 		[Fact]
+		public void MeasureClipsAMergedRangeThatRunsPastTheLastColumn()
+		{
+			lIlI1II1I grid = Grid(1, 2);
+			UseBoxes(grid);
+			grid.SetDefaultAutoSizeColumns(true);
+			grid.m_Data.SetValueAt(0, 1, new SizeF(50, 4));
+			grid.MergeCells(new NRange(new Rectangle(1, 0, 2, 1)));
+
+			Measure(grid);
+
+			Assert.Equal(50, grid.Columns.GetScaledValueAt(1));
+		}
+
+		[Fact]
 		public void RenderDrawsFillsGridLinesAndBorders()
 		{
 			lIlI1II1I grid = Grid(2, 3);

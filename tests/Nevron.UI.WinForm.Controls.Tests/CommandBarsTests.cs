@@ -219,6 +219,24 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			Assert.True(m_Format.Left >= m_Standard.Right);
 		}
 
+		[Fact]
+		public void CommandDroppedBeforeALaterCommandOfItsToolbarLandsJustBeforeIt()
+		{
+			NCommand cut = Command("Cut");
+			m_Standard.Commands.Add(cut);
+			m_Standard.Commands.Add(Command("Copy"));
+			Application.DoEvents();
+			int x = 0, y = m_Standard.Height / 2;
+			while (x < m_Standard.Width && m_Standard.Commands[new Point(x, y)] != cut)
+				x++;
+
+			// the left half of Cut
+			Cursor.Position = m_Standard.PointToScreen(new Point(x + 1, y));
+			m_Standard.DropHere(m_Open);
+
+			Assert.Equal(m_Standard.Commands.IndexOf(cut) - 1, m_Standard.Commands.IndexOf(m_Open));
+		}
+
 		/// <summary>
 		/// A docking toolbar driven by the mouse handlers, at the cursor's current position.
 		/// </summary>
@@ -244,6 +262,14 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			{
 				Point pt = PointToClient(Cursor.Position);
 				OnMouseUp(new MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0));
+			}
+
+			// a command dragged over the toolbar and dropped at the cursor
+			public void DropHere(NCommand command)
+			{
+				DragEventArgs e = new DragEventArgs(new DataObject(command), 0, Cursor.Position.X, Cursor.Position.Y, DragDropEffects.Move, DragDropEffects.Move);
+				OnDragOver(e);
+				OnDragDrop(e);
 			}
 
 			// a move with the left button down, or the release, that reaches another window during the drag
