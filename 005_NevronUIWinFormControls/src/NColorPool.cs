@@ -333,8 +333,8 @@ namespace Nevron.UI.WinForm.Controls
 					return;
                 
                 // Hue, saturation and luminance are kept within 0 to 1.
-                value = value = Math.Min(1, value);
-                value = value = Math.Max(0, value);
+                value = Math.Min(1, value);
+                value = Math.Max(0, value);
 
 				m_Hue = value;
 
@@ -358,8 +358,8 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Saturation == value)
 					return;
 
-                value = value = Math.Min(1, value);
-                value = value = Math.Max(0, value);
+                value = Math.Min(1, value);
+                value = Math.Max(0, value);
 
                 m_Saturation = value;
 
@@ -384,8 +384,8 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Luminance == value)
 					return;
 
-                value = value = Math.Min(1, value);
-                value = value = Math.Max(0, value);
+                value = Math.Min(1, value);
+                value = Math.Max(0, value);
                 
                 m_Luminance = value;
 
