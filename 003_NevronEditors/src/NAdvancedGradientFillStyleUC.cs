@@ -236,19 +236,19 @@ namespace Nevron.Editors
                     NAdvancedGradientImagePanel selectedPanel = (NAdvancedGradientImagePanel)this.gradientSelector.SelectedPanel;
                     if (selectedPanel != null)
                     {
-                        NAdvancedGradientImagePanel index = new NAdvancedGradientImagePanel(this.gradientSelector, 4, selectedPanel.AdvancedGradientDescription);
-                        index.StoreInGallery = true;
-                        this.gradientSelector.CustomAdvancedGradients.Add(index);
+                        NAdvancedGradientImagePanel customCopy = new NAdvancedGradientImagePanel(this.gradientSelector, 4, selectedPanel.AdvancedGradientDescription);
+                        customCopy.StoreInGallery = true;
+                        this.gradientSelector.CustomAdvancedGradients.Add(customCopy);
                     }
                 }
                 else
                 {
                     // In the custom view a new default gradient is added to both lists, selected
                     // as the last panel, and the alias box and style are refreshed.
-                    NAdvancedGradientImagePanel index2 = new NAdvancedGradientImagePanel(this.gradientSelector, 4, new NAdvancedGradientFillStyle());
-                    index2.StoreInGallery = true;
-                    this.gradientSelector.CustomAdvancedGradients.Add(index2);
-                    this.gradientSelector.Panels.Add(index2);
+                    NAdvancedGradientImagePanel newPanel = new NAdvancedGradientImagePanel(this.gradientSelector, 4, new NAdvancedGradientFillStyle());
+                    newPanel.StoreInGallery = true;
+                    this.gradientSelector.CustomAdvancedGradients.Add(newPanel);
+                    this.gradientSelector.Panels.Add(newPanel);
                     this.gradientSelector.RearrangePanels();
                     this.gradientSelector.SelectedPanelIndex = this.gradientSelector.Panels.Count - 1;
                     this.OnSelectedItemChanged(null, null);
@@ -288,18 +288,18 @@ namespace Nevron.Editors
         /// </summary>
         private void UpdateCommandsState()
         {
-            bool flag = this.gradientSelector.SelectedPanel != null;
-            this.editCommand.Enabled = flag && (this.predefinedComboBox.SelectedIndex == 0);
-            this.deleteCommand.Enabled = flag && (this.predefinedComboBox.SelectedIndex == 0);
-            this.aliasTextBox.Enabled = flag && (this.predefinedComboBox.SelectedIndex == 0);
+            bool hasSelection = this.gradientSelector.SelectedPanel != null;
+            this.editCommand.Enabled = hasSelection && (this.predefinedComboBox.SelectedIndex == 0);
+            this.deleteCommand.Enabled = hasSelection && (this.predefinedComboBox.SelectedIndex == 0);
+            this.aliasTextBox.Enabled = hasSelection && (this.predefinedComboBox.SelectedIndex == 0);
             // A disabled alias box is cleared so it never shows a name that cannot be edited.
             if (!this.aliasTextBox.Enabled)
             {
                 this.aliasTextBox.Text = "";
             }
-            this.zoomInCommand.Enabled = flag && this.scrollableImageSelector.CanZoomIn();
-            this.zoomOutCommand.Enabled = flag && this.scrollableImageSelector.CanZoomOut();
-            this.newCommand.Enabled = (flag && (this.predefinedComboBox.SelectedIndex != 0)) || (this.predefinedComboBox.SelectedIndex == 0);
+            this.zoomInCommand.Enabled = hasSelection && this.scrollableImageSelector.CanZoomIn();
+            this.zoomOutCommand.Enabled = hasSelection && this.scrollableImageSelector.CanZoomOut();
+            this.newCommand.Enabled = (hasSelection && (this.predefinedComboBox.SelectedIndex != 0)) || (this.predefinedComboBox.SelectedIndex == 0);
         }
 
         private void OnSelectedItemChanged(object sender, EventArgs e)

@@ -103,11 +103,11 @@ namespace Nevron.Editors
         private void OnColorChanged(object sender, EventArgs e)
         {
             // Channels are scaled from 0-255 to 0-1, for example R = 128 gives 128/255 ≈ 0.502.
-            float num = ((float)this.colorPicker.Color.R) / 255f;
-            float num2 = ((float)this.colorPicker.Color.G) / 255f;
-            float num3 = ((float)this.colorPicker.Color.B) / 255f;
-            float num4 = ((float)this.colorPicker.Color.A) / 255f;
-            this.m_MaterialStyle.SetAmbientDiffuse(num, num2, num3, num4);
+            float red = ((float)this.colorPicker.Color.R) / 255f;
+            float green = ((float)this.colorPicker.Color.G) / 255f;
+            float blue = ((float)this.colorPicker.Color.B) / 255f;
+            float alpha = ((float)this.colorPicker.Color.A) / 255f;
+            this.m_MaterialStyle.SetAmbientDiffuse(red, green, blue, alpha);
             this.OnStyleChanged(sender, e);
         }
 
