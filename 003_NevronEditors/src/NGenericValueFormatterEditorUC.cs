@@ -115,7 +115,7 @@ namespace Nevron.Editors
 		{
 			int index = this.IntIndexOf(culture);
 
-			int selectedIndex = (int)index + 1;
+			int selectedIndex = index + 1;
 			this.FormatClendarComboBox.SelectedIndex = selectedIndex;
 		}
 		/// <summary>
@@ -124,8 +124,8 @@ namespace Nevron.Editors
 		/// </summary>
 		internal System.Globalization.CultureInfo IntGetCulture()
 		{
-			int selectedIndex = (int)this.FormatClendarComboBox.SelectedIndex;
-			int index = (int)selectedIndex - 1;
+			int selectedIndex = this.FormatClendarComboBox.SelectedIndex;
+			int index = selectedIndex - 1;
 			if(index < 0)
 				return System.Globalization.CultureInfo.CurrentCulture;
 
