@@ -606,7 +606,7 @@ namespace Nevron.UI.WinForm.Controls
 			int f = (active == true) ? 1 : 0;
 
 			// draw the updated window
-			NUser32.SendMessage(c.Handle, 0x0086 /*WM_NCACTIVATE*/, f, 0);
+			NUser32.SendMessage(c.Handle, NConstants.WM_NCACTIVATE, f, 0);
 		}
 
 		public static void NCActivate(Control c, bool active)
@@ -619,7 +619,7 @@ namespace Nevron.UI.WinForm.Controls
 			int f = (active == true) ? 1 : 0;
 	
 			// draw the updated window
-			NUser32.SendMessage(c.Handle, 0x0086 /*WM_NCACTIVATE*/, f, 0);
+			NUser32.SendMessage(c.Handle, NConstants.WM_NCACTIVATE, f, 0);
 		}
 		#endregion
 

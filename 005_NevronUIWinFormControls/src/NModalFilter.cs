@@ -354,16 +354,15 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual int FormWindowProc(IntPtr hwnd, int msg, IntPtr wparam, IntPtr lparam)
 		{
-			// WM_NCACTIVATE: keep the caption drawn as active
-			if (msg == 0x86)
+			// Keep the caption drawn as active
+			if (msg == NConstants.WM_NCACTIVATE)
 			{
 				// WM_NCACTIVATE with wParam 1 draws the caption as active. Forcing it keeps the
 				// form looking active while focus moves to popup windows.
 				wparam = new IntPtr(1);
 			}
 
-			// WM_DESTROY
-			if (msg == 0x0002)
+			if (msg == NConstants.WM_DESTROY)
 			{
 				// The saved procedure is put back so it handles this and every later message.
 				NUser32.SetWindowLong(hwnd, -4, m_ActiveFormWindowProcOld); // GWL_WNDPROC
