@@ -12,7 +12,7 @@ namespace Nevron.Editors
 		{
 			for (int i = 0; i < 16; i++)
 			{
-				m_arrPanels.Add(new lIl1lIlll(this, Color.Black, Color.White, 1));
+				m_arrPanels.Add(new NTwoColorPanel(this, Color.Black, Color.White, 1));
 			}
 			RearrangePanels();
 		}

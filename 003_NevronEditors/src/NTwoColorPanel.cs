@@ -8,14 +8,14 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Panel that displays 2 colors
 	/// </summary>
-	internal class lIl1lIlll : NColorPanel
+	internal class NTwoColorPanel : NColorPanel
 	{
 		#region Constructors
 		/// <summary>
 		/// The base is given the checked color; the color actually drawn is picked per paint from
 		/// the panel state.
 		/// </summary>
-		public lIl1lIlll(ImageSelector imageSelector, 
+		public NTwoColorPanel(ImageSelector imageSelector, 
 			Color colorChecked,
 			Color colorUnchecked,
 			int nDistanceFromBorder)

@@ -8,11 +8,11 @@ using Nevron.GraphicsCore;
 namespace Nevron.Editors
 {
 	//Panel that displays a hatch brush
-	internal class lIII11III : BitmapPanel
+	internal class PatternPanel : BitmapPanel
 	{
         #region Constructors
         
-        public lIII11III(ImageSelector imageSelector,
+        public PatternPanel(ImageSelector imageSelector,
             int nDistanceFromBorder,
             HatchStyle nPatternType,
             Color beginColor, 
@@ -68,7 +68,7 @@ namespace Nevron.Editors
 
 		public override object Clone()  
 		{
-			lIII11III id = (lIII11III)this.MemberwiseClone();
+			PatternPanel id = (PatternPanel)this.MemberwiseClone();
 			if (id.m_Bitmap != null)
 			{
 				id.m_Bitmap = null;

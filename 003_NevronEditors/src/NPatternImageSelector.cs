@@ -73,12 +73,12 @@ namespace Nevron.Editors
 		/// </summary>
 		protected void Init()
 		{
-			lIII11III pnl;
+			PatternPanel pnl;
 
 			//dispose the old panels
 			for (int i = 0; i < m_arrPanels.Count; i++)
 			{
-				pnl = (lIII11III)m_arrPanels[i];
+				pnl = (PatternPanel)m_arrPanels[i];
 				pnl.Dispose();
 			}
 	
@@ -106,7 +106,7 @@ namespace Nevron.Editors
 			//create panels
 			for (int i = 0; i <= nMax; i++)
 			{
-				pnl = new lIII11III(this, 2, (HatchStyle)i, m_BeginColor, m_EndColor);
+				pnl = new PatternPanel(this, 2, (HatchStyle)i, m_BeginColor, m_EndColor);
 				m_arrPanels.Add(pnl);
 			}
 
