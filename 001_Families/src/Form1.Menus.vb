@@ -4,7 +4,8 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ' The handlers of Form1's menus, toolbar buttons, keys and list. The View, Insert, Format and
-    ' Table bodies and the KeyDown and toolbar-width bodies come from the twin MainForm4 (.5 and .3).
+    ' Table bodies and the KeyDown and toolbar-width bodies come from the twin MainForm4
+    ' (MainForm4.Menus.vb and MainForm4.EventHandlers.vb).
 
 #Region "Form, keys and list"
 

@@ -4,7 +4,7 @@ Imports DevComponents.DotNetBar
 Partial Public Class Form1
 
     ' The phrase bar, joined from the twin's LoadMenuItems and the digit keys of its HandleKeyDown
-    ' (MainForm4.3.vb). The phrase file's name is hidden in the twin and is kept as it stands there.
+    ' (MainForm4.EventHandlers.vb). The phrase file's name is hidden in the twin and is kept as it stands there.
     Friend Const sPhraseFile As String = "ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓍᓊᓝ"
 
     ''' <summary>The bar that holds LabelItem1 ("Case phrases").</summary>

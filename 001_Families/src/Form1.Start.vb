@@ -3,7 +3,7 @@ Imports DevComponents.DotNetBar
 
 Partial Public Class Form1
 
-    ' The start of the main window, joined from the twin's InitializeEditor (MainForm4.3.vb) and
+    ' The start of the main window, joined from the twin's InitializeEditor (MainForm4.EventHandlers.vb) and
     ' adapted to this form's members.
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' sAppPath ends with a separator, since the data file names are appended to it directly.
