@@ -884,14 +884,14 @@ namespace Nevron.UI.WinForm.Controls
 			// newColorLabel
 			// 
 			this.newColorLabel.Location = new System.Drawing.Point(304, 256);
-			this.newColorLabel.Name = "l1Illll1l";
+			this.newColorLabel.Name = "newColorLabel";
 			this.newColorLabel.Size = new System.Drawing.Size(88, 32);
 			this.newColorLabel.TabIndex = 3;
 			// 
 			// currentColorLabel
 			// 
 			this.currentColorLabel.Location = new System.Drawing.Point(304, 288);
-			this.currentColorLabel.Name = "l1lIll11l";
+			this.currentColorLabel.Name = "currentColorLabel";
 			this.currentColorLabel.Size = new System.Drawing.Size(88, 32);
 			this.currentColorLabel.TabIndex = 4;
 			// 

@@ -197,7 +197,7 @@ namespace Nevron.UI.WinForm.Controls
 			// widthUpDown
 			//
 			this.widthUpDown.Location = new System.Drawing.Point(8, 24);
-			this.widthUpDown.Name = "lI1llIII";
+			this.widthUpDown.Name = "widthUpDown";
 			this.widthUpDown.Size = new System.Drawing.Size(96, 20);
 			this.widthUpDown.TabIndex = 0;
 			this.widthUpDown.ValueChanged += new System.EventHandler(this.OnWidthValueChanged);
@@ -205,7 +205,7 @@ namespace Nevron.UI.WinForm.Controls
 			// heightUpDown
 			//
 			this.heightUpDown.Location = new System.Drawing.Point(8, 72);
-			this.heightUpDown.Name = "l1llIIlII";
+			this.heightUpDown.Name = "heightUpDown";
 			this.heightUpDown.Size = new System.Drawing.Size(96, 20);
 			this.heightUpDown.TabIndex = 1;
 			this.heightUpDown.ValueChanged += new System.EventHandler(this.OnHeightValueChanged);
@@ -232,7 +232,7 @@ namespace Nevron.UI.WinForm.Controls
 			//
 			this.exceedBoundsComboBox.ListProperties.ColumnOnLeft = false;
 			this.exceedBoundsComboBox.Location = new System.Drawing.Point(8, 120);
-			this.exceedBoundsComboBox.Name = "l1lIl11Il";
+			this.exceedBoundsComboBox.Name = "exceedBoundsComboBox";
 			this.exceedBoundsComboBox.Size = new System.Drawing.Size(168, 22);
 			this.exceedBoundsComboBox.TabIndex = 2;
 			this.exceedBoundsComboBox.SelectedIndexChanged += new System.EventHandler(this.OnExceedBoundsSelectedIndexChanged);
@@ -240,7 +240,7 @@ namespace Nevron.UI.WinForm.Controls
 			// setTextButton
 			//
 			this.setTextButton.Location = new System.Drawing.Point(184, 176);
-			this.setTextButton.Name = "lI11lI1l1";
+			this.setTextButton.Name = "setTextButton";
 			this.setTextButton.Size = new System.Drawing.Size(56, 21);
 			this.setTextButton.TabIndex = 4;
 			this.setTextButton.Text = "Set Te&xt";
@@ -250,7 +250,7 @@ namespace Nevron.UI.WinForm.Controls
 			// textTextBox
 			//
 			this.textTextBox.Location = new System.Drawing.Point(8, 176);
-			this.textTextBox.Name = "l1ll1I1";
+			this.textTextBox.Name = "textTextBox";
 			this.textTextBox.Size = new System.Drawing.Size(168, 21);
 			this.textTextBox.TabIndex = 3;
 			this.textTextBox.Text = "";
@@ -268,7 +268,7 @@ namespace Nevron.UI.WinForm.Controls
 			// beginGroupCheckBox
 			//
 			this.beginGroupCheckBox.Location = new System.Drawing.Point(8, 208);
-			this.beginGroupCheckBox.Name = "lI1lIIl11";
+			this.beginGroupCheckBox.Name = "beginGroupCheckBox";
 			this.beginGroupCheckBox.TabIndex = 5;
 			this.beginGroupCheckBox.Text = "&Begin a group";
 			this.beginGroupCheckBox.CheckedChanged += new System.EventHandler(this.OnBeginGroupCheckedChanged);

@@ -33,7 +33,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// Private Members
 		/// The actual tab control that displays the tabs
 		/// </summary>
-		internal lIIIII1l			m_TabStripHost;
+		internal NTabStripHost			m_TabStripHost;
 
 		/// <summary>
 		/// Private members
@@ -65,7 +65,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The strip host must exist before Init, because Init sizes and positions it; the page
 			// collection is only created afterwards, so LayoutTabStrip treats a null collection as
 			// having no pages.
-			m_TabStripHost			= new lIIIII1l(this);
+			m_TabStripHost			= new NTabStripHost(this);
 			m_TabStripHost.m_TabStrip.SelectedTabChanged += new EventHandler(OnTabStripSelectedTabChanged);
 
 			Init();
@@ -207,7 +207,7 @@ namespace Nevron.UI.WinForm.Controls
 			Control ctrl			= e.Control;
 
 			// return if it is the tab strip host itself
-			if (ctrl is lIIIII1l)
+			if (ctrl is NTabStripHost)
 			{
 				// bye _
 				return;

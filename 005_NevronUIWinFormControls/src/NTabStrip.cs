@@ -49,7 +49,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.UpdateFirstTabOffset();
 		}
 
-		public NTabStrip(lIIIII1l ctrl)
+		public NTabStrip(NTabStripHost ctrl)
 			: this()
 		{
 			this.Parent = ctrl;
@@ -919,9 +919,9 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal Rectangle GetTabsBounds()
 		{
-			// This assumes the parent is lIIIII1l; with any other parent the cast yields null and
+			// This assumes the parent is NTabStripHost; with any other parent the cast yields null and
 			// the next member access throws.
-			lIIIII1l parent = this.Parent as lIIIII1l;
+			NTabStripHost parent = this.Parent as NTabStripHost;
 
 			int l1 = 0, t1 = 0;	// these are the left and the top offsets
 
@@ -1022,10 +1022,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			this.Refresh();
 
-			if ( !(this.Parent is lIIIII1l) )
+			if ( !(this.Parent is NTabStripHost) )
 				return;
 
-			lIIIII1l ctrl = this.Parent as lIIIII1l;
+			NTabStripHost ctrl = this.Parent as NTabStripHost;
 			ctrl.UpdateLayout();
 		}
 

@@ -38,7 +38,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 		static Control Host(NTabControl tabs)
 		{
-			return tabs.Controls.OfType<lIIIII1l>().Single();
+			return tabs.Controls.OfType<NTabStripHost>().Single();
 		}
 
 		static NTabStrip Strip(NTabControl tabs)

@@ -157,7 +157,7 @@ namespace Nevron.UI.WinForm.Controls
 			// container sees it and returns early.
 			if( m_Container == null )
 			{
-				m_Container = new l111111l1();
+				m_Container = new NBandContainerPanel();
 				Controls.Add(m_Container);
 			}
 
@@ -355,13 +355,13 @@ namespace Nevron.UI.WinForm.Controls
 		#region Properties
 
 		[Browsable( false )]
-		public l111111l1 ContainerPanel 
+		public NBandContainerPanel ContainerPanel 
 		{
 			get
 			{
 				if( m_Container == null )
 				{
-					m_Container = new l111111l1();
+					m_Container = new NBandContainerPanel();
 					Controls.Add(m_Container);					
 				}
 
@@ -549,7 +549,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Data
 
 		internal BandState m_State;
-		internal l111111l1 m_Container; 
+		internal NBandContainerPanel m_Container; 
 		internal NBandCaptionButton m_CaptionButton;
 		internal int m_CaptionHeight;
 		internal string m_Description;
@@ -833,13 +833,13 @@ namespace Nevron.UI.WinForm.Controls
 	}
 	#endregion
 
-	#region l111111l1
+	#region NBandContainerPanel
 	[Browsable(false), ToolboxItem(false), EditorBrowsable(EditorBrowsableState.Never)]
-	public class l111111l1 : NContainerPanel
+	public class NBandContainerPanel : NContainerPanel
 	{
 		#region Constructors
 
-		public l111111l1()
+		public NBandContainerPanel()
 		{
 
 		}

@@ -7,7 +7,7 @@ namespace Nevron.UI.WinForm.Controls
 {
 	[ToolboxItem(false)]
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public class lIIIII1l : Panel
+	public class NTabStripHost : Panel
 	{
 		internal NTabStrip m_TabStrip;
 
@@ -31,7 +31,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// Creates the strip and the buttons and joins the tab control; the scroll buttons are on
 		/// and the close button off, as the tab control's HasArrows and HasClose defaults say.
 		/// </summary>
-		internal lIIIII1l(NTabControl ctrl)
+		internal NTabStripHost(NTabControl ctrl)
 		{
 			this.m_ButtonSize = new Size(16, 16);
 			this.m_ScrollStep = 20;

@@ -1,6 +1,6 @@
 namespace Nevron.UI.WinForm.Controls
 {
-	internal class lIIIl1lll : NPropertyPage
+	internal class NGlobalMenuOptionsPropertyPage : NPropertyPage
 	{
 		private System.Windows.Forms.Label m_OffsetLabel;
 		private NGroupBox m_ShadowGroupBox;
@@ -21,14 +21,14 @@ namespace Nevron.UI.WinForm.Controls
 		private NNumericUpDown m_DropDownDelayNumeric;
 		private System.Windows.Forms.Label label1;
 
-		internal lIIIl1lll(NGlobalMenuOptions props)
+		internal NGlobalMenuOptionsPropertyPage(NGlobalMenuOptions props)
 		{
 			this.InitializeComponent();
 			this.m_Options = props;
 			this.m_sDescription = "Edit Menu Properties";
 		}
 
-		internal lIIIl1lll()
+		internal NGlobalMenuOptionsPropertyPage()
 		{
 			this.InitializeComponent();
 		}
@@ -151,7 +151,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		private void InitializeComponent()
 		{
-			System.Resources.ResourceManager resourceManager = new System.Resources.ResourceManager(typeof(lIIIl1lll));
+			System.Resources.ResourceManager resourceManager = new System.Resources.ResourceManager(typeof(NGlobalMenuOptionsPropertyPage));
 			this.m_AnimationTypeCombo = new NComboBox();
 			this.label1 = new System.Windows.Forms.Label();
 			this.m_OffsetLabel = new System.Windows.Forms.Label();
