@@ -44,8 +44,8 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
 		{
 			NTabControl nTabControl = base.Parent as NTabControl;
-			int num;
-			int num2;
+			int widthGrowth;
+			int heightGrowth;
 			// Only a parent of type NTabControl triggers the scroll correction; other parents just
 			// get the base bounds change.
 			if (nTabControl != null)
@@ -60,14 +60,14 @@ namespace Nevron.UI.WinForm.Controls
 					// by 30, Left becomes -20; growth of 80 gives 0, not +30.
 					if (width > base.Width && this.m_TabStrip.Left < 0)
 					{
-						num = width - base.Width;
-						if (this.m_TabStrip.Left + num > 0)
+						widthGrowth = width - base.Width;
+						if (this.m_TabStrip.Left + widthGrowth > 0)
 						{
 							this.m_TabStrip.Left = 0;
 						}
 						else
 						{
-							this.m_TabStrip.Left += num;
+							this.m_TabStrip.Left += widthGrowth;
 						}
 					}
 					break;
@@ -77,14 +77,14 @@ namespace Nevron.UI.WinForm.Controls
 					// Top) back down, never past Top 0.
 					if (height > base.Height && this.m_TabStrip.Top < 0)
 					{
-						num2 = height - base.Height;
-						if (this.m_TabStrip.Top + num2 > 0)
+						heightGrowth = height - base.Height;
+						if (this.m_TabStrip.Top + heightGrowth > 0)
 						{
 							this.m_TabStrip.Top = 0;
 						}
 						else
 						{
-							this.m_TabStrip.Top += num2;
+							this.m_TabStrip.Top += heightGrowth;
 						}
 					}
 					break;
@@ -243,14 +243,14 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			// Counts visible buttons: close adds 1, scroll buttons add 2 together.
-			int num = 0;
+			int buttonCount = 0;
 			if (this.m_ShowCloseButton)
 			{
 				if (this.m_CloseButton.Parent == null)
 				{
 					this.m_CloseButton.Parent = this.m_ButtonPanel;
 				}
-				num++;
+				buttonCount++;
 			}
 			// Buttons are only attached, never detached, so turning a flag off later leaves the
 			// button parented.
@@ -264,17 +264,17 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					this.m_ScrollRightButton.Parent = this.m_ButtonPanel;
 				}
-				num += 2;
+				buttonCount += 2;
 			}
 			switch (tabAlign)
 			{
 			case TabAlign.Top:
-				if (num > 0)
+				if (buttonCount > 0)
 				{
 					// Length is the button count times the button width plus a 6-pixel margin.
 					// Example: 3 buttons of width 16 give 54. Side edges reuse the width for the
 					// panel's height.
-					this.m_ButtonPanel.Width = num * this.m_ButtonSize.Width + 6;
+					this.m_ButtonPanel.Width = buttonCount * this.m_ButtonSize.Width + 6;
 					// The panel is 2 pixels shorter than this one; Bottom offsets it by 2 on the
 					// tab side, Top keeps it at 0.
 					this.m_ButtonPanel.Height = base.Height - 2;
@@ -285,9 +285,9 @@ namespace Nevron.UI.WinForm.Controls
 				this.m_ButtonPanel.Width = 0;
 				return;
 			case TabAlign.Bottom:
-				if (num > 0)
+				if (buttonCount > 0)
 				{
-					this.m_ButtonPanel.Width = num * this.m_ButtonSize.Width + 6;
+					this.m_ButtonPanel.Width = buttonCount * this.m_ButtonSize.Width + 6;
 					this.m_ButtonPanel.Height = base.Height - 2;
 					this.m_ButtonPanel.Location = new Point(base.Width - this.m_ButtonPanel.Width, 2);
 					return;
@@ -295,9 +295,9 @@ namespace Nevron.UI.WinForm.Controls
 				this.m_ButtonPanel.Width = 0;
 				return;
 			case TabAlign.Left:
-				if (num > 0)
+				if (buttonCount > 0)
 				{
-					this.m_ButtonPanel.Height = num * this.m_ButtonSize.Width + 6;
+					this.m_ButtonPanel.Height = buttonCount * this.m_ButtonSize.Width + 6;
 					this.m_ButtonPanel.Width = base.Width - 2;
 					this.m_ButtonPanel.Location = new Point(0, base.Height - this.m_ButtonPanel.Height);
 					return;
@@ -305,9 +305,9 @@ namespace Nevron.UI.WinForm.Controls
 				this.m_ButtonPanel.Height = 0;
 				return;
 			case TabAlign.Right:
-				if (num > 0)
+				if (buttonCount > 0)
 				{
-					this.m_ButtonPanel.Height = num * this.m_ButtonSize.Width + 6;
+					this.m_ButtonPanel.Height = buttonCount * this.m_ButtonSize.Width + 6;
 					this.m_ButtonPanel.Width = base.Width - 2;
 					this.m_ButtonPanel.Location = new Point(2, base.Height - this.m_ButtonPanel.Height);
 					return;
@@ -322,8 +322,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal void UpdateButtons()
 		{
 			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
-			int num;
-			int num2;
+			int buttonTop;
+			int buttonLeft;
 			Point location;
 			switch (tabAlign)
 			{
@@ -332,8 +332,8 @@ namespace Nevron.UI.WinForm.Controls
 			case TabAlign.Top:
 			case TabAlign.Bottom:
 				// Centre the buttons across the panel's thickness; odd differences round down.
-				num = (this.m_ButtonPanel.Height - this.m_ButtonSize.Height) / 2;
-				location = new Point(1, num);
+				buttonTop = (this.m_ButtonPanel.Height - this.m_ButtonSize.Height) / 2;
+				location = new Point(1, buttonTop);
 				// Scroll buttons come first, so the close button sits after them, or at the start
 				// when they are hidden.
 				if (this.m_ShowScrollButtons)
@@ -347,8 +347,8 @@ namespace Nevron.UI.WinForm.Controls
 				break;
 			case TabAlign.Left:
 			case TabAlign.Right:
-				num2 = (this.m_ButtonPanel.Width - this.m_ButtonSize.Width) / 2;
-				location = new Point(num2, 1);
+				buttonLeft = (this.m_ButtonPanel.Width - this.m_ButtonSize.Width) / 2;
+				location = new Point(buttonLeft, 1);
 				if (this.m_ShowScrollButtons)
 				{
 					this.m_ScrollLeftButton.Bounds = new Rectangle(location, this.m_ButtonSize);
@@ -479,7 +479,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			// When scrolling forward, the extra first-tab offset plus 2 pixels keeps space beyond
 			// the tab's far edge.
-			int num = this.m_TabStrip.m_iFirstTabOffset + 2;
+			int margin = this.m_TabStrip.m_iFirstTabOffset + 2;
 			switch (this.m_TabStrip.m_TabAlign)
 			{
 			case TabAlign.Top:
@@ -492,7 +492,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				else if (bounds.Right > rectangle.Right)
 				{
-					this.MoveTabStripLeft(bounds.Right - rectangle.Right + num);
+					this.MoveTabStripLeft(bounds.Right - rectangle.Right + margin);
 				}
 				break;
 			case TabAlign.Left:
@@ -503,7 +503,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				else if (bounds.Bottom > rectangle.Bottom)
 				{
-					this.MoveTabStripUp(bounds.Bottom - rectangle.Bottom + num);
+					this.MoveTabStripUp(bounds.Bottom - rectangle.Bottom + margin);
 				}
 				break;
 			}
@@ -518,21 +518,21 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NTab selectedTab = this.m_TabStrip.m_SelectedTab;
 			NTabControl nTabControl = base.Parent as NTabControl;
-			int num = this.m_TabStrip.m_Tabs.IndexOf(selectedTab);
+			int index = this.m_TabStrip.m_Tabs.IndexOf(selectedTab);
 			NTabPage nTabPage = selectedTab.m_Param as NTabPage;
 			nTabControl.Controls.Remove(nTabPage);
 			// After removal the old index may be past the end; clamp to Count - 1, which is -1
 			// when empty and skipped below.
-			num = Math.Min(this.m_TabStrip.m_Tabs.Count - 1, num);
+			index = Math.Min(this.m_TabStrip.m_Tabs.Count - 1, index);
 			if (this.m_TabStrip.m_Tabs.Count > 0)
 			{
-				this.m_TabStrip.SetSelected(this.m_TabStrip.m_Tabs[num] as NTab);
+				this.m_TabStrip.SetSelected(this.m_TabStrip.m_Tabs[index] as NTab);
 			}
 		}
 
 		protected virtual void ButtonScrollLeft_Click(object sender, EventArgs e)
 		{
-			int num = this.m_ScrollStep;
+			int step = this.m_ScrollStep;
 			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
@@ -540,20 +540,20 @@ namespace Nevron.UI.WinForm.Controls
 			case TabAlign.Right:
 				// Clamp so the strip stops at 0 instead of moving past its start. Example: Top -10
 				// with step 25 moves by 10.
-				if (this.m_TabStrip.Top + num > 0)
+				if (this.m_TabStrip.Top + step > 0)
 				{
-					num = -this.m_TabStrip.Top;
+					step = -this.m_TabStrip.Top;
 				}
-				this.MoveTabStripDown(num);
+				this.MoveTabStripDown(step);
 				break;
 			case TabAlign.Top:
 			case TabAlign.Bottom:
 				// Same clamp on the horizontal axis, keeping Left at most 0.
-				if (this.m_TabStrip.Left + num > 0)
+				if (this.m_TabStrip.Left + step > 0)
 				{
-					num = -this.m_TabStrip.Left;
+					step = -this.m_TabStrip.Left;
 				}
-				this.MoveTabStripRight(num);
+				this.MoveTabStripRight(step);
 				break;
 			}
 			this.UpdateButtonStates();
@@ -561,7 +561,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected virtual void ButtonScrollRight_Click(object sender, EventArgs e)
 		{
-			int num = this.m_ScrollStep;
+			int step = this.m_ScrollStep;
 			TabAlign tabAlign = this.m_TabStrip.m_TabAlign;
 			switch (tabAlign)
 			{
@@ -569,20 +569,20 @@ namespace Nevron.UI.WinForm.Controls
 			case TabAlign.Right:
 				// Clamp so the strip's end stops at the button panel's near edge instead of
 				// leaving a gap before it.
-				if (this.m_TabStrip.Bottom - num < this.m_ButtonPanel.Top)
+				if (this.m_TabStrip.Bottom - step < this.m_ButtonPanel.Top)
 				{
-					num = this.m_TabStrip.Bottom - this.m_ButtonPanel.Top;
+					step = this.m_TabStrip.Bottom - this.m_ButtonPanel.Top;
 				}
-				this.MoveTabStripUp(num);
+				this.MoveTabStripUp(step);
 				break;
 			case TabAlign.Top:
 			case TabAlign.Bottom:
 				// Horizontal form: Right never goes below the button panel's Left.
-				if (this.m_TabStrip.Right - num < this.m_ButtonPanel.Left)
+				if (this.m_TabStrip.Right - step < this.m_ButtonPanel.Left)
 				{
-					num = this.m_TabStrip.Right - this.m_ButtonPanel.Left;
+					step = this.m_TabStrip.Right - this.m_ButtonPanel.Left;
 				}
-				this.MoveTabStripLeft(num);
+				this.MoveTabStripLeft(step);
 				break;
 			}
 			this.UpdateButtonStates();
