@@ -66,10 +66,10 @@ namespace Nevron.UI.WinForm.Controls
 			this.m_AnimationTypeCombo.SelectedIndex = (int)this.m_Options.m_Animation;
 			this.m_ShadowOffsetNumeric.Value = this.m_Options.m_ShadowOffset;
 			this.m_DropDownDelayNumeric.Value = this.m_Options.m_DropDownDelay;
-			bool flag = this.m_Options.m_Shadow;
-			this.m_ShadowOffsetNumeric.Enabled = flag;
-			this.m_ShadowColorButton.Enabled = flag;
-			this.m_ShadowAlphaNumeric.Enabled = flag;
+			bool hasShadow = this.m_Options.m_Shadow;
+			this.m_ShadowOffsetNumeric.Enabled = hasShadow;
+			this.m_ShadowColorButton.Enabled = hasShadow;
+			this.m_ShadowAlphaNumeric.Enabled = hasShadow;
 			this.m_nUpdating--;
 		}
 
@@ -113,12 +113,12 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				return;
 			}
-			bool flag = !this.m_HasShadowCheck.Checked;
-			this.m_Options.m_Shadow = !flag;
+			bool noShadow = !this.m_HasShadowCheck.Checked;
+			this.m_Options.m_Shadow = !noShadow;
 			// The offset, colour and alpha boxes are only editable while the shadow is on.
-			this.m_ShadowOffsetNumeric.Enabled = !flag;
-			this.m_ShadowColorButton.Enabled = !flag;
-			this.m_ShadowAlphaNumeric.Enabled = !flag;
+			this.m_ShadowOffsetNumeric.Enabled = !noShadow;
+			this.m_ShadowColorButton.Enabled = !noShadow;
+			this.m_ShadowAlphaNumeric.Enabled = !noShadow;
 		}
 
 		private void OnAnimationTypeChanged(object sender, System.EventArgs e)

@@ -158,8 +158,8 @@ public void Layout()
 /// </summary>
 public Size GetPrefferedTabsSize()
 {
-    int num = 0;
-    int num2 = 0;
+    int width = 0;
+    int height = 0;
     // m_Tabs must not be null here; only Layout checks for a null or empty collection.
     int count = this.m_Tabs.Count;
     for (int i = 0; i < count; i++)
@@ -172,36 +172,36 @@ public Size GetPrefferedTabsSize()
                 switch (this.m_Info.Style)
                 {
                     case TabStyle.Standard:
-                        num += (bounds.Width + 2);
+                        width += (bounds.Width + 2);
                         break;
                     case TabStyle.Buttons:
-                        num += (bounds.Width + 5);
+                        width += (bounds.Width + 5);
                         break;
                     case TabStyle.MultiDocument:
-                        num += bounds.Width;
+                        width += bounds.Width;
                         break;
                 }
-                num2 = Math.Max(bounds.Height, num2);
+                height = Math.Max(bounds.Height, height);
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
                 switch (this.m_Info.Style)
                 {
                     case TabStyle.Standard:
-                        num2 += (bounds.Height + 2);
+                        height += (bounds.Height + 2);
                         break;
                     case TabStyle.Buttons:
-                        num2 += (bounds.Height + 5);
+                        height += (bounds.Height + 5);
                         break;
                     case TabStyle.MultiDocument:
-                        num2 += bounds.Height;
+                        height += bounds.Height;
                         break;
                 }
-                num = Math.Max(bounds.Width, num);
+                width = Math.Max(bounds.Width, width);
                 break;
         }
     }
-    return new Size(num, num2);
+    return new Size(width, height);
 }
 
 /// <summary>
@@ -249,7 +249,7 @@ internal void UpdateTabSizes()
 internal void LayoutStandard()
 {
     int firstTabOffset = this.m_Info.FirstTabOffset;
-    int num2 = firstTabOffset;
+    int position = firstTabOffset;
     int space = this.m_Info.TabSpace;
     int count = this.m_Tabs.Count;
     int selectedTabOffset = this.m_Info.SelectedTabOffset;
@@ -274,9 +274,9 @@ internal void LayoutStandard()
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.m_Bounds.Y = num2;
+                tab.m_Bounds.Y = position;
                 tab.m_Bounds.X = (this.m_Info.Align == TabAlign.Left) ? selectedTabOffset : 0;
-                num2 += (tab.m_Bounds.Height + space);
+                position += (tab.m_Bounds.Height + space);
                 break;
         }
     }
@@ -285,7 +285,7 @@ internal void LayoutStandard()
 internal void LayoutButtons()
 {
     int firstTabOffset = this.m_Info.FirstTabOffset;
-    int num2 = firstTabOffset;
+    int position = firstTabOffset;
     int count = this.m_Tabs.Count;
     for (int i = 0; i < count; i++)
     {
@@ -302,9 +302,9 @@ internal void LayoutButtons()
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.m_Bounds.Y = num2;
+                tab.m_Bounds.Y = position;
                 tab.m_Bounds.X = (this.m_Info.Align == TabAlign.Left) ? 1: 3;
-                num2 += (tab.m_Bounds.Height + 5);
+                position += (tab.m_Bounds.Height + 5);
                 break;
         }
     }
@@ -313,7 +313,7 @@ internal void LayoutButtons()
 internal void LayoutMultiDocument()
 {
     int firstTabOffset = this.m_Info.FirstTabOffset;
-    int num2 = firstTabOffset;
+    int position = firstTabOffset;
     int count = this.m_Tabs.Count;
     // Unlike LayoutStandard, this reads m_Info.Parent with no null check, so the multi-document
     // style requires a parent.
@@ -333,9 +333,9 @@ internal void LayoutMultiDocument()
                 break;
             case TabAlign.Left:
             case TabAlign.Right:
-                tab.m_Bounds.Y = num2;
+                tab.m_Bounds.Y = position;
                 tab.m_Bounds.X = (this.m_Info.Align == TabAlign.Left) ? m_iTabBorderPadding: 0;
-                num2 += tab.m_Bounds.Height;
+                position += tab.m_Bounds.Height;
                 break;
         }
     }
@@ -344,15 +344,15 @@ internal void LayoutMultiDocument()
 internal void OnResize(NResizeInfo info)
 {
     this.m_ResizeInfo = info;
-    bool flag = false;
+    bool shrunk = false;
     TabFitMode fitMode = this.m_Info.FitMode;
     // Only TabFitMode.Shrink changes tab sizes on resize; every other fit mode leaves the layout
     // as it is.
     if (fitMode == TabFitMode.Shrink)
     {
-        flag = this.ShrinkTabs();
+        shrunk = this.ShrinkTabs();
     }
-    if (flag)
+    if (shrunk)
     {
         this.Layout();
     }
@@ -428,43 +428,43 @@ internal void ShrinkHorizontal(NTabShrinkInfo info)
     // Signed gap between the space available and the space the tabs now take; negative when the
     // tabs overflow, so each tab gives up a share proportional to its width. Example: widths 60
     // and 40 (current 100) into 80 gives -20, so -12 and -8, leaving 48 and 32.
-    int num2 = info.SizeToFit - info.CurrentSize;
+    int gap = info.SizeToFit - info.CurrentSize;
     for (int i = 0; i < count; i++)
     {
         NTab tab = this.m_Tabs[i];
-        int num4 = tab.m_Bounds.Width;
+        int size = tab.m_Bounds.Width;
         // CurrentSize comes from GetTabsSize; if it is zero the float division gives NaN or
         // infinity, and the int cast of that result is not meaningful.
-        float num5 = ((float) num4) / ((float) info.CurrentSize);
+        float share = ((float) size) / ((float) info.CurrentSize);
         // Math.Ceiling rounds toward positive infinity, so a negative share such as -7.5 becomes
         // -7 and the tabs may still overrun the target by up to one pixel each.
-        int num6 = (int) Math.Ceiling((double) (num5 * num2));
-        num4 += num6;
+        int change = (int) Math.Ceiling((double) (share * gap));
+        size += change;
         // A tab never grows past the width held in m_ContentBounds, so a positive gap cannot stretch
         // tabs beyond that width.
-        num4 = Math.Min(num4, tab.m_ContentBounds.Width);
+        size = Math.Min(size, tab.m_ContentBounds.Width);
         // Width is never below 3, even when the gap exceeds the current size.
-        num4 = Math.Max(3, num4);
-        tab.m_Bounds.Width = num4;
+        size = Math.Max(3, size);
+        tab.m_Bounds.Width = size;
     }
 }
 
 internal void ShrinkVertical(NTabShrinkInfo info)
 {
     int count = this.m_Tabs.Count;
-    int num2 = info.SizeToFit - info.CurrentSize;
+    int gap = info.SizeToFit - info.CurrentSize;
     for (int i = 0; i < count; i++)
     {
         NTab tab = this.m_Tabs[i];
-        int num4 = tab.m_Bounds.Height;
+        int size = tab.m_Bounds.Height;
         // Same proportional rule as ShrinkHorizontal, applied to heights for tabs on the left or
         // right side.
-        float num5 = ((float) num4) / ((float) info.CurrentSize);
-        int num6 = (int) Math.Ceiling((double) (num5 * num2));
-        num4 += num6;
-        num4 = Math.Min(num4, tab.m_ContentBounds.Height);
-        num4 = Math.Max(3, num4);
-        tab.m_Bounds.Height = num4;
+        float share = ((float) size) / ((float) info.CurrentSize);
+        int change = (int) Math.Ceiling((double) (share * gap));
+        size += change;
+        size = Math.Min(size, tab.m_ContentBounds.Height);
+        size = Math.Max(3, size);
+        tab.m_Bounds.Height = size;
     }
 }
 
