@@ -11,13 +11,13 @@ namespace Nevron.Grid
 	/// </summary>
 	public interface INCellControl
 	{
-		SizeF Measure(l1lII1lll device, object obj);
-		void Draw(l1lII1lll device, RectangleF rcBounds, object obj);
+		SizeF Measure(NGraphicsDevice device, object obj);
+		void Draw(NGraphicsDevice device, RectangleF rcBounds, object obj);
 		void WriteToImageMap(INHtmlMapWriter htmlMapWriter, RectangleF rcBounds, object obj);
 		void Scale(float scaleX, float scaleY);
-		void BeforeMeasureGrid(l1lII1lll device);
-		void AfterMeasureGrid(l1lII1lll device);
-		void BeforeRenderGrid(l1lII1lll device);
-		void AfterRenderGrid(l1lII1lll device);
+		void BeforeMeasureGrid(NGraphicsDevice device);
+		void AfterMeasureGrid(NGraphicsDevice device);
+		void BeforeRenderGrid(NGraphicsDevice device);
+		void AfterRenderGrid(NGraphicsDevice device);
 	}
 }

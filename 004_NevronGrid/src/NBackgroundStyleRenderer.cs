@@ -18,7 +18,7 @@ namespace Nevron.Grid
 	{
 		#region Constructors
 
-		public NBackgroundStyleRenderer(lIlI1II1I grid) : base(grid)
+		public NBackgroundStyleRenderer(NGrid grid) : base(grid)
 		{
 			// Whole-grid white fill added first, so every cell has a background until a newer
 			// range overrides it.
@@ -33,7 +33,7 @@ namespace Nevron.Grid
 
 		#region Implementation
 
-		public override void Draw(l1lII1lll device)
+		public override void Draw(NGraphicsDevice device)
 		{
 			NRangeStyleEntry range;
 			NFillStyle style;

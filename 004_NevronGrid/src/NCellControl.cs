@@ -43,7 +43,7 @@ namespace Nevron.Grid
 		/// <param name="device">Device that specifies the device context for the control </param>
 		/// <param name="obj">Object that is the value that needs to be measured</param>
 		/// <returns>SizeF object that specifies the required area to draw the object</returns>
-		public abstract SizeF Measure(l1lII1lll device, object obj);
+		public abstract SizeF Measure(NGraphicsDevice device, object obj);
 
         /// <summary>
         /// In that method the control needs to draw the object in the specified rectangle
@@ -51,7 +51,7 @@ namespace Nevron.Grid
         /// <param name="device">Device that specifies the device context for the control</param>
         /// <param name="rcBounds">RectangleF that specifies the bounding rectangle for the control</param>
         /// <param name="obj">object that specifies the value for the control</param>
-		public abstract void Draw(l1lII1lll device, RectangleF rcBounds, object obj);
+		public abstract void Draw(NGraphicsDevice device, RectangleF rcBounds, object obj);
 
 		/// <summary>
 		/// In that method the control writes itself to the specified HTME map 
@@ -86,7 +86,7 @@ namespace Nevron.Grid
 			// returns it while references are being updated.
 			m_Provider = provider;
 
-			lIIl1llI1.UpdateReferences(this,provider);
+			NCloneHelper.UpdateReferences(this,provider);
 		}
         /// <summary>
         /// This method is an INReferenceHolder implementatation method.
@@ -94,7 +94,7 @@ namespace Nevron.Grid
 		[ EditorBrowsable(EditorBrowsableState.Never)]
 		public virtual void CreateNonSerializedObjects()
 		{
-			lIIl1llI1.CreateNonSerializedObjects(this);
+			NCloneHelper.CreateNonSerializedObjects(this);
 		}
         /// <summary>
         /// This method is an INReferenceHolder implementatation method.
@@ -114,7 +114,7 @@ namespace Nevron.Grid
 		{
 			// The copy is deep, so it shares no mutable state such as a text style with this
 			// control.
-			return lIIl1llI1.DeepClone(this);
+			return NCloneHelper.DeepClone(this);
 		}
 
 		/// <summary>
@@ -130,42 +130,42 @@ namespace Nevron.Grid
 		/// work on the grid.
 		/// </summary>
 		/// <param name="device">Device to draw upon.</param>
-		public virtual void BeforeMeasureGrid(l1lII1lll device)
+		public virtual void BeforeMeasureGrid(NGraphicsDevice device)
 		{	
 		}
 		/// <summary>
 		/// Called after the grid was measured.
 		/// </summary>
 		/// <param name="device">Device to draw upon.</param>
-		public virtual void AfterMeasureGrid(l1lII1lll device)
+		public virtual void AfterMeasureGrid(NGraphicsDevice device)
 		{	
 		}
          /// <summary>
         /// Called before rendering the grid.
         /// </summary>
         /// <param name="device">Device to draw upon.</param>
-		public virtual void BeforeRenderGrid(l1lII1lll device)
+		public virtual void BeforeRenderGrid(NGraphicsDevice device)
 		{
 		}
         /// <summary>
 		/// Called after the grid rendering.
 		/// </summary>
         /// <param name="device">Device to draw upon.</param>
-        public virtual void AfterRenderGrid(l1lII1lll device)
+        public virtual void AfterRenderGrid(NGraphicsDevice device)
 		{
 		}
 		/// <summary>
 		/// Called before the scroll grid renders the current region.
 		/// </summary>
 		/// <param name="device">Device to draw upon.</param>
-		public virtual void BeforeRenderRegion(l1lII1lll device)
+		public virtual void BeforeRenderRegion(NGraphicsDevice device)
 		{
 		}
 		/// <summary>
 		/// Called after the scroll grid renders the current region.
 		/// </summary>
         /// <param name="device">Device to draw upon.</param>
-		public virtual void AfterRenderRegion(l1lII1lll device)
+		public virtual void AfterRenderRegion(NGraphicsDevice device)
 		{
 		}
 		#endregion
@@ -239,7 +239,7 @@ namespace Nevron.Grid
 		/// <param name="obj">The text to draw. 1 pixel is added to the size to compensate for rounding issues with fonts.</param>
 		/// <returns>SizeF object that specifies the required area to draw the object</returns>
 		[ EditorBrowsable(EditorBrowsableState.Never)]
-		public override SizeF Measure(l1lII1lll device, object obj)
+		public override SizeF Measure(NGraphicsDevice device, object obj)
 		{
 			// A value that is not a string throws InvalidCastException here, so this control
 			// should only cover cells that hold strings.
@@ -255,7 +255,7 @@ namespace Nevron.Grid
         /// <param name="rcBounds">RectangleF that specifies the bounding rectangle for the control</param>
         /// <param name="obj">object that specifies the value for the control</param>
 		[ EditorBrowsable(EditorBrowsableState.Never)]
-		public override void Draw(l1lII1lll device, RectangleF rcBounds, object obj)
+		public override void Draw(NGraphicsDevice device, RectangleF rcBounds, object obj)
 		{
 			// Draw does not add the extra pixel that Measure reports, so the bounds it receives
 			// can be one pixel larger than the text.

@@ -28,7 +28,7 @@ namespace Nevron.Grid
         /// Ctor
         /// </summary>
         /// <param name="grid"></param>
-		public NControlStyleRenderer(lIlI1II1I grid) : base(grid)
+		public NControlStyleRenderer(NGrid grid) : base(grid)
 		{
 			m_GridStyleAttribute = GridStyleAttribute.Control;
 			
@@ -45,7 +45,7 @@ namespace Nevron.Grid
 		#endregion
 
 
-		public void FireBeforeMeasureGrid(l1lII1lll device)
+		public void FireBeforeMeasureGrid(NGraphicsDevice device)
 		{
 			if(!m_bFireMeasureEvents)
 				return;
@@ -61,7 +61,7 @@ namespace Nevron.Grid
 			}
 		}
 
-		public void FireAfterMeasureGrid(l1lII1lll device)
+		public void FireAfterMeasureGrid(NGraphicsDevice device)
 		{
 			if(!m_bFireMeasureEvents)
 				return;
@@ -76,7 +76,7 @@ namespace Nevron.Grid
 			}
 		}
 
-		public void FireBeforeRenderGrid(l1lII1lll device)
+		public void FireBeforeRenderGrid(NGraphicsDevice device)
 		{
 			NRangeStyleEntry range;
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
@@ -88,7 +88,7 @@ namespace Nevron.Grid
 			}
 		}
 
-		public void FireAfterRenderGrid(l1lII1lll device)
+		public void FireAfterRenderGrid(NGraphicsDevice device)
 		{
 			NRangeStyleEntry range;
 			for(int i = 0; i < m_RangeToStyle.Count; i++)
@@ -114,7 +114,7 @@ namespace Nevron.Grid
 
 		#region Implementation
 
-		public override void Draw(l1lII1lll device)
+		public override void Draw(NGraphicsDevice device)
 		{
 
 

@@ -80,7 +80,7 @@ namespace Nevron.Grid
         /// <returns></returns>
 		public object Clone()
 		{
-			NGridData clone = (NGridData)lIIl1llI1.DeepClone(this);
+			NGridData clone = (NGridData)NCloneHelper.DeepClone(this);
 			return clone;
 		}
 		#endregion

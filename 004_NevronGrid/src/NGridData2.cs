@@ -100,7 +100,7 @@ namespace Nevron.Grid
         /// <returns></returns>
 		public object Clone()
 		{
-			NGridData2 clone = (NGridData2)lIIl1llI1.DeepClone(this);
+			NGridData2 clone = (NGridData2)NCloneHelper.DeepClone(this);
 			return clone;
 		}
         #endregion

@@ -17,7 +17,7 @@ namespace Nevron.Grid
 	{
 		#region Constructors
 
-		public NHorizontalBorderStyleRenderer(lIlI1II1I grid) : base(grid)
+		public NHorizontalBorderStyleRenderer(NGrid grid) : base(grid)
 		{
 			m_GridStyleAttribute = GridStyleAttribute.HorizontalBorderStyle;
 
@@ -30,7 +30,7 @@ namespace Nevron.Grid
 
 		#region Implementation
 
-		public override void Draw(l1lII1lll device)
+		public override void Draw(NGraphicsDevice device)
 		{
 			// Deactivate the NFillStyle
 			device.ActivateFillStyle(null);

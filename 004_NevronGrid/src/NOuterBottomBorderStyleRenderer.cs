@@ -14,7 +14,7 @@ namespace Nevron.Grid
 	{
 		#region Constructors
 
-		public NOuterBottomBorderStyleRenderer(lIlI1II1I grid) : base(grid)
+		public NOuterBottomBorderStyleRenderer(NGrid grid) : base(grid)
 		{
 			m_GridStyleAttribute = GridStyleAttribute.OuterBottomBorderStyle;
 
@@ -27,7 +27,7 @@ namespace Nevron.Grid
 
 		#region Implementation
 
-		public override void Draw(l1lII1lll device)
+		public override void Draw(NGraphicsDevice device)
 		{
 			// Draw all bottom grid lines
 			NRangeStyleEntry range;
@@ -39,7 +39,7 @@ namespace Nevron.Grid
 
 			// Widths are converted to device lengths before the zero check, so a nonzero width
 			// that converts to zero is also skipped.
-			lIll1l1I lc = device.m_LengthConverter;
+			NLengthConverter lc = device.m_LengthConverter;
 
 			// Deactivate the NFillStyle
 			device.ActivateFillStyle(null);

@@ -14,7 +14,7 @@ namespace Nevron.Grid
 	{
 		#region Constructors
 
-		public NOuterLeftBorderStyleRenderer(lIlI1II1I grid) : base(grid)
+		public NOuterLeftBorderStyleRenderer(NGrid grid) : base(grid)
 		{
 			m_GridStyleAttribute = GridStyleAttribute.OuterLeftBorderStyle;
 
@@ -27,7 +27,7 @@ namespace Nevron.Grid
 
 		#region Implementation
 
-		public override void Draw(l1lII1lll device)
+		public override void Draw(NGraphicsDevice device)
 		{
 			// Draw all left vertical grid lines
 			NRangeStyleEntry range;

@@ -8,7 +8,7 @@ namespace Nevron.Grid
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	internal class NOuterRightBorderStyleRenderer : NStyleRenderer
 	{
-		public NOuterRightBorderStyleRenderer(lIlI1II1I grid)
+		public NOuterRightBorderStyleRenderer(NGrid grid)
 			: base(grid)
 		{
 			base.m_GridStyleAttribute = GridStyleAttribute.OuterRightBorderStyle;
@@ -18,9 +18,9 @@ namespace Nevron.Grid
 			base.m_RangeToStyle.Add(new NRangeStyleEntry(key, new NStrokeStyle(1, Color.Black), false));
 		}
 
-		public override void Draw(Nevron.Graphics2D.l1lII1lll device)
+		public override void Draw(Nevron.Graphics2D.NGraphicsDevice device)
 		{
-			lIll1l1I lengthConverter = ((lIlI1llll)device).m_LengthConverter;
+			NLengthConverter lengthConverter = ((NDevice)device).m_LengthConverter;
 			device.ActivateFillStyle(null);
 			float right = base.m_Grid.m_nCols;
 			for (int i = 0; i < base.m_ProcessedRangeToStyle.Count; i++)

@@ -8,7 +8,7 @@ namespace Nevron.Grid
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	internal class NOuterTopBorderStyleRenderer : NStyleRenderer
 	{
-		public NOuterTopBorderStyleRenderer(lIlI1II1I grid)
+		public NOuterTopBorderStyleRenderer(NGrid grid)
 			: base(grid)
 		{
 			base.m_GridStyleAttribute = GridStyleAttribute.OuterTopBorderStyle;
@@ -18,9 +18,9 @@ namespace Nevron.Grid
 			base.m_RangeToStyle.Add(new NRangeStyleEntry(key, new NStrokeStyle(1, Color.Black), false));
 		}
 
-		public override void Draw(Nevron.Graphics2D.l1lII1lll device)
+		public override void Draw(Nevron.Graphics2D.NGraphicsDevice device)
 		{
-			lIll1l1I lengthConverter = ((lIlI1llll)device).m_LengthConverter;
+			NLengthConverter lengthConverter = ((NDevice)device).m_LengthConverter;
 			device.ActivateFillStyle(null);
 			for (int i = 0; i < base.m_ProcessedRangeToStyle.Count; i++)
 			{

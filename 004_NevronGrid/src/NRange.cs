@@ -218,7 +218,7 @@ namespace Nevron.Grid
         /// <returns></returns>
         public object Clone()
 		{
-			NRange clone = (NRange)lIIl1llI1.DeepClone(this);
+			NRange clone = (NRange)NCloneHelper.DeepClone(this);
 			return clone;
 		}
 

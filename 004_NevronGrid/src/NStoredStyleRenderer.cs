@@ -11,43 +11,43 @@ namespace Nevron.Grid
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	internal abstract class NStoredStyleRenderer : NStyleRenderer
 	{
-		protected NStoredStyleRenderer(lIlI1II1I grid, GridStyleAttribute attribute) : base(grid)
+		protected NStoredStyleRenderer(NGrid grid, GridStyleAttribute attribute) : base(grid)
 		{
 			m_GridStyleAttribute = attribute;
 		}
 
-		public override void Draw(l1lII1lll device)
+		public override void Draw(NGraphicsDevice device)
 		{
 		}
 	}
 
 	/// <summary>Font styles of cell ranges.</summary>
-	internal class lI1llI1II : NStoredStyleRenderer
+	internal class NFontStyleRenderer : NStoredStyleRenderer
 	{
-		public lI1llI1II(lIlI1II1I grid) : base(grid, GridStyleAttribute.FontStyle) {}
+		public NFontStyleRenderer(NGrid grid) : base(grid, GridStyleAttribute.FontStyle) {}
 	}
 
 	/// <summary>Font sizes of cell ranges.</summary>
-	internal class lI1I1Illl : NStoredStyleRenderer
+	internal class NFontSizeStyleRenderer : NStoredStyleRenderer
 	{
-		public lI1I1Illl(lIlI1II1I grid) : base(grid, GridStyleAttribute.FontSize) {}
+		public NFontSizeStyleRenderer(NGrid grid) : base(grid, GridStyleAttribute.FontSize) {}
 	}
 
 	/// <summary>Font names of cell ranges.</summary>
-	internal class lI1I1IlI : NStoredStyleRenderer
+	internal class NFontNameStyleRenderer : NStoredStyleRenderer
 	{
-		public lI1I1IlI(lIlI1II1I grid) : base(grid, GridStyleAttribute.FontName) {}
+		public NFontNameStyleRenderer(NGrid grid) : base(grid, GridStyleAttribute.FontName) {}
 	}
 
 	/// <summary>Alignment of cell ranges.</summary>
-	internal class lIllll1ll : NStoredStyleRenderer
+	internal class NCellAlignmentStyleRenderer : NStoredStyleRenderer
 	{
-		public lIllll1ll(lIlI1II1I grid) : base(grid, GridStyleAttribute.CellAlignment) {}
+		public NCellAlignmentStyleRenderer(NGrid grid) : base(grid, GridStyleAttribute.CellAlignment) {}
 	}
 
 	/// <summary>Cell controls kept beside the control registry, which draws the cells.</summary>
-	internal class lIlIlI11 : NStoredStyleRenderer
+	internal class NCellControlStyleRenderer : NStoredStyleRenderer
 	{
-		public lIlIlI11(lIlI1II1I grid) : base(grid, GridStyleAttribute.CellControl) {}
+		public NCellControlStyleRenderer(NGrid grid) : base(grid, GridStyleAttribute.CellControl) {}
 	}
 }

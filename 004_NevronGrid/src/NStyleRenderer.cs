@@ -40,17 +40,17 @@ namespace Nevron.Grid
 		protected ArrayList m_ProcessedRangeToStyle;
 
 		// The owner grid
-		protected lIlI1II1I m_Grid;
+		protected NGrid m_Grid;
 		#endregion
 
 		#region Abstraction
 
-		public abstract void Draw(l1lII1lll device);
+		public abstract void Draw(NGraphicsDevice device);
 
 		#endregion
 
 		#region Constructors
-		public NStyleRenderer(lIlI1II1I grid)
+		public NStyleRenderer(NGrid grid)
 		{
 			m_RangeToStyle = new ArrayList();
 			m_ProcessedRangeToStyle = new ArrayList();

@@ -8,7 +8,7 @@ namespace Nevron.Grid
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	internal class NVerticalBorderStyleRenderer : NStyleRenderer
 	{
-		public NVerticalBorderStyleRenderer(lIlI1II1I grid)
+		public NVerticalBorderStyleRenderer(NGrid grid)
 			: base(grid)
 		{
 			base.m_GridStyleAttribute = GridStyleAttribute.VerticalBorderStyle;
@@ -17,7 +17,7 @@ namespace Nevron.Grid
 			base.m_RangeToStyle.Add(new NRangeStyleEntry(key, new NStrokeStyle(1, Color.Gray), false));
 		}
 
-		public override void Draw(Nevron.Graphics2D.l1lII1lll device)
+		public override void Draw(Nevron.Graphics2D.NGraphicsDevice device)
 		{
 			device.ActivateFillStyle(null);
 			for (int i = 0; i < base.m_ProcessedRangeToStyle.Count; i++)

@@ -24,7 +24,7 @@ class Program
 			for (int col = 0; col < 3; col++)
 				data.SetValueAt(row, col, values[row, col]);
 
-		lIlI1II1I grid = new lIlI1II1I();
+		NGrid grid = new NGrid();
 		grid.Data = data;
 		grid.SetDefaultAutoSizeColumns(true);
 		// Ranges are (column, row, width, height).
@@ -42,7 +42,7 @@ class Program
 		using (Bitmap scratch = new Bitmap(1, 1))
 		using (Graphics graphics = Graphics.FromImage(scratch))
 		{
-			size = grid.Measure(new l1lII1lll(graphics));
+			size = grid.Measure(new NGraphicsDevice(graphics));
 		}
 		grid.SetBounds(new Rectangle(10, 10, size.Width, size.Height), 1, 1);
 		using (Bitmap bitmap = new Bitmap(size.Width + 21, size.Height + 21))
@@ -50,7 +50,7 @@ class Program
 			using (Graphics graphics = Graphics.FromImage(bitmap))
 			{
 				graphics.Clear(Color.White);
-				grid.Render(new l1lII1lll(graphics));
+				grid.Render(new NGraphicsDevice(graphics));
 			}
 			bitmap.Save(path, ImageFormat.Png);
 		}

@@ -11,7 +11,7 @@ namespace Nevron.Graphics2D
 	/// <summary>
 	/// A drawing device that is handed a Graphics for each drawing pass.
 	/// </summary>
-	public class GraphicsDeviceGDI : l1lII1lll, IDisposable
+	public class GraphicsDeviceGDI : NGraphicsDevice, IDisposable
 	{
 		public GraphicsDeviceGDI() : base(96f)
 		{
@@ -155,7 +155,7 @@ namespace Nevron.Graphics2D
 			if (!shadowOnly)
 			{
 				using (GraphicsPath path = CreatePath(backplaneStyle, rect))
-				using (Brush brush = l1lII1lll.CreateBrush(backplaneStyle.FillStyle, rect))
+				using (Brush brush = NGraphicsDevice.CreateBrush(backplaneStyle.FillStyle, rect))
 				using (Pen pen = backplaneStyle.StrokeStyle.CreatePen(m_Device.m_LengthConverter))
 				{
 					if (brush != null)

@@ -7,7 +7,7 @@ namespace Nevron.Graphics2D.Shapes
 {
 	public class NRectShape
 	{
-		internal NRectShape(l1lII1lll device)
+		internal NRectShape(NGraphicsDevice device)
 		{
 			m_Device = device;
 		}
@@ -18,7 +18,7 @@ namespace Nevron.Graphics2D.Shapes
 		public void Render()
 		{
 			NBrush activeBrush = m_Device.m_ActiveBrush;
-			using (Brush brush = l1lII1lll.CreateBrush(activeBrush.m_FillStyle, activeBrush.m_bUseCalibrationRectangle ? activeBrush.m_rcCalibrationRectangle : m_Rect))
+			using (Brush brush = NGraphicsDevice.CreateBrush(activeBrush.m_FillStyle, activeBrush.m_bUseCalibrationRectangle ? activeBrush.m_rcCalibrationRectangle : m_Rect))
 			using (Pen pen = m_Device.CreatePen())
 			{
 				if (brush != null)
@@ -45,12 +45,12 @@ namespace Nevron.Graphics2D.Shapes
 		}
 
 		public RectangleF m_Rect;
-		readonly l1lII1lll m_Device;
+		readonly NGraphicsDevice m_Device;
 	}
 
 	public class NLineShape
 	{
-		internal NLineShape(l1lII1lll device)
+		internal NLineShape(NGraphicsDevice device)
 		{
 			m_Device = device;
 		}
@@ -69,6 +69,6 @@ namespace Nevron.Graphics2D.Shapes
 			}
 		}
 
-		readonly l1lII1lll m_Device;
+		readonly NGraphicsDevice m_Device;
 	}
 }

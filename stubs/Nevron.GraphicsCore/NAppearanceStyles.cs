@@ -160,7 +160,7 @@ namespace Nevron.GraphicsCore
 
 		public object Clone()
 		{
-			return lIIl1llI1.DeepClone(this);
+			return NCloneHelper.DeepClone(this);
 		}
 
 		NColorValue m_Ambient;

@@ -27,17 +27,17 @@ namespace Nevron.GraphicsCore
 
 		public virtual object Clone()
 		{
-			return lIIl1llI1.DeepClone(this);
+			return NCloneHelper.DeepClone(this);
 		}
 
 		public virtual void UpdateReferences(INReferenceProvider provider)
 		{
-			lIIl1llI1.UpdateReferences(this, provider);
+			NCloneHelper.UpdateReferences(this, provider);
 		}
 
 		public virtual void CreateNonSerializedObjects()
 		{
-			lIIl1llI1.CreateNonSerializedObjects(this);
+			NCloneHelper.CreateNonSerializedObjects(this);
 		}
 
 		public virtual INReferenceProvider GetReferenceProvider()

@@ -1,5 +1,5 @@
 // Stands in for the length types of the outside Nevron.GraphicsCore library: NGraphicsUnit, NLength,
-// the length converter NLengthConverter (part 004 names it lIll1l1I) and the device base lIlI1llll.
+// the length converter NLengthConverter and the device base NDevice.
 using System;
 using System.Drawing;
 
@@ -92,18 +92,11 @@ namespace Nevron.GraphicsCore
 		SizeF m_ControlSize;
 	}
 
-	public class lIll1l1I : NLengthConverter
-	{
-		public lIll1l1I(float dpi) : base(new NResolution(dpi, dpi))
-		{
-		}
-	}
-
 	/// <summary>
 	/// Base of the drawing devices.
 	/// </summary>
-	public abstract class lIlI1llll
+	public abstract class NDevice
 	{
-		public lIll1l1I m_LengthConverter;
+		public NLengthConverter m_LengthConverter;
 	}
 }

@@ -336,7 +336,7 @@ namespace Nevron.GraphicsCore
 		public override void UpdateReferences(INReferenceProvider provider)
 		{
 			m_Provider = provider;
-			lIIl1llI1.UpdateReferences(this, provider);
+			NCloneHelper.UpdateReferences(this, provider);
 		}
 
 		public override INReferenceProvider GetReferenceProvider()

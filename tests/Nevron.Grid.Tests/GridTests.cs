@@ -15,12 +15,12 @@ namespace Nevron.Grid.Tests
 			public readonly List<string> Drawn = new List<string>();
 			public readonly List<string> Mapped = new List<string>();
 
-			public override SizeF Measure(l1lII1lll device, object obj)
+			public override SizeF Measure(NGraphicsDevice device, object obj)
 			{
 				return (SizeF)obj;
 			}
 
-			public override void Draw(l1lII1lll device, RectangleF rcBounds, object obj)
+			public override void Draw(NGraphicsDevice device, RectangleF rcBounds, object obj)
 			{
 				Drawn.Add(obj + " " + rcBounds);
 			}
@@ -40,10 +40,10 @@ namespace Nevron.Grid.Tests
 			public void PopTransform() { Calls.Add("pop"); }
 		}
 
-		static lIlI1II1I Grid(int rows, int cols)
+		static NGrid Grid(int rows, int cols)
 		{
 			NGridData2 data = new NGridData2(rows, cols);
-			lIlI1II1I grid = new lIlI1II1I();
+			NGrid grid = new NGrid();
 			grid.Data = data;
 			return grid;
 		}
@@ -55,7 +55,7 @@ namespace Nevron.Grid.Tests
 			return style;
 		}
 
-		static BoxControl UseBoxes(lIlI1II1I grid)
+		static BoxControl UseBoxes(NGrid grid)
 		{
 			BoxControl control = new BoxControl();
 			grid.SetRangeStyle(new NRange(new Rectangle(0, 0, grid.m_nCols, grid.m_nRows)), Style(GridStyleAttribute.Control, control));
@@ -63,7 +63,7 @@ namespace Nevron.Grid.Tests
 		}
 
 		// Renders the grid at (10, 10) with unit scale onto a white bitmap.
-		static Bitmap Render(lIlI1II1I grid)
+		static Bitmap Render(NGrid grid)
 		{
 			Size size = grid.MeasureCached(new Rectangle(0, 0, grid.m_nCols, grid.m_nRows));
 			Bitmap bitmap = new Bitmap(size.Width + 20, size.Height + 20);
@@ -71,17 +71,17 @@ namespace Nevron.Grid.Tests
 			{
 				graphics.Clear(Color.White);
 				grid.SetBounds(new Rectangle(10, 10, size.Width, size.Height), 1, 1);
-				grid.Render(new l1lII1lll(graphics));
+				grid.Render(new NGraphicsDevice(graphics));
 			}
 			return bitmap;
 		}
 
-		static Size Measure(lIlI1II1I grid)
+		static Size Measure(NGrid grid)
 		{
 			using (Bitmap bitmap = new Bitmap(1, 1))
 			using (Graphics graphics = Graphics.FromImage(bitmap))
 			{
-				return grid.Measure(new l1lII1lll(graphics));
+				return grid.Measure(new NGraphicsDevice(graphics));
 			}
 		}
 
@@ -102,7 +102,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void NewestRangeStyleWins()
 		{
-			lIlI1II1I grid = Grid(4, 4);
+			NGrid grid = Grid(4, 4);
 			NColorFillStyle red = new NColorFillStyle(Color.Red);
 			NColorFillStyle blue = new NColorFillStyle(Color.Blue);
 			grid.SetRangeStyle(new NRange(new Rectangle(0, 0, 3, 3)), Style(GridStyleAttribute.BackgroundFillStyle, red));
@@ -119,7 +119,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void TransparentFillLetsOlderRangeShowThrough()
 		{
-			lIlI1II1I grid = Grid(2, 2);
+			NGrid grid = Grid(2, 2);
 			grid.SetRangeStyle(new NRange(new Rectangle(0, 0, 2, 2)), Style(GridStyleAttribute.BackgroundFillStyle, new NColorFillStyle(Color.Red)));
 			grid.SetRangeStyle(new NRange(new Rectangle(0, 0, 1, 1)), Style(GridStyleAttribute.BackgroundFillStyle, new NColorFillStyle(Color.Transparent)));
 
@@ -132,7 +132,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void MergedCellIsDrawnOnceAcrossItsRange()
 		{
-			lIlI1II1I grid = Grid(2, 3);
+			NGrid grid = Grid(2, 3);
 			BoxControl control = UseBoxes(grid);
 			grid.m_Data.SetValueAt(0, 0, new SizeF(1, 1));
 			grid.m_Data.SetValueAt(0, 1, new SizeF(2, 2));
@@ -149,7 +149,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void MeasureAutoSizesAndWidensTheLastColumnOfAMergedRange()
 		{
-			lIlI1II1I grid = Grid(3, 2);
+			NGrid grid = Grid(3, 2);
 			UseBoxes(grid);
 			grid.SetDefaultAutoSizeColumns(true);
 			grid.SetDefaultAutoSizeRows(true);
@@ -172,7 +172,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void MeasureClipsAMergedRangeThatRunsPastTheLastColumn()
 		{
-			lIlI1II1I grid = Grid(1, 2);
+			NGrid grid = Grid(1, 2);
 			UseBoxes(grid);
 			grid.SetDefaultAutoSizeColumns(true);
 			grid.m_Data.SetValueAt(0, 1, new SizeF(50, 4));
@@ -186,7 +186,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void RenderDrawsFillsGridLinesAndBorders()
 		{
-			lIlI1II1I grid = Grid(2, 3);
+			NGrid grid = Grid(2, 3);
 			grid.SetRangeStyle(new NRange(new Rectangle(1, 1, 2, 1)), Style(GridStyleAttribute.BackgroundFillStyle, new NColorFillStyle(Color.Red)));
 			grid.MergeCells(new NRange(new Rectangle(0, 0, 2, 1)));
 
@@ -205,7 +205,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void ClearedStylesRenderNothingAroundMergedCells()
 		{
-			lIlI1II1I grid = Grid(2, 2);
+			NGrid grid = Grid(2, 2);
 			grid.MergeCells(new NRange(new Rectangle(0, 0, 2, 1)));
 			grid.ClearStyles();
 
@@ -218,7 +218,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void HitTestFindsTheCellUnderAPoint()
 		{
-			lIlI1II1I grid = Grid(3, 3);
+			NGrid grid = Grid(3, 3);
 			grid.Columns.SetValueAt(0, 40);
 			grid.SetBounds(new Rectangle(10, 10, 80, 60), 1, 1);
 			Point cell = new Point(-1, -1);
@@ -233,7 +233,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void ImageMapListsDrawnCellsAndPushesTheScaleTransform()
 		{
-			lIlI1II1I grid = Grid(2, 2);
+			NGrid grid = Grid(2, 2);
 			BoxControl control = UseBoxes(grid);
 			grid.m_Data.SetValueAt(0, 0, new SizeF(1, 1));
 			grid.m_Data.SetValueAt(1, 1, new SizeF(2, 2));
@@ -250,10 +250,10 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void CloneIsIndependentAndKeepsItsStyles()
 		{
-			lIlI1II1I grid = Grid(2, 2);
+			NGrid grid = Grid(2, 2);
 			grid.SetRangeStyle(new NRange(new Rectangle(0, 0, 1, 1)), Style(GridStyleAttribute.BackgroundFillStyle, new NColorFillStyle(Color.Red)));
 			grid.MergeCells(new NRange(new Rectangle(0, 1, 2, 1)));
-			lIlI1II1I clone = (lIlI1II1I)grid.Clone();
+			NGrid clone = (NGrid)grid.Clone();
 			grid.ClearMergeCells();
 			grid.Columns.SetValueAt(0, 50);
 
@@ -269,7 +269,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void MergedRangesGiveMasterCoveredAndSingleCells()
 		{
-			lIlI1II1I grid = Grid(4, 4);
+			NGrid grid = Grid(4, 4);
 			grid.MergeCells(new NRange(new Rectangle(1, 1, 2, 2)));
 			grid.MergeCells(new NRange(new Rectangle(2, 2, 2, 2)));
 
@@ -283,7 +283,7 @@ namespace Nevron.Grid.Tests
 		[Fact]
 		public void SizeTableOffsetsSumScaledSizes()
 		{
-			l1II1lI1l sizes = new l1II1lI1l(20, false);
+			NRowColumnSizes sizes = new NRowColumnSizes(20, false);
 			sizes.SetValueAt(1, 30);
 			sizes.m_fScale = 1.5f;
 

@@ -9,7 +9,7 @@ namespace Nevron.Grid
 	/// holds a cell decides its type.
 	/// </summary>
 	[Serializable]
-	internal class l111IIll1 : ArrayList
+	internal class NMergedCellsCollection : ArrayList
 	{
 		public void AddMergeCell(NRange range)
 		{

@@ -1,4 +1,4 @@
-// Stands in for the drawing device of the outside Nevron.Graphics2D library (l1lII1lll, its active
+// Stands in for the drawing device of the outside Nevron.Graphics2D library (NGraphicsDevice, its active
 // brush and its text renderer): it draws through System.Drawing onto a Graphics.
 using System.Drawing;
 using System.Drawing.Drawing2D;
@@ -10,9 +10,9 @@ namespace Nevron.Graphics2D
 	/// <summary>
 	/// Draws shapes and text with the active fill and stroke styles onto a Graphics.
 	/// </summary>
-	public class l1lII1lll : lIlI1llll
+	public class NGraphicsDevice : NDevice
 	{
-		public l1lII1lll(Graphics graphics) : this(graphics.DpiY)
+		public NGraphicsDevice(Graphics graphics) : this(graphics.DpiY)
 		{
 			m_Graphics = graphics;
 		}
@@ -20,9 +20,9 @@ namespace Nevron.Graphics2D
 		/// <summary>
 		/// A device that is given its Graphics later.
 		/// </summary>
-		protected l1lII1lll(float dpi)
+		protected NGraphicsDevice(float dpi)
 		{
-			m_LengthConverter = new lIll1l1I(dpi);
+			m_LengthConverter = new NLengthConverter(new NResolution(dpi, dpi));
 			m_ActiveBrush = new NBrush();
 			m_Rectangle = new NRectShape(this);
 			m_Line = new NLineShape(this);
@@ -126,7 +126,7 @@ namespace Nevron.Graphics2D
 
 	public class NTextStyleRenderer
 	{
-		internal NTextStyleRenderer(l1lII1lll device)
+		internal NTextStyleRenderer(NGraphicsDevice device)
 		{
 			m_Device = device;
 		}
@@ -146,7 +146,7 @@ namespace Nevron.Graphics2D
 		{
 			Graphics graphics = m_Device.m_Graphics;
 			using (Font font = CreateFont(textStyle))
-			using (Brush brush = l1lII1lll.CreateBrush(textStyle.m_FillStyle))
+			using (Brush brush = NGraphicsDevice.CreateBrush(textStyle.m_FillStyle))
 			using (StringFormat format = new StringFormat())
 			{
 				if (brush == null)
@@ -186,6 +186,6 @@ namespace Nevron.Graphics2D
 			return new Font(fontStyle.Name, m_Device.m_LengthConverter.ConvertNLengthToLength(ref emSize), fontStyle.Style, GraphicsUnit.Pixel);
 		}
 
-		readonly l1lII1lll m_Device;
+		readonly NGraphicsDevice m_Device;
 	}
 }

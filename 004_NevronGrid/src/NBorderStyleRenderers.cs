@@ -11,9 +11,9 @@ namespace Nevron.Grid
 	/// SetRangeStyle, so each takes the styles of its own attribute.
 	/// </summary>
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	internal class l1III1I1I
+	internal class NBorderStyleRenderers
 	{
-		public l1III1I1I(lIlI1II1I grid)
+		public NBorderStyleRenderers(NGrid grid)
 		{
 			m_Renderers = new NStyleRenderer[]
 			{
@@ -45,7 +45,7 @@ namespace Nevron.Grid
 			}
 		}
 
-		public void Draw(l1lII1lll device)
+		public void Draw(NGraphicsDevice device)
 		{
 			foreach (NStyleRenderer renderer in m_Renderers)
 			{

@@ -1,5 +1,5 @@
-// Stands in for the object-copy helper of the outside Nevron.Utility library (lIIl1llI1 and its
-// field-selection flags lI11lI11I): a field-by-field deep copy and walks over reference holders.
+// Stands in for the object-copy helper of the outside Nevron.Utility library (NCloneHelper and its
+// field-selection flags NCloneFields): a field-by-field deep copy and walks over reference holders.
 using System;
 using System.Collections.Generic;
 using System.Reflection;
@@ -11,17 +11,17 @@ namespace Nevron.Utility
 	/// <summary>
 	/// Which fields of an object a copy takes.
 	/// </summary>
-	public enum lI11lI11I
+	public enum NCloneFields
 	{
 		All,
 		AllButNonSerialized
 	}
 
-	public static class lIIl1llI1
+	public static class NCloneHelper
 	{
 		public static object DeepClone(object obj)
 		{
-			return DeepClone(obj, lI11lI11I.AllButNonSerialized, lI11lI11I.AllButNonSerialized);
+			return DeepClone(obj, NCloneFields.AllButNonSerialized, NCloneFields.AllButNonSerialized);
 		}
 
 		/// <summary>
@@ -29,7 +29,7 @@ namespace Nevron.Utility
 		/// fields taken from obj itself, nestedFields those of every object below it; a field left
 		/// out keeps its default value. Fields marked NReferenceField are shared, not copied.
 		/// </summary>
-		public static object DeepClone(object obj, lI11lI11I rootFields, lI11lI11I nestedFields)
+		public static object DeepClone(object obj, NCloneFields rootFields, NCloneFields nestedFields)
 		{
 			return new Copier(nestedFields).Copy(obj, rootFields);
 		}
@@ -78,13 +78,13 @@ namespace Nevron.Utility
 
 		sealed class Copier : IEqualityComparer<object>
 		{
-			public Copier(lI11lI11I nestedFields)
+			public Copier(NCloneFields nestedFields)
 			{
 				m_NestedFields = nestedFields;
 				m_Copies = new Dictionary<object, object>(this);
 			}
 
-			public object Copy(object obj, lI11lI11I fields)
+			public object Copy(object obj, NCloneFields fields)
 			{
 				// Immutable values and wrappers of outside resources (GDI objects, controls) are shared.
 				if (obj == null || obj is string || obj is MemberInfo || obj is Delegate || obj is MarshalByRefObject)
@@ -122,7 +122,7 @@ namespace Nevron.Utility
 				m_Copies[obj] = copy;
 				foreach (FieldInfo field in Fields(type))
 				{
-					if (field.IsNotSerialized && fields == lI11lI11I.AllButNonSerialized)
+					if (field.IsNotSerialized && fields == NCloneFields.AllButNonSerialized)
 					{
 						continue;
 					}
@@ -142,7 +142,7 @@ namespace Nevron.Utility
 				return RuntimeHelpers.GetHashCode(obj);
 			}
 
-			readonly lI11lI11I m_NestedFields;
+			readonly NCloneFields m_NestedFields;
 			readonly Dictionary<object, object> m_Copies;
 		}
 	}

@@ -14,7 +14,7 @@ namespace Nevron.Grid
 	[Serializable]
 	[ClassInterface(ClassInterfaceType.AutoDual)]
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public class lIlI1II1I : INReferenceHolder, ICloneable, INHtmlMapElement
+	public class NGrid : INReferenceHolder, ICloneable, INHtmlMapElement
 	{
 		#region Configuration Properties
 
@@ -27,7 +27,7 @@ namespace Nevron.Grid
 
 		#region Constructors
 
-		public lIlI1II1I()
+		public NGrid()
 		{
 			Reset();
 		}
@@ -81,14 +81,14 @@ namespace Nevron.Grid
 			}
 		}
 
-		public l1II1lI1l Columns
+		public NRowColumnSizes Columns
 		{
 			get
 			{
 				return m_ColWidths;
 			}
 		}
-		public l1II1lI1l Rows
+		public NRowColumnSizes Rows
 		{
 			get
 			{
@@ -175,7 +175,7 @@ namespace Nevron.Grid
 
 			return totalHeight;
 		}
-		public void MeasureColumns(l1lII1lll device, int startColumn, int endColumn)
+		public void MeasureColumns(NGraphicsDevice device, int startColumn, int endColumn)
 		{
 			int row;
 
@@ -220,7 +220,7 @@ namespace Nevron.Grid
 			}
 			m_RangeToStyleRegistry.FireAfterMeasureGrid(device);
 		}
-		public void MeasureRows(l1lII1lll device, int startRow, int endRow)
+		public void MeasureRows(NGraphicsDevice device, int startRow, int endRow)
 		{
 			int col;
 
@@ -257,9 +257,9 @@ namespace Nevron.Grid
 			}
 			m_RangeToStyleRegistry.FireAfterMeasureGrid(device);
 		}
-		public void MeasureMergeCells(l1lII1lll device, ArrayList arrMergeCellRanges)
+		public void MeasureMergeCells(NGraphicsDevice device, ArrayList arrMergeCellRanges)
 		{
-			object converter = ((lIlI1llll)device).m_LengthConverter;
+			object converter = ((NDevice)device).m_LengthConverter;
 
             INCellControl cellControl;
             object cellValue;
@@ -307,7 +307,7 @@ namespace Nevron.Grid
 		/// Sizes are measured unscaled because both scales are set to 1.0 first. The size returned
 		/// covers only the requested region, even when merged ranges widened the measured one.
 		/// </summary>
-		public Size Measure(l1lII1lll device, Rectangle region)
+		public Size Measure(NGraphicsDevice device, Rectangle region)
 		{
 			Rectangle originalRegion = region;
 
@@ -360,7 +360,7 @@ namespace Nevron.Grid
 
 			return new Size(width, height); 
 		}
-		public Size Measure(l1lII1lll device)
+		public Size Measure(NGraphicsDevice device)
 		{
 			return Measure(device, new Rectangle(0, 0, m_nCols, m_nRows));
 		}
@@ -476,7 +476,7 @@ namespace Nevron.Grid
 		/// below can run, since both test the scale but opposite values of m_bScaleGridLines. If
 		/// both scales are 1.0, no transform is pushed.
 		/// </summary>
-		public void Render(l1lII1lll device, Rectangle region)
+		public void Render(NGraphicsDevice device, Rectangle region)
 		{
 			// Validate the bounds
 			if(m_Bounds.Width == 0 || m_Bounds.Height == 0)
@@ -537,7 +537,7 @@ namespace Nevron.Grid
 			m_RowHeights.m_fScale = fRealScaleY;
 			m_ColWidths.m_fScale = fRealScaleX;
 		}
-		public void Render(l1lII1lll device)
+		public void Render(NGraphicsDevice device)
 		{
 			Render(device, new Rectangle(0, 0, m_nCols, m_nRows));
 		}
@@ -568,9 +568,9 @@ namespace Nevron.Grid
 		public void Reset()
 		{
 			m_MergeCellsMeasureMode = MergeCellsAutoSize.ExpandLastCellInRange;
-			m_MergedCellsCollection = new l111IIll1();
-			m_ColWidths = new l1II1lI1l(DefaultColWidth, DefaultAutoSizeColumns);
-			m_RowHeights = new l1II1lI1l(DefaultRowHeight, DefaultAutoSizeRows);
+			m_MergedCellsCollection = new NMergedCellsCollection();
+			m_ColWidths = new NRowColumnSizes(DefaultColWidth, DefaultAutoSizeColumns);
+			m_RowHeights = new NRowColumnSizes(DefaultRowHeight, DefaultAutoSizeRows);
 
 			m_bScaleGridLines = false;
 
@@ -588,7 +588,7 @@ namespace Nevron.Grid
 		#region ICloneable Members
 		public object Clone()
 		{
-			lIlI1II1I result = (lIlI1II1I)lIIl1llI1.DeepClone(this, lI11lI11I.All, lI11lI11I.AllButNonSerialized);
+			NGrid result = (NGrid)NCloneHelper.DeepClone(this, NCloneFields.All, NCloneFields.AllButNonSerialized);
 			return result;
 		}
 		#endregion
@@ -599,7 +599,7 @@ namespace Nevron.Grid
 		public virtual void UpdateReferences(INReferenceProvider provider)
 		{
 			m_Provider = provider;
-			lIIl1llI1.UpdateReferences(this, provider);
+			NCloneHelper.UpdateReferences(this, provider);
 		}
 		
 		[EditorBrowsable(EditorBrowsableState.Never)]
@@ -607,7 +607,7 @@ namespace Nevron.Grid
 		{
 			CreateRangeToStyleCollections();
 
-			lIIl1llI1.CreateNonSerializedObjects(this);
+			NCloneHelper.CreateNonSerializedObjects(this);
 		}
 		
 		[EditorBrowsable(EditorBrowsableState.Never)]
@@ -706,7 +706,7 @@ namespace Nevron.Grid
 
             if (m_FontStyles == null)
             {
-                m_FontStyles = new lI1llI1II(this);
+                m_FontStyles = new NFontStyleRenderer(this);
             }
             else
             {
@@ -715,7 +715,7 @@ namespace Nevron.Grid
 
             if (m_FontSizes == null)
             {
-                m_FontSizes = new lI1I1Illl(this);
+                m_FontSizes = new NFontSizeStyleRenderer(this);
             }
             else
             {
@@ -724,7 +724,7 @@ namespace Nevron.Grid
 
             if (m_FontNames == null)
             {
-                m_FontNames = new Nevron.Grid.lI1I1IlI(this);
+                m_FontNames = new Nevron.Grid.NFontNameStyleRenderer(this);
             }
             else
             {
@@ -733,7 +733,7 @@ namespace Nevron.Grid
 
             if (m_CellAlignment == null)
             {
-                m_CellAlignment = new lIllll1ll(this);
+                m_CellAlignment = new NCellAlignmentStyleRenderer(this);
             }
             else
             {
@@ -742,7 +742,7 @@ namespace Nevron.Grid
 
             if (m_BorderStyles == null)
             {
-                m_BorderStyles = new l1III1I1I(this);
+                m_BorderStyles = new NBorderStyleRenderers(this);
             }
             else
             {
@@ -751,7 +751,7 @@ namespace Nevron.Grid
 
             if (m_CellControls == null)
             {
-                m_CellControls = new lIlIlI11(this);
+                m_CellControls = new NCellControlStyleRenderer(this);
             }
             else
             {
@@ -828,7 +828,7 @@ namespace Nevron.Grid
 		/// Each collection is rebuilt for the region right before it draws. The border and
 		/// cell-control passes come after the fill and font passes, so they are drawn over them.
 		/// </summary>
-		internal void RenderStyleRanges(l1lII1lll device, ref Rectangle region)
+		internal void RenderStyleRanges(NGraphicsDevice device, ref Rectangle region)
 		{
 			m_CellColors.Rebuild(ref region);
 			m_CellColors.Draw(device);
@@ -858,26 +858,26 @@ namespace Nevron.Grid
 		internal int m_nRows;
 		internal int m_nCols;
 		internal BoundsMode m_BoundsMode;
-		internal l111IIll1 m_MergedCellsCollection;
+		internal NMergedCellsCollection m_MergedCellsCollection;
 		internal MergeCellsAutoSize m_MergeCellsMeasureMode;
-		internal l1II1lI1l m_ColWidths;
-		internal l1II1lI1l m_RowHeights;
+		internal NRowColumnSizes m_ColWidths;
+		internal NRowColumnSizes m_RowHeights;
 		internal bool m_bScaleGridLines;
 
 		[NonSerialized]
 		internal NBackgroundStyleRenderer m_CellColors;
 		[NonSerialized]
-		internal lI1llI1II m_FontStyles;
+		internal NFontStyleRenderer m_FontStyles;
 		[NonSerialized]
-		internal lI1I1Illl m_FontSizes;
+		internal NFontSizeStyleRenderer m_FontSizes;
 		[NonSerialized]
-		internal lI1I1IlI m_FontNames;
+		internal NFontNameStyleRenderer m_FontNames;
 		[NonSerialized]
-		internal lIllll1ll m_CellAlignment;
+		internal NCellAlignmentStyleRenderer m_CellAlignment;
 		[NonSerialized]
-		internal l1III1I1I m_BorderStyles;
+		internal NBorderStyleRenderers m_BorderStyles;
 		[NonSerialized]
-		internal lIlIlI11 m_CellControls;
+		internal NCellControlStyleRenderer m_CellControls;
 		[NonSerialized]
 		internal NControlStyleRenderer m_RangeToStyleRegistry;
 		[NonSerialized]

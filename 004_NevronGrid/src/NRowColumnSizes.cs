@@ -10,9 +10,9 @@ namespace Nevron.Grid
 	/// </summary>
 	[Serializable]
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public class l1II1lI1l
+	public class NRowColumnSizes
 	{
-		public l1II1lI1l(int defaultSize, bool defaultAutoSize)
+		public NRowColumnSizes(int defaultSize, bool defaultAutoSize)
 		{
 			m_nDefaultSize = defaultSize;
 			m_bDefaultAutoSize = defaultAutoSize;
