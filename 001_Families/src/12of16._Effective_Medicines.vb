@@ -61,10 +61,11 @@ Partial Public Class RemedyForm
         ' A 10 by 10 box in the top-right corner. On a 200-pixel-wide panel it spans x 189 to 199.
         Dim closeBox As New RectangleF(sender.Width - 11, 0, 10, 10)
         graphicsTarget.FillRectangle(redBrush, closeBox)
+        redBrush.Dispose()
 
         ' Two white diagonals draw the cross inside the box.
-        e.Graphics.DrawLine(New Pen(Color.White), sender.Width - 9, 2, sender.Width - 2, 8)
-        e.Graphics.DrawLine(New Pen(Color.White), sender.Width - 9, 8, sender.Width - 2, 2)
+        e.Graphics.DrawLine(Pens.White, sender.Width - 9, 2, sender.Width - 2, 8)
+        e.Graphics.DrawLine(Pens.White, sender.Width - 9, 8, sender.Width - 2, 2)
     End Sub
 
     Private Sub HandleMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel2.MouseUp, Panel3.MouseUp
