@@ -253,6 +253,8 @@ Public Class ChartMenuForm
         Catch ex
 
         End Try
+        oFont.Dispose()
+        s.Dispose()
 
     End Sub
 
@@ -272,13 +274,13 @@ Public Class ChartMenuForm
                 Case "animal"
                     strTitle = "Animal"
                     ar = arAnimals
-                Case "plant"
+                Case "plant", "plants"
                     strTitle = "Plants"
                     ar = arPlants
                 Case "environment"
                     strTitle = "Environment"
                     ar = arMinerals
-                Case "genealogy"
+                Case "genealogy", "gend"
                     strTitle = "Genealogy"
                     ar = arGenealogy
             End Select
@@ -289,6 +291,7 @@ Public Class ChartMenuForm
             f.ShowDialog()
 
         Catch ex
+            MessageBox.Show(ex.Message)
 
         End Try
     End Sub
@@ -329,6 +332,7 @@ Public Class ChartMenuForm
         f._selectedCode = f._groups(ht.PointIndex).Label
         f._groupIndex = ht.PointIndex ' just in case
         f.ShowDialog()
+        f.Dispose()
 
         ' Once the dialog closes, the axes are rescaled and the chart is repainted so it reflects
         ' the current point values.
@@ -348,14 +352,16 @@ Public Class ChartMenuForm
         chart.Controls.Add(btn)
         ' The width is the caption's measured width plus 40 px, and the height is fixed at 32. For
         ' example, a caption 60 px wide gives a 100 px button.
-        btn.SetBounds(0, 0, CInt(btn.CreateGraphics().MeasureString(strCaption, _
-            btn.Font).Width + 40), 32)
+        btn.Font = New Font("Arial Rounded MT Bold", 10)
+        Using g As Graphics = btn.CreateGraphics()
+            btn.SetBounds(0, 0, CInt(g.MeasureString(strCaption, _
+                btn.Font).Width + 40), 32)
+        End Using
 
         ' With no anchor the button does not stay in a corner as the chart resizes. Panel_Resize
         ' puts it back at the top-left.
         btn.Anchor = AnchorStyles.None
 
-        btn.Font = New Font("Arial Rounded MT Bold", 10)
         btn.Text = strCaption
         btn.Tag = strTag
         Select Case strTag
