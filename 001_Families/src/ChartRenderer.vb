@@ -54,15 +54,15 @@ Friend Module ChartRenderer
     ' The chart must sit on a RemedyForm, because F1 is used unchecked when each point is scaled.
     F1 = Chart.FindForm
 
-    Dim AvgWt As Integer
+    Dim AvgWt As Single
     Dim AvgCapt As Single
     Dim AvgRateGain As Single
     Dim AvgDmgAvd As Single
 
     'calculate the sort weighting
     AvgWt = AppState.ARWingCostWt + AppState.ARWingRateGainWt + AppState.ARWingMasteryWt
-    ' AvgWt is an Integer, so the mean is rounded before the zero test. Weights 0.2, 0.3 and 0.1
-    ' average 0.2 and round to 0, which triggers the reset below.
+    ' AvgWt is a Single, so the mean keeps its fraction for the zero test. Weights 0.2, 0.3 and 0.1
+    ' average 0.2, and only a mean of 0 triggers the reset below.
     AvgWt = AvgWt / 3
     ' On reset the AppState weights are overwritten with the reciprocals of the maxima, and the
     ' change persists after this call. A maximum of 0 gives a weight of 0, which avoids dividing
