@@ -60,7 +60,7 @@ Partial Public Class DocumentEditorForm
                     Catch
                         ' If loading in the internal format throws, the same copy is loaded again
                         ' as RTF.
-                        Me.TextControl1.Load(AppState.AppPath + TextLookup.GetString("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), TXTextControl.StreamType.RichTextFormat)
+                        Me.TextControl1.Load(AppState.AppPath + TextLookup.GetString("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), TXTextControl.StreamType.RichTextFormat, tx_settings)
                     End Try
 
                     Me.TextControl1.PageSize = New Drawing.Size(tx_settings.PageSize.Width, tx_settings.PageSize.Height)
@@ -187,23 +187,31 @@ Partial Public Class DocumentEditorForm
 
     Private Sub ComboBoxItem1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxItem1.TextChanged
         Dim z_factor As Integer
-        If Me.ComboBoxItem1.ControlText.IndexOf("%") > -1 Then
-            ' The text before "%" is converted to Integer, so "125%" gives 125. Text without "%"
-            ' is converted whole, so "80" gives 80.
-            z_factor = Me.ComboBoxItem1.ControlText.Substring(0, Me.ComboBoxItem1.ControlText.IndexOf("%"))
-        Else
-            z_factor = Me.ComboBoxItem1.ControlText
-        End If
+        Try
+            If Me.ComboBoxItem1.ControlText.IndexOf("%") > -1 Then
+                ' The text before "%" is converted to Integer, so "125%" gives 125. Text without "%"
+                ' is converted whole, so "80" gives 80.
+                z_factor = Me.ComboBoxItem1.ControlText.Substring(0, Me.ComboBoxItem1.ControlText.IndexOf("%"))
+            Else
+                z_factor = Me.ComboBoxItem1.ControlText
+            End If
+        Catch
+            Exit Sub
+        End Try
         Me.TextControl1.ZoomFactor = z_factor
     End Sub
 
     Private Sub ComboBoxItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxItem1.Click
         Dim z_factor As Integer
-        If Me.ComboBoxItem1.ControlText.IndexOf("%") > -1 Then
-            z_factor = Me.ComboBoxItem1.ControlText.Substring(0, Me.ComboBoxItem1.ControlText.IndexOf("%"))
-        Else
-            z_factor = Me.ComboBoxItem1.ControlText
-        End If
+        Try
+            If Me.ComboBoxItem1.ControlText.IndexOf("%") > -1 Then
+                z_factor = Me.ComboBoxItem1.ControlText.Substring(0, Me.ComboBoxItem1.ControlText.IndexOf("%"))
+            Else
+                z_factor = Me.ComboBoxItem1.ControlText
+            End If
+        Catch
+            Exit Sub
+        End Try
         Me.TextControl1.ZoomFactor = z_factor
     End Sub
 End Class
