@@ -119,7 +119,7 @@ Public Class DocumentManager
                         _textControl.Load(openDialog.FileName, TXTextControl.StreamType.InternalUnicodeFormat, loadSettings)
                 End Select
             End If
-            Me._filePath = loadSettings.LoadedFile
+            If loadSettings.LoadedFile <> TextLookup.a("") Then Me._filePath = loadSettings.LoadedFile
             ' Inside the Try, so the view mode is not changed when the load throws.
             _textControl.ViewMode = CType(3, TXTextControl.ViewMode)
         Catch ex As Exception
