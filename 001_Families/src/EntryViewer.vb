@@ -76,25 +76,30 @@ Public Class EntryViewer
         ' This measuring pass follows the block order used in DefinitionPanel, so the scroll range
         ' fits what is painted.
         Graph = Panel1.CreateGraphics
-        Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Bold)
+        Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 14, Drawing.FontStyle.Bold)
         TextArea.X = 0
         TextArea.Y = 0
         TextArea.Width = CInt(sender.Width - 12)
         TextArea.Height = 20
         Length = CInt(Graph.MeasureString(_currentKey, Font, TextArea.Width).Height)
+        Font.Dispose()
         Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Regular)
         TextArea.X = 10
         TextArea.Width = TextArea.Width - 10
         TextArea.Y = TextArea.Height
         Length = CInt(Length + Graph.MeasureString(Txts(0), Font, TextArea.Width).Height)
+        Font.Dispose()
         Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Bold)
         TextArea.X = 0
         TextArea.Y = TextArea.Y + TextArea.Height
         Length = CInt(Length + Graph.MeasureString(TextLookup.a("ᒴᓒᓗᓐᓍᓘᓖᒉᓠᓘᓛᓍᓜᒉᓊᓗᓍᒉᓎᓡᓙᓛᓎᓜᓜᓒᓘᓗᓜᒉᓏᓘᓞᓗᓍᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎᒣ"), Font, TextArea.Width).Height)
+        Font.Dispose()
         Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Regular)
         TextArea.Y = TextArea.Y + TextArea.Height
         TextArea.X = 10
         Length = CInt(Length + Graph.MeasureString(Txts(1), Font, TextArea.Width).Height)
+        Font.Dispose()
+        Graph.Dispose()
         ' The 20% margin covers rounding and the gaps between lines. For example, blocks of 20,
         ' 40, 20 and 60 give 140, then 168. With a 156 panel the Maximum becomes 12.
         Length = CInt(Length * 1.2)
@@ -128,6 +133,7 @@ Public Class EntryViewer
         ' Each block's wrapped height sets where the next block starts.
         TextArea.Height = CInt(e.Graphics.MeasureString(_currentKey, Font, TextArea.Width).Height)
         e.Graphics.DrawString(_currentKey, Font, Brushes.Black, TextArea)
+        Font.Dispose()
         Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Regular)
         TextArea.X = 10
         ' Indented blocks lose the same 10 pixels in width, so they wrap at the same right edge.
@@ -135,16 +141,19 @@ Public Class EntryViewer
         TextArea.Y = TextArea.Y + TextArea.Height
         TextArea.Height = CInt(e.Graphics.MeasureString(Txts(0), Font, TextArea.Width).Height)
         e.Graphics.DrawString(Txts(0), Font, Brushes.Black, TextArea)
+        Font.Dispose()
         Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Bold)
         TextArea.X = 0
         TextArea.Y = TextArea.Y + TextArea.Height
         TextArea.Height = CInt(e.Graphics.MeasureString(TextLookup.a("ᒴᓒᓗᓐᓍᓘᓖᒉᓠᓘᓛᓍᓜᒉᓊᓗᓍᒉᓎᓡᓙᓛᓎᓜᓜᓒᓘᓗᓜᒉᓏᓘᓞᓗᓍᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎᒣ"), Font, TextArea.Width).Height)
         e.Graphics.DrawString(TextLookup.a("ᒴᓒᓗᓐᓍᓘᓖᒉᓠᓘᓛᓍᓜᒉᓊᓗᓍᒉᓎᓡᓙᓛᓎᓜᓜᓒᓘᓗᓜᒉᓏᓘᓞᓗᓍᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎᒣ"), Font, Brushes.Black, TextArea)
+        Font.Dispose()
         Font = New Drawing.Font(TextLookup.a("ᒽᓊᓑᓘᓖᓊ"), 12, Drawing.FontStyle.Regular)
         TextArea.Y = TextArea.Y + TextArea.Height
         TextArea.X = 10
         TextArea.Height = CInt(e.Graphics.MeasureString(Txts(1), Font, TextArea.Width).Height)
         e.Graphics.DrawString(Txts(1), Font, Brushes.Black, TextArea)
+        Font.Dispose()
     End Sub
     'This is what happens when we click on a definition
     Private Sub DefinitionClick(ByVal sender As Object, ByVal e As System.EventArgs)
