@@ -204,7 +204,7 @@ Partial Public Class Form1
                                     aSRemedy(nIDD).sSize = a(nIDD).Split(":")(16)
                                 End If
 
-                                If aSRemedy(nIDD).sSize.Length > 0 Then
+                                If Not String.IsNullOrEmpty(aSRemedy(nIDD).sSize) Then
                                     Select Case aSRemedy(nIDD).sSize
                                         Case "P", "Polycrest"
                                             aSRemedy(nIDD).nSize = 4
@@ -382,7 +382,7 @@ Partial Public Class Form1
                                             aSRemedy(nIDD).sSize = a(nIDD).Split(":")(16)
                                         End If
 
-                                        If aSRemedy(nIDD).sSize.Length > 0 Then
+                                        If Not String.IsNullOrEmpty(aSRemedy(nIDD).sSize) Then
                                             Select Case aSRemedy(nIDD).sSize
                                                 Case "P", "Polycrest"
                                                     aSRemedy(nIDD).nSize = 4
