@@ -380,10 +380,10 @@ Partial Public Class Form1
                 If MessageBox.Show("Your text has changed.  Do you want to save your changes?", "Case changed", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                     Save_Click(Nothing, New System.EventArgs)
                 End If
-                bEdited = False
 
             End If
             FileHandler1.FileOpen()
+            If FileHandler1.DocumentFileName <> "" Then bEdited = False
             ' Reached only if FileOpen did not throw, so a failed open keeps the current exclude
             ' list.
             aExclude = New ArrayList
@@ -395,8 +395,10 @@ Partial Public Class Form1
 
     Public Sub FileSave()
         Try
-            bEdited = False
+            ' FileSave clears the dirty flag only when it wrote a file.
+            FileHandler1.DocumentDirty = True
             FileHandler1.FileSave()
+            If Not FileHandler1.DocumentDirty Then bEdited = False
             ' The title changes only when a file name is set.
             If FileHandler1.DocumentFileName <> "" Then
                 Me.Text = FileHandler1.DocumentFileName
