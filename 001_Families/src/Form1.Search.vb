@@ -404,13 +404,13 @@ Partial Public Class Form1
                 Case Keys.Up
                     If Me.ListBox2.SelectedIndex > 0 Then
                         Me.ListBox2.SelectedIndex -= 1
-                    Else
+                    ElseIf Me.ListBox2.Items.Count > 0 Then
                         Me.ListBox2.SelectedIndex = 0
                     End If
                 Case Keys.Down
                     If Me.ListBox2.SelectedIndex < Me.ListBox2.Items.Count - 1 Then
                         Me.ListBox2.SelectedIndex += 1
-                    Else
+                    ElseIf Me.ListBox2.Items.Count > 0 Then
                         Me.ListBox2.SelectedIndex = 0
                     End If
                 Case Keys.Home
