@@ -63,7 +63,7 @@ Public Class ItemPickerForm
         ' width gives cells 231 wide.
         cellWidth = sender.width / 4
         cellHeight = sender.height / 12
-        column = e.X \ cellWidth
+        column = Math.Min(e.X \ cellWidth, 3)
         row = e.Y \ cellHeight + VScrollBar1.Value
         ' A tile's key is "column|row", where row counts from the top of the whole list, not the
         ' visible area. GridPanel_Paint and Button1_Click rebuild the same format, so all three
@@ -162,12 +162,14 @@ Public Class ItemPickerForm
         End Select
 
         'look for any keys which are letters or numbers and jump the list to that portion of the list
-        If e.KeyCode.ToString Like "[0-9a-zA-Z]" Then
+        Dim keyText As String = e.KeyCode.ToString
+        If keyText Like "D[0-9]" Then keyText = keyText.Substring(1)
+        If keyText Like "[0-9a-zA-Z]" Then
             ' BinarySearch only works because lineKeys was sorted in Load. It may land on any key
             ' with that first letter, so the loop below walks back to the first one.
-            Dim index As Integer = lineKeys.BinarySearch(e.KeyCode.ToString, New FirstCharComparer)
-            If index > 0 Then
-                While index >= 0 AndAlso lineKeys(index).Substring(0, 1) = e.KeyCode.ToString
+            Dim index As Integer = lineKeys.BinarySearch(keyText, New FirstCharComparer)
+            If index >= 0 Then
+                While index >= 0 AndAlso lineKeys(index).Substring(0, 1) = keyText
                     index -= 1
                 End While
                 index += 1
@@ -231,7 +233,8 @@ Public Class ItemPickerForm
             Dim dialog As New OptionsDialog
             dialog.ShowDialog()
         ElseIf IsNothing(Me.Owner) = False Then
-            Me.Owner.ShowDialog()
+            Me.Owner.Show()
+            Me.Close()
         Else
             Me.Close()
         End If
@@ -366,7 +369,7 @@ Public Class ItemPickerForm
                 ' This undoes the "column|row" key with four tiles per row; for example "2|5" maps
                 ' to lineKeys(22).
                 index = CInt(entry.Split("|")(0)) + 4 * CInt(entry.Split("|")(1))
-                AppState.ahk.Add(lineKeys(index) & "")
+                If index < lineKeys.Count Then AppState.ahk.Add(lineKeys(index) & "")
             Next
         End If
 
@@ -381,7 +384,7 @@ Public Class ItemPickerForm
 
         ' One wheel notch reports a Delta of 120, so each notch moves one row. The sign of Delta
         ' decides the direction.
-        newValue = VScrollBar1.Value + e.Delta / 120
+        newValue = VScrollBar1.Value - e.Delta / 120
         ' Value must stay within 0 to Maximum, since the scroll bar throws outside its range;
         ' out-of-range moves are dropped rather than clamped.
         If newValue > VScrollBar1.Maximum Then
@@ -389,7 +392,7 @@ Public Class ItemPickerForm
         ElseIf newValue < 0 Then
             Exit Sub
         Else
-            VScrollBar1.Value += e.Delta / 120
+            VScrollBar1.Value -= e.Delta / 120
         End If
         gridPanel.Refresh()
 
