@@ -22,7 +22,9 @@ Public Class MainForm
     Dim s As String = "Device: " & vbNewLine & "Same family devices are displayed." & vbNewLine & vbNewLine & "Date: " & vbNewLine & "Same dated devices are displayed." & vbNewLine & vbNewLine & "Show: " & vbNewLine & "Same showed devices are displayed." & vbNewLine & vbNewLine & "All Devs: " & vbNewLine & "All devices are displayed including currently not visible alike devices."
     s += vbNewLine & vbNewLine & "Notice: " & vbNewLine & "All filters can be used with each other eg.: Device <-> Date, Device <-> Show"
     ' Help text starts at the right edge of the hidden Panel2, which keeps a left margin.
-    e.Graphics.DrawString(s, sender.Font, New SolidBrush(AppState.col_fore), New Rectangle(Panel2.Right, Panel2.Top, re.Width - Panel2.Right, re.Bottom))
+    Using br As New SolidBrush(AppState.col_fore)
+      e.Graphics.DrawString(s, sender.Font, br, New Rectangle(Panel2.Right, Panel2.Top, re.Width - Panel2.Right, re.Bottom))
+    End Using
     Dim sf As New StringFormat
     sf.Alignment = StringAlignment.Far
     sf.LineAlignment = StringAlignment.Near
@@ -30,7 +32,9 @@ Public Class MainForm
 
     ' The selection count is drawn only when at least one cell is ticked.
     If AppState.itemList.Count > 0 Then
-      e.Graphics.DrawString("Selected Items: " & AppState.itemList.Count, sender.Font, New SolidBrush(AppState.col_fore), re, sf)
+      Using br As New SolidBrush(AppState.col_fore)
+        e.Graphics.DrawString("Selected Items: " & AppState.itemList.Count, sender.Font, br, re, sf)
+      End Using
     End If
     e.Graphics.DrawImage(AppState.frm_main.ImageList3.Images(1), New Rectangle(New Point(0, 0), New Size(32, 32)))
     e.Graphics.SmoothingMode = old
@@ -104,18 +108,23 @@ Public Class MainForm
         ' The tick mark sits in a 10 px box near the top-right corner of a checked cell.
         mark.AddLine(New Point(re.Right - 20, re.Top + 10), New Point(re.Right - 15, re.Top + 15))
         mark.AddLine(New Point(re.Right - 15, re.Top + 15), New Point(re.Right - 10, re.Top + 5))
-        e.Graphics.DrawPath(New Pen(Color.Red, 3), mark)
+        Using tickPen As New Pen(Color.Red, 3)
+          e.Graphics.DrawPath(tickPen, mark)
+        End Using
       Catch ex As Exception
 
       End Try
+      mark.Dispose()
     Else
       Call FillRoundedRect(e.Graphics, re, 30, Brushes.White)
       Call DrawRoundedRect(e.Graphics, New Rectangle(re.Left + 2, re.Top + 2, re.Width - 4, re.Height - 4), 20, Pens.Black)
     End If
     sf.Alignment = StringAlignment.Center
     sf.LineAlignment = StringAlignment.Center
-    e.Graphics.DrawRectangle(New Pen(Color.White, 2), re)
-    e.Graphics.DrawString(txt, sender.Font, New SolidBrush(Color.Black), re, sf)
+    Using borderPen As New Pen(Color.White, 2)
+      e.Graphics.DrawRectangle(borderPen, re)
+    End Using
+    e.Graphics.DrawString(txt, sender.Font, Brushes.Black, re, sf)
   End Sub
 
   Private Sub dataCanvasKeyup(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
@@ -133,13 +142,13 @@ Public Class MainForm
     End Select
 
     ' KeyPreview is set, so letter and arrow keys reach this handler whichever control has focus.
-    If e.KeyCode.ToString Like "[a-z]" Then
+    If e.KeyCode.ToString Like "[A-Z]" Then
       ' BinarySearch needs itemColl sorted, which Load does. A negative result means no entry was
       ' found.
       pos = itemColl.BinarySearch(e.KeyCode.ToString, New FirstCharComparer)
       ' The search may land on any of several entries that share a first letter, so this walk
       ' moves back to the first of them.
-      If pos > 0 Then
+      If pos >= 0 Then
         Do While itemColl(pos).Substring(0, 1) = e.KeyCode.ToString
           pos -= 1
           If pos < 0 Then Exit Do
@@ -204,7 +213,7 @@ Public Class MainForm
   End Sub
 
   Private Sub btnUpMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button3.MouseDown
-    ' The timer is disabled before the tick runs, so each press moves exactly one row.
+    ' The timer is disabled before the tick runs, so the first repeat waits the longer start delay.
     tmrUpRepeat.Enabled = False
     btnUp_Tick(tmrUpRepeat, EventArgs.Empty)
   End Sub
@@ -227,19 +236,25 @@ Public Class MainForm
     Dim sf As New StringFormat
     sf.Alignment = StringAlignment.Center
     sf.LineAlignment = StringAlignment.Center
-    e.Graphics.DrawString("Date", sender.Font, New SolidBrush(AppState.col_fore), r, sf)
+    Using textBrush As New SolidBrush(AppState.col_fore)
+      e.Graphics.DrawString("Date", sender.Font, textBrush, r, sf)
+    End Using
+    Dim arrowPen As New Pen(AppState.col_fore, 3)
     Dim path As New GraphicsPath
     Try
       path.AddLine(New Point(CInt(r.Width / 2 - 40), CInt(r.Height / 2)), New Point(CInt(r.Width / 2 - 35), CInt(r.Height / 2 - 5)))
       path.AddLine(New Point(CInt(r.Width / 2 - 35), CInt(r.Height / 2 - 5)), New Point(CInt(r.Width / 2 - 28), CInt(r.Height / 2 - 1)))
-      e.Graphics.DrawPath(New Pen(AppState.col_fore, 3), path)
+      e.Graphics.DrawPath(arrowPen, path)
+      path.Dispose()
       path = New GraphicsPath
       path.AddLine(New Point(CInt(r.Width / 2 + 30), CInt(r.Height / 2)), New Point(CInt(r.Width / 2 + 35), CInt(r.Height / 2 - 5)))
       path.AddLine(New Point(CInt(r.Width / 2 + 35), CInt(r.Height / 2 - 5)), New Point(CInt(r.Width / 2 + 42), CInt(r.Height / 2 - 1)))
-      e.Graphics.DrawPath(New Pen(AppState.col_fore, 3), path)
+      e.Graphics.DrawPath(arrowPen, path)
     Catch ex As Exception
 
     End Try
+    path.Dispose()
+    arrowPen.Dispose()
   End Sub
 
   Private Sub btnDnPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Button4.Paint
@@ -247,19 +262,25 @@ Public Class MainForm
     Dim sf As New StringFormat
     sf.Alignment = StringAlignment.Center
     sf.LineAlignment = StringAlignment.Center
-    e.Graphics.DrawString("Show", sender.Font, New SolidBrush(AppState.col_fore), r, sf)
+    Using textBrush As New SolidBrush(AppState.col_fore)
+      e.Graphics.DrawString("Show", sender.Font, textBrush, r, sf)
+    End Using
+    Dim arrowPen As New Pen(AppState.col_fore, 3)
     Dim path As New GraphicsPath
     Try
       path.AddLine(New Point(CInt(r.Width / 2 - 40), CInt(r.Height / 2)), New Point(CInt(r.Width / 2 - 35), CInt(r.Height / 2 + 5)))
       path.AddLine(New Point(CInt(r.Width / 2 - 35), CInt(r.Height / 2 + 5)), New Point(CInt(r.Width / 2 - 28), CInt(r.Height / 2 - 1)))
-      e.Graphics.DrawPath(New Pen(AppState.col_fore, 3), path)
+      e.Graphics.DrawPath(arrowPen, path)
+      path.Dispose()
       path = New GraphicsPath
       path.AddLine(New Point(CInt(r.Width / 2 + 30), CInt(r.Height / 2)), New Point(CInt(r.Width / 2 + 35), CInt(r.Height / 2 + 5)))
       path.AddLine(New Point(CInt(r.Width / 2 + 35), CInt(r.Height / 2 + 5)), New Point(CInt(r.Width / 2 + 42), CInt(r.Height / 2 - 1)))
-      e.Graphics.DrawPath(New Pen(AppState.col_fore, 3), path)
+      e.Graphics.DrawPath(arrowPen, path)
     Catch ex As Exception
 
     End Try
+    path.Dispose()
+    arrowPen.Dispose()
 
 
   End Sub
@@ -294,10 +315,12 @@ Public Class MainForm
     Dim sf As New StringFormat
     Dim re As New Rectangle(New Point(0, 0), New Size(30, 30))
     e.Graphics.FillEllipse(Brushes.White, re)
-    e.Graphics.DrawEllipse(New Pen(Color.Blue), re)
+    e.Graphics.DrawEllipse(Pens.Blue, re)
     sf.Alignment = StringAlignment.Center
     sf.LineAlignment = StringAlignment.Center
-    e.Graphics.DrawString("X", New Font("Microsoft Sans Serif", 24, FontStyle.Italic), Brushes.Blue, sender.DisplayRectangle, sf)
+    Using closeFont As New Font("Microsoft Sans Serif", 24, FontStyle.Italic)
+      e.Graphics.DrawString("X", closeFont, Brushes.Blue, sender.DisplayRectangle, sf)
+    End Using
   End Sub
 
   Private Sub clearAll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -325,12 +348,12 @@ Public Class MainForm
 
   Private Sub dataCanvas_MouseWheel(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel3.MouseWheel
     ' One row per 120-unit wheel notch. Results below 0 or above Maximum are ignored.
-    Dim d As Double = VScrollBar1.Value + e.Delta / 120
+    Dim d As Double = VScrollBar1.Value - e.Delta / 120
     If d > VScrollBar1.Maximum Then Exit Sub
     If d < 0 Then
     Else
       ' The Double result is converted to Integer on assignment, so partial notches are rounded.
-      VScrollBar1.Value += e.Delta / 120
+      VScrollBar1.Value -= e.Delta / 120
       dataCanvas.Refresh()
     End If
   End Sub
@@ -346,7 +369,7 @@ Public Class MainForm
       ' This applies the 400 ms initial delay.
       tmrUpRepeat.Interval = dnTimeOut
     End If
-    tmrUpRepeat.Stop()
+    tmrUpRepeat.Start()
   End Sub
 
   Private Sub btnDn_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrDnRepeat.Tick
@@ -358,7 +381,7 @@ Public Class MainForm
     Else ' or set to the original inital start delay...
       tmrDnRepeat.Interval = dnTimeOut
     End If
-    tmrDnRepeat.Stop()
+    tmrDnRepeat.Start()
   End Sub
 
   Private Sub repaintScroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
