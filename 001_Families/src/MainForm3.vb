@@ -182,7 +182,7 @@ Public Class MainForm3
                             If sCats.Length > 0 Then sCats.Append(ChrW(44) + Space(1))
                             sCats.Append(CType(ppRem(idx).remedies(i), AppState.Record).Name)
                         Next
-                        If sCats.Length > 0 Then ppRemText(1) = sCats.ToString
+                        ppRemText(1) = sCats.ToString
                         ' Must run after ppRemText is filled, since the height is measured from
                         ' that text. Only the height changes, so position and width stay as they
                         ' are.
@@ -234,6 +234,7 @@ Public Class MainForm3
         reps._selectedCategory = selectedRemCat
         reps._rareEntries = _chartPoints
         reps.ShowDialog()
+        reps.Dispose()
 
         ' Every button is cleared after the dialog so the next open starts with no choice. Each
         ' change also runs RadioButton_CheckedChanged, which puts back the plain Tag text.
@@ -284,7 +285,7 @@ Public Class MainForm3
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
         Dim sb As New SolidBrush(Drawing.Color.Black)
-        Dim f As New Font("Arial", 16)
+        Dim f As Font
 
         Dim newRectangle As Rectangle = Panel1.ClientRectangle
         Dim drawFormat As StringFormat = New StringFormat()
@@ -294,6 +295,9 @@ Public Class MainForm3
 
         s = TextLookup.GetString("ᒹᓕᓎᓊᓜᓎᒉᓜᓎᓕᓎᓌᓝᒉᓝᓑᓎᒉᓖᓒᓊᓜᓖᒉᓢᓘᓞᒉᓠᓒᓜᓑᒉᓝᓘᒉᓎᓖᓙᓑᓊᓜᓒᓜᓎᒉᓊᓗᓍᒉᓌᓘᓗᓝᓒᓗᓞᓎᒗ")
         e.Graphics.DrawString(s, f, sb, newRectangle, drawFormat)
+        f.Dispose()
+        sb.Dispose()
+        drawFormat.Dispose()
     End Sub
 
     Private Sub PicRemedies_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicRemedies.MouseUp
@@ -314,33 +318,37 @@ Public Class MainForm3
         Try
             Dim TopText As Single
 
-            e.Graphics.DrawString(zRemsCategory, smallBold, New SolidBrush(Drawing.Color.Black), New RectangleF(0, 0, sender.Width, sender.Height))
+            e.Graphics.DrawString(zRemsCategory, smallBold, Brushes.Black, New RectangleF(0, 0, sender.Width, sender.Height))
 
-            e.Graphics.DrawString(ppRemText(0), small, New SolidBrush(Drawing.Color.Black), New RectangleF(0, small.Height * 2, sender.Width, sender.Height))
+            e.Graphics.DrawString(ppRemText(0), small, Brushes.Black, New RectangleF(0, small.Height * 2, sender.Width, sender.Height))
 
             ' Each heading is placed below the measured, wrapped height of the text above it, so
             ' long names push later lines down. This sequence must stay in step with
             ' MeasureDetailHeight.
             TopText = e.Graphics.MeasureString(zRemsCategory, smallBold, sender.Width).Height + e.Graphics.MeasureString(ppRemText(0), small, sender.Width).Height
 
-            e.Graphics.DrawString(TextLookup.GetString("ᒽᓑᓎᓖᓎᓜᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎ"), smallBold, New SolidBrush(Drawing.Color.Black), New RectangleF(0, TopText, sender.Width, sender.Height))
+            e.Graphics.DrawString(TextLookup.GetString("ᒽᓑᓎᓖᓎᓜᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎ"), smallBold, Brushes.Black, New RectangleF(0, TopText, sender.Width, sender.Height))
 
             TopText += e.Graphics.MeasureString(TextLookup.GetString("ᒽᓑᓎᓖᓎᓜᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎ"), smallBold, sender.Width).Height
 
-            e.Graphics.DrawString(ppRemText(1), small, New SolidBrush(Drawing.Color.Black), New RectangleF(0, TopText, sender.Width, sender.Height))
+            e.Graphics.DrawString(ppRemText(1), small, Brushes.Black, New RectangleF(0, TopText, sender.Width, sender.Height))
 
             TopText += e.Graphics.MeasureString(ppRemText(1), small, sender.Width).Height
 
-            e.Graphics.DrawString(TextLookup.GetString("ᒻᓎᓖᓎᓍᓒᓎᓜᒉᓒᓗᒉᓏᓊᓖᓒᓕᓢ"), smallBold, New SolidBrush(Drawing.Color.Black), New RectangleF(0, TopText, sender.Width, sender.Height))
+            e.Graphics.DrawString(TextLookup.GetString("ᒻᓎᓖᓎᓍᓒᓎᓜᒉᓒᓗᒉᓏᓊᓖᓒᓕᓢ"), smallBold, Brushes.Black, New RectangleF(0, TopText, sender.Width, sender.Height))
 
             ' If the resource cannot be loaded, DrawImage throws and the close box below is not
             ' painted.
-            e.Graphics.DrawImage(LoadEmbeddedImage(), New Rectangle(sender.Width - 40, 0, 20, 20))
-            e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.Red), New RectangleF(sender.Width - 21, 0, 20, 20))
+            Using img As Drawing.Image = LoadEmbeddedImage()
+                e.Graphics.DrawImage(img, New Rectangle(sender.Width - 40, 0, 20, 20))
+            End Using
+            e.Graphics.FillRectangle(Brushes.Red, New RectangleF(sender.Width - 21, 0, 20, 20))
 
             ' The two diagonals make a white cross on the red box.
-            e.Graphics.DrawLine(New Pen(Drawing.Color.White, 2), sender.Width - 19, 3, sender.Width - 3, 18)
-            e.Graphics.DrawLine(New Pen(Drawing.Color.White, 2), sender.Width - 19, 18, sender.Width - 3, 3)
+            Using whitePen As New Pen(Drawing.Color.White, 2)
+                e.Graphics.DrawLine(whitePen, sender.Width - 19, 3, sender.Width - 3, 18)
+                e.Graphics.DrawLine(whitePen, sender.Width - 19, 18, sender.Width - 3, 3)
+            End Using
 
         Catch ex As Exception
 
@@ -361,21 +369,23 @@ Public Class MainForm3
         Dim small As New Font(MainFont.Name, MainFont.Size, MainFont.Style)
         Dim smallBold As New Font(MainFont.Name, MainFont.Size, FontStyle.Bold)
         Dim remHt As Single
+        Dim g As Graphics = PicRemedies.CreateGraphics
         If zRemsCategory.Length > 0 Then
-            remHt = PicRemedies.CreateGraphics.MeasureString(zRemsCategory, smallBold, PicRemedies.Width).Height
+            remHt = g.MeasureString(zRemsCategory, smallBold, PicRemedies.Width).Height
         End If
 
         If ppRemText(0).Length > 0 Then
-            remHt += PicRemedies.CreateGraphics.MeasureString(ppRemText(0), small, PicRemedies.Width).Height
+            remHt += g.MeasureString(ppRemText(0), small, PicRemedies.Width).Height
         End If
-        remHt += PicRemedies.CreateGraphics.MeasureString(TextLookup.GetString("ᒽᓑᓎᓖᓎᓜᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎ"), smallBold, PicRemedies.Width).Height
+        remHt += g.MeasureString(TextLookup.GetString("ᒽᓑᓎᓖᓎᓜᒉᓒᓗᒉᓌᓞᓛᓛᓎᓗᓝᒉᓌᓊᓜᓎ"), smallBold, PicRemedies.Width).Height
 
         If ppRemText(1).Length > 0 Then
-            remHt += PicRemedies.CreateGraphics.MeasureString(ppRemText(1), small, PicRemedies.Width).Height
+            remHt += g.MeasureString(ppRemText(1), small, PicRemedies.Width).Height
         End If
 
-        remHt += PicRemedies.CreateGraphics.MeasureString(TextLookup.GetString("ᒻᓎᓖᓎᓍᓒᓎᓜᒉᓒᓗᒉᓏᓊᓖᓒᓕᓢ"), smallBold, PicRemedies.Width).Height
+        remHt += g.MeasureString(TextLookup.GetString("ᒻᓎᓖᓎᓍᓒᓎᓜᒉᓒᓗᒉᓏᓊᓖᓒᓕᓢ"), smallBold, PicRemedies.Width).Height
 
+        g.Dispose()
         small.Dispose()
         smallBold.Dispose()
 
@@ -395,9 +405,13 @@ Public Class MainForm3
             Str.Read(Bytes, 0, Str.Length)
 
             ' Read leaves the stream at its end, so it is rewound before decoding.
-            ' Image.FromStream needs the stream kept open for as long as the image is used.
+            ' The decoded image is copied so the stream can be closed once it is read.
             Str.Position = 0
-            Return Drawing.Image.FromStream(Str)
+            Using Str
+                Using img As Drawing.Image = Drawing.Image.FromStream(Str)
+                    Return New Drawing.Bitmap(img)
+                End Using
+            End Using
 
         Catch
             ' Any failure, including a missing resource, gives Nothing.
@@ -501,6 +515,7 @@ Public Class MainForm3
             End If
 
             Chart1.Series.Clear()
+            cha.AxisX.CustomLabels.Clear()
             cha.AxisX.MajorGrid.Enabled = False
             cha.AxisX.LabelStyle.Font = New Font(TextLookup.GetString("ᒶᒼᒉᒼᓊᓗᓜᒉᒼᓎᓛᓒᓏ"), 10)
             cha.AxisY.MajorTickMark.Enabled = False
