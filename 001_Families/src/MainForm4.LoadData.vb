@@ -234,7 +234,7 @@ Partial Public Class MainForm4
                                     ' Each code has a short and a long form that give the same
                                     ' weight l: 4, 3, 2 or 1. Unknown codes also get 1. l is not
                                     ' set when ain is empty.
-                                    If (AppState.afw(j).ain.Length > 0) Then
+                                    If (Not String.IsNullOrEmpty(AppState.afw(j).ain)) Then
                                         Select Case AppState.afw(j).ain
                                             Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
                                                 AppState.afw(j).l = 4
@@ -431,7 +431,7 @@ Partial Public Class MainForm4
                                                 AppState.afw(j).ain = i2(j).Split(":"c)(16)
                                             End If
 
-                                            If (AppState.afw(j).ain.Length > 0) Then
+                                            If (Not String.IsNullOrEmpty(AppState.afw(j).ain)) Then
                                                 Select Case AppState.afw(j).ain
                                                     Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
                                                         AppState.afw(j).l = 4
@@ -549,9 +549,9 @@ Partial Public Class MainForm4
                 LastPerson = -1
                 ' Reset before counting aga, so the afz totals do not carry over.
                 PersonCount = 0
-                ' aga is counted in its loaded order, because it is only sorted after this pass.
-                ' Equal keys must already be next to each other. If a key shows up again later,
-                ' its count restarts and overwrites the earlier count.
+                ' Sorting aga here puts equal leading keys next to each other, which the counting
+                ' loop below depends on.
+                Array.Sort(AppState.aga)
                 For j = 0 To AppState.aga.GetUpperBound(0)
                     If (LastPerson <> CDbl(AppState.aga(j).Split(":"c)(0))) Then
                         If (LastPerson > -1) Then
