@@ -87,10 +87,10 @@ Module Module1
         CheckLimeTrial()
         bFull = True
         Try
-            ' Exceptions from the dialog are swallowed, so Main returns and the application exits.
+            ' Exceptions from the dialog are shown in a message, then Main returns and the application exits.
             If Not fm.Visible Then fm.ShowDialog()
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "Main")
         End Try
 
 
@@ -321,7 +321,7 @@ Module Module1
                 sFromDecSep = "."
                 sToDecSep = ","
             Else
-                sFromDecSep = sDecSep.Substring(1, 0)
+                sFromDecSep = sDecSep.Substring(1, sDecSep.Length - 2)
                 sToDecSep = sFromDecSep
             End If
 
