@@ -32,7 +32,7 @@ Public Class NoiseListForm
                     'If word is not already in noise list
                     If lstNoise.Items.IndexOf(TextBox1.Text.ToLower) <= -1 Then
                         'Add new word to the list
-                        lstNoise.Items.Add(TextBox1.Text)
+                        lstNoise.Items.Add(TextBox1.Text.ToLower)
 
                         'Write the noise list and update the global arraylist
                         AppState.WriteNoise(Me)
