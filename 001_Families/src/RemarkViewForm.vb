@@ -41,6 +41,8 @@ Public Class RemarkViewForm
                 ElseIf File.Exists("C:\Pictures\ChartMessages\ReadMe.txt") Then
                     messagesPath = "C:\Pictures\ChartMessages\"
                 End If
+            Else
+                messagesPath = messagesPath & "ChartMessages\"
             End If
         Catch ex As Exception
             If File.Exists("C:\Quaneno\Pictures\ChartMessages\ReadMe.txt") Then
