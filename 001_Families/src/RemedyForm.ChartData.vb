@@ -228,16 +228,16 @@ Partial Public Class RemedyForm
 
                         If TempString = CStr("f") Then
                             sinkint2 += 1
-                            GodKnowsWhyVariableName = sinkint2 <= NumericUpDown6.Value
+                            GodKnowsWhyVariableName = sinkint2 < NumericUpDown6.Value
                         ElseIf TempString = CStr("w") Then
                             VocabRemedyFrameCounter += 1
-                            GodKnowsWhyVariableName = VocabRemedyFrameCounter <= NumericUpDown6.Value
+                            GodKnowsWhyVariableName = VocabRemedyFrameCounter < NumericUpDown6.Value
                         ElseIf TempString = CStr("k") Then
                             COunterInteger4 += 1
-                            GodKnowsWhyVariableName = COunterInteger4 <= NumericUpDown6.Value
+                            GodKnowsWhyVariableName = COunterInteger4 < NumericUpDown6.Value
                         ElseIf TempString = CStr("i") Then
                             sinkint += 1
-                            GodKnowsWhyVariableName = sinkint <= NumericUpDown6.Value
+                            GodKnowsWhyVariableName = sinkint < NumericUpDown6.Value
                         End If
 
                     End If
@@ -352,13 +352,13 @@ Partial Public Class RemedyForm
 
         Tempstoreint3 = 1
 
-        Do While (tempsinglelong5 * Tempstoreint3) < tempoutgotint
+        Do While (tempsinglelong5 * Tempstoreint3) < tempoutgotint And tempsinglelong5 > 0
             Tempstoreint3 *= 10
         Loop
-        Do While (TempStoreInt2 * Tempstoreint3) < tempoutgotint
+        Do While (TempStoreInt2 * Tempstoreint3) < tempoutgotint And TempStoreInt2 > 0
             Tempstoreint3 *= 10
         Loop
-        Do While (tempsinglelong3 * Tempstoreint3) < tempoutgotint
+        Do While (tempsinglelong3 * Tempstoreint3) < tempoutgotint And tempsinglelong3 > 0
             Tempstoreint3 *= 10
         Loop
 
