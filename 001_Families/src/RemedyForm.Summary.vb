@@ -6,10 +6,11 @@ Partial Public Class RemedyForm
     Private Sub PaintRemedySummary(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PicRemedies.Paint
         Dim normalFont As New Font(BaseFont.Name, BaseFont.Size, BaseFont.Style)
         Dim boldFont As New Font(BaseFont.Name, BaseFont.Size, FontStyle.Bold)
+        Dim whitePen As New Pen(Color.White, 2)
         Dim top As Single, caption As String, count As Single
         Try
-            e.Graphics.DrawString(TitleText, boldFont, New SolidBrush(Color.Black), New RectangleF(0, 0, sender.Width, sender.Height))
-            e.Graphics.DrawString(InfoLines(0), normalFont, New SolidBrush(Color.Black), New RectangleF(0, normalFont.Height * 2, sender.Width, sender.Height))
+            e.Graphics.DrawString(TitleText, boldFont, Brushes.Black, New RectangleF(0, 0, sender.Width, sender.Height))
+            e.Graphics.DrawString(InfoLines(0), normalFont, Brushes.Black, New RectangleF(0, normalFont.Height * 2, sender.Width, sender.Height))
             top = e.Graphics.MeasureString(TitleText, boldFont, sender.Width).Height + e.Graphics.MeasureString(InfoLines(0), normalFont, sender.Width).Height
             ' An empty InfoLines(1) still splits into one element, so the caption then says "There
             ' were 1".
@@ -31,21 +32,24 @@ Partial Public Class RemedyForm
             Else
                 caption = caption & " people:"
             End If
-            e.Graphics.DrawString(caption, boldFont, New SolidBrush(Color.Black), New RectangleF(0, top, sender.Width, sender.Height))
+            e.Graphics.DrawString(caption, boldFont, Brushes.Black, New RectangleF(0, top, sender.Width, sender.Height))
             top = top + e.Graphics.MeasureString(caption, boldFont, sender.Width).Height
-            e.Graphics.DrawString(InfoLines(1), normalFont, New SolidBrush(Color.Black), New RectangleF(0, top, sender.Width, sender.Height))
+            e.Graphics.DrawString(InfoLines(1), normalFont, Brushes.Black, New RectangleF(0, top, sender.Width, sender.Height))
             top = top + e.Graphics.MeasureString(InfoLines(1), normalFont, sender.Width).Height
-            e.Graphics.DrawString("People at risk identified in the graph above are connected by red lines:", boldFont, New SolidBrush(Color.Black), New RectangleF(0, top, sender.Width, sender.Height))
+            e.Graphics.DrawString("People at risk identified in the graph above are connected by red lines:", boldFont, Brushes.Black, New RectangleF(0, top, sender.Width, sender.Height))
             ' The banner and the close box sit in the top-right strips that HandleRemedyPanelClick
             ' tests.
-            e.Graphics.DrawImage(LoadBanner(), New Rectangle(sender.Width - 40, 0, 20, 20))
-            e.Graphics.FillRectangle(New SolidBrush(Color.Red), New RectangleF((sender.Width - 21), 0, 20, 20))
-            e.Graphics.DrawLine(New Pen(Color.White, 2), (sender.Width - 19), 3, (sender.Width - 3), 18)
-            e.Graphics.DrawLine(New Pen(Color.White, 2), (sender.Width - 19), 18, (sender.Width - 3), 3)
+            Using banner As Image = LoadBanner()
+                e.Graphics.DrawImage(banner, New Rectangle(sender.Width - 40, 0, 20, 20))
+            End Using
+            e.Graphics.FillRectangle(Brushes.Red, New RectangleF((sender.Width - 21), 0, 20, 20))
+            e.Graphics.DrawLine(whitePen, (sender.Width - 19), 3, (sender.Width - 3), 18)
+            e.Graphics.DrawLine(whitePen, (sender.Width - 19), 18, (sender.Width - 3), 3)
         Catch
         Finally
             normalFont.Dispose()
             boldFont.Dispose()
+            whitePen.Dispose()
         End Try
     End Sub
 
@@ -96,6 +100,7 @@ Partial Public Class RemedyForm
         detailForm._selectedCode = AppState.afm(hit.PointIndex).aip
         detailForm._groupIndex = hit.PointIndex
         detailForm.ShowDialog()
+        detailForm.Dispose()
     End Sub
 
     Public Function ApplyCodeWeights(ByVal items As System.Collections.ArrayList) As System.Collections.ArrayList
