@@ -16,23 +16,31 @@ Partial Public Class RemedyForm
         brush1 = New SolidBrush(Color.Blue)
         Dim pen1 As Pen
         ba.Graphics.FillRectangle(brush1, New RectangleF(0, 0, az.Width, az.Height / 3))
+        brush1.Dispose()
         brush1 = New SolidBrush(Color.White)
         font1 = az.Font
-        ba.Graphics.DrawString(TextLookup.a("ᒵᓎᓊᓍᓒᓗᓐᒉᒻᓎᓖᓎᓍᓒᓎᓜ"), New Font(font1.Name, font1.Size + 2, FontStyle.Bold), brush1, New RectangleF(0, 0, az.Width, az.Height / 2), format1)
+        Using titleFont As New Font(font1.Name, font1.Size + 2, FontStyle.Bold)
+            ba.Graphics.DrawString(TextLookup.a("ᒵᓎᓊᓍᓒᓗᓐᒉᒻᓎᓖᓎᓍᓒᓎᓜ"), titleFont, brush1, New RectangleF(0, 0, az.Width, az.Height / 2), format1)
+        End Using
+        brush1.Dispose()
         brush1 = New SolidBrush(Color.FromArgb(142, 253, 146))
         ' Blocks start at 0.66 of the height and are half the height tall. Painting is clipped to
         ' the panel, so only the lower third shows.
         ba.Graphics.FillRectangle(brush1, New RectangleF(0, az.Height * 0.66, float1 * 0.25, az.Height / 2))
         ba.Graphics.FillRectangle(brush1, New RectangleF(az.Width * 0.5, az.Height * 0.66, float1 * 0.25, az.Height / 2))
+        brush1.Dispose()
         brush1 = New SolidBrush(Color.FromArgb(132, 193, 255))
         ba.Graphics.FillRectangle(brush1, New RectangleF(float1 * 0.25, az.Height * 0.66, float1 * 0.25, az.Height / 2))
         ba.Graphics.FillRectangle(brush1, New RectangleF(az.Width * 0.5 + float1 * 0.25, az.Height * 0.66, float1 * 0.25, az.Height / 2))
+        brush1.Dispose()
         brush1 = New SolidBrush(Color.FromArgb(255, 157, 157))
         ba.Graphics.FillRectangle(brush1, New RectangleF(float1 * 0.5, az.Height * 0.66, float1 * 0.25, az.Height / 2))
         ba.Graphics.FillRectangle(brush1, New RectangleF(az.Width * 0.5 + float1 * 0.5, az.Height * 0.66, float1 * 0.25, az.Height / 2))
+        brush1.Dispose()
         brush1 = New SolidBrush(Color.FromArgb(255, 216, 255))
         ba.Graphics.FillRectangle(brush1, New RectangleF(float1 * 0.75, az.Height * 0.66, float1 * 0.25, az.Height / 2))
         ba.Graphics.FillRectangle(brush1, New RectangleF(az.Width * 0.5 + float1 * 0.75, az.Height * 0.66, float1 * 0.25, az.Height / 2))
+        brush1.Dispose()
         brush1 = New SolidBrush(Color.Black)
         ba.Graphics.DrawString(TextLookup.a("ᓀᓒᓝᓑᓘᓞᓝᒉᒶᓒᓊᓜᓖᓜ"), az.Font, brush1, New RectangleF(0, az.Height * 0.33, float1, az.Height / 2), format1)
         ba.Graphics.DrawString(TextLookup.a("ᒹᓕᓊᓗᓝᓜ"), az.Font, brush1, New RectangleF(0, az.Height * 0.67, float1 * 0.25, az.Height / 2), format1)
@@ -46,9 +54,9 @@ Partial Public Class RemedyForm
         ba.Graphics.DrawString(TextLookup.a("ᒸᓝᓑᓎᓛᓜ"), az.Font, brush1, New RectangleF(az.Width * 0.5 + float1 * 0.75, az.Height * 0.67, float1 * 0.25, az.Height / 2), format1)
         ' The close mark is a 10-pixel square one pixel in from the top-right corner, crossed by
         ' the two lines below.
-        ba.Graphics.FillRectangle(New SolidBrush(Color.Red), New RectangleF(az.Width - 11, 0, 10, 10))
-        ba.Graphics.DrawLine(New Pen(Color.White), az.Width - 9, 2, az.Width - 2, 8)
-        ba.Graphics.DrawLine(New Pen(Color.White), az.Width - 9, 8, az.Width - 2, 2)
+        ba.Graphics.FillRectangle(Brushes.Red, New RectangleF(az.Width - 11, 0, 10, 10))
+        ba.Graphics.DrawLine(Pens.White, az.Width - 9, 2, az.Width - 2, 8)
+        ba.Graphics.DrawLine(Pens.White, az.Width - 9, 8, az.Width - 2, 2)
         ' A value of -1 or below means nothing is selected, so no outline is drawn.
         If _activeAxis > -1 Then
             ' Outline colours follow the fill order: green, blue, red, violet.
@@ -70,6 +78,9 @@ Partial Public Class RemedyForm
             ' matching block. The second group uses the same offset from mid-width.
             ba.Graphics.DrawRectangle(pen1, New Rectangle(CInt(float1 * 0.25 * _activeAxis), az.Height * 0.67, CInt(float1 * 0.25), az.Height / 3))
             ba.Graphics.DrawRectangle(pen1, New Rectangle(az.Width * 0.5 + float1 * 0.25 * _activeAxis, az.Height * 0.67, CInt(float1 * 0.25), az.Height / 3))
+            pen1.Dispose()
         End If
+        brush1.Dispose()
+        format1.Dispose()
     End Sub
 End Class
