@@ -82,7 +82,7 @@ Partial Public Class RemedyForm
         End Select
         ' A newly opened item always starts scrolled to the top.
         VScrollBar3.Value = 0
-        Panel6.Visible = True
+        Panel6.Visible = Panel6.Tag IsNot Nothing
         Panel6.Refresh()
     End Sub
 
@@ -93,8 +93,9 @@ Partial Public Class RemedyForm
 
     Private Sub PaintRemedyPopup(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Panel6.Paint
         Dim sectionIndex, partIndex As Integer
-        Dim textBrush As SolidBrush
+        Dim textBrush As SolidBrush = Nothing
         Dim popupFont As Font
+        Dim boldFont As Font = Nothing
         Dim item As AppState.RemedyItem
         Dim parts(), sections() As String
         Dim details As StringBuilder
@@ -103,12 +104,15 @@ Partial Public Class RemedyForm
         Try
             textBrush = New SolidBrush(Color.Black)
             popupFont = sender.Font
+            boldFont = New Font(popupFont, FontStyle.Bold)
             ' The popup scrolls in whole text lines, so all drawing starts above the panel by the
             ' scrolled line count.
             y = -VScrollBar3.Value * popupFont.Height
-            e.Graphics.DrawRectangle(New Pen(textBrush), New Rectangle(0, 0, CInt(sender.Width - 1), CInt(sender.Height - 1)))
+            Using framePen As New Pen(textBrush)
+                e.Graphics.DrawRectangle(framePen, New Rectangle(0, 0, CInt(sender.Width - 1), CInt(sender.Height - 1)))
+            End Using
             item = CType(sender.Tag, AppState.RemedyItem)
-            e.Graphics.DrawString(item.Name & "  ID:" & item.Id & "  SpNr:" & CInt(item.Grade).ToString, New Font(popupFont, FontStyle.Bold), textBrush, 0, y)
+            e.Graphics.DrawString(item.Name & "  ID:" & item.Id & "  SpNr:" & CInt(item.Grade).ToString, boldFont, textBrush, 0, y)
             ' Details hold ";"-separated sections, each shaped "heading:part:part". For example,
             ' "Use:a:b;Dose:c" draws the bold heading "Use" followed by "a; b", then "Dose"
             ' followed by "c".
@@ -116,8 +120,8 @@ Partial Public Class RemedyForm
             For sectionIndex = 0 To sections.GetUpperBound(0)
                 parts = sections(sectionIndex).Split(CChar(":"))
                 ' Sections start two font lines down, which leaves room for the title line.
-                e.Graphics.DrawString(parts(0), New Font(popupFont, FontStyle.Bold), textBrush, New RectangleF(0, y + sender.Font.Height * 2, sender.Width - VScrollBar3.Width, sender.Height))
-                y += e.Graphics.MeasureString(parts(0), New Font(popupFont, FontStyle.Bold), sender.Width - VScrollBar3.Width).Height
+                e.Graphics.DrawString(parts(0), boldFont, textBrush, New RectangleF(0, y + sender.Font.Height * 2, sender.Width - VScrollBar3.Width, sender.Height))
+                y += e.Graphics.MeasureString(parts(0), boldFont, sender.Width - VScrollBar3.Width).Height
                 details = New StringBuilder
                 For partIndex = 1 To parts.GetUpperBound(0)
                     If details.Length > 0 Then details.Append("; ")
@@ -125,14 +129,19 @@ Partial Public Class RemedyForm
                 Next
 
                 e.Graphics.DrawString(details.ToString.Replace("<BR>", "; "), popupFont, textBrush, New RectangleF(5, y + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5, sender.Height))
-                y += e.Graphics.MeasureString(details.ToString.Replace("<BR>", "; "), New Font(popupFont, FontStyle.Bold), sender.Width - VScrollBar3.Width).Height
+                y += e.Graphics.MeasureString(details.ToString.Replace("<BR>", "; "), boldFont, sender.Width - VScrollBar3.Width).Height
             Next
+            textBrush.Dispose()
             textBrush = New SolidBrush(Color.Red)
             e.Graphics.FillRectangle(textBrush, New Rectangle(sender.Width - 10 - VScrollBar3.Width, 0, 10, 10))
+            textBrush.Dispose()
             textBrush = New SolidBrush(Color.White)
             e.Graphics.DrawString("X", sender.Font, textBrush, New RectangleF(CSng(sender.Width - 10 - VScrollBar3.Width), 0 - 2, 10, sender.Font.Height))
         Catch ex
 
+        Finally
+            If textBrush IsNot Nothing Then textBrush.Dispose()
+            If boldFont IsNot Nothing Then boldFont.Dispose()
         End Try
 
     End Sub
@@ -232,8 +241,8 @@ Partial Public Class RemedyForm
             For index = 0 To AppState.SynonymGroups.Count - 1
                 ' A hit past the first entry means the name is a synonym, and the group's first
                 ' entry is the main name. That main name is returned only if it is selected.
-                If Array.IndexOf(AppState.SynonymGroups.Item(index).Split("<BR>"), remedyName.ToUpper) > 0 Then
-                    If AppState.SelectedNames.IndexOf(AppState.SynonymGroups.Item(index).Split("<BR>")(0).ToLower) > -1 Then Return AppState.SynonymGroups.Item(index).Split("<BR>")(0)
+                If Array.IndexOf(AppState.SynonymGroups.Item(index).Split(New String() {"<BR>"}, StringSplitOptions.None), remedyName.ToUpper) > 0 Then
+                    If AppState.SelectedNames.IndexOf(AppState.SynonymGroups.Item(index).Split(New String() {"<BR>"}, StringSplitOptions.None)(0).ToLower) > -1 Then Return AppState.SynonymGroups.Item(index).Split(New String() {"<BR>"}, StringSplitOptions.None)(0)
                 End If
             Next
         End If
