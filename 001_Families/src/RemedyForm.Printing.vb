@@ -19,6 +19,7 @@ Partial Public Class RemedyForm
 
         Dim ExistingFont As Font
         ExistingFont = New Font("Verdana", 10)
+        Dim TitleFont As New Font(ExistingFont.Name, ExistingFont.Size + 2, FontStyle.Bold)
 
         Dim Rect As AppState.RemedyItem
 
@@ -45,14 +46,14 @@ Partial Public Class RemedyForm
         If Not IsNothing(AppState.Title) Then
             ' The title is drawn one font height above the top margin, so it lands inside the
             ' margin rather than over the blue banner.
-            e.Graphics.DrawString(AppState.Title, New Font(ExistingFont.Name, ExistingFont.Size + 2, FontStyle.Bold), BrushBlack, New RectangleF(X, Y - ExistingFont.Height, Width - X, ExistingFont.Height), StrFormat)
+            e.Graphics.DrawString(AppState.Title, TitleFont, BrushBlack, New RectangleF(X, Y - ExistingFont.Height, Width - X, ExistingFont.Height), StrFormat)
         End If
 
         BrushBlack.Color = Color.Blue
         e.Graphics.FillRectangle(BrushBlack, New RectangleF(X, Y, Width - X, ExistingFont.Height + 4))
 
         BrushBlack.Color = Color.White
-        e.Graphics.DrawString("Prescribed Remedy and Repertorisation Symptom", New Font(ExistingFont.Name, ExistingFont.Size + 2, FontStyle.Bold), BrushBlack, New RectangleF(X, Y, Width - X, ExistingFont.Height + 4), StrFormat)
+        e.Graphics.DrawString("Prescribed Remedy and Repertorisation Symptom", TitleFont, BrushBlack, New RectangleF(X, Y, Width - X, ExistingFont.Height + 4), StrFormat)
 
         'Draw the color header
         BrushBlack.Color = Color.FromArgb(142, 253, 146)
@@ -328,7 +329,9 @@ Partial Public Class RemedyForm
             Next
 
             'Drawing the left and right rectangles now
-            e.Graphics.DrawRectangle(New Pen(BrushBlack), New Rectangle(X + (ixup * HalfWidth), Y, HalfWidth, e.MarginBounds.Bottom - Y))
+            Using OutlinePen As New Pen(BrushBlack)
+                e.Graphics.DrawRectangle(OutlinePen, New Rectangle(X + (ixup * HalfWidth), Y, HalfWidth, e.MarginBounds.Bottom - Y))
+            End Using
 
 
             'Setting the color of the rectangle
@@ -368,6 +371,9 @@ Partial Public Class RemedyForm
         'Destroy objects
         BrushBlack.Dispose()
         BrushPartColor.Dispose()
+        PenSolidWidth4.Dispose()
+        TitleFont.Dispose()
+        ExistingFont.Dispose()
 
     End Sub
 
@@ -397,7 +403,7 @@ Partial Public Class RemedyForm
                 FntStyle = FntStyle + FontStyle.Underline
             End If
 
-            MyfontDialog.Font = New Font(CStr(CallByName(sender, TextLookup.a("ᒯᓘᓗᓝ"), CallType.Get).FontFamily), CSng(sender.Font.FontSize), FntStyle)
+            MyfontDialog.Font = New Font(CStr(CallByName(sender, TextLookup.a("ᒯᓘᓗᓝ"), CallType.Get).FontFamily.Name), CSng(sender.Font.Size), FntStyle)
             MyfontDialog.ShowColor = False
             ' Choices are limited to sizes 8 to 18.
             MyfontDialog.MinSize = 8
@@ -485,6 +491,7 @@ Partial Public Class RemedyForm
             ' VB ReDim takes an upper bound, so the array has Length + 1 elements.
             ReDim ByteMyImage(MyStream.Length)
             MyStream.Read(ByteMyImage, 0, MyStream.Length)
+            MyStream.Position = 0
 
             CurrentImage = Image.FromStream(MyStream)
 
@@ -511,23 +518,25 @@ Partial Public Class RemedyForm
         Dim ExistingFont1 As New Font(BaseFont.Name, BaseFont.Size, FontStyle.Bold)
 
         Dim SngSymptomsHt As Single
+        Dim MeasureGraphics As Graphics = PicRemedies.CreateGraphics
 
         If TitleText.Length > 0 Then
-            SngSymptomsHt = PicRemedies.CreateGraphics.MeasureString(TitleText, ExistingFont1, PicRemedies.Width).Height
+            SngSymptomsHt = MeasureGraphics.MeasureString(TitleText, ExistingFont1, PicRemedies.Width).Height
         End If
 
         ' Empty info lines add no height, but the two fixed headings are always counted.
         If InfoLines(0).Length > 0 Then
-            SngSymptomsHt = SngSymptomsHt + PicRemedies.CreateGraphics.MeasureString(InfoLines(0), ExistingFont, PicRemedies.Width).Height
+            SngSymptomsHt = SngSymptomsHt + MeasureGraphics.MeasureString(InfoLines(0), ExistingFont, PicRemedies.Width).Height
         End If
 
-        SngSymptomsHt = SngSymptomsHt + PicRemedies.CreateGraphics.MeasureString("Prescribed Remedy and Repertorisation Symptom", ExistingFont1, PicRemedies.Width).Height
+        SngSymptomsHt = SngSymptomsHt + MeasureGraphics.MeasureString("Prescribed Remedy and Repertorisation Symptom", ExistingFont1, PicRemedies.Width).Height
 
         If InfoLines(1).Length > 0 Then
-            SngSymptomsHt = SngSymptomsHt + PicRemedies.CreateGraphics.MeasureString(InfoLines(1), ExistingFont, PicRemedies.Width).Height
+            SngSymptomsHt = SngSymptomsHt + MeasureGraphics.MeasureString(InfoLines(1), ExistingFont, PicRemedies.Width).Height
         End If
 
-        SngSymptomsHt = SngSymptomsHt + PicRemedies.CreateGraphics.MeasureString("Repertorisation Chart Symptom", ExistingFont1, PicRemedies.Width).Height
+        SngSymptomsHt = SngSymptomsHt + MeasureGraphics.MeasureString("Repertorisation Chart Symptom", ExistingFont1, PicRemedies.Width).Height
+        MeasureGraphics.Dispose()
         ExistingFont.Dispose()
         ExistingFont1.Dispose()
 
