@@ -313,7 +313,7 @@ Partial Public Class RemedyForm2
                     If NumericUpDown6.Value = 0 Then
                         bSHS = True
                     Else
-                        Select Case AppState.alFamBackbone(iFound).Diagnostic.ToLower
+                        Select Case strNI
                             Case TextLookup.GetText("ᓙ")
                                 intMinIndex += 1
                                 bSHS = (intMinIndex <= NumericUpDown6.Value)
@@ -333,7 +333,7 @@ Partial Public Class RemedyForm2
                     eTemp = Nothing
                     ' A negative result means the remedy is not yet in this column, so a new item
                     ' is built. Otherwise the stored item is updated.
-                    iTemp = alChildren.BinarySearch(arrTree(iREMS).Header, eComp)
+                    iTemp = IndexOfHeader(alChildren, arrTree(iREMS).Header, eComp)
                     If iTemp < 0 Then
                         eTemp.Init()
                         eTemp.ID = arrTree(iREMS).Header
@@ -370,7 +370,7 @@ Partial Public Class RemedyForm2
                         End If
                         eTemp.PivotWord = arrTree(iREMS)
 
-                        iPos = _groupedRemedies.BinarySearch(arrTree(iREMS).Header, eComp)
+                        iPos = IndexOfHeader(_groupedRemedies, arrTree(iREMS).Header, eComp)
 
                         ' Leading starts as the group average, which is 3.33 in the example, and
                         ' becomes the largest group, 5, whenever any group exists.
@@ -433,7 +433,7 @@ Partial Public Class RemedyForm2
 
                         ' _allSlots keeps one item per header: an existing one is replaced and a
                         ' new one is appended.
-                        iPos = _allSlots.BinarySearch(arrTree(iREMS).Header, eComp)
+                        iPos = IndexOfHeader(_allSlots, arrTree(iREMS).Header, eComp)
                         If iPos > -1 Then
                             _allSlots.Item(iPos) = eTemp
                         Else
@@ -489,7 +489,7 @@ Partial Public Class RemedyForm2
                             End If
                         End If
 
-                        iPos2 = _groupedRemedies.BinarySearch(arrTree(iREMS).Header, eComp)
+                        iPos2 = IndexOfHeader(_groupedRemedies, arrTree(iREMS).Header, eComp)
                         If iPos2 > -1 Then
                             _groupedRemedies.Item(iPos2) = eTemp
                             _groupedRemedies.Sort(eSort)
@@ -505,7 +505,7 @@ Partial Public Class RemedyForm2
                         ' Each pass over a code multiplies the stored Leading again. Example: 5
                         ' with 4 tags becomes 20 after one pass and 80 after two. Values below -1
                         ' are left as they are.
-                        If arrTree(iREMS).Links.Count = 0 Then
+                        If arrTree(iREMS).Groups.Count = 0 Then
                             eTemp.Leading = avgPerNode
                             arrTree(iREMS).Weight = avgPerNode
                         ElseIf arrTree(iREMS).Links.Count > 0 Then
@@ -528,7 +528,7 @@ Partial Public Class RemedyForm2
                         alChildren.Item(iTemp) = eTemp
                         alChildren.Sort(eSort)
 
-                        iPos2 = _allSlots.BinarySearch(arrTree(iREMS).Header, eComp)
+                        iPos2 = IndexOfHeader(_allSlots, arrTree(iREMS).Header, eComp)
                         If iPos2 > -1 Then
                             _allSlots.Item(iPos2) = eTemp
                             _allSlots.Sort(eSort)
@@ -581,6 +581,13 @@ Partial Public Class RemedyForm2
 
 
     End Sub
+
+    Private Function IndexOfHeader(ByVal list As ArrayList, ByVal header As Object, ByVal comp As Comparers.IdComparer) As Integer
+        For i As Integer = 0 To list.Count - 1
+            If comp.Compare(list(i), header) = 0 Then Return i
+        Next
+        Return -1
+    End Function
 #End Region
 
 End Class
