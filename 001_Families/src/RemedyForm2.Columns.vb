@@ -40,12 +40,16 @@ Partial Public Class RemedyForm2
 
         fillBrush = New System.Drawing.SolidBrush(Drawing.Color.FromArgb(255, 182, 253, 186))
         e.Graphics.FillRectangle(fillBrush, New Drawing.RectangleF(0, 0, areaWidth * 1 / 4, sender.Height))
+        fillBrush.Dispose()
         fillBrush = New System.Drawing.SolidBrush(Drawing.Color.FromArgb(255, 172, 233, 255))
         e.Graphics.FillRectangle(fillBrush, New Drawing.RectangleF(areaWidth * 1 / 4, 0, areaWidth * 1 / 4, sender.Height))
+        fillBrush.Dispose()
         fillBrush = New System.Drawing.SolidBrush(Drawing.Color.FromArgb(255, 255, 197, 197))
         e.Graphics.FillRectangle(fillBrush, New Drawing.RectangleF(areaWidth * 2 / 4, 0, areaWidth * 1 / 4, sender.Height))
+        fillBrush.Dispose()
         fillBrush = New System.Drawing.SolidBrush(Drawing.Color.FromArgb(255, 235, 236, 255))
         e.Graphics.FillRectangle(fillBrush, New Drawing.RectangleF(areaWidth * 3 / 4, 0, areaWidth * 1 / 4, sender.Height))
+        fillBrush.Dispose()
 
         textBrush = New System.Drawing.SolidBrush(Drawing.Color.Black)
 
@@ -91,6 +95,7 @@ Partial Public Class RemedyForm2
             startValue = 0
         End If
 
+        accentBrush.Dispose()
         accentBrush = New SolidBrush(Drawing.Color.FromArgb(255, 152, 213, 255))
 
         For Each item In items
@@ -111,6 +116,7 @@ Partial Public Class RemedyForm2
             startValue = 0
         End If
 
+        accentBrush.Dispose()
         accentBrush = New SolidBrush(Drawing.Color.FromArgb(255, 255, 167, 167))
 
         For Each item In items
@@ -131,6 +137,7 @@ Partial Public Class RemedyForm2
             startValue = 0
         End If
 
+        accentBrush.Dispose()
         accentBrush = New SolidBrush(Drawing.Color.FromArgb(255, 215, 216, 255))
 
         For Each item In items
@@ -139,7 +146,9 @@ Partial Public Class RemedyForm2
         Next item
 
 
-        e.Graphics.DrawRectangle(New Pen(textBrush), New Rectangle(0, 0, sender.Width, sender.Height))
+        Using borderPen As New Pen(textBrush)
+            e.Graphics.DrawRectangle(borderPen, New Rectangle(0, 0, sender.Width, sender.Height))
+        End Using
 
         textBrush.Dispose()
         accentBrush.Dispose()
@@ -148,6 +157,7 @@ Partial Public Class RemedyForm2
 
     Private Sub RefreshBarPanel(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
         Panel4.Refresh()
+        Panel6.Visible = False
     End Sub
 
 
