@@ -19,12 +19,16 @@ Partial Public Class RemedyForm2
             ' three lines are hidden.
             widthcount = -VScrollBar3.Value * myfont.Height
             ' The border uses fixed coordinates, so it does not move when the content scrolls.
-            e.Graphics.DrawRectangle(New Pen(mySolidBrush), New Rectangle(0, 0, sender.Width - 1, sender.Height - 1))
+            Using borderPen As New Pen(mySolidBrush)
+                e.Graphics.DrawRectangle(borderPen, New Rectangle(0, 0, sender.Width - 1, sender.Height - 1))
+            End Using
 
             If RadioButton1.Checked Or RadioButton3.Checked Then
                 Dim myPerson As AppState.RemedyItem
                 myPerson = sender.Tag
-                e.Graphics.DrawString(myPerson.Persnam & ", " & myPerson.Persvon & ", " & myPerson.PersGebu.ToString, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), mySolidBrush, 0, widthcount)
+                Using headerFont As New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold)
+                    e.Graphics.DrawString(myPerson.Persnam & ", " & myPerson.Persvon & ", " & myPerson.PersGebu.ToString, headerFont, mySolidBrush, 0, widthcount)
+                End Using
                 Dim myperspartner() As String = myPerson.Persspu.Split(";")
                 Dim myrelationship As AnalysisRow
                 myrelationship = myPerson.relationship
@@ -36,6 +40,7 @@ Partial Public Class RemedyForm2
                     ' BinarySearch only works if _allEntries is sorted in the order EntryComparer3
                     ' defines. A miss returns a negative value, which the check below rejects.
                     rel = Array.BinarySearch(_allEntries, relatedperson.Title, myRel)
+                    partnertext = ""
                     If rel > -1 Then
                         partnertext = "Connections to other Records. Number of records= " & _allEntries(rel).RelatedPersons.Count.ToString
                         For Each relatedperson1 As AppState.Record In _allEntries(rel).RelatedPersons
@@ -53,10 +58,10 @@ Partial Public Class RemedyForm2
 
                     ' widthcount is an Integer, so each Single height added here is rounded. For
                     ' example, a height of 27.6 advances it by 28.
-                    widthcount += (e.Graphics.MeasureString(partnertext, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
+                    widthcount += (e.Graphics.MeasureString(partnertext, myfont1, sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
                 Next
                 ' Leaves one bold line of space between the groups section and the links section.
-                widthcount += (e.Graphics.MeasureString("line", New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width)).Height
+                widthcount += (e.Graphics.MeasureString("line", myfont1, sender.Width - VScrollBar3.Width)).Height
                 partnertext = "Parents:"
                 For Each internalno As String In myrelationship.Links
                     'Find the internal no saved in the relationship and find the corresponding uniqueidentitfier
@@ -74,7 +79,7 @@ Partial Public Class RemedyForm2
                     e.Graphics.DrawString(partnertext, myfont1, mySolidBrush, New RectangleF(5, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5, sender.Height))
                     Dim whatwasdrawn As SizeF = e.Graphics.MeasureString(partnertext, myfont1, sender.Width - VScrollBar3.Width)
                     e.Graphics.DrawString(internalno, myfont, mySolidBrush, New RectangleF(5 + whatwasdrawn.Width, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5 - whatwasdrawn.Width, sender.Height))
-                    widthcount += (e.Graphics.MeasureString(internalno, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
+                    widthcount += (e.Graphics.MeasureString(internalno, myfont1, sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
                 Next
 
                 ' "(all)" marks a row that has no links.
@@ -91,14 +96,17 @@ Partial Public Class RemedyForm2
                         End If
                         partnertext &= tag
                     Next
-                    partnertext &= "line"
+                    partnertext &= Environment.NewLine
                 End If
                 e.Graphics.DrawString(partnertext, myfont, mySolidBrush, New RectangleF(5, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5, sender.Height))
-                widthcount += (e.Graphics.MeasureString(partnertext, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width)).Height
+                widthcount += (e.Graphics.MeasureString(partnertext, myfont1, sender.Width - VScrollBar3.Width)).Height
+                myfont1.Dispose()
             ElseIf RadioButton2.Checked Then
                 Dim myPerson As AppState.RemedyItem
                 myPerson = sender.Tag
-                e.Graphics.DrawString(myPerson.Persnam & ", " & myPerson.Persvon & ", " & myPerson.PersGebu.ToString, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), mySolidBrush, 0, widthcount)
+                Using headerFont As New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold)
+                    e.Graphics.DrawString(myPerson.Persnam & ", " & myPerson.Persvon & ", " & myPerson.PersGebu.ToString, headerFont, mySolidBrush, 0, widthcount)
+                End Using
                 Dim myperspartner() As String = myPerson.Persspu.Split(";")
                 Dim myrelationship As AnalysisRow
                 myrelationship = myPerson.relationship
@@ -110,6 +118,7 @@ Partial Public Class RemedyForm2
                     myperson1id = relatedperson.Title
                     Dim rel As Integer
                     rel = Array.BinarySearch(_allEntries, myperson1id, myRel)
+                    partnertext = ""
                     If rel > -1 Then
                         partnertext = "Connections to other Records. Number of records= " & _allEntries(rel).RelatedPersons.Count.ToString
                         For Each relatedperson1 As AppState.Record In _allEntries(rel).RelatedPersons
@@ -120,14 +129,15 @@ Partial Public Class RemedyForm2
                     Dim whatwasdrawn As SizeF = e.Graphics.MeasureString(myperson1id, myfont1, sender.Width - VScrollBar3.Width)
                     e.Graphics.DrawString(partnertext, myfont, mySolidBrush, New RectangleF(5 + whatwasdrawn.Width, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5 - whatwasdrawn.Width, sender.Height))
 
-                    widthcount += (e.Graphics.MeasureString(partnertext, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
+                    widthcount += (e.Graphics.MeasureString(partnertext, myfont1, sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
                 Next
 
-                widthcount += (e.Graphics.MeasureString("line", New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width)).Height
-                partnertext = "spaceline"
+                widthcount += (e.Graphics.MeasureString("line", myfont1, sender.Width - VScrollBar3.Width)).Height
+                partnertext = "Parents:"
                 myperson1id = ""
                 ' Each link number is looked up in Munit in the same way as above.
                 For Each child As Integer In myrelationship.Links
+                    myperson1id = child.ToString
                     Dim i = -1
                     For index = 0 To AppState.Munit.GetUpperBound(0)
                         If child = AppState.Munit(index).iind Then
@@ -138,7 +148,7 @@ Partial Public Class RemedyForm2
                     e.Graphics.DrawString(partnertext, myfont1, mySolidBrush, New RectangleF(5, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5, sender.Height))
                     Dim whatwasdrawn As SizeF = e.Graphics.MeasureString(partnertext, myfont1, sender.Width - VScrollBar3.Width)
                     e.Graphics.DrawString(myperson1id, myfont, mySolidBrush, New RectangleF(5 + whatwasdrawn.Width, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5 - whatwasdrawn.Width, sender.Height))
-                    widthcount += (e.Graphics.MeasureString(myperson1id, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
+                    widthcount += (e.Graphics.MeasureString(myperson1id, myfont1, sender.Width - VScrollBar3.Width - whatwasdrawn.Width)).Height
                 Next
 
                 If myrelationship.Links.Count = 0 Then
@@ -153,20 +163,24 @@ Partial Public Class RemedyForm2
                         End If
                         partnertext &= tag
                     Next
-                    partnertext &= "line"
+                    partnertext &= Environment.NewLine
                 End If
                 e.Graphics.DrawString(partnertext, myfont, mySolidBrush, New RectangleF(5, widthcount + sender.Font.Height * 2, sender.Width - VScrollBar3.Width - 5, sender.Height))
-                widthcount += (e.Graphics.MeasureString(partnertext, New System.Drawing.Font(myfont, System.Drawing.FontStyle.Bold), sender.Width - VScrollBar3.Width)).Height
+                widthcount += (e.Graphics.MeasureString(partnertext, myfont1, sender.Width - VScrollBar3.Width)).Height
+                myfont1.Dispose()
             End If
 
             ' The close marker is drawn last, so it sits on top of any text. It uses y = 0 rather
             ' than widthcount, so it stays in the top-right corner beside the scrollbar while the
             ' content scrolls.
+            mySolidBrush.Dispose()
             mySolidBrush = New SolidBrush(Color.Red)
             e.Graphics.FillRectangle(mySolidBrush, New Rectangle((sender.Width - 10) - VScrollBar3.Width, 0, 10, 10))
+            mySolidBrush.Dispose()
             mySolidBrush = New SolidBrush(Color.White)
             ' The "x" is drawn inside the same 10 px square as the red marker.
             e.Graphics.DrawString("x", sender.Font, mySolidBrush, New RectangleF((sender.Width - 10) - VScrollBar3.Width, -2, 10, sender.Font.Height))
+            mySolidBrush.Dispose()
         Catch ex As Exception
 
         End Try
