@@ -23,6 +23,7 @@ Partial Public Class RemedyForm2
         Dim textFont As Font
         Dim comparer As New Comparers.CodeComparer
         textFont = New Font(TextLookup.Decode("ᒪᓛᓒᓊᓕ"), 10)
+        Dim boldFont As New Font(textFont.Name, textFont.Size + 2, FontStyle.Bold)
         Dim item As AppState.RemedyItem
         Dim row2, marginBottom, marginLeft, marginRight, marginTop, firstRow, topScore, row4, row1 As Integer
         Dim framePen As Pen
@@ -47,7 +48,7 @@ Partial Public Class RemedyForm2
         If Not IsNothing(AppState.ReportTitle) Then
             ' The title sits one text line above the top margin, so it prints inside the margin
             ' area.
-            e.Graphics.DrawString(AppState.ReportTitle, New Font(textFont.Name, textFont.Size + 2, FontStyle.Bold), textBrush, New RectangleF(marginLeft, marginTop - textFont.Height, marginRight - marginLeft, textFont.Height), fmt)
+            e.Graphics.DrawString(AppState.ReportTitle, boldFont, textBrush, New RectangleF(marginLeft, marginTop - textFont.Height, marginRight - marginLeft, textFont.Height), fmt)
         End If
 
         ' One brush is recoloured for each fill, so its colour must be set right before every use.
@@ -55,7 +56,7 @@ Partial Public Class RemedyForm2
         e.Graphics.FillRectangle(textBrush, New RectangleF(marginLeft, marginTop, marginRight - marginLeft, textFont.Height + 4))
         textBrush.Color = Color.White
 
-        e.Graphics.DrawString(TextLookup.Decode("ᒵᓎᓊᓍᓒᓗᓐᒉᒻᓎᓖᓎᓍᓒᓎᓜ"), New Font(textFont.Name, textFont.Size + 2, FontStyle.Bold), _
+        e.Graphics.DrawString(TextLookup.Decode("ᒵᓎᓊᓍᓒᓗᓐᒉᒻᓎᓖᓎᓍᓒᓎᓜ"), boldFont, _
             textBrush, New RectangleF(marginLeft, marginTop, marginRight - marginLeft, textFont.Height + 4), fmt)
 
         textBrush.Color = Color.FromArgb(142, 253, 146)
@@ -199,7 +200,9 @@ Partial Public Class RemedyForm2
             Next
 
             ' The outline of the whole half is drawn after the lists, so it lies over the fills.
-            e.Graphics.DrawRectangle(New Pen(textBrush), New Rectangle(CInt(marginLeft + column * half), firstRow, CInt(half), marginBottom - firstRow))
+            Using outlinePen As New Pen(textBrush)
+                e.Graphics.DrawRectangle(outlinePen, New Rectangle(CInt(marginLeft + column * half), firstRow, CInt(half), marginBottom - firstRow))
+            End Using
             If _selectedColorIndex > -1 Then
                 Select Case _selectedColorIndex
                     Case 0
@@ -220,6 +223,9 @@ Partial Public Class RemedyForm2
         Next
         textBrush.Dispose()
         highlightBrush.Dispose()
+        framePen.Dispose()
+        boldFont.Dispose()
+        textFont.Dispose()
 
     End Sub
 
@@ -232,6 +238,7 @@ Partial Public Class RemedyForm2
             Dim str As Stream = Me.GetType.Assembly.GetManifestResourceStream(TextLookup.Decode("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓘᓙᓝᓒᓘᓗᓜᒜᒛᒗᓐᓒᓏ"))
             buf = New Byte(CInt(str.Length)) {}
             str.Read(buf, 0, CInt(str.Length))
+            str.Position = 0
             Return System.Drawing.Image.FromStream(str)
         Catch
             Return Nothing
@@ -260,11 +267,12 @@ Partial Public Class RemedyForm2
 
         Dim text As String
         Dim fmt As New StringFormat
+        Dim headerFont As New Font(TextLookup.Decode("ᒶᒼᒉᒼᓊᓗᓜᒉᒼᓎᓛᓒᓏ"), 12)
         fmt.Alignment = StringAlignment.Center
 
         text = TextLookup.Decode("ᒽᓑᓒᓜᒉᓒᓜᒉᓊᓗᒉᓎᓡᓙᓎᓛᓒᓖᓎᓗᓝᓊᓕᒉᓊᓗᓊᓕᓢᓜᓒᓜᒉᓠᓑᓒᓌᓑᒉᓞᓜᓎᓜᒉᓝᓑᓎᒉᓕᓎᓊᓍᓒᓗᓐᒉᒯᓊᓖᓒᓕᓒᓎᓜᒉᓝᓑᓎᓖᓎᓜᒉᓊᓗᓍᒉᓊᓕᓜᓘᒉᒶᓒᓊᓜᓖᓊᓝᓒᓌᒉᓝᓑᓎᓖᓎᓜᒉᓝᓘᒉᓍᓎᓝᓎᓛᓖᓒᓗᓎᒉᓙᓘᓜᓜᓒᓋᓕᓎᒉᓛᓎᓖᓎᓍᓒᓎᓜᒗ")
 
-        e.Graphics.DrawString(text, New Font(TextLookup.Decode("ᒶᒼᒉᒼᓊᓗᓜᒉᒼᓎᓛᓒᓏ"), 12), Brushes.Black, Panel8.ClientRectangle, fmt)
+        e.Graphics.DrawString(text, headerFont, Brushes.Black, Panel8.ClientRectangle, fmt)
 
         ' Only the second string is aligned to the bottom of the panel; the first keeps the top
         ' alignment.
@@ -286,7 +294,8 @@ Partial Public Class RemedyForm2
         End Select
 
         text = TextLookup.Decode("")
-        e.Graphics.DrawString(text, New Font(TextLookup.Decode("ᒶᒼᒉᒼᓊᓗᓜᒉᒼᓎᓛᓒᓏ"), 12), Brushes.Black, Panel8.ClientRectangle, fmt)
+        e.Graphics.DrawString(text, headerFont, Brushes.Black, Panel8.ClientRectangle, fmt)
+        headerFont.Dispose()
 
     End Sub
 
@@ -325,7 +334,8 @@ Partial Public Class RemedyForm2
             ' Refresh repaints Panel8 at once, so DrawHeader picks up the radio button state that
             ' just changed.
             Panel8.Refresh()
-            tool.Kill()
+            If Not tool.HasExited Then tool.Kill()
+            tool.Dispose()
             Button5.Enabled = False
         End If
     End Sub
