@@ -16,7 +16,8 @@ Partial Public Class RemedyForm2
             pnlByRemedyFreq.Visible = Not sender.Checked
             pnlLeadingRems.Visible = sender.Checked
             Panel8.Refresh()
-            oProcess.Kill()
+            If Not oProcess.HasExited Then oProcess.Kill()
+            oProcess.Dispose()
             ' Button5 is usable only in the leading-remedies view.
             Button5.Enabled = True
         End If
@@ -36,7 +37,8 @@ Partial Public Class RemedyForm2
             pnlByRemedyFreq.Visible = sender.Checked
             pnlLeadingRems.Visible = Not sender.Checked
             Panel8.Refresh()
-            oProcess.Kill()
+            If Not oProcess.HasExited Then oProcess.Kill()
+            oProcess.Dispose()
             Button5.Enabled = False
         End If
     End Sub
@@ -82,25 +84,31 @@ Partial Public Class RemedyForm2
                     foreC = Color.DeepSkyBlue
             End Select
             With e.Graphics
-                .FillRectangle(New SolidBrush(foreC), sender.ClientRectangle)
+                Using oBack As New SolidBrush(foreC)
+                    .FillRectangle(oBack, sender.ClientRectangle)
+                End Using
             End With
-            e.Graphics.DrawString(bJ.RemedyName, oFont, New SolidBrush(Color.White), sender.ClientRectangle, oStrFmt)
+            e.Graphics.DrawString(bJ.RemedyName, oFont, Brushes.White, sender.ClientRectangle, oStrFmt)
             ' The score, details and subtitle use the tile's own font size.
+            oFont.Dispose()
             oFont = New Font(fRemType, tltW)
             oStrFmt.LineAlignment = StringAlignment.Center
             oStrFmt.Alignment = StringAlignment.Center
-            e.Graphics.DrawString(bJ.Score.ToString, oFont, New SolidBrush(Color.White), sender.ClientRectangle, oStrFmt)
+            e.Graphics.DrawString(bJ.Score.ToString, oFont, Brushes.White, sender.ClientRectangle, oStrFmt)
             oStrFmt.LineAlignment = StringAlignment.Far
             oStrFmt.Alignment = StringAlignment.Near
             ' The text before the first colon is drawn bottom-left, and only when Details contains
             ' a hyphen. For example, "3-5:x" draws "3-5".
             If bJ.Details.IndexOf("-") > -1 Then
-                e.Graphics.DrawString(bJ.Details.Split(":"c)(0), oFont, New SolidBrush(Color.White), sender.ClientRectangle, oStrFmt)
+                e.Graphics.DrawString(bJ.Details.Split(":"c)(0), oFont, Brushes.White, sender.ClientRectangle, oStrFmt)
             End If
             oStrFmt.Alignment = StringAlignment.Far
-            e.Graphics.DrawString(CType(bJ.Row, AnalysisRow).Subtitle, oFont, New SolidBrush(Color.White), sender.ClientRectangle, oStrFmt)
+            e.Graphics.DrawString(CType(bJ.Row, AnalysisRow).Subtitle, oFont, Brushes.White, sender.ClientRectangle, oStrFmt)
         Catch ex As Exception
 
+        Finally
+            oFont.Dispose()
+            oStrFmt.Dispose()
         End Try
     End Sub
 
@@ -177,6 +185,7 @@ Partial Public Class RemedyForm2
         oProcess.StartInfo.FileName = My.Application.Info.DirectoryPath & "\Libraries\RHero.exe"
         oProcess.StartInfo.Arguments = "KENT-REPERTORY PERMANENT-REV-FRAMEWORK"
         oProcess.Start()
+        Try
         ' The working list is rebuilt from scratch on every toggle, then sorted before the panels
         ' are loaded and the scrollbar is sized.
         Me._allItems.Clear()
@@ -204,9 +213,8 @@ Partial Public Class RemedyForm2
         ' An empty list leaves nothing to scroll.
         If Me._allItems.Count > 0 Then
             ' Integer division throughout. Example: a 300-pixel panel gives 300 \ 50 - 1 = 5 rows,
-            ' so 23 items give 23 \ 5 + 5 = 9. The panel must be at least 100 pixels high, or the
-            ' divisor is zero.
-            vscLRems.Maximum = _allItems.Count \ (pnlLeadingRems.Height \ 50 - 1) + 5
+            ' so 23 items give 23 \ 5 + 5 = 9. Below 100 pixels high, the divisor is held at one.
+            vscLRems.Maximum = _allItems.Count \ Math.Max(1, pnlLeadingRems.Height \ 50 - 1) + 5
         Else
             vscLRems.Maximum = 0
         End If
@@ -214,7 +222,10 @@ Partial Public Class RemedyForm2
         If pnlByRemedyFreq.Visible Then
             pnlByRemedyFreq.Refresh()
         End If
-        oProcess.Kill()
+        Finally
+            If Not oProcess.HasExited Then oProcess.Kill()
+            oProcess.Dispose()
+        End Try
     End Sub
 
 End Class
