@@ -99,16 +99,15 @@ Partial Public Class RemedyForm2
             FLPRare.Controls.Add(titleLabel)
         End If
 
-        ' A group with zero or one item leaves its scroll bar Maximum at whatever it was before.
-        If polyCount > 0 Then vscPoly.Maximum = polyCount
-        If freqCount > 0 Then vscFreq.Maximum = freqCount
-        If infreqCount > 0 Then vscInfreq.Maximum = infreqCount
-        If rareCount > 0 Then vscRare.Maximum = rareCount
+        ' A group with zero or one item sets its scroll bar Maximum to 0.
+        vscPoly.Maximum = Math.Max(0, polyCount)
+        vscFreq.Maximum = Math.Max(0, freqCount)
+        vscInfreq.Maximum = Math.Max(0, infreqCount)
+        vscRare.Maximum = Math.Max(0, rareCount)
         If Me._allItems.Count > 0 Then
             ' Rows visible are panel height \ 50, less one. Example: height 300 gives 5 rows, and
-            ' 23 items give 23 \ 5 + 5 = 9. Below 100 pixels the divisor is zero and integer
-            ' division throws.
-            vscLRems.Maximum = (_allItems.Count \ ((pnlLeadingRems.Height \ 50) - 1)) + 5
+            ' 23 items give 23 \ 5 + 5 = 9. Below 100 pixels one row is assumed.
+            vscLRems.Maximum = (_allItems.Count \ Math.Max(1, (pnlLeadingRems.Height \ 50) - 1)) + 5
         Else
             vscLRems.Maximum = 0
         End If
@@ -194,7 +193,7 @@ Partial Public Class RemedyForm2
                 Else
                     key = ""
                 End If
-                Select Case key
+                Select Case key.ToUpper
                     Case "D" : buttonColor = Color.DarkRed
                     Case "S" : buttonColor = Color.DarkBlue
                     Case "W" : buttonColor = Color.DarkOrange
@@ -226,6 +225,8 @@ Partial Public Class RemedyForm2
         drawFont = New Font(fontName, fontSize + 2)
 
         sf = New StringFormat()
+        Dim whiteBrush As SolidBrush = New SolidBrush(Color.White)
+        Dim smallFont As Font = Nothing
 
         ' The first pass adds 50, so the first card is drawn at y 20, the same offset the MouseUp
         ' handlers subtract.
@@ -260,26 +261,28 @@ Partial Public Class RemedyForm2
                     Case Else : itemColor = Color.DeepSkyBlue
                 End Select
 
-                e.Graphics.FillRectangle(New SolidBrush(itemColor), itemRect)
-                e.Graphics.DrawString(item.RemedyName, drawFont, New SolidBrush(Color.White), itemRect, sf)
+                Using fillBrush As New SolidBrush(itemColor)
+                    e.Graphics.FillRectangle(fillBrush, itemRect)
+                End Using
+                e.Graphics.DrawString(item.RemedyName, drawFont, whiteBrush, itemRect, sf)
 
-                drawFont = New Font(fontName, fontSize)
+                If smallFont Is Nothing Then smallFont = New Font(fontName, fontSize)
 
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
-                e.Graphics.DrawString(item.Score.ToString(), drawFont, New SolidBrush(Color.White), itemRect, sf)
+                e.Graphics.DrawString(item.Score.ToString(), smallFont, whiteBrush, itemRect, sf)
 
                 sf.LineAlignment = StringAlignment.Far
                 sf.Alignment = StringAlignment.Near
                 ' The status is drawn bottom left only when it contains "D", and only its text
                 ' before the first colon. A status without a colon is drawn whole.
                 If item.Status.IndexOf("D") > -1 Then _
-                e.Graphics.DrawString(item.Status.Split(New Char() {":"c})(0), drawFont, New SolidBrush(Color.White), itemRect, sf)
+                e.Graphics.DrawString(item.Status.Split(New Char() {":"c})(0), smallFont, whiteBrush, itemRect, sf)
 
                 ' The subtitle shares the bottom line with the status, right-aligned.
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(item.Analysis.Subtitle, drawFont, New SolidBrush(Color.White), itemRect, sf)
+                e.Graphics.DrawString(item.Analysis.Subtitle, smallFont, whiteBrush, itemRect, sf)
 
                 ' Painting stops after the first card whose top is past the panel's bottom, so at
                 ' most one card beyond the visible area is drawn.
@@ -287,6 +290,11 @@ Partial Public Class RemedyForm2
 
             Next
         Catch ex As Exception
+        Finally
+            drawFont.Dispose()
+            If smallFont IsNot Nothing Then smallFont.Dispose()
+            whiteBrush.Dispose()
+            sf.Dispose()
         End Try
     End Sub
 
@@ -337,7 +345,7 @@ Partial Public Class RemedyForm2
                 Else
                     key = ""
                 End If
-                Select Case key
+                Select Case key.ToUpper
                     Case "D" : buttonColor = Color.DarkRed
                     Case "S" : buttonColor = Color.DarkBlue
                     Case "W" : buttonColor = Color.DarkOrange
@@ -367,6 +375,8 @@ Partial Public Class RemedyForm2
         drawFont = New Font(fontName, fontSize + 2)
 
         sf = New StringFormat()
+        Dim whiteBrush As SolidBrush = New SolidBrush(Color.White)
+        Dim smallFont As Font = Nothing
 
         ' Same layout as PaintPolyItems: 50-pixel rows, the first at y 20.
         top = -30
@@ -394,29 +404,36 @@ Partial Public Class RemedyForm2
                     Case Else : itemColor = Color.DeepSkyBlue
                 End Select
 
-                e.Graphics.FillRectangle(New SolidBrush(itemColor), itemRect)
-                e.Graphics.DrawString(item.RemedyName, drawFont, New SolidBrush(Color.White), itemRect, sf)
+                Using fillBrush As New SolidBrush(itemColor)
+                    e.Graphics.FillRectangle(fillBrush, itemRect)
+                End Using
+                e.Graphics.DrawString(item.RemedyName, drawFont, whiteBrush, itemRect, sf)
 
-                drawFont = New Font(fontName, fontSize)
+                If smallFont Is Nothing Then smallFont = New Font(fontName, fontSize)
 
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
-                e.Graphics.DrawString(item.Score.ToString(), drawFont, New SolidBrush(Color.White), itemRect, sf)
+                e.Graphics.DrawString(item.Score.ToString(), smallFont, whiteBrush, itemRect, sf)
 
                 sf.LineAlignment = StringAlignment.Far
                 sf.Alignment = StringAlignment.Near
                 If item.Status.IndexOf("D") > -1 Then _
-                e.Graphics.DrawString(item.Status.Split(New Char() {":"c})(0), drawFont, New SolidBrush(Color.White), itemRect, sf)
+                e.Graphics.DrawString(item.Status.Split(New Char() {":"c})(0), smallFont, whiteBrush, itemRect, sf)
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(item.Analysis.Subtitle, drawFont, New SolidBrush(Color.White), itemRect, sf)
+                e.Graphics.DrawString(item.Analysis.Subtitle, smallFont, whiteBrush, itemRect, sf)
 
                 ' Stops after the first card drawn past the panel's bottom.
                 If top > sender.Height Then Exit For ' Optimization
 
             Next
         Catch ex As Exception
+        Finally
+            drawFont.Dispose()
+            If smallFont IsNot Nothing Then smallFont.Dispose()
+            whiteBrush.Dispose()
+            sf.Dispose()
         End Try
     End Sub
 
