@@ -64,7 +64,7 @@ Partial Public Class RemedyForm2
 
                 ' These colours must stay in step with the paint handler's mapping so the button
                 ' matches the tile it came from. An empty Key falls to DeepSkyBlue.
-                Select Case retVal
+                Select Case retVal.ToUpper
                     Case TextLookup.GetText("ᒪ")
                         remType = Color.DarkRed
                     Case TextLookup.GetText("ᒶ")
@@ -104,6 +104,8 @@ Partial Public Class RemedyForm2
         ' The title uses a font two points larger than the panel's own.
         drawFont = New System.Drawing.Font(fontName, fontSize + 2)  'Prep font for title bar;
         textFormat = New StringFormat
+        Dim smallFont As New System.Drawing.Font(fontName, fontSize)  'Prep for rubric freq indicator
+        Dim textBrush As New SolidBrush(Color.White)
         ' tileTop starts at -30 so that the first += 50 puts the first tile at y = 20. Tiles are
         ' 49 high on a 50 pitch, leaving a 1-pixel gap, which is the same geometry the click
         ' handler reverses.
@@ -128,26 +130,32 @@ Partial Public Class RemedyForm2
                     Case TextLookup.GetText("ᒹ") : tileColor = Color.DarkGreen
                     Case Else : tileColor = Color.DeepSkyBlue
                 End Select
-                e.Graphics.FillRectangle(New SolidBrush(tileColor), tileRect)
-                e.Graphics.DrawString(item.Title, drawFont, New SolidBrush(Color.White), tileRect, textFormat)
-                drawFont = New System.Drawing.Font(fontName, fontSize)  'Prep for rubric freq indicator
+                Using tileBrush As New SolidBrush(tileColor)
+                    e.Graphics.FillRectangle(tileBrush, tileRect)
+                End Using
+                e.Graphics.DrawString(item.Title, drawFont, textBrush, tileRect, textFormat)
                 ' The frequency goes in the middle of the tile, the reference prefix bottom left
                 ' and the subtitle bottom right.
                 textFormat.LineAlignment = StringAlignment.Center
                 textFormat.Alignment = StringAlignment.Center
-                e.Graphics.DrawString(item.Frequency.ToString, drawFont, New SolidBrush(Color.White), tileRect, textFormat)
+                e.Graphics.DrawString(item.Frequency.ToString, smallFont, textBrush, tileRect, textFormat)
                 textFormat.LineAlignment = StringAlignment.Far
                 textFormat.Alignment = StringAlignment.Near
                 ' Only the text before the first colon is drawn, so "abc:def" shows as "abc".
-                If item.Reference.IndexOf(TextLookup.GetText("ᒣ")) > -1 Then e.Graphics.DrawString(item.Reference.Split(":"c)(0), drawFont, New SolidBrush(Color.White), tileRect, textFormat)
+                If item.Reference.IndexOf(TextLookup.GetText("ᒣ")) > -1 Then e.Graphics.DrawString(item.Reference.Split(":"c)(0), smallFont, textBrush, tileRect, textFormat)
                 textFormat.Alignment = StringAlignment.Far
-                e.Graphics.DrawString(CType(item.Rubric, AnalysisRow).Subtitle, drawFont, New SolidBrush(Color.White), tileRect, textFormat)
+                e.Graphics.DrawString(CType(item.Rubric, AnalysisRow).Subtitle, smallFont, textBrush, tileRect, textFormat)
                 ' Stops after the first tile whose top is below the panel. With a height of 400,
                 ' the tile at 420 is still drawn and then the loop ends.
                 If tileTop > sender.Height Then Return
             Next
         Catch ex As Exception
             Exit Sub
+        Finally
+            textBrush.Dispose()
+            smallFont.Dispose()
+            drawFont.Dispose()
+            textFormat.Dispose()
         End Try
     End Sub
 
@@ -195,7 +203,7 @@ Partial Public Class RemedyForm2
                     retVal = ""
                 End If
 
-                Select Case retVal
+                Select Case retVal.ToUpper
                     Case TextLookup.GetText("ᒪ")
                         remType = Color.DarkRed
                     Case TextLookup.GetText("ᒶ")
@@ -229,6 +237,8 @@ Partial Public Class RemedyForm2
         fontSize = CSng(sender.Font.Size)
         drawFont = New System.Drawing.Font(fontName, fontSize + 2)  'Prep font for title bar;
         textFormat = New StringFormat
+        Dim smallFont As New System.Drawing.Font(fontName, fontSize)  'Prep for rubric freq indicator
+        Dim textBrush As New SolidBrush(Color.White)
         Dim rubricType As String, tileTop As Integer = -30, index As Integer, tileColor As System.Drawing.Color
 
         Try
@@ -249,21 +259,27 @@ Partial Public Class RemedyForm2
                     Case TextLookup.GetText("ᒹ") : tileColor = Color.DarkGreen
                     Case Else : tileColor = Color.DeepSkyBlue
                 End Select
-                e.Graphics.FillRectangle(New SolidBrush(tileColor), tileRect)
-                e.Graphics.DrawString(item.Title, drawFont, New SolidBrush(Color.White), tileRect, textFormat)
-                drawFont = New System.Drawing.Font(fontName, fontSize)  'Prep for rubric freq indicator
+                Using tileBrush As New SolidBrush(tileColor)
+                    e.Graphics.FillRectangle(tileBrush, tileRect)
+                End Using
+                e.Graphics.DrawString(item.Title, drawFont, textBrush, tileRect, textFormat)
                 textFormat.LineAlignment = StringAlignment.Center
                 textFormat.Alignment = StringAlignment.Center
-                e.Graphics.DrawString(item.Frequency.ToString, drawFont, New SolidBrush(Color.White), tileRect, textFormat)
+                e.Graphics.DrawString(item.Frequency.ToString, smallFont, textBrush, tileRect, textFormat)
                 textFormat.LineAlignment = StringAlignment.Far
                 textFormat.Alignment = StringAlignment.Near
-                If item.Reference.IndexOf(TextLookup.GetText("ᒣ")) > -1 Then e.Graphics.DrawString(item.Reference.Split(":"c)(0), drawFont, New SolidBrush(Color.White), tileRect, textFormat)
+                If item.Reference.IndexOf(TextLookup.GetText("ᒣ")) > -1 Then e.Graphics.DrawString(item.Reference.Split(":"c)(0), smallFont, textBrush, tileRect, textFormat)
                 textFormat.Alignment = StringAlignment.Far
-                e.Graphics.DrawString(CType(item.Rubric, AnalysisRow).Subtitle, drawFont, New SolidBrush(Color.White), tileRect, textFormat)
+                e.Graphics.DrawString(CType(item.Rubric, AnalysisRow).Subtitle, smallFont, textBrush, tileRect, textFormat)
                 If tileTop > sender.Height Then Return
             Next
         Catch ex As Exception
             Exit Sub
+        Finally
+            textBrush.Dispose()
+            smallFont.Dispose()
+            drawFont.Dispose()
+            textFormat.Dispose()
         End Try
     End Sub
 
@@ -426,6 +442,7 @@ Partial Public Class RemedyForm2
                 pnlLeadingRems.Refresh()
             End If
         End If
+        findForm.Dispose()
     End Sub
 
     ''' <summary>
