@@ -29,6 +29,10 @@ Friend Class RepertoryForm
 
         'Load the translation file
         LoadDataFile()
+        _languageIndex = ReadIniInt("ᒼᓎᓝᓝᓒᓗᓐᓜ", "ᒵᓊᓗᓐᓞᓊᓐᓎ", 1)
+        'we force it to be at least 1
+        If _languageIndex = 0 Then _languageIndex = 1
+        If _languageIndex = 2 Then _saveGraphicName = "ᒰᓎᓛᓖᓊᓗᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ"
         'translate form
         TranslateControls(Me)
 
@@ -36,10 +40,6 @@ Friend Class RepertoryForm
 
         Dim preferencesItem As DevComponents.DotNetBar.ButtonItem = CType(Me.DotNetBarManager1.GetItem("ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒚ"), DevComponents.DotNetBar.ButtonItem)
         preferencesItem.Text = TranslateText("ᒹᓛᓎᓏᓎᓛᓎᓗᓌᓎᓜ")
-        _languageIndex = ReadIniInt("ᒼᓎᓝᓝᓒᓗᓐᓜ", "ᒵᓊᓗᓐᓞᓊᓐᓎ", 1)
-        'we force it to be at least 1
-        If _languageIndex = 0 Then _languageIndex = 1
-        If _languageIndex = 2 Then _saveGraphicName = "ᒰᓎᓛᓖᓊᓗᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ"
         'load the font preferences
         LoadFontPreferences("ᒲᓗᓜᓒᓐᓑᓝᓜ", _fontPreferences)
         'initialize the colors for the panel background
@@ -163,16 +163,18 @@ Friend Class RepertoryForm
             ' The state arrow moves right by _animOffset from the state list's right edge, and the
             ' family arrow moves left by the same amount from the family list's left edge. Seven
             ' strokes are drawn 3 pixels apart, from 5 to 23 pixels down the 29-pixel box.
-            e.Graphics.DrawRectangle(New Pen(Color.DarkMagenta), _animOffset + arrowX, _animTop, 20, 29)
+            Dim arrowPen As New Pen(Color.DarkMagenta)
+            e.Graphics.DrawRectangle(arrowPen, _animOffset + arrowX, _animTop, 20, 29)
             For lineIndex = 0 To 6
-                e.Graphics.DrawLine(New Pen(Color.DarkMagenta), _animOffset + arrowX + 4, _animTop + 5 + lineIndex * 3, _animOffset + arrowX + 12, _animTop + 5 + lineIndex * 3)
+                e.Graphics.DrawLine(arrowPen, _animOffset + arrowX + 4, _animTop + 5 + lineIndex * 3, _animOffset + arrowX + 12, _animTop + 5 + lineIndex * 3)
             Next
             'arrow moving from the family list
             arrowX = lstfamily.Left
-            e.Graphics.DrawRectangle(New Pen(Color.DarkMagenta), -_animOffset + arrowX, _animTop, 20, 29)
+            e.Graphics.DrawRectangle(arrowPen, -_animOffset + arrowX, _animTop, 20, 29)
             For lineIndex = 0 To 6
-                e.Graphics.DrawLine(New Pen(Color.DarkMagenta), -_animOffset + arrowX - 5, _animTop + 5 + lineIndex * 3, -_animOffset + arrowX - 17, _animTop + 5 + lineIndex * 3)
+                e.Graphics.DrawLine(arrowPen, -_animOffset + arrowX - 5, _animTop + 5 + lineIndex * 3, -_animOffset + arrowX - 17, _animTop + 5 + lineIndex * 3)
             Next
+            arrowPen.Dispose()
         End If
         If Not IsNothing(headerFormat) Then headerFormat.Dispose()
         If Not IsNothing(headerFont) Then headerFont.Dispose()
@@ -370,12 +372,14 @@ Friend Class RepertoryForm
             textArea.Y = 2
             ' This leaves 2 pixels on the left and 4 on the right inside the box.
             textArea.Width = .Width - 6 'Distance between right side and text start
-            textArea.Height = e.Graphics.MeasureString(_remedyText, New Font("ᒽᓊᓑᓘᓖᓊ", 9), textArea.Width).Height
+            Dim tooltipFont As New Font("ᒽᓊᓑᓘᓖᓊ", 9)
+            textArea.Height = e.Graphics.MeasureString(_remedyText, tooltipFont, textArea.Width).Height
             ' Setting Height triggers another paint, so the height is changed only when it
             ' differs. Otherwise the box would keep repainting. The 4 adds the 2-pixel top offset
             ' and a 2-pixel bottom margin to the measured text height.
             If .Height <> textArea.Height + 4 Then .Height = textArea.Height + 4
-            e.Graphics.DrawString(_remedyText, New Font("ᒽᓊᓑᓘᓖᓊ", 9), _textBrush, textArea)
+            e.Graphics.DrawString(_remedyText, tooltipFont, _textBrush, textArea)
+            tooltipFont.Dispose()
         End With
     End Sub
 
