@@ -27,14 +27,18 @@ Partial Public Class ScrollListForm
                              & "und somit das Spiel zusammen einen Sinn ergibt."
 
         ' The info text fills the area to the right of the question-mark box Panel2.
-        e.Graphics.DrawString(infoText, sender.font, New SolidBrush(AppState.textSchriftfarbe), New Rectangle(Panel2.Right, Panel2.Top, r.Width - Panel2.Right, r.Bottom))
+        Using textBrush As New SolidBrush(AppState.textSchriftfarbe)
+            e.Graphics.DrawString(infoText, sender.font, textBrush, New Rectangle(Panel2.Right, Panel2.Top, r.Width - Panel2.Right, r.Bottom))
+        End Using
 
         Dim s As New StringFormat
         s.Alignment = StringAlignment.Far
         s.LineAlignment = StringAlignment.Near
         ' The count is shown only when at least one entry is selected.
         If AppState.FamiliePaket.Count > 0 Then
-            e.Graphics.DrawString("Auswahl einer Familie aus  " & AppState.FamiliePaket.Count, sender.font, New SolidBrush(AppState.textSchriftfarbe), r, s)
+            Using textBrush As New SolidBrush(AppState.textSchriftfarbe)
+                e.Graphics.DrawString("Auswahl einer Familie aus  " & AppState.FamiliePaket.Count, sender.font, textBrush, r, s)
+            End Using
         End If
 
         ' The 32 by 32 icon in the top left corner comes from image 2 of ImageList3.
@@ -104,19 +108,19 @@ Partial Public Class ScrollListForm
                 ' The k checks end drawing as soon as the entries run out, which leaves the last
                 ' row partly filled.
                 If k > arraySpin.Count - 1 Then Exit Sub
-                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(0, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("S:" & z.ToString))
+                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(0, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("0:" & z.ToString))
 
                 k = k + 1
                 If k > arraySpin.Count - 1 Then Exit Sub
-                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(v1, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("T:" & z.ToString))
+                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(v1, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("1:" & z.ToString))
 
                 k = k + 1
                 If k > arraySpin.Count - 1 Then Exit Sub
-                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(v1 * 2, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("U:" & z.ToString))
+                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(v1 * 2, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("2:" & z.ToString))
 
                 k = k + 1
                 If k > arraySpin.Count - 1 Then Exit Sub
-                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(v1 * 3, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("V:" & z.ToString))
+                returnFamilieChar(sender, e, arraySpin(k), New Rectangle(v1 * 3, (z - VScrollBar1.Value) * v2, v1, v2), AppState.FamiliePaket.Contains("3:" & z.ToString))
                 k = k + 1
                 If k > arraySpin.Count - 1 Then Exit Sub
 
@@ -151,11 +155,14 @@ Partial Public Class ScrollListForm
 
                 gp.AddLine(New Point(rec.Right - 20, rec.Top + 10), New Point(rec.Right - 15, rec.Top + 15))
                 gp.AddLine(New Point(rec.Right - 15, rec.Top + 15), New Point(rec.Right - 10, rec.Top + 5))
-                e.Graphics.DrawPath(New Pen(Color.Red, 3), gp)
+                Using tickPen As New Pen(Color.Red, 3)
+                    e.Graphics.DrawPath(tickPen, gp)
+                End Using
 
             Catch ex As Exception
 
             End Try
+            gp.Dispose()
 
         Else
             FillRoundedRect(e.Graphics, rec, 30, Brushes.White)
@@ -165,8 +172,10 @@ Partial Public Class ScrollListForm
         s.Alignment = StringAlignment.Center
         s.LineAlignment = StringAlignment.Center
 
-        e.Graphics.DrawRectangle(New Pen(Color.White, 2), rec)
-        e.Graphics.DrawString(Text, v.Font, New SolidBrush(Color.Black), rec, s)
+        Using borderPen As New Pen(Color.White, 2)
+            e.Graphics.DrawRectangle(borderPen, rec)
+        End Using
+        e.Graphics.DrawString(Text, v.Font, Brushes.Black, rec, s)
 
 
     End Sub
@@ -195,7 +204,7 @@ Partial Public Class ScrollListForm
                 ' BinarySearch may land on any of several matching entries. This loop steps back
                 ' to the first one, and i + 1 undoes the final step past it.
                 Do
-                    If arraySpin(i)(0, 1) = e.KeyCode.ToString Then i = i - 1 Else Exit Do
+                    If Mid(CStr(arraySpin(i)), 1, 1) = e.KeyCode.ToString Then i = i - 1 Else Exit Do
                 Loop While i >= 0
                 i = i + 1
                 ' Four entries fill a row, so index 9 scrolls to row 2.
@@ -296,26 +305,32 @@ Partial Public Class ScrollListForm
         Dim s As New StringFormat
         s.Alignment = StringAlignment.Center
         s.LineAlignment = StringAlignment.Center
-        e.Graphics.DrawString("blättern", sender.font, New SolidBrush(AppState.textSchriftfarbe), zv, s)
+        Using textBrush As New SolidBrush(AppState.textSchriftfarbe)
+            e.Graphics.DrawString("blättern", sender.font, textBrush, zv, s)
+        End Using
 
+        Dim arrowPen As New Pen(AppState.textSchriftfarbe, 3)
         Dim graph As New Drawing2D.GraphicsPath
         Try
 
             graph.AddLine(New Point(zv.Width / 2 - 40, zv.Height / 2), New Point(zv.Width / 2 - 35, zv.Height / 2 - 5))
             graph.AddLine(New Point(zv.Width / 2 - 35, zv.Height / 2 - 5), New Point(zv.Width / 2 - 28, zv.Height / 2 - 1))
 
-            e.Graphics.DrawPath(New Pen(AppState.textSchriftfarbe, 3), graph)
+            e.Graphics.DrawPath(arrowPen, graph)
 
+            graph.Dispose()
             graph = New Drawing2D.GraphicsPath
             graph.AddLine(New Point(zv.Width / 2 + 30, zv.Height / 2), New Point(zv.Width / 2 + 35, zv.Height / 2 - 5))
             graph.AddLine(New Point(zv.Width / 2 + 35, zv.Height / 2 - 5), New Point(zv.Width / 2 + 42, zv.Height / 2 - 1))
 
-            e.Graphics.DrawPath(New Pen(AppState.textSchriftfarbe, 3), graph)
+            e.Graphics.DrawPath(arrowPen, graph)
 
 
         Catch ex As Exception
 
         End Try
+        graph.Dispose()
+        arrowPen.Dispose()
 
 
     End Sub
@@ -344,26 +359,32 @@ Partial Public Class ScrollListForm
         s.Alignment = StringAlignment.Center
         s.LineAlignment = StringAlignment.Center
 
-        e.Graphics.DrawString("weiter", sender.font, New SolidBrush(AppState.textSchriftfarbe), zv, s)
+        Using textBrush As New SolidBrush(AppState.textSchriftfarbe)
+            e.Graphics.DrawString("weiter", sender.font, textBrush, zv, s)
+        End Using
 
+        Dim arrowPen As New Pen(AppState.textSchriftfarbe, 3)
         Dim graph As New Drawing2D.GraphicsPath
         Try
 
             graph.AddLine(New Point(zv.Width / 2 - 40, zv.Height / 2), New Point(zv.Width / 2 - 35, zv.Height / 2 + 5))
             graph.AddLine(New Point(zv.Width / 2 - 35, zv.Height / 2 + 5), New Point(zv.Width / 2 - 28, zv.Height / 2 - 1))
 
-            e.Graphics.DrawPath(New Pen(AppState.textSchriftfarbe, 3), graph)
+            e.Graphics.DrawPath(arrowPen, graph)
 
+            graph.Dispose()
             graph = New Drawing2D.GraphicsPath
             graph.AddLine(New Point(zv.Width / 2 + 30, zv.Height / 2), New Point(zv.Width / 2 + 35, zv.Height / 2 + 5))
             graph.AddLine(New Point(zv.Width / 2 + 35, zv.Height / 2 + 5), New Point(zv.Width / 2 + 42, zv.Height / 2 - 1))
 
-            e.Graphics.DrawPath(New Pen(AppState.textSchriftfarbe, 3), graph)
+            e.Graphics.DrawPath(arrowPen, graph)
 
 
         Catch ex As Exception
 
         End Try
+        graph.Dispose()
+        arrowPen.Dispose()
 
     End Sub
 
@@ -414,12 +435,14 @@ Partial Public Class ScrollListForm
 
         rec = New Rectangle(New Point(0, 0), New Size(30, 30))
         e.Graphics.FillEllipse(Brushes.White, rec)
-        e.Graphics.DrawEllipse(New Pen(Color.Blue), rec)
+        e.Graphics.DrawEllipse(Pens.Blue, rec)
 
         s.Alignment = StringAlignment.Center
         s.LineAlignment = StringAlignment.Center
 
-        e.Graphics.DrawString("?", New Font("Microsoft Sans Serif", 24, FontStyle.Italic), Brushes.Blue, sender.rectangle, s)
+        Using questionFont As New Font("Microsoft Sans Serif", 24, FontStyle.Italic)
+            e.Graphics.DrawString("?", questionFont, Brushes.Blue, sender.rectangle, s)
+        End Using
 
     End Sub
 
@@ -435,10 +458,10 @@ Partial Public Class ScrollListForm
 
             For Each item As String In AppState.FamiliePaket
 
-                ' Each entry is split on "|" into two numbers. The first is added to four times
-                ' the second, so "2|6" gives arraySpin index 26. Every label is passed on with a
+                ' Each entry is split on ":" into two numbers. The first is added to four times
+                ' the second, so "2:6" gives arraySpin index 26. Every label is passed on with a
                 ' trailing "|".
-                Dim conv As Integer = CInt(item.Split("|")(0)) + 4 * CInt(item.Split("|")(1))
+                Dim conv As Integer = CInt(item.Split(":")(0)) + 4 * CInt(item.Split(":")(1))
                 AppState.FamiliePaketNutzerListe.Add(arraySpin(conv) & "|")
 
             Next
@@ -455,16 +478,16 @@ Partial Public Class ScrollListForm
 
     Private Sub Panel3_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel3.MouseWheel
 
-        ' One wheel notch reports a Delta of 120. Wheel up raises the value, and a change that
+        ' One wheel notch reports a Delta of 120. Wheel up lowers the value, and a change that
         ' would leave the range 0 to Maximum is ignored.
-        Dim wert As Double = VScrollBar1.Value + (e.Delta / 120)
+        Dim wert As Double = VScrollBar1.Value - (e.Delta / 120)
 
         If wert > VScrollBar1.Maximum Then
         ElseIf wert < 0 Then
         Else
 
-            ' Delta / 120 is a Double and is rounded when added to the Integer value.
-            VScrollBar1.Value += (e.Delta / 120)
+            ' Delta / 120 is a Double and is rounded when taken from the Integer value.
+            VScrollBar1.Value -= (e.Delta / 120)
             FamilieNav.Refresh()
 
         End If
@@ -484,7 +507,7 @@ Partial Public Class ScrollListForm
             tmrUpRepeat.Interval = wOFirst
         End If
 
-        tmrUpRepeat.Stop()
+        tmrUpRepeat.Start()
 
     End Sub
 
@@ -500,7 +523,7 @@ Partial Public Class ScrollListForm
             tmrDnRepeat.Interval = wOFirst
         End If
 
-        tmrDnRepeat.Stop()
+        tmrDnRepeat.Start()
 
     End Sub
 
