@@ -75,9 +75,9 @@ Public Class ListViewColumnSorter
             If IsNumeric(tmp1) And IsNumeric(tmp2) Then
                 'This deals with numbers
                 If OrderOfSort = SortOrder.Ascending Then
-                    Return CInt(tmp1 * 100 - tmp2 * 100)
+                    Return CSng(tmp1).CompareTo(CSng(tmp2))
                 Else
-                    Return CInt(tmp2 * 100 - tmp1 * 100)
+                    Return CSng(tmp2).CompareTo(CSng(tmp1))
                 End If
             Else
                 'No number - Sorts alphabetically
@@ -98,6 +98,6 @@ Friend Class FirstCharComparer
     Friend Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
         Dim tmp1 As String = x
         Dim tmp2 As String = y
-        Return tmp1.Substring(0, 1).CompareTo(Left(tmp2, 1))
+        Return Left(tmp1, 1).CompareTo(Left(tmp2, 1))
     End Function
 End Class
