@@ -71,12 +71,18 @@ Friend Class NativeFileStruct
             GetType(NativeFilePath)))
         ' False: the block is freshly allocated, so there is no old structure to free.
         Marshal.StructureToPtr(lpParameter, Me.lpParameters, False)
+        ' the marshaled copy now owns the path string; it is freed in Finalize below
+        GC.SuppressFinalize(lpParameter)
 
     End Sub
 
     Protected Overrides Sub Finalize()
         Try
             ' free memory
+            If Me.lpParameters <> IntPtr.Zero Then
+                Marshal.FreeCoTaskMem(Marshal.ReadIntPtr(Me.lpParameters, _
+                    Marshal.OffsetOf(GetType(NativeFilePath), "lpFilePath").ToInt32()))
+            End If
             Marshal.FreeCoTaskMem(Me.lpParameters)
         Finally
             MyBase.Finalize()
