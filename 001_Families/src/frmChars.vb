@@ -63,6 +63,7 @@ Partial Public Class RemedyForm2
         ' Any exception stops drawing the remaining tiles without reporting.
         Try
             For i As Integer = startIndex To _allItems.Count - 1
+                textFont.Dispose()
                 textFont = New Font(fontName, fontSize + 2)
                 item = _allItems(i)
                 format.Alignment = StringAlignment.Center
@@ -78,13 +79,14 @@ Partial Public Class RemedyForm2
                 rect = New Rectangle(boxLeft, boxTop, boxWidth, 49)
                 Dim row As AnalysisRow = item.Analysis
                 Dim fillColor As Color
-                If row.Key.Length > 0 Then
+                If Not String.IsNullOrEmpty(row.Key) Then
                     prefix = CType(item.Analysis, AnalysisRow).Key.Substring(0, 1)
                 Else
                     prefix = ""
                 End If
                 ' The first letter of Key picks the fill. The border is yellow on dark fills and
                 ' black on orange and sky blue.
+                pen.Dispose()
                 Select Case prefix.ToUpper()
                     Case "M"
                         fillColor = Color.DarkRed
@@ -102,12 +104,15 @@ Partial Public Class RemedyForm2
                         fillColor = Color.DeepSkyBlue
                         pen = New Pen(Color.Black, 3)
                 End Select
-                e.Graphics.FillRectangle(New SolidBrush(fillColor), rect)
-                e.Graphics.DrawString(item.Name, textFont, New SolidBrush(Color.White), rect, format)
+                Using fillBrush As New SolidBrush(fillColor)
+                    e.Graphics.FillRectangle(fillBrush, rect)
+                End Using
+                e.Graphics.DrawString(item.Name, textFont, Brushes.White, rect, format)
+                textFont.Dispose()
                 textFont = New Font(fontName, fontSize)
                 format.LineAlignment = StringAlignment.Center
                 format.Alignment = StringAlignment.Center
-                e.Graphics.DrawString(item.Score.ToString(), textFont, New SolidBrush(Color.White), rect, format)
+                e.Graphics.DrawString(item.Score.ToString(), textFont, Brushes.White, rect, format)
                 format.LineAlignment = StringAlignment.Far
                 format.Alignment = StringAlignment.Near
                 If Not IsNothing(item.Analysis) Then
@@ -120,12 +125,12 @@ Partial Public Class RemedyForm2
                         ' Only the first group's title is drawn.
                         Exit For
                     Next
-                    e.Graphics.DrawString(lst.ToString(), textFont, New SolidBrush(Color.White), rect, format)
+                    e.Graphics.DrawString(lst.ToString(), textFont, Brushes.White, rect, format)
                 ElseIf item.Remarks.IndexOf(";") > -1 Then
-                    e.Graphics.DrawString(item.Remarks.Split(CChar(":"))(0), textFont, New SolidBrush(Color.White), rect, format)
+                    e.Graphics.DrawString(item.Remarks.Split(CChar(";"))(0), textFont, Brushes.White, rect, format)
                 End If
                 format.Alignment = StringAlignment.Far
-                e.Graphics.DrawString(CType(item.Analysis, AnalysisRow).Subtitle, textFont, New SolidBrush(Color.White), rect, format)
+                e.Graphics.DrawString(CType(item.Analysis, AnalysisRow).Subtitle, textFont, Brushes.White, rect, format)
                 ' Only the highlighted tile gets a border.
                 If _currentIndex = i Then
                     e.Graphics.DrawRectangle(pen, rect)
@@ -135,6 +140,10 @@ Partial Public Class RemedyForm2
                 End If
             Next
         Catch ex As Exception
+        Finally
+            textFont.Dispose()
+            pen.Dispose()
+            format.Dispose()
         End Try
     End Sub
 
@@ -149,8 +158,8 @@ Partial Public Class RemedyForm2
 
     Private Sub OnPanelResize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlLeadingRems.Resize
         ' Sets the scroll range from the items per column less one. 100 items at height 260 give
-        ' 99 \ 4 + 5 = 29. Heights from 50 to 99 make the divisor zero and throw.
-        vscLRems.Maximum = ((_allItems.Count - 1) \ ((pnlLeadingRems.Height \ 50) - 1)) + 5
+        ' 99 \ 4 + 5 = 29. Heights from 50 to 99 use a divisor of one.
+        vscLRems.Maximum = ((_allItems.Count - 1) \ Math.Max((pnlLeadingRems.Height \ 50) - 1, 1)) + 5
     End Sub
 
     Private Sub OnOpenLinkClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnhelp.Click
