@@ -387,9 +387,11 @@ Public Class frmKingdomDisplay
         Dim btn As New Button
         btn.Visible = True
         cht.Controls.Add(btn)
-        btn.SetBounds(0, 0, btn.CreateGraphics.MeasureString(sTitle, btn.Font).Width + 40, 32)
-        btn.Anchor = AnchorStyles.None
         btn.Font = New Font("MS Sans Serif", 10)
+        Using g As Graphics = btn.CreateGraphics
+            btn.SetBounds(0, 0, g.MeasureString(sTitle, btn.Font).Width + 40, 32)
+        End Using
+        btn.Anchor = AnchorStyles.None
         btn.Text = sTitle
         btn.Tag = sTag
         Select Case sTag
