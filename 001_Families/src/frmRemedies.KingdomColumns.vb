@@ -31,20 +31,26 @@ Partial Public Class frmRemedies
         ' labels at about two thirds. Cells taller than the space left are clipped by the panel.
         e.Graphics.FillRectangle(ForeColor, New RectangleF(0, 0, sender.width, sender.height / 3))
 
+        ForeColor.Dispose()
         ForeColor = New SolidBrush(Color.White)
 
 
         Dim fExisting As Font = CType(sender.font, Font)
+        ForeColor.Dispose()
         ForeColor = New SolidBrush(Color.FromArgb(142, 253, 146))
         e.Graphics.FillRectangle(ForeColor, New RectangleF(0, CSng(sender.height * 0.66), CSng(w * 0.25), CSng(sender.height / 2)))
+        ForeColor.Dispose()
         ForeColor = New SolidBrush(Color.FromArgb(132, 193, 255))
         e.Graphics.FillRectangle(ForeColor, New RectangleF(CSng(w * 0.25), CSng(sender.height * 0.66), CSng(w * 0.25), CSng(sender.height / 2)))
+        ForeColor.Dispose()
         ForeColor = New SolidBrush(Color.FromArgb(255, 157, 157))
         e.Graphics.FillRectangle(ForeColor, New RectangleF(CSng(w * 0.5), CSng(sender.height * 0.66), CSng(w * 0.25), CSng(sender.height / 2)))
+        ForeColor.Dispose()
         ForeColor = New SolidBrush(Color.FromArgb(255, 216, 255))
         e.Graphics.FillRectangle(ForeColor, New RectangleF(CSng(w * 0.75), CSng(sender.height * 0.66), CSng(w * 0.25), CSng(sender.height / 2)))
 
 
+        ForeColor.Dispose()
         ForeColor = New SolidBrush(Color.Black)
         ' A checked box means miasms are not being applied.
         If Me.CheckBox6.Checked = True Then
@@ -58,10 +64,16 @@ Partial Public Class frmRemedies
         e.Graphics.DrawString("Others", sender.font, ForeColor, New RectangleF(CSng(w * 0.75), CSng(sender.height * 0.67), CSng(w * 0.25), CSng(sender.height / 2)), sf)
 
 
-        e.Graphics.FillRectangle(New SolidBrush(Color.Red), New RectangleF(sender.width - 11, 0, 10, 10))
+        ForeColor.Dispose()
+        ForeColor = New SolidBrush(Color.Red)
+        e.Graphics.FillRectangle(ForeColor, New RectangleF(sender.width - 11, 0, 10, 10))
 
-        e.Graphics.DrawLine(New Pen(Color.White), sender.width - 9, 2, sender.width - 2, 8)
-        e.Graphics.DrawLine(New Pen(Color.White), sender.width - 9, 8, sender.width - 2, 2)
+        Dim crossPen As New Pen(Color.White)
+        e.Graphics.DrawLine(crossPen, sender.width - 9, 2, sender.width - 2, 8)
+        e.Graphics.DrawLine(crossPen, sender.width - 9, 8, sender.width - 2, 2)
+        crossPen.Dispose()
+        ForeColor.Dispose()
+        sf.Dispose()
     End Sub
 
 
@@ -84,12 +96,16 @@ Partial Public Class frmRemedies
         Dim ColorRem As Brush
         Dim colorTitle As Brush = New SolidBrush(Color.FromArgb(255, 182, 253, 186))
         e.Graphics.FillRectangle(colorTitle, New RectangleF(0, 0, CSng(w * 0.25), sender.height))
+        colorTitle.Dispose()
         colorTitle = New SolidBrush(Color.FromArgb(255, 172, 233, 255))
         e.Graphics.FillRectangle(colorTitle, New RectangleF(CSng(w * 0.25), 0, CSng(w * 0.25), sender.height))
+        colorTitle.Dispose()
         colorTitle = New SolidBrush(Color.FromArgb(255, 255, 197, 197))
         e.Graphics.FillRectangle(colorTitle, New RectangleF(CSng(w * 0.5), 0, CSng(w * 0.25), sender.height))
+        colorTitle.Dispose()
         colorTitle = New SolidBrush(Color.FromArgb(255, 235, 236, 255))
         e.Graphics.FillRectangle(colorTitle, New RectangleF(CSng(w * 0.75), 0, CSng(w * 0.25), sender.height))
+        colorTitle.Dispose()
         Dim ForeColor As Brush = New SolidBrush(Color.Black)
         ' The counters start at -1 so the first increment yields row 0. Each column keeps its own
         ' counter, but all four share one scroll offset.
@@ -125,6 +141,7 @@ Partial Public Class frmRemedies
             aRem = aMRemM
         End If
         If aRem.Count > 0 Then lvb0 = CType(aRem(0), LVBuilder) : j = CInt(lvb0.ni1) Else j = 0
+        ColorRem.Dispose()
         ColorRem = New SolidBrush(Color.FromArgb(255, 152, 213, 255))
         For Each lvb In aRem
             i += 1
@@ -137,6 +154,7 @@ Partial Public Class frmRemedies
             aRem = aARemM
         End If
         If aRem.Count > 0 Then lvb0 = CType(aRem(0), LVBuilder) : j = CInt(lvb0.ni1) Else j = 0
+        ColorRem.Dispose()
         ColorRem = New SolidBrush(Color.FromArgb(255, 255, 167, 167))
         For Each lvb In aRem
             r += 1
@@ -149,6 +167,7 @@ Partial Public Class frmRemedies
             aRem = aORemM
         End If
         If aRem.Count > 0 Then lvb0 = CType(aRem(0), LVBuilder) : j = CInt(lvb0.ni1) Else j = 0
+        ColorRem.Dispose()
         ColorRem = New SolidBrush(Color.FromArgb(255, 215, 216, 255))
         For Each lvb In aRem
             m += 1
@@ -156,7 +175,9 @@ Partial Public Class frmRemedies
         Next
 
         ' The border is drawn last so the column fills cannot paint over it.
-        e.Graphics.DrawRectangle(New Pen(ForeColor), New Rectangle(0, 0, CInt(sender.width), CInt(sender.height)))
+        Dim borderPen As New Pen(ForeColor)
+        e.Graphics.DrawRectangle(borderPen, New Rectangle(0, 0, CInt(sender.width), CInt(sender.height)))
+        borderPen.Dispose()
         ForeColor.Dispose()
         ColorRem.Dispose()
     End Sub
