@@ -35,9 +35,9 @@ Partial Public Class frmRemedies
         Else
             Panel6.SetBounds(0, e.Y, fPanelWidth, Panel6.Height)
         End If
-        ' Assigning to an Integer rounds, so subtracting 0.5 maps each pixel band to one line.
-        ' With a 16-pixel font, e.Y = 40 gives 2.5 - 0.5 = 2, plus the first visible line.
-        iLineVis = e.Y / fLineHeight - 0.5 + iFirstVisibleLine
+        ' Flooring the quotient maps each pixel band to one line.
+        ' With a 16-pixel font, e.Y = 40 gives floor(2.5) = 2, plus the first visible line.
+        iLineVis = CInt(Math.Floor(e.Y / fLineHeight)) + iFirstVisibleLine
         If iLineVis < 0 Then iLineVis = 0
         Dim l As Single = e.X / fPanelWidth
         If l < 0.25 Then
@@ -83,7 +83,7 @@ Partial Public Class frmRemedies
                 aRem = aORemM
             End If
             If iLineVis >= 0 And iLineVis < aRem.Count Then
-                Panel6.Tag = aRem.Item(CInt(e.Y / fLineHeight - 0.5 + iFirstVisibleLine))
+                Panel6.Tag = aRem.Item(iLineVis)
             Else
                 Panel6.Tag = Nothing
             End If
