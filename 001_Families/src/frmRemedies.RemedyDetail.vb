@@ -23,12 +23,15 @@ Partial Public Class frmRemedies
             Dim nFam As Integer
             Dim n As Integer
 
-            e.Graphics.DrawRectangle(New Pen(brush), New Rectangle(0, 0, sender.width - 1, sender.height - 1))
+            Using pen As New Pen(brush)
+                e.Graphics.DrawRectangle(pen, New Rectangle(0, 0, sender.width - 1, sender.height - 1))
+            End Using
 
             If RadioButton1.Checked = True Or RadioButton3.Checked Then
                 lv = sender.tag
+                Dim bold As New Font(font, FontStyle.Bold)
 
-                e.Graphics.DrawString(lv.si0 & ": " & lv.si1 & ", " & CSng(lv.ni1).ToString, New Font(font, FontStyle.Bold), brush, 0, nTop)
+                e.Graphics.DrawString(lv.si0 & ": " & lv.si1 & ", " & CSng(lv.ni1).ToString, bold, brush, 0, nTop)
 
                 Dim aPos() As String = lv.tag.Split(";")
 
@@ -38,7 +41,6 @@ Partial Public Class frmRemedies
                 Dim sWordsMiasm As String
                 Dim famFinder As New clsWdCompare.FamilyFinder
 
-                Dim bold As New Font(font, FontStyle.Bold)
                 Dim sizeF As SizeF
                 Dim famdata As FamData
 
@@ -69,13 +71,13 @@ Partial Public Class frmRemedies
                     sizeF = e.Graphics.MeasureString(famdata.sFamName, bold, sender.width - VScrollBar3.Width)
                     e.Graphics.DrawString(sWords, font, brush, New RectangleF(5 + sizeF.Width, nTop + sender.font.Height * 2, sender.width - VScrollBar3.Width - 5 - sizeF.Width, sender.height))
 
-                    ' Advances by the wrapped height of the word list, so the next family starts
-                    ' below the last wrapped line.
-                    nTop += e.Graphics.MeasureString(sWords, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width - sizeF.Width).Height
+                    ' Advances by the wrapped height of the word list, or of the name if taller, so
+                    ' the next family starts below the last wrapped line.
+                    nTop += Math.Max(sizeF.Height, e.Graphics.MeasureString(sWords, bold, sender.width - VScrollBar3.Width - sizeF.Width).Height)
                 Next
 
                 ' Adds one blank line between the families and the miasms.
-                nTop += e.Graphics.MeasureString(vbCrLf, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width).Height
+                nTop += e.Graphics.MeasureString(vbCrLf, bold, sender.width - VScrollBar3.Width).Height
 
                 sWordsMiasm = "Miasm: "
 
@@ -98,7 +100,7 @@ Partial Public Class frmRemedies
                     sizeF = e.Graphics.MeasureString(sWordsMiasm, bold, sender.width - VScrollBar3.Width)
 
                     e.Graphics.DrawString(sMiasm, font, brush, New RectangleF(5 + sizeF.Width, nTop + sender.font.Height * 2, sender.width - VScrollBar3.Width - 5 - sizeF.Width, sender.height))
-                    nTop += e.Graphics.MeasureString(sMiasm, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width - sizeF.Width).Height
+                    nTop += e.Graphics.MeasureString(sMiasm, bold, sender.width - VScrollBar3.Width - sizeF.Width).Height
                 Next
 
                 'Write average word count
@@ -130,12 +132,14 @@ Partial Public Class frmRemedies
 
 
                 e.Graphics.DrawString(sWordsMiasm, font, brush, New RectangleF(5, nTop + sender.font.Height * 2, sender.width - VScrollBar3.Width - 5, sender.height))
-                nTop += e.Graphics.MeasureString(sWordsMiasm, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width).Height
+                nTop += e.Graphics.MeasureString(sWordsMiasm, bold, sender.width - VScrollBar3.Width).Height
+                bold.Dispose()
             ElseIf RadioButton2.Checked Then
 
                 lv = sender.tag
+                Dim bold As New Font(font, FontStyle.Bold)
 
-                e.Graphics.DrawString(lv.si0 & ": " & lv.si1 & ", " & CSng(lv.ni1).ToString, New Font(font, FontStyle.Bold), brush, 0, nTop)
+                e.Graphics.DrawString(lv.si0 & ": " & lv.si1 & ", " & CSng(lv.ni1).ToString, bold, brush, 0, nTop)
 
                 Dim aPos() As String = lv.tag.Split(";")
 
@@ -145,7 +149,6 @@ Partial Public Class frmRemedies
                 Dim sWordsMiasm As String
 
                 Dim famFinder As New clsWdCompare.FamilyFinder
-                Dim bold As New Font(font, FontStyle.Bold)
                 Dim sizeF As SizeF
 
 
@@ -170,10 +173,10 @@ Partial Public Class frmRemedies
 
                     sizeF = e.Graphics.MeasureString(sFam, bold, sender.width - VScrollBar3.Width)
                     e.Graphics.DrawString(sWords, font, brush, New RectangleF(5 + sizeF.Width, nTop + sender.font.Height * 2, sender.width - VScrollBar3.Width - 5 - sizeF.Width, sender.height))
-                    nTop += e.Graphics.MeasureString(sWords, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width - sizeF.Width).Height
+                    nTop += Math.Max(sizeF.Height, e.Graphics.MeasureString(sWords, bold, sender.width - VScrollBar3.Width - sizeF.Width).Height)
                 Next
 
-                nTop += e.Graphics.MeasureString(vbCrLf, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width).Height
+                nTop += e.Graphics.MeasureString(vbCrLf, bold, sender.width - VScrollBar3.Width).Height
 
                 sWordsMiasm = "Miasm: "
 
@@ -194,7 +197,7 @@ Partial Public Class frmRemedies
                     sizeF = e.Graphics.MeasureString(sWordsMiasm, bold, sender.width - VScrollBar3.Width)
 
                     e.Graphics.DrawString(sMiasm, font, brush, New RectangleF(5 + sizeF.Width, nTop + sender.font.Height * 2, sender.width - VScrollBar3.Width - 5 - sizeF.Width, sender.height))
-                    nTop += e.Graphics.MeasureString(sMiasm, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width - sizeF.Width).Height
+                    nTop += e.Graphics.MeasureString(sMiasm, bold, sender.width - VScrollBar3.Width - sizeF.Width).Height
                 Next
 
                 'Write average word count
@@ -223,19 +226,23 @@ Partial Public Class frmRemedies
 
 
                 e.Graphics.DrawString(sWordsMiasm, font, brush, New RectangleF(5, nTop + sender.font.Height * 2, sender.width - VScrollBar3.Width - 5, sender.height))
-                nTop += e.Graphics.MeasureString(sWordsMiasm, New Font(font, FontStyle.Bold), sender.width - VScrollBar3.Width).Height
+                nTop += e.Graphics.MeasureString(sWordsMiasm, bold, sender.width - VScrollBar3.Width).Height
+                bold.Dispose()
             End If
 
             'Fill symbol close for list control
+            brush.Dispose()
             brush = New SolidBrush(Color.Red)
             ' The close box sits at the top right, just left of the scrollbar. Its y position
             ' ignores nTop, so it stays in place while scrolling. It is drawn last so it covers
             ' any text beneath it.
             e.Graphics.FillRectangle(brush, New Rectangle(sender.width - 10 - VScrollBar3.Width, 0, 10, 10))
 
+            brush.Dispose()
             brush = New SolidBrush(Color.White)
             ' The y of -2 raises the X so it fits inside the 10-pixel box.
             e.Graphics.DrawString("X", sender.font, brush, New RectangleF(sender.width - 10 - VScrollBar3.Width, -2, 10, sender.font.height))
+            brush.Dispose()
 
         Catch ex As Exception
 
