@@ -293,7 +293,7 @@ Partial Public Class frmRemedies
             If Module1.aSFamily(i).FamilyID = FT Then
 
                 iFam = Me.IndexOfFam(Module1.aSFamily(i).FamilyName(0))
-                If Me.alSFamilyResults(iFam).aLinkWord.Count > 0 Then
+                If iFam > -1 AndAlso Me.alSFamilyResults(iFam).aLinkWord.Count > 0 Then
 
                     Return 1
                 End If
