@@ -144,7 +144,7 @@ Partial Public Class frmRemedies
         'Button5
         '
         Me.Button5.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button5.Location = New System.Drawing.Point(484, 88)
+        Me.Button5.Location = New System.Drawing.Point(237, 58)
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(32, 32)
         Me.Button5.TabIndex = 2

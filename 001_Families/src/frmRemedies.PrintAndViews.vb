@@ -28,6 +28,7 @@ Partial Public Class frmRemedies
         Dim ft As New clsWdCompare.FamTabFinder
         'Font to be displayed
         Dim fntDG As Font = New Font("Arial", 10)
+        Dim fntBold As Font = New Font(fntDG.Name, fntDG.Size + 2, FontStyle.Bold)
         'Main tab holder for each entry
         Dim lvi As LVBuilder
         Dim cFam As Integer
@@ -74,7 +75,7 @@ Partial Public Class frmRemedies
         clrBrush = New SolidBrush(Color.Black)
         ' The file name sits one font height above the top margin, outside the margin box. It is
         ' skipped when sFilename is Nothing.
-        If Not IsNothing(sFilename) Then e.Graphics.DrawString(sFilename, New Font(fntDG.Name, fntDG.Size + 2, FontStyle.Bold), clrBrush, New RectangleF(lefMargin, topMargin - fntDG.Height, rightMargin - lefMargin, fntDG.Height), stFormat)
+        If Not IsNothing(sFilename) Then e.Graphics.DrawString(sFilename, fntBold, clrBrush, New RectangleF(lefMargin, topMargin - fntDG.Height, rightMargin - lefMargin, fntDG.Height), stFormat)
 
         'Block Heading
         'Dark Blue block 
@@ -82,7 +83,7 @@ Partial Public Class frmRemedies
         e.Graphics.FillRectangle(clrBrush, New RectangleF(lefMargin, topMargin, rightMargin - lefMargin, fntDG.Height + 4))
         'Heading
         clrBrush.Color = Color.White
-        e.Graphics.DrawString("Leading Remedies", New Font(fntDG.Name, fntDG.Size + 2, FontStyle.Bold), clrBrush, New RectangleF(lefMargin, topMargin, rightMargin - lefMargin, fntDG.Height + 4), stFormat)
+        e.Graphics.DrawString("Leading Remedies", fntBold, clrBrush, New RectangleF(lefMargin, topMargin, rightMargin - lefMargin, fntDG.Height + 4), stFormat)
 
         'Col Blocks 
         ' Half Vertical 
@@ -268,7 +269,9 @@ FoundFinishO:
 FoundFinishP:
 
             'Block outline
-            e.Graphics.DrawRectangle(New Pen(clrBrush), New Rectangle(lefMargin + (cFam * nHalf), nRow, nHalf, bottomMargin - nRow))
+            Using bPen As New Pen(clrBrush)
+                e.Graphics.DrawRectangle(bPen, New Rectangle(lefMargin + (cFam * nHalf), nRow, nHalf, bottomMargin - nRow))
+            End Using
             'Show highlight family
             If Me.nCol > -1 Then
                 Select Case nCol
@@ -290,6 +293,9 @@ FoundFinishP:
         ' disposed once after both halves are drawn.
         clrBrush.Dispose()
         frmBrush.Dispose()
+        cPen.Dispose()
+        fntBold.Dispose()
+        fntDG.Dispose()
     End Sub
     ''' <summary>
     ''' Returns Nothing on any failure, including a missing resource, so callers must check the
@@ -302,6 +308,7 @@ FoundFinishP:
             Dim imageData(stream.Length) As Byte
 
             stream.Read(imageData, 0, stream.Length)
+            stream.Position = 0
 
             Return System.Drawing.Image.FromStream(stream)
 
@@ -332,11 +339,12 @@ FoundFinishP:
         Dim sText As String
         Dim stFormat As New StringFormat
         stFormat.Alignment = StringAlignment.Center
+        Dim fntPanel As New Font("MS Sans Serif", 12)
 
         sText = "This is an experimental analysis which uses the leading Families themes " +
             "and also Miasmatic themes to determine possible remedies."
 
-        e.Graphics.DrawString(sText, New Font("MS Sans Serif", 12), Brushes.Black, Panel8.ClientRectangle, stFormat)
+        e.Graphics.DrawString(sText, fntPanel, Brushes.Black, Panel8.ClientRectangle, stFormat)
 
         stFormat.LineAlignment = StringAlignment.Far
 
@@ -348,8 +356,8 @@ FoundFinishP:
             Case Else
                 sText = "Leading Remedies by Remedy Frequency"
         End Select
-        sText = ""
-        e.Graphics.DrawString(sText, New Font("MS Sans Serif", 12), Brushes.Black, Panel8.ClientRectangle, stFormat)
+        e.Graphics.DrawString(sText, fntPanel, Brushes.Black, Panel8.ClientRectangle, stFormat)
+        fntPanel.Dispose()
 
     End Sub
 
@@ -393,6 +401,7 @@ FoundFinishP:
             Panel8.Refresh()
 
             p1.Kill()
+            p1.Dispose()
             ' Button5 is enabled only in the Leading Remedies mode.
             Button5.Enabled = False
         End If
@@ -413,6 +422,7 @@ FoundFinishP:
             Panel8.Refresh()
 
             p1.Kill()
+            p1.Dispose()
             Button5.Enabled = True
         End If
     End Sub
@@ -432,6 +442,7 @@ FoundFinishP:
             Panel8.Refresh()
 
             p1.Kill()
+            p1.Dispose()
             Button5.Enabled = False
         End If
     End Sub
