@@ -33,6 +33,7 @@ Partial Public Class frmRemedies
         Dim f As New Font(CStr(sender.font.name), CSng(sender.font.size + 2))
         Dim b As LVBuilder = sender.tag
         Dim sf As New StringFormat
+        Dim wb As New SolidBrush(Color.White)
         Try
             sf.Alignment = StringAlignment.Center
             Dim sKingdom As String
@@ -57,21 +58,28 @@ Partial Public Class frmRemedies
                 Case Else
                     c = Color.DeepSkyBlue
             End Select
-            e.Graphics.FillRectangle(New SolidBrush(c), sender.clientrectangle)
-            e.Graphics.DrawString(b.si0, f, New SolidBrush(Color.White), sender.clientrectangle, sf)
+            Using cb As New SolidBrush(c)
+                e.Graphics.FillRectangle(cb, sender.clientrectangle)
+            End Using
+            e.Graphics.DrawString(b.si0, f, wb, sender.clientrectangle, sf)
+            f.Dispose()
             f = New Font(CStr(sender.font.name), CSng(sender.font.size))
             sf.LineAlignment = StringAlignment.Center
             sf.Alignment = StringAlignment.Center
-            e.Graphics.DrawString(b.ni1.ToString, f, New SolidBrush(Color.White), sender.clientrectangle, sf)
+            e.Graphics.DrawString(b.ni1.ToString, f, wb, sender.clientrectangle, sf)
             sf.LineAlignment = StringAlignment.Far
             sf.Alignment = StringAlignment.Near
             ' The left-hand label is drawn only when the tag contains a colon.
             If b.tag.IndexOf(":") > -1 Then
-                e.Graphics.DrawString(b.tag.Split(":")(0), f, New SolidBrush(Color.White), sender.clientrectangle, sf)
+                e.Graphics.DrawString(b.tag.Split(":")(0), f, wb, sender.clientrectangle, sf)
             End If
             sf.Alignment = StringAlignment.Far
-            e.Graphics.DrawString(CType(b.ob, RemData).sMiasm, f, New SolidBrush(Color.White), sender.clientrectangle, sf)
+            e.Graphics.DrawString(CType(b.ob, RemData).sMiasm, f, wb, sender.clientrectangle, sf)
         Catch ex As Exception
+        Finally
+            wb.Dispose()
+            sf.Dispose()
+            f.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -150,6 +158,7 @@ Partial Public Class frmRemedies
         aProcess.StartInfo.Arguments = "Analysing remedies, miasms and families........"
 
         aProcess.Start()
+        Try
         ' Cleared first because AddRange appends, so without it both variants would pile up in one
         ' list.
         aRemList.Clear()
@@ -182,7 +191,10 @@ Partial Public Class frmRemedies
         If pnlByRemedyFreq.Visible Then
             pnlByRemedyFreq.Refresh()
         End If
-        aProcess.Kill()
+        Finally
+            aProcess.Kill()
+            aProcess.Dispose()
+        End Try
     End Sub
     Public Sub LoadFLPs()
         Cursor.Current = Cursors.WaitCursor
