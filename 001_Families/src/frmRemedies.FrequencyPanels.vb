@@ -12,7 +12,10 @@ Partial Public Class frmRemedies
         ' font sets both text sizes.
         Dim sFonFly As String = sender.font.name
         Dim iFonSzFly As Single = sender.font.size
-        Dim fon As Font = New Font(sFonFly, iFonSzFly + 2)
+        Dim fonBig As Font = New Font(sFonFly, iFonSzFly + 2)
+        Dim fonSm As Font = New Font(sFonFly, iFonSzFly)
+        Dim fon As Font = fonBig
+        Dim brW As New SolidBrush(Color.White)
         Dim sf As New StringFormat
         Dim skng As String = ""
         ' Starts at -30 so the first += 50 puts the first tile at y = 20. Tiles are 49 high on a
@@ -64,14 +67,16 @@ Partial Public Class frmRemedies
                         c = Color.DeepSkyBlue
                 End Select
 
-                e.Graphics.FillRectangle(New SolidBrush(c), rect)
+                Using brC As New SolidBrush(c)
+                    e.Graphics.FillRectangle(brC, rect)
+                End Using
 
-                e.Graphics.DrawString(LVB.si0, fon, New SolidBrush(Color.White), rect, sf)
-                fon = New Font(sFonFly, iFonSzFly)
+                e.Graphics.DrawString(LVB.si0, fonBig, brW, rect, sf)
+                fon = fonSm
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(LVB.ni1.ToString, fon, New SolidBrush(Color.White), rect, sf)
+                e.Graphics.DrawString(LVB.ni1.ToString, fon, brW, rect, sf)
 
                 ' Far line alignment puts the group and the miasm on the tile's bottom line.
                 sf.LineAlignment = StringAlignment.Far
@@ -80,18 +85,22 @@ Partial Public Class frmRemedies
                 ' Only the text before the first colon is drawn, at bottom left; a tag with no
                 ' colon leaves that corner empty.
                 If LVB.tag.IndexOf(":") > -1 Then
-                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, New SolidBrush(Color.White), rect, sf)
+                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, brW, rect, sf)
                 End If
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, New SolidBrush(Color.White), rect, sf)
+                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, brW, rect, sf)
                 ' Drawing stops once a tile has started below the panel bottom, so the rest of the
                 ' list is skipped.
                 If y > sender.height Then Exit For
             Next I
         Catch ex As Exception
 
+        Finally
+            fonBig.Dispose()
+            fonSm.Dispose()
+            brW.Dispose()
         End Try
     End Sub
 
@@ -188,7 +197,10 @@ Partial Public Class frmRemedies
 
         Dim sFonFly As String = sender.font.name
         Dim iFonSzFly As Single = sender.font.size
-        Dim fon As Font = New Font(sFonFly, iFonSzFly + 2)
+        Dim fonBig As Font = New Font(sFonFly, iFonSzFly + 2)
+        Dim fonSm As Font = New Font(sFonFly, iFonSzFly)
+        Dim fon As Font = fonBig
+        Dim brW As New SolidBrush(Color.White)
         Dim sf As New StringFormat
         Dim skng As String = ""
         Dim y As Integer = -30
@@ -231,25 +243,27 @@ Partial Public Class frmRemedies
                         c = Color.DeepSkyBlue
                 End Select
 
-                e.Graphics.FillRectangle(New SolidBrush(c), rect)
+                Using brC As New SolidBrush(c)
+                    e.Graphics.FillRectangle(brC, rect)
+                End Using
 
-                e.Graphics.DrawString(LVB.si0, fon, New SolidBrush(Color.White), rect, sf)
-                fon = New Font(sFonFly, iFonSzFly)
+                e.Graphics.DrawString(LVB.si0, fonBig, brW, rect, sf)
+                fon = fonSm
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(LVB.ni1.ToString, fon, New SolidBrush(Color.White), rect, sf)
+                e.Graphics.DrawString(LVB.ni1.ToString, fon, brW, rect, sf)
 
                 sf.LineAlignment = StringAlignment.Far
                 sf.Alignment = StringAlignment.Near
 
                 If LVB.tag.IndexOf(":") > -1 Then
-                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, New SolidBrush(Color.White), rect, sf)
+                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, brW, rect, sf)
                 End If
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, New SolidBrush(Color.White), rect, sf)
+                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, brW, rect, sf)
 
                 If y > sender.height Then
                     Exit For
@@ -257,6 +271,10 @@ Partial Public Class frmRemedies
             Next I
         Catch ex As Exception
 
+        Finally
+            fonBig.Dispose()
+            fonSm.Dispose()
+            brW.Dispose()
         End Try
 
     End Sub
@@ -336,7 +354,10 @@ Partial Public Class frmRemedies
 
         Dim sFonFly As String = sender.font.name
         Dim iFonSzFly As Single = sender.font.size
-        Dim fon As Font = New Font(sFonFly, iFonSzFly + 2)
+        Dim fonBig As Font = New Font(sFonFly, iFonSzFly + 2)
+        Dim fonSm As Font = New Font(sFonFly, iFonSzFly)
+        Dim fon As Font = fonBig
+        Dim brW As New SolidBrush(Color.White)
         Dim sf As New StringFormat
         Dim skng As String = ""
         Dim y As Integer = -30
@@ -378,25 +399,27 @@ Partial Public Class frmRemedies
                         c = Color.DeepSkyBlue
                 End Select
 
-                e.Graphics.FillRectangle(New SolidBrush(c), rect)
+                Using brC As New SolidBrush(c)
+                    e.Graphics.FillRectangle(brC, rect)
+                End Using
 
-                e.Graphics.DrawString(LVB.si0, fon, New SolidBrush(Color.White), rect, sf)
-                fon = New Font(sFonFly, iFonSzFly)
+                e.Graphics.DrawString(LVB.si0, fonBig, brW, rect, sf)
+                fon = fonSm
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(LVB.ni1.ToString, fon, New SolidBrush(Color.White), rect, sf)
+                e.Graphics.DrawString(LVB.ni1.ToString, fon, brW, rect, sf)
 
                 sf.LineAlignment = StringAlignment.Far
                 sf.Alignment = StringAlignment.Near
 
                 If LVB.tag.IndexOf(":") > -1 Then
-                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, New SolidBrush(Color.White), rect, sf)
+                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, brW, rect, sf)
                 End If
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, New SolidBrush(Color.White), rect, sf)
+                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, brW, rect, sf)
 
                 If y > sender.height Then
                     Exit For
@@ -404,6 +427,10 @@ Partial Public Class frmRemedies
             Next I
         Catch ex As Exception
 
+        Finally
+            fonBig.Dispose()
+            fonSm.Dispose()
+            brW.Dispose()
         End Try
     End Sub
 
