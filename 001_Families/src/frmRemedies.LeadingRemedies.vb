@@ -53,6 +53,7 @@ Partial Public Class frmRemedies
             ' Here the scroll value is a tile index with one tile per row. nHt starts at -30, so
             ' the first tile sits at y=20.
             For i As Integer = vscRare.Value To alRare.Count - 1
+                BoxFont = New Font(sFontName, nFontSize + 2)
                 lvb = DirectCast(alRare(i), Module1.LVBuilder)
                 _stringFormat.Alignment = StringAlignment.Center
                 _stringFormat.LineAlignment = StringAlignment.Near
@@ -270,7 +271,7 @@ Partial Public Class frmRemedies
         ' index is (2+2)*5+2 = 22.
         Dim ind As Integer = (irow + vscLRems.Value) * (pnlLeadingRems.Height \ 50) + icol
         ' A click below or right of the last tile hits no remedy.
-        If ind > aRemList.Count - 1 Then Exit Sub
+        If icol >= pnlLeadingRems.Height \ 50 OrElse ind > aRemList.Count - 1 Then Exit Sub
         Select Case e.Button
             Case Windows.Forms.MouseButtons.Right
                 Dim fnt As Single = pnlLeadingRems.Width
