@@ -67,12 +67,13 @@ Partial Public Class frmRemedies
         bInclude = CheckBox1.Checked
         Dim nFamToRemScore As Single, n As Integer
 
-        ' The progress helper runs as a separate process and is ended only at the end of Load. An
-        ' exception outside the Try leaves it open.
+        ' The progress helper runs as a separate process and is ended at the end of Load, also
+        ' when an exception is thrown.
         Dim sp As New Process
         sp.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ProgBar.exe"
         sp.StartInfo.Arguments = "Analysing remedies, miasms and families........"
         sp.Start()
+        Try
         Cursor.Current = Cursors.WaitCursor
         '............................................................................
         NumericUpDown1.Value = GetDefaultSng("Settings", "RPlants", 1)
@@ -229,7 +230,7 @@ Partial Public Class frmRemedies
             If nMMod > 0 Then nMWd = 1 / nMMod Else nMWd = 1
             If nAMod > 0 Then nAWd = 1 / nAMod Else nAWd = 1
         End If
-        ' Any exception ends the loop for all remaining remedies without a message. The lists keep
+        ' Any exception ends the loop for all remaining remedies and a message is shown. The lists keep
         ' what was built before it, and the form still loads.
         Try
             '.........................................................
@@ -269,8 +270,10 @@ Partial Public Class frmRemedies
                             Case "m" : nMCount += 1 : bInclude = (nMCount <= NumericUpDown6.Value)
                             Case "a" : nACount += 1 : bInclude = (nACount <= NumericUpDown6.Value)
                             Case "o" : nOCount += 1 : bInclude = (nOCount <= NumericUpDown6.Value)
+                            Case Else : bInclude = True
                         End Select
                     End If
+                    If Not bInclude Then Continue For
                     Dim lvB As New LVBuilder
                     ' BinarySearch finds the entry only when the list is ordered the way NA
                     ' compares. A negative result means a new entry is built.
@@ -310,7 +313,7 @@ Partial Public Class frmRemedies
                         End If
                         lvB.ob = aRemData(Idx)
                         'also build LVBuilder for the unfiltered list of remedies
-                        idx2 = aRemListWO.BinarySearch(aRemData(Idx).RemAbb, NA)
+                        idx2 = FindRemIndex(aRemListWO, aRemData(Idx).RemAbb, NA)
                         If idx2 > -1 Then
                             If aRemData(Idx).asFamData.Count > 0 Then lvB.ni1 = nScore / aRemData(Idx).asFamData.Count
                             ' Whenever the remedy has a family, this overwrites the average above.
@@ -378,23 +381,13 @@ Partial Public Class frmRemedies
                         aList.Sort(LVfl)
                         'by adding the above sort the order of the list becomes a best fit order according to the weighting factors
                         'a list based upon the orginal search will only appear once
-                        idx2 = aRemListW.BinarySearch(aRemData(Idx).RemAbb, NA)
+                        idx2 = FindRemIndex(aRemListW, aRemData(Idx).RemAbb, NA)
                         ' In this single-line If, every statement after Else belongs to Else, so
                         ' nSize is set only when the remedy is added, not when an existing entry
                         ' is replaced.
                         If idx2 > -1 Then aRemListW(idx2) = lvB Else lvB.nSize = aRemData(Idx).nSize : aRemListW.Add(lvB)
                     Else 'remedy already found initially that means: 1 - we want to refine the search or 2 - more than one kingdom
                         lvB = DirectCast(aList(Idx1), LVBuilder) : 'lvData
-                        Select Case Km.ToLower 'set up weightings
-                            ' The weight is the kingdom factor times ten, e.g. nScore 6 with nPA
-                            ' 1.5 gives 90.
-                            Case "p" : nFamToRemScore = nScore * nPA * 10 / n
-                            Case "m" : nFamToRemScore = nScore * nMA * 10 / n
-                            Case "a" : nFamToRemScore = nScore * nAA * 10 / n
-                            Case "o" : nFamToRemScore = nScore * nOA * 10 / n
-                            Case Else : nFamToRemScore = nScore * 10 / n
-                        End Select
-                        nFamToRemScore = ModifyPAM(Km.ToLower, nFamToRemScore, MWeight) 'this modifies the first and second choice
                         nScore = 0 'reset word count score
                         ' nScore becomes the total matched words of the remedy's families that are
                         ' found in alSFamilyResults. Families that are not found add nothing.
@@ -433,6 +426,17 @@ Partial Public Class frmRemedies
                             aRemListWO.Add(lvB)
                             aRemListWO.Sort(LVfl)
                         End If
+                        Select Case Km.ToLower 'set up weightings
+                            ' The weight is the kingdom factor times ten, e.g. nScore 6 with nPA
+                            ' 1.5 gives 90.
+                            Case "p" : nFamToRemScore = nScore * nPA * 10 / n
+                            Case "m" : nFamToRemScore = nScore * nMA * 10 / n
+                            Case "a" : nFamToRemScore = nScore * nAA * 10 / n
+                            Case "o" : nFamToRemScore = nScore * nOA * 10 / n
+                            Case Else : nFamToRemScore = nScore * 10 / n
+                        End Select
+                        nFamToRemScore = ModifyPAM(Km.ToLower, nFamToRemScore, MWeight) 'this modifies the first and second choice
+                        lvB.ni1 = nFamToRemScore
                         If aRemData(Idx).aMiasm.Count = 0 Then
                             lvB.ni1 = nFSc
                             aRemData(Idx).nMiasmAveScore = nFSc
@@ -460,6 +464,7 @@ Partial Public Class frmRemedies
                 Next 'family
             Next 'each remedy
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
         ' The final order of every list comes from LVSor2, whatever order LVfl gave while
@@ -488,7 +493,16 @@ Partial Public Class frmRemedies
         ' 70 \ 7 + 5 = 15. Below 100 px the integer division by zero throws.
         vscLRems.Maximum = aRemList.Count \ (pnlLeadingRems.Height \ 50 - 1) + 5
         LoadFLPs()
-        sp.Kill()
+        Finally
+            sp.Kill()
+        End Try
         Cursor = Cursors.Default
     End Sub
+
+    Private Function FindRemIndex(ByVal aL As ArrayList, ByVal oAbb As Object, ByVal cmp As System.Collections.IComparer) As Integer
+        For i As Integer = 0 To aL.Count - 1
+            If cmp.Compare(aL(i), oAbb) = 0 Then Return i
+        Next
+        Return -1
+    End Function
 End Class
