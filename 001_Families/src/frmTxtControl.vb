@@ -53,7 +53,7 @@ Public Class frmTxtControl
                     Try
                         TextControl1.Load(sAppPath & "Output.dec", TXTextControl.StreamType.InternalUnicodeFormat, oLoadSet)
                     Catch
-                        TextControl1.Load(sAppPath & "Output.dec", TXTextControl.StreamType.InternalFormat)
+                        TextControl1.Load(sAppPath & "Output.dec", TXTextControl.StreamType.InternalFormat, oLoadSet)
                     End Try
                     ' Page size comes from the loaded document's settings so the view matches the
                     ' file.
@@ -160,10 +160,10 @@ Public Class frmTxtControl
     Private Sub ComboBoxItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxItem1.Click
         Dim iPercent As Integer
         If ComboBoxItem1.ControlText.IndexOf("%") > -1 Then
-            ' "150%" gives Substring "150", which is converted implicitly to 150.
-            iPercent = ComboBoxItem1.ControlText.Substring(0, ComboBoxItem1.ControlText.IndexOf("%"))
+            ' "150%" gives Substring "150", which is parsed to 150.
+            If Not Integer.TryParse(ComboBoxItem1.ControlText.Substring(0, ComboBoxItem1.ControlText.IndexOf("%")), iPercent) Then Exit Sub
         Else
-            iPercent = ComboBoxItem1.ControlText.ToString
+            If Not Integer.TryParse(ComboBoxItem1.ControlText, iPercent) Then Exit Sub
         End If
         TextControl1.ZoomFactor = iPercent
     End Sub
@@ -171,9 +171,9 @@ Public Class frmTxtControl
     Private Sub ComboBoxItem1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxItem1.TextChanged
         Dim iPercent As Integer
         If ComboBoxItem1.ControlText.IndexOf("%") > -1 Then
-            iPercent = ComboBoxItem1.ControlText.Substring(0, ComboBoxItem1.ControlText.IndexOf("%"))
+            If Not Integer.TryParse(ComboBoxItem1.ControlText.Substring(0, ComboBoxItem1.ControlText.IndexOf("%")), iPercent) Then Exit Sub
         Else
-            iPercent = ComboBoxItem1.ControlText.ToString
+            If Not Integer.TryParse(ComboBoxItem1.ControlText, iPercent) Then Exit Sub
         End If
         TextControl1.ZoomFactor = iPercent
     End Sub
