@@ -116,6 +116,23 @@ Public Class Form1MenuTests
     End Sub
 
     <Fact>
+    Public Sub ChangedTextStaysMarkedWhenOpenOrSaveIsCancelled()
+        Dim bEdited As FieldInfo = GetType(Form1).GetField("bEdited", BindingFlags.NonPublic Or BindingFlags.Instance)
+        fm1.TextControl1.Selection.Text = "restless at night"
+        ' No to saving the changes, then Cancel in the open dialog: the text stays as it was.
+        AnswerDialog(Sub(dlg)
+                         dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "No").PerformClick()
+                         AnswerDialog(Sub(fileDlg) fileDlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
+                     End Sub)
+        fm1.mnuFile_Open.PerformClick()
+        Assert.Equal("restless at night", fm1.TextControl1.Text)
+        Assert.True(CBool(bEdited.GetValue(fm1)))
+        AnswerDialog(Sub(fileDlg) fileDlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
+        fm1.mnuFile_Save.PerformClick()
+        Assert.True(CBool(bEdited.GetValue(fm1)))
+    End Sub
+
+    <Fact>
     Public Sub PageSetupKeepsTheMarginsWhenOKIsPressedAgain()
         Dim aMargins As New List(Of String)
         For i As Integer = 1 To 2

@@ -80,6 +80,10 @@ Public Class RemediesTests
             Assert.Equal({"Ferr.", "Nat-m."}, Names(frm, "aMRem"))
             Assert.Equal({"Tarent.", "Lach.", "Naja"}, Names(frm, "aARemM"))
             Assert.Equal({"Col-r.", "Psor.", "Tub."}, Names(frm, "aORemM"))
+            ' A click on the top pixel row of the fourth line opens the fourth remedy.
+            Dim nLine As Integer = frm.Panel4.Font.Height
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.Panel4, {New MouseEventArgs(MouseButtons.Left, 1, 5, 3 * nLine, 0)})
+            Assert.Equal("Arn.", frm.Button1.Text)
         End Using
     End Sub
 
