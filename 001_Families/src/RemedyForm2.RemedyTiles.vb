@@ -186,42 +186,42 @@ Partial Public Class RemedyForm2
         oProcess.StartInfo.Arguments = "KENT-REPERTORY PERMANENT-REV-FRAMEWORK"
         oProcess.Start()
         Try
-        ' The working list is rebuilt from scratch on every toggle, then sorted before the panels
-        ' are loaded and the scrollbar is sized.
-        Me._allItems.Clear()
-        If CheckBox6.Checked Then
-            ' The ampersand is not shown. It makes the next letter the checkbox's access key.
-            CheckBox6.Text = "Cases assigned remedies&not assigned remedies"
-            Me._allItems.AddRange(Me._groupedRemedies)
-            Panel4.Visible = True
-            Panel4.Dock = DockStyle.Fill
-            Panel5.Dock = DockStyle.Fill
-            Panel5.Visible = False
-        Else
-            CheckBox6.Text = "Cases assigned remedies&selected remedy"
-            Me._allItems.AddRange(Me._allSlots)
-            Panel4.Visible = False
-            Panel5.Visible = True
-            Panel5.Dock = DockStyle.Fill
-        End If
-        Me._allItems.Sort(New Comparers.OrderComparer())
+            ' The working list is rebuilt from scratch on every toggle, then sorted before the panels
+            ' are loaded and the scrollbar is sized.
+            Me._allItems.Clear()
+            If CheckBox6.Checked Then
+                ' The ampersand is not shown. It makes the next letter the checkbox's access key.
+                CheckBox6.Text = "Cases assigned remedies&not assigned remedies"
+                Me._allItems.AddRange(Me._groupedRemedies)
+                Panel4.Visible = True
+                Panel4.Dock = DockStyle.Fill
+                Panel5.Dock = DockStyle.Fill
+                Panel5.Visible = False
+            Else
+                CheckBox6.Text = "Cases assigned remedies&selected remedy"
+                Me._allItems.AddRange(Me._allSlots)
+                Panel4.Visible = False
+                Panel5.Visible = True
+                Panel5.Dock = DockStyle.Fill
+            End If
+            Me._allItems.Sort(New Comparers.OrderComparer())
 
-        Panel3.Refresh()
+            Panel3.Refresh()
 
-        LoadRemedyPanels()
+            LoadRemedyPanels()
 
-        ' An empty list leaves nothing to scroll.
-        If Me._allItems.Count > 0 Then
-            ' Integer division throughout. Example: a 300-pixel panel gives 300 \ 50 - 1 = 5 rows,
-            ' so 23 items give 23 \ 5 + 5 = 9. Below 100 pixels high, the divisor is held at one.
-            vscLRems.Maximum = _allItems.Count \ Math.Max(1, pnlLeadingRems.Height \ 50 - 1) + 5
-        Else
-            vscLRems.Maximum = 0
-        End If
-        vscLRems.Value = 0
-        If pnlByRemedyFreq.Visible Then
-            pnlByRemedyFreq.Refresh()
-        End If
+            ' An empty list leaves nothing to scroll.
+            If Me._allItems.Count > 0 Then
+                ' Integer division throughout. Example: a 300-pixel panel gives 300 \ 50 - 1 = 5 rows,
+                ' so 23 items give 23 \ 5 + 5 = 9. Below 100 pixels high, the divisor is held at one.
+                vscLRems.Maximum = _allItems.Count \ Math.Max(1, pnlLeadingRems.Height \ 50 - 1) + 5
+            Else
+                vscLRems.Maximum = 0
+            End If
+            vscLRems.Value = 0
+            If pnlByRemedyFreq.Visible Then
+                pnlByRemedyFreq.Refresh()
+            End If
         Finally
             If Not oProcess.HasExited Then oProcess.Kill()
             oProcess.Dispose()

@@ -159,38 +159,38 @@ Partial Public Class frmRemedies
 
         aProcess.Start()
         Try
-        ' Cleared first because AddRange appends, so without it both variants would pile up in one
-        ' list.
-        aRemList.Clear()
-        If CheckBox6.Checked Then
-            CheckBox6.Text = "Miasms are off" & vbCrLf & "Click to activate"
-            aRemList.AddRange(aRemListWO)
-            Panel4.Visible = True
-            Panel4.Dock = DockStyle.Fill
-            Panel5.Dock = DockStyle.Fill
-            Panel5.Visible = False
-        Else
-            CheckBox6.Text = "Miasms are on" & vbCrLf & "Click to deactivate"
-            aRemList.AddRange(aRemListW)
-            Panel4.Visible = False
-            Panel5.Visible = True
-            Panel5.Dock = DockStyle.Fill
-        End If
-        ' Sorted before LoadFLPs because the groups are filled in list order.
-        aRemList.Sort(New LVSorter2)
-        Panel3.Refresh()
-        LoadFLPs()
-        If aRemList.Count > 0 Then
-            ' Example: a 400 px panel gives 400 \ 50 - 1 = 7 rows, so 70 remedies give 70 \ 7 + 5
-            ' = 15.
-            vscLRems.Maximum = aRemList.Count \ (Me.pnlLeadingRems.Height \ 50 - 1) + 5
-        Else
-            vscLRems.Maximum = 0
-        End If
-        vscLRems.Value = 0
-        If pnlByRemedyFreq.Visible Then
-            pnlByRemedyFreq.Refresh()
-        End If
+            ' Cleared first because AddRange appends, so without it both variants would pile up in one
+            ' list.
+            aRemList.Clear()
+            If CheckBox6.Checked Then
+                CheckBox6.Text = "Miasms are off" & vbCrLf & "Click to activate"
+                aRemList.AddRange(aRemListWO)
+                Panel4.Visible = True
+                Panel4.Dock = DockStyle.Fill
+                Panel5.Dock = DockStyle.Fill
+                Panel5.Visible = False
+            Else
+                CheckBox6.Text = "Miasms are on" & vbCrLf & "Click to deactivate"
+                aRemList.AddRange(aRemListW)
+                Panel4.Visible = False
+                Panel5.Visible = True
+                Panel5.Dock = DockStyle.Fill
+            End If
+            ' Sorted before LoadFLPs because the groups are filled in list order.
+            aRemList.Sort(New LVSorter2)
+            Panel3.Refresh()
+            LoadFLPs()
+            If aRemList.Count > 0 Then
+                ' Example: a 400 px panel gives 400 \ 50 - 1 = 7 rows, so 70 remedies give 70 \ 7 + 5
+                ' = 15.
+                vscLRems.Maximum = aRemList.Count \ (Me.pnlLeadingRems.Height \ 50 - 1) + 5
+            Else
+                vscLRems.Maximum = 0
+            End If
+            vscLRems.Value = 0
+            If pnlByRemedyFreq.Visible Then
+                pnlByRemedyFreq.Refresh()
+            End If
         Finally
             aProcess.Kill()
             aProcess.Dispose()
