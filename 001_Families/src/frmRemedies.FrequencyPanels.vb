@@ -14,7 +14,6 @@ Partial Public Class frmRemedies
         Dim iFonSzFly As Single = sender.font.size
         Dim fonBig As Font = New Font(sFonFly, iFonSzFly + 2)
         Dim fonSm As Font = New Font(sFonFly, iFonSzFly)
-        Dim fon As Font = fonBig
         Dim brW As New SolidBrush(Color.White)
         Dim sf As New StringFormat
         Dim skng As String = ""
@@ -72,11 +71,10 @@ Partial Public Class frmRemedies
                 End Using
 
                 e.Graphics.DrawString(LVB.si0, fonBig, brW, rect, sf)
-                fon = fonSm
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(LVB.ni1.ToString, fon, brW, rect, sf)
+                e.Graphics.DrawString(LVB.ni1.ToString, fonSm, brW, rect, sf)
 
                 ' Far line alignment puts the group and the miasm on the tile's bottom line.
                 sf.LineAlignment = StringAlignment.Far
@@ -85,12 +83,12 @@ Partial Public Class frmRemedies
                 ' Only the text before the first colon is drawn, at bottom left; a tag with no
                 ' colon leaves that corner empty.
                 If LVB.tag.IndexOf(":") > -1 Then
-                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, brW, rect, sf)
+                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fonSm, brW, rect, sf)
                 End If
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, brW, rect, sf)
+                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fonSm, brW, rect, sf)
                 ' Drawing stops once a tile has started below the panel bottom, so the rest of the
                 ' list is skipped.
                 If y > sender.height Then Exit For
@@ -199,7 +197,6 @@ Partial Public Class frmRemedies
         Dim iFonSzFly As Single = sender.font.size
         Dim fonBig As Font = New Font(sFonFly, iFonSzFly + 2)
         Dim fonSm As Font = New Font(sFonFly, iFonSzFly)
-        Dim fon As Font = fonBig
         Dim brW As New SolidBrush(Color.White)
         Dim sf As New StringFormat
         Dim skng As String = ""
@@ -248,22 +245,21 @@ Partial Public Class frmRemedies
                 End Using
 
                 e.Graphics.DrawString(LVB.si0, fonBig, brW, rect, sf)
-                fon = fonSm
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(LVB.ni1.ToString, fon, brW, rect, sf)
+                e.Graphics.DrawString(LVB.ni1.ToString, fonSm, brW, rect, sf)
 
                 sf.LineAlignment = StringAlignment.Far
                 sf.Alignment = StringAlignment.Near
 
                 If LVB.tag.IndexOf(":") > -1 Then
-                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, brW, rect, sf)
+                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fonSm, brW, rect, sf)
                 End If
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, brW, rect, sf)
+                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fonSm, brW, rect, sf)
 
                 If y > sender.height Then
                     Exit For
@@ -356,7 +352,6 @@ Partial Public Class frmRemedies
         Dim iFonSzFly As Single = sender.font.size
         Dim fonBig As Font = New Font(sFonFly, iFonSzFly + 2)
         Dim fonSm As Font = New Font(sFonFly, iFonSzFly)
-        Dim fon As Font = fonBig
         Dim brW As New SolidBrush(Color.White)
         Dim sf As New StringFormat
         Dim skng As String = ""
@@ -404,22 +399,21 @@ Partial Public Class frmRemedies
                 End Using
 
                 e.Graphics.DrawString(LVB.si0, fonBig, brW, rect, sf)
-                fon = fonSm
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
 
-                e.Graphics.DrawString(LVB.ni1.ToString, fon, brW, rect, sf)
+                e.Graphics.DrawString(LVB.ni1.ToString, fonSm, brW, rect, sf)
 
                 sf.LineAlignment = StringAlignment.Far
                 sf.Alignment = StringAlignment.Near
 
                 If LVB.tag.IndexOf(":") > -1 Then
-                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fon, brW, rect, sf)
+                    e.Graphics.DrawString(LVB.tag.Split(":"c)(0), fonSm, brW, rect, sf)
                 End If
 
                 sf.Alignment = StringAlignment.Far
 
-                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fon, brW, rect, sf)
+                e.Graphics.DrawString(CType(LVB.ob, RemData).sMiasm, fonSm, brW, rect, sf)
 
                 If y > sender.height Then
                     Exit For
