@@ -68,7 +68,7 @@ Partial Public Class RemedyForm
         e.Graphics.DrawLine(Pens.White, sender.Width - 9, 8, sender.Width - 2, 2)
     End Sub
 
-    Private Sub HandleMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel2.MouseUp, Panel3.MouseUp
+    Private Sub PanelCloseBox_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel2.MouseUp, Panel3.MouseUp
 
         ' Close-box hit test: on a width of 200, X above 190 and Y below 10. A release here on
         ' Panel3 also hides Panel2.
