@@ -3,7 +3,7 @@ Imports TXTextControl
 Partial Public Class MainForm4
  Inherits System.Windows.Forms.Form
 
- Private Sub RenameDocumentTarget(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuEdit_Target.Click
+ Private Sub RenameDocumentTarget(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEdit_Target.Click
 
   Try
 
@@ -26,7 +26,7 @@ Partial Public Class MainForm4
 
  End Sub
 
- Private Sub UpdateViewMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView.Popup
+ Private Sub UpdateViewMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView.Popup
   '//set checked property for individual items
   mnuView_Normal.Checked = TextControl1.ViewMode = ViewMode.Normal
   mnuView_PageLayout.Checked = TextControl1.ViewMode = ViewMode.PageView
@@ -35,12 +35,12 @@ Partial Public Class MainForm4
   mnuView_Ruler.Checked = TxRulerBar1.Visible
  End Sub
 
- Private Sub SetNormalView(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_Normal.Click
+ Private Sub SetNormalView(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Normal.Click
   '//set the view mode to normal view
   TextControl1.ViewMode = ViewMode.Normal
  End Sub
 
- Private Sub SetPageLayoutView(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_PageLayout.Click
+ Private Sub SetPageLayoutView(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_PageLayout.Click
   '//set the view mode to page layout view
   TextControl1.ViewMode = ViewMode.PageView
  End Sub
@@ -49,7 +49,7 @@ Partial Public Class MainForm4
  ''' Creates all four header and footer kinds in one call, but only when none exist, so a second
  ''' click does not add them again.
  ''' </summary>
- Private Sub EditHeadersAndFooters(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_HeadersAndFooters.Click
+ Private Sub EditHeadersAndFooters(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_HeadersAndFooters.Click
   Try
    '//if no HeadersAndFooters exist, create headers and footers
    If TextControl1.HeadersAndFooters.Count() = 0 Then
@@ -76,22 +76,22 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub ToggleToolbar(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_Toolbar.Click
+ Private Sub ToggleToolbar(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Toolbar.Click
   '//show or hide the toolbar
   _currentBar.Visible = Not _currentBar.Visible
  End Sub
 
- Private Sub ToggleButtonBar(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_ButtonBar.Click
+ Private Sub ToggleButtonBar(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_ButtonBar.Click
   '//show or hide the button bar
   _buttonBar2.Visible = Not _buttonBar2.Visible
  End Sub
 
- Private Sub ToggleStatusBar(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_StatusBar.Click
+ Private Sub ToggleStatusBar(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_StatusBar.Click
   '//show or hide the status bar
   lp.Visible = Not lp.Visible
  End Sub
 
- Private Sub ToggleRuler(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_Ruler.Click
+ Private Sub ToggleRuler(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Ruler.Click
   '//show or hide the ruler
   TxRulerBar1.Visible = Not TxRulerBar1.Visible
  End Sub
@@ -99,7 +99,7 @@ Partial Public Class MainForm4
  ''' <summary>
  ''' Only the exact factors listed get a check mark. Any other zoom leaves every item unchecked.
  ''' </summary>
- Private Sub UpdateZoomMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_Zoom.Popup
+ Private Sub UpdateZoomMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Zoom.Popup
   '//check the current zoom factor
   mnuView_Zoom_25.Checked = (TextControl1.ZoomFactor = 25)
   mnuView_Zoom_50.Checked = (TextControl1.ZoomFactor = 50)
@@ -115,9 +115,9 @@ Partial Public Class MainForm4
  ''' The zoom is picked by the caption of the clicked item, so changing a caption breaks the match.
  ''' The sender must be a Control. Text that matches no Case leaves the zoom unchanged.
  ''' </summary>
- Private Sub SetZoomFromMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuView_Zoom_25.Click, mnuView_Zoom_50.Click, mnuView_Zoom_75.Click, mnuView_Zoom_100.Click, mnuView_Zoom_150.Click, mnuView_Zoom_200.Click, mnuView_Zoom_175.Click, mnuView_Zoom_125.Click
+ Private Sub SetZoomFromMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Zoom_25.Click, mnuView_Zoom_50.Click, mnuView_Zoom_75.Click, mnuView_Zoom_100.Click, mnuView_Zoom_150.Click, mnuView_Zoom_200.Click, mnuView_Zoom_175.Click, mnuView_Zoom_125.Click
   '//set the zoom factor
-  Select Case DirectCast(by, Control).Text
+  Select Case DirectCast(sender, Control).Text
    Case TextLookup.a("ᒛᒞᒎ")
     TextControl1.ZoomFactor = 25
    Case TextLookup.a("ᒞᒙᒎ")
@@ -139,7 +139,7 @@ Partial Public Class MainForm4
   End Select
  End Sub
 
- Private Sub UpdateInsertMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert.Popup
+ Private Sub UpdateInsertMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert.Popup
   '//check if entries can be added
   Try
    mnuInsert_Hyperlink.Enabled = TextControl1.HypertextLinks.CanAdd
@@ -149,7 +149,7 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub RunPendingOperation(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert_File.Click
+ Private Sub RunPendingOperation(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_File.Click
   Try
    _session.e()
   Catch Exception As Exception
@@ -157,7 +157,7 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub InsertImage(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert_Image.Click
+ Private Sub InsertImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_Image.Click
   '//create a new image object
   Dim newImage As New TXTextControl.Image
 
@@ -165,7 +165,7 @@ Partial Public Class MainForm4
   TextControl1.Images.Add(newImage, TXTextControl.HorizontalAlignment.Left, -1, CType(3, ImageInsertionMode))
  End Sub
 
- Private Sub InsertTextFrame(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert_TextFrame.Click
+ Private Sub InsertTextFrame(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_TextFrame.Click
   '//create a new TextFrame object
   Dim frame As TextFrame = New TextFrame(New Size(2000, 1000))
 
@@ -173,7 +173,7 @@ Partial Public Class MainForm4
   TextControl1.TextFrames.Add(frame, TXTextControl.HorizontalAlignment.Left, -1, CType(3, TextFrameInsertionMode))
  End Sub
 
- Private Sub ShowHyperlinkDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert_Hyperlink.Click
+ Private Sub ShowHyperlinkDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_Hyperlink.Click
   Try
    '//find the item that should be edited
    TextControl1.HypertextLinks.GetItem()
@@ -190,7 +190,7 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub InsertDocumentTarget(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert_Target.Click
+ Private Sub InsertDocumentTarget(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_Target.Click
   Try
    '//get the Name value for the new target
    Dim key As String = InputBox(TextLookup.a("ᒽᓊᓛᓐᓎᓝᒉᓗᓊᓖᓎᒣ"), TextLookup.a("ᒲᓗᓜᓎᓛᓝᒉᒽᓊᓛᓐᓎᓝ"), TextLookup.a(""))
@@ -208,11 +208,11 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub ResetSelectionText(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuInsert_PageBreak.Click
+ Private Sub ResetSelectionText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_PageBreak.Click
   TextControl1.Selection.Text = TextLookup.a("ᑵ")
  End Sub
 
- Private Sub UpdateFormatMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat.Popup
+ Private Sub UpdateFormatMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat.Popup
   '//check if items are enabled
   mnuFormat_Image.Enabled = Not IsNothing(TextControl1.Images.GetItem)
   mnuFormat_TextFrame.Enabled = Not IsNothing(TextControl1.TextFrames.GetItem)
@@ -228,15 +228,15 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub ShowFontDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_Character.Click
+ Private Sub ShowFontDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_Character.Click
   TextControl1.FontDialog()
  End Sub
 
- Private Sub ShowParagraphDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_Paragraph.Click
+ Private Sub ShowParagraphDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_Paragraph.Click
   TextControl1.ParagraphFormatDialog()
  End Sub
 
- Private Sub ShowTabDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_Tabs.Click
+ Private Sub ShowTabDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_Tabs.Click
   TextControl1.TabDialog()
  End Sub
 
@@ -244,13 +244,13 @@ Partial Public Class MainForm4
  ''' Not applies to the comparison, not to the whole expression. Both items need list text. Levels
  ''' are kept between 1 and 10 only by enabling these items.
  ''' </summary>
- Private Sub UpdateBulletLevelMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering.Popup
+ Private Sub UpdateBulletLevelMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering.Popup
   '//indent list items
   mnuFormat_BulletsAndNumbering_IncreaseLevel.Enabled = Not TextControl1.Selection.ListFormat.Type = ListType.None And TextControl1.Selection.ListFormat.Level < 10
   mnuFormat_BulletsAndNumbering_DecreaseLevel.Enabled = Not TextControl1.Selection.ListFormat.Type = ListType.None And TextControl1.Selection.ListFormat.Level > 1
  End Sub
 
- Private Sub ShowListFormatDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Attributes.Click
+ Private Sub ShowListFormatDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Attributes.Click
   TextControl1.ListFormatDialog()
  End Sub
 
@@ -258,12 +258,12 @@ Partial Public Class MainForm4
  ''' Each level step moves the left indent by one hanging indent. For example, with a hanging indent
  ''' of 360, going from level 1 to 2 moves a left indent of 360 to 720.
  ''' </summary>
- Private Sub IncreaseListLevel(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_IncreaseLevel.Click
+ Private Sub IncreaseListLevel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_IncreaseLevel.Click
   TextControl1.Selection.ListFormat.Level += 1
   TextControl1.Selection.ListFormat.LeftIndent += TextControl1.Selection.ListFormat.HangingIndent
  End Sub
 
- Private Sub DecreaseListLevel(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_DecreaseLevel.Click
+ Private Sub DecreaseListLevel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_DecreaseLevel.Click
   ' This undoes IncreaseListLevel exactly, as long as the hanging indent has not changed in
   ' between.
   TextControl1.Selection.ListFormat.Level -= 1
@@ -271,67 +271,67 @@ Partial Public Class MainForm4
  End Sub
 
 
- Private Sub ApplyListNumberStyle3(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_ArabicNumbers.Click
+ Private Sub ApplyListNumberStyle3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_ArabicNumbers.Click
   ' The type is set to Numbered first, so the number format takes effect on list text.
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.ArabicNumbers
  End Sub
 
- Private Sub ApplyListNumberStyle5(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_CapitalLetters.Click
+ Private Sub ApplyListNumberStyle5(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_CapitalLetters.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.CapitalLetters
  End Sub
 
- Private Sub ApplyListNumberStyle4(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Letters.Click
+ Private Sub ApplyListNumberStyle4(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Letters.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.Letters
  End Sub
 
- Private Sub ApplyListNumberStyle6(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_RomanNumbers.Click
+ Private Sub ApplyListNumberStyle6(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_RomanNumbers.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.RomanNumbers
  End Sub
 
- Private Sub ApplyListNumberStyle7(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_SmallRomanNumbers.Click
+ Private Sub ApplyListNumberStyle7(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_SmallRomanNumbers.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.SmallRomanNumbers
  End Sub
 
- Private Sub ApplyBulletList(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Bullets.Click
+ Private Sub ApplyBulletList(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Bullets.Click
   TextControl1.Selection.ListFormat.Type = ListType.Bulleted
  End Sub
 
- Private Sub ShowFormattingStylesDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_Styles.Click
+ Private Sub ShowFormattingStylesDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_Styles.Click
   '//show the formatting styles dialog
   TextControl1.FormattingStylesDialog()
  End Sub
 
- Private Sub ShowImageAttributesDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_Image.Click
+ Private Sub ShowImageAttributesDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_Image.Click
   TextControl1.ImageAttributesDialog()
  End Sub
 
- Private Sub ShowTextFrameAttributesDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_TextFrame.Click
+ Private Sub ShowTextFrameAttributesDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextFrame.Click
   TextControl1.TextFrameAttributesDialog()
  End Sub
 
- Private Sub ToggleTextFrameMarkerLines(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_TextFrameMarkerLines.Click
+ Private Sub ToggleTextFrameMarkerLines(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextFrameMarkerLines.Click
   TextControl1.TextFrameMarkerLines = Not TextControl1.TextFrameMarkerLines
  End Sub
 
 
- Private Sub ApplyTableStyle0(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_TextColor.Click
+ Private Sub ApplyTableStyle0(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextColor.Click
   a(0)
  End Sub
 
- Private Sub ApplyTableStyle1(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_DocumentBackgroundColor.Click
+ Private Sub ApplyTableStyle1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_DocumentBackgroundColor.Click
   a(1)
  End Sub
 
- Private Sub ApplyTableStyle2(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuFormat_TextBackgroundColor.Click
+ Private Sub ApplyTableStyle2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextBackgroundColor.Click
   a(2)
  End Sub
 
- Private Sub UpdateTableMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable.Popup
+ Private Sub UpdateTableMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable.Popup
   '//check if items are enabled
   Dim currentTable As Table = TextControl1.Tables.GetItem
   mnuTable_Properties.Enabled = Not IsNothing(currentTable)
@@ -346,7 +346,7 @@ Partial Public Class MainForm4
   End If
  End Sub
 
- Private Sub UpdateTableInsertMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Insert.Popup
+ Private Sub UpdateTableInsertMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Insert.Popup
   '//check if entries can be added
   mnuTable_Insert_Table.Enabled = TextControl1.Tables.CanAdd
 
@@ -364,7 +364,7 @@ Partial Public Class MainForm4
   End If
  End Sub
 
- Private Sub ShowTableDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Insert_Table.Click
+ Private Sub ShowTableDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Insert_Table.Click
   '//show the table creation form
   Dim frmCreateTable As New ProjectForm17
   ' The dialog inserts into this TextControl, so it must be set before ShowDialog.
@@ -376,23 +376,23 @@ Partial Public Class MainForm4
  ''' This relies on the Insert popup disabling the item outside a table. There GetItem returns
  ''' Nothing and the call throws.
  ''' </summary>
- Private Sub InsertColumnBefore(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Insert_ColumnToTheLeft.Click
+ Private Sub InsertColumnBefore(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Insert_ColumnToTheLeft.Click
   TextControl1.Tables.GetItem().Columns.Add(TableAddPosition.Before)
  End Sub
 
- Private Sub InsertColumnAfter(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Insert_ColumnToTheRight.Click
+ Private Sub InsertColumnAfter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Insert_ColumnToTheRight.Click
   TextControl1.Tables.GetItem().Columns.Add(TableAddPosition.After)
  End Sub
 
- Private Sub InsertRowAbove(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Insert_RowAbove.Click
+ Private Sub InsertRowAbove(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Insert_RowAbove.Click
   TextControl1.Tables.GetItem.Rows.Add(TableAddPosition.Before, 1)
  End Sub
 
- Private Sub InsertRowBelow(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Insert_RowBelow.Click
+ Private Sub InsertRowBelow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Insert_RowBelow.Click
   TextControl1.Tables.GetItem.Rows.Add(TableAddPosition.After, 1)
  End Sub
 
- Private Sub UpdateTableDeleteMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Delete.Popup
+ Private Sub UpdateTableDeleteMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Delete.Popup
   '//check if entries can be removed
   Dim currentTable As Table = TextControl1.Tables.GetItem
   If IsNothing(currentTable) Then
@@ -406,36 +406,36 @@ Partial Public Class MainForm4
   End If
  End Sub
 
- Private Sub DeleteTable(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Delete_Table.Click
+ Private Sub DeleteTable(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Delete_Table.Click
   TextControl1.Tables.Remove()
  End Sub
 
  ''' <summary>
  ''' This relies on the Delete popup disabling the item outside a table.
  ''' </summary>
- Private Sub DeleteColumn(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Delete_Column.Click
+ Private Sub DeleteColumn(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Delete_Column.Click
   TextControl1.Tables.GetItem().Columns.Remove()
  End Sub
 
- Private Sub DeleteRows(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Delete_Rows.Click
+ Private Sub DeleteRows(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Delete_Rows.Click
   TextControl1.Tables.GetItem().Rows.Remove()
  End Sub
 
  ''' <summary>
  ''' This relies on the Table popup enabling Split only when CanSplit is true.
  ''' </summary>
- Private Sub SplitTableBefore(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Split_Above.Click
+ Private Sub SplitTableBefore(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Split_Above.Click
   TextControl1.Tables.GetItem().Split(TableAddPosition.Before)
  End Sub
 
- Private Sub SplitTableAfter(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Split_Below.Click
+ Private Sub SplitTableAfter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Split_Below.Click
   TextControl1.Tables.GetItem().Split(TableAddPosition.After)
  End Sub
 
  ''' <summary>
  ''' Outside a table, row and cell stay Nothing, so all three items are disabled.
  ''' </summary>
- Private Sub UpdateTableSelectMenu(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Select.Popup
+ Private Sub UpdateTableSelectMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Select.Popup
   Dim currentTable As Table = Nothing
   Dim row As TableRow = Nothing
   Dim cell As TableCell = Nothing
@@ -452,24 +452,24 @@ Partial Public Class MainForm4
  End Sub
 
 
- Private Sub SelectTable(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Select_Table.Click
+ Private Sub SelectTable(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Select_Table.Click
   TextControl1.Tables.GetItem.Select()
  End Sub
 
- Private Sub SelectRow(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Select_Row.Click
+ Private Sub SelectRow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Select_Row.Click
   ' This relies on the Select popup disabling the item when no row is found.
   TextControl1.Tables.GetItem.Rows.GetItem.Select()
  End Sub
 
- Private Sub SelectCell(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Select_Cell.Click
+ Private Sub SelectCell(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Select_Cell.Click
   TextControl1.Tables.GetItem.Cells.GetItem.Select()
  End Sub
 
- Private Sub ToggleTableGridLines(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_GridLines.Click
+ Private Sub ToggleTableGridLines(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_GridLines.Click
   TextControl1.Tables.GridLines = Not TextControl1.Tables.GridLines
  End Sub
 
- Private Sub ShowTableFormatDialog(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuTable_Properties.Click
+ Private Sub ShowTableFormatDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable_Properties.Click
   TextControl1.TableFormatDialog()
  End Sub
 
@@ -488,7 +488,7 @@ Partial Public Class MainForm4
   Me.MdiParent.LayoutMdi(MdiLayout.ArrangeIcons)
  End Sub
 
- Private Sub ShowAboutBox(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuAbout.Click
+ Private Sub ShowAboutBox(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
   ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
   Dim objAbout As New AboutDialog()
   objAbout.ShowDialog()
@@ -496,12 +496,12 @@ Partial Public Class MainForm4
  End Sub
 
 
- Private Sub OpenWebsite(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuSupport.Click
+ Private Sub OpenWebsite(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSupport.Click
   Dim search As New System.Diagnostics.Process
   search = System.Diagnostics.Process.Start(TextLookup.a("ᒲᒮᓡᓙᓕᓘᓛᓎᒗᓎᓡᓎ"), TextLookup.a("ᓠᓠᓠᒗᓖᓒᓌᓌᓊᓗᓝᒗᓌᓘᓖᒘᓜᓞᓙᓙᓘᓛᓝ"))
  End Sub
 
- Private Sub OpenSupportPage(ByVal by As System.Object, ByVal [do] As System.EventArgs) Handles mnuVision.Click
+ Private Sub OpenSupportPage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVision.Click
   Dim search As New System.Diagnostics.Process
   search = System.Diagnostics.Process.Start(TextLookup.a("ᒲᒮᓡᓙᓕᓘᓛᓎᒗᓎᓡᓎ"), TextLookup.a("ᓠᓠᓠᒗᓖᓒᓌᓌᓊᓗᓝᒗᓌᓘᓖᒘᓒᓜᓒᓜᓟᓒᓜᓒᓘᓗ"))
  End Sub
