@@ -149,9 +149,9 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub RunPendingOperation(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_File.Click
+ Private Sub InsertFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_File.Click
   Try
-   _session.e()
+   _session.LoadIntoSelection()
   Catch Exception As Exception
    MsgBox(Exception.Message)
   End Try
@@ -208,7 +208,7 @@ Partial Public Class MainForm4
   End Try
  End Sub
 
- Private Sub ResetSelectionText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_PageBreak.Click
+ Private Sub InsertPageBreak(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuInsert_PageBreak.Click
   TextControl1.Selection.Text = TextLookup.a("ᑵ")
  End Sub
 
@@ -271,28 +271,28 @@ Partial Public Class MainForm4
  End Sub
 
 
- Private Sub ApplyListNumberStyle3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_ArabicNumbers.Click
+ Private Sub ApplyArabicNumbers(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_ArabicNumbers.Click
   ' The type is set to Numbered first, so the number format takes effect on list text.
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.ArabicNumbers
  End Sub
 
- Private Sub ApplyListNumberStyle5(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_CapitalLetters.Click
+ Private Sub ApplyCapitalLetters(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_CapitalLetters.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.CapitalLetters
  End Sub
 
- Private Sub ApplyListNumberStyle4(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Letters.Click
+ Private Sub ApplyLetters(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_Letters.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.Letters
  End Sub
 
- Private Sub ApplyListNumberStyle6(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_RomanNumbers.Click
+ Private Sub ApplyRomanNumbers(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_RomanNumbers.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.RomanNumbers
  End Sub
 
- Private Sub ApplyListNumberStyle7(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_SmallRomanNumbers.Click
+ Private Sub ApplySmallRomanNumbers(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_BulletsAndNumbering_SmallRomanNumbers.Click
   TextControl1.Selection.ListFormat.Type = ListType.Numbered
   TextControl1.Selection.ListFormat.NumberFormat = NumberFormat.SmallRomanNumbers
  End Sub
@@ -319,16 +319,16 @@ Partial Public Class MainForm4
  End Sub
 
 
- Private Sub ApplyTableStyle0(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextColor.Click
-  a(0)
+ Private Sub ColourText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextColor.Click
+  RTBColourText(0)
  End Sub
 
- Private Sub ApplyTableStyle1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_DocumentBackgroundColor.Click
-  a(1)
+ Private Sub ColourDocumentBackground(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_DocumentBackgroundColor.Click
+  RTBColourText(1)
  End Sub
 
- Private Sub ApplyTableStyle2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextBackgroundColor.Click
-  a(2)
+ Private Sub ColourTextBackground(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormat_TextBackgroundColor.Click
+  RTBColourText(2)
  End Sub
 
  Private Sub UpdateTableMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTable.Popup
