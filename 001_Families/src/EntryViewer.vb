@@ -35,12 +35,12 @@ Public Class EntryViewer
         Dim Definition As String
         Dim Def As AppState.Record
         bs_comparer = New Comparers.CodeComparer
-        ' BinarySearch needs AppState.afu sorted in the order CodeComparer defines. A negative
+        ' BinarySearch needs AppState.aSFamily sorted in the order CodeComparer defines. A negative
         ' result means no match, and Txts(0) then stays empty.
-        Index = Array.BinarySearch(AppState.afu, _currentKey, bs_comparer)
+        Index = Array.BinarySearch(AppState.aSFamily, _currentKey, bs_comparer)
         If Index > -1 Then
-            If AppState.afu(Index).b.Length > 0 Then
-                Txts(0) = AppState.afu(Index).b.Substring(0, 1).ToUpper + AppState.afu(Index).b.Substring(1)
+            If AppState.aSFamily(Index).b.Length > 0 Then
+                Txts(0) = AppState.aSFamily(Index).b.Substring(0, 1).ToUpper + AppState.aSFamily(Index).b.Substring(1)
             Else
                 Txts(0) = TextLookup.a("")
             End If

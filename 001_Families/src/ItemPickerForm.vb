@@ -187,7 +187,7 @@ Public Class ItemPickerForm
 
         'create an index from all of the keys in the entire table which are lines
 
-        For Each entry As String In AppState.afx
+        For Each entry As String In AppState.aSWord
             ' Entries are colon separated, with a "1" in the third field marking a line and its
             ' key in the second. An entry with fewer than three fields throws here.
             If entry.Split(":")(2) = "1" Then

@@ -83,7 +83,7 @@ Partial Public Class MainForm4
                                 Dim myEntity As String()
                                 myEntity = ns.b.Split("#"c)
 
-                                ReDim AppState.afu(myEntity.GetUpperBound(0))
+                                ReDim AppState.aSFamily(myEntity.GetUpperBound(0))
                                 Dim k As Integer = -1
 
                                 ' Each record needs at least 7 ':' fields, and field 0 must
@@ -95,159 +95,159 @@ Partial Public Class MainForm4
                                     k += 1
 
                                     ' Called on each element before any of its fields are written.
-                                    AppState.afu(k).a()
-                                    AppState.afu(k).aia = CInt(myEntity(j).Split(":"c)(0))
-                                    AppState.afu(k).aib(0) = myEntity(j).Split(":"c)(1)
-                                    AppState.afu(k).aib(1) = myEntity(j).Split(":"c)(2)
-                                    AppState.afu(k).aib(2) = myEntity(j).Split(":"c)(3)
-                                    AppState.afu(k).aic = myEntity(j).Split(":"c)(4)
+                                    AppState.aSFamily(k).a()
+                                    AppState.aSFamily(k).aia = CInt(myEntity(j).Split(":"c)(0))
+                                    AppState.aSFamily(k).aib(0) = myEntity(j).Split(":"c)(1)
+                                    AppState.aSFamily(k).aib(1) = myEntity(j).Split(":"c)(2)
+                                    AppState.aSFamily(k).aib(2) = myEntity(j).Split(":"c)(3)
+                                    AppState.aSFamily(k).aic = myEntity(j).Split(":"c)(4)
                                     ' Field 5 is compared case-insensitively.
                                     If (String.Compare(myEntity(j).Split(":"c)(5), TextLookup.a("ᓢ"), True) = 0) Then
-                                        AppState.afu(k).aid = True
+                                        AppState.aSFamily(k).aid = True
                                     Else
-                                        AppState.afu(k).aid = False
+                                        AppState.aSFamily(k).aid = False
                                     End If
-                                    AppState.afu(k).b = myEntity(j).Split(":"c)(6)
+                                    AppState.aSFamily(k).b = myEntity(j).Split(":"c)(6)
 
                                 Next
 
                                 If (k < (j - 1)) Then
-                                    ReDim Preserve AppState.afu(k)
+                                    ReDim Preserve AppState.aSFamily(k)
                                 End If
 
                             Case 2
 
-                                AppState.afx = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
-                                For j = 0 To AppState.afx.GetUpperBound(0)
+                                AppState.aSWord = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+                                For j = 0 To AppState.aSWord.GetUpperBound(0)
                                     ' Only entries ending in that character are trimmed. Trim also
                                     ' removes leading whitespace from those entries.
-                                    If AppState.afx(j).EndsWith(TextLookup.a("ᒉ")) Then
-                                        AppState.afx(j) = AppState.afx(j).Trim()
+                                    If AppState.aSWord(j).EndsWith(TextLookup.a("ᒉ")) Then
+                                        AppState.aSWord(j) = AppState.aSWord(j).Trim()
                                     End If
                                 Next
 
                             Case 3
-                                AppState.afz = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+                                AppState.aSLink = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
 
                             Case 4
 
                                 Dim i2 As String()
                                 i2 = ns.b.Split("#"c)
 
-                                ReDim AppState.afv(i2.GetUpperBound(0))
+                                ReDim AppState.aSMiasm(i2.GetUpperBound(0))
                                 For j = 0 To i2.GetUpperBound(0)
-                                    AppState.afv(j).a = CInt(i2(j).Split(":"c)(0))
-                                    AppState.afv(j).aif = i2(j).Split(":"c)(1)
+                                    AppState.aSMiasm(j).a = CInt(i2(j).Split(":"c)(0))
+                                    AppState.aSMiasm(j).aif = i2(j).Split(":"c)(1)
                                     ' The third field is optional. b is left untouched when a
                                     ' record has only two fields.
                                     If (i2(j).Split(":"c).GetUpperBound(0) >= 2) Then
-                                        AppState.afv(j).b = i2(j).Split(":"c)(2)
+                                        AppState.aSMiasm(j).b = i2(j).Split(":"c)(2)
                                     End If
                                 Next
 
                             Case 5
 
-                                AppState.afy = ns.b.Split("#"c)
+                                AppState.aSMWord = ns.b.Split("#"c)
 
                             Case 6
 
-                                AppState.aga = ns.b.Split("#"c)
+                                AppState.aSMLink = ns.b.Split("#"c)
 
                             Case 7
 
                                 Dim i2 As String()
                                 i2 = ns.b.Split("#"c)
 
-                                ReDim AppState.afw(i2.GetUpperBound(0))
+                                ReDim AppState.aSRemedy(i2.GetUpperBound(0))
 
                                 ' Fields 0 to 14 are required. Fields 15 and 16 are read only when
                                 ' present.
                                 For j = 0 To i2.GetUpperBound(0)
-                                    AppState.afw(j).aih = CInt(i2(j).Split(":"c)(0))
-                                    AppState.afw(j).aii = i2(j).Split(":"c)(1)
-                                    AppState.afw(j).b = i2(j).Split(":"c)(2)
-                                    AppState.afw(j).c = i2(j).Split(":"c)(3)
+                                    AppState.aSRemedy(j).aih = CInt(i2(j).Split(":"c)(0))
+                                    AppState.aSRemedy(j).aii = i2(j).Split(":"c)(1)
+                                    AppState.aSRemedy(j).b = i2(j).Split(":"c)(2)
+                                    AppState.aSRemedy(j).c = i2(j).Split(":"c)(3)
                                     ' Numeric fields 4 to 13 that are not numeric get -1 as a
                                     ' marker. IsNumeric accepts decimals, and CInt rounds them
                                     ' half to even: "2.5" becomes 2 and "3.5" becomes 4. A value
                                     ' outside the Integer range throws OverflowException and
                                     ' switches to the alternate parser.
                                     If (IsNumeric(i2(j).Split(":"c)(4))) Then
-                                        AppState.afw(j).aij = CInt(i2(j).Split(":"c)(4))
+                                        AppState.aSRemedy(j).aij = CInt(i2(j).Split(":"c)(4))
                                     Else
-                                        AppState.afw(j).aij = -1
+                                        AppState.aSRemedy(j).aij = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(5))) Then
-                                        AppState.afw(j).aik = CInt(i2(j).Split(":"c)(5))
+                                        AppState.aSRemedy(j).aik = CInt(i2(j).Split(":"c)(5))
                                     Else
-                                        AppState.afw(j).aik = -1
+                                        AppState.aSRemedy(j).aik = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(6))) Then
-                                        AppState.afw(j).d = CInt(i2(j).Split(":"c)(6))
+                                        AppState.aSRemedy(j).d = CInt(i2(j).Split(":"c)(6))
                                     Else
-                                        AppState.afw(j).d = -1
+                                        AppState.aSRemedy(j).d = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(7))) Then
-                                        AppState.afw(j).e = CInt(i2(j).Split(":"c)(7))
+                                        AppState.aSRemedy(j).e = CInt(i2(j).Split(":"c)(7))
                                     Else
-                                        AppState.afw(j).e = -1
+                                        AppState.aSRemedy(j).e = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(8))) Then
-                                        AppState.afw(j).f = CInt(i2(j).Split(":"c)(8))
+                                        AppState.aSRemedy(j).f = CInt(i2(j).Split(":"c)(8))
                                     Else
-                                        AppState.afw(j).f = -1
+                                        AppState.aSRemedy(j).f = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(9))) Then
-                                        AppState.afw(j).g = CInt(i2(j).Split(":"c)(9))
+                                        AppState.aSRemedy(j).g = CInt(i2(j).Split(":"c)(9))
                                     Else
-                                        AppState.afw(j).g = -1
+                                        AppState.aSRemedy(j).g = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(10))) Then
-                                        AppState.afw(j).h = CInt(i2(j).Split(":"c)(10))
+                                        AppState.aSRemedy(j).h = CInt(i2(j).Split(":"c)(10))
                                     Else
-                                        AppState.afw(j).h = -1
+                                        AppState.aSRemedy(j).h = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(11))) Then
-                                        AppState.afw(j).i = CInt(i2(j).Split(":"c)(11))
+                                        AppState.aSRemedy(j).i = CInt(i2(j).Split(":"c)(11))
                                     Else
-                                        AppState.afw(j).i = -1
+                                        AppState.aSRemedy(j).i = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(12))) Then
-                                        AppState.afw(j).j = CInt(i2(j).Split(":"c)(12))
+                                        AppState.aSRemedy(j).j = CInt(i2(j).Split(":"c)(12))
                                     Else
-                                        AppState.afw(j).j = -1
+                                        AppState.aSRemedy(j).j = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(13))) Then
-                                        AppState.afw(j).k = CInt(i2(j).Split(":"c)(13))
+                                        AppState.aSRemedy(j).k = CInt(i2(j).Split(":"c)(13))
                                     Else
-                                        AppState.afw(j).k = -1
+                                        AppState.aSRemedy(j).k = -1
                                     End If
-                                    AppState.afw(j).ail = i2(j).Split(":"c)(14)
+                                    AppState.aSRemedy(j).ail = i2(j).Split(":"c)(14)
 
                                     If (i2(j).Split(":"c).GetUpperBound(0) >= 15) Then
-                                        AppState.afw(j).aim = i2(j).Split(":"c)(15)
+                                        AppState.aSRemedy(j).aim = i2(j).Split(":"c)(15)
                                     End If
                                     If (i2(j).Split(":"c).GetUpperBound(0) >= 16) Then
-                                        AppState.afw(j).ain = i2(j).Split(":"c)(16)
+                                        AppState.aSRemedy(j).ain = i2(j).Split(":"c)(16)
                                     End If
 
                                     ' Each code has a short and a long form that give the same
                                     ' weight l: 4, 3, 2 or 1. Unknown codes also get 1. l is not
                                     ' set when ain is empty.
-                                    If (Not String.IsNullOrEmpty(AppState.afw(j).ain)) Then
-                                        Select Case AppState.afw(j).ain
+                                    If (Not String.IsNullOrEmpty(AppState.aSRemedy(j).ain)) Then
+                                        Select Case AppState.aSRemedy(j).ain
                                             Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
-                                                AppState.afw(j).l = 4
+                                                AppState.aSRemedy(j).l = 4
                                             Case TextLookup.a("ᒯ"), TextLookup.a("ᒯᓛᓎᓚᓞᓎᓗᓝ")
-                                                AppState.afw(j).l = 3
+                                                AppState.aSRemedy(j).l = 3
                                             Case TextLookup.a("ᒲ"), TextLookup.a("ᒲᓗᓏᓛᓎᓚᓞᓎᓗᓝ")
-                                                AppState.afw(j).l = 2
+                                                AppState.aSRemedy(j).l = 2
                                             Case TextLookup.a("ᒼ"), TextLookup.a("ᒼᓖᓊᓕᓕ")
-                                                AppState.afw(j).l = 1
+                                                AppState.aSRemedy(j).l = 1
                                             Case TextLookup.a("ᒽ"), TextLookup.a("ᒽᓒᓗᓢ")
-                                                AppState.afw(j).l = 1
+                                                AppState.aSRemedy(j).l = 1
                                             Case Else
-                                                AppState.afw(j).l = 1
+                                                AppState.aSRemedy(j).l = 1
                                         End Select
                                     End If
 
@@ -300,151 +300,151 @@ Partial Public Class MainForm4
                                         Dim myEntity As String()
                                         myEntity = ns.b.Split("#"c)
 
-                                        ReDim AppState.afu(myEntity.GetUpperBound(0))
+                                        ReDim AppState.aSFamily(myEntity.GetUpperBound(0))
                                         Dim k As Integer = -1
 
                                         For j = 0 To myEntity.GetUpperBound(0)
 
                                             k += 1
 
-                                            AppState.afu(k).a()
-                                            AppState.afu(k).aia = CInt(myEntity(j).Split(":"c)(0))
-                                            AppState.afu(k).aib(0) = myEntity(j).Split(":"c)(1)
-                                            AppState.afu(k).aib(1) = myEntity(j).Split(":"c)(2)
-                                            AppState.afu(k).aib(2) = myEntity(j).Split(":"c)(3)
-                                            AppState.afu(k).aic = myEntity(j).Split(":"c)(4)
+                                            AppState.aSFamily(k).a()
+                                            AppState.aSFamily(k).aia = CInt(myEntity(j).Split(":"c)(0))
+                                            AppState.aSFamily(k).aib(0) = myEntity(j).Split(":"c)(1)
+                                            AppState.aSFamily(k).aib(1) = myEntity(j).Split(":"c)(2)
+                                            AppState.aSFamily(k).aib(2) = myEntity(j).Split(":"c)(3)
+                                            AppState.aSFamily(k).aic = myEntity(j).Split(":"c)(4)
                                             If (String.Compare(myEntity(j).Split(":"c)(5), TextLookup.a("ᓢ"), True) = 0) Then
-                                                AppState.afu(k).aid = True
+                                                AppState.aSFamily(k).aid = True
                                             Else
-                                                AppState.afu(k).aid = False
+                                                AppState.aSFamily(k).aid = False
                                             End If
-                                            AppState.afu(k).b = myEntity(j).Split(":"c)(6)
+                                            AppState.aSFamily(k).b = myEntity(j).Split(":"c)(6)
 
                                         Next
 
                                         If (k < (j - 1)) Then
-                                            ReDim Preserve AppState.afu(k)
+                                            ReDim Preserve AppState.aSFamily(k)
                                         End If
 
                                     Case 2
 
-                                        AppState.afx = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
-                                        For j = 0 To AppState.afx.GetUpperBound(0)
-                                            If AppState.afx(j).EndsWith(TextLookup.a("ᒉ")) Then
-                                                AppState.afx(j) = AppState.afx(j).Trim()
+                                        AppState.aSWord = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+                                        For j = 0 To AppState.aSWord.GetUpperBound(0)
+                                            If AppState.aSWord(j).EndsWith(TextLookup.a("ᒉ")) Then
+                                                AppState.aSWord(j) = AppState.aSWord(j).Trim()
                                             End If
                                         Next
 
                                     Case 3
-                                        AppState.afz = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
+                                        AppState.aSLink = ns.b.Replace(TextLookup.a("ᑶᑳ"), TextLookup.a("")).Split("#"c)
 
                                     Case 4
 
                                         Dim i2 As String()
                                         i2 = ns.b.Split("#"c)
 
-                                        ReDim AppState.afv(i2.GetUpperBound(0))
+                                        ReDim AppState.aSMiasm(i2.GetUpperBound(0))
                                         For j = 0 To i2.GetUpperBound(0)
-                                            AppState.afv(j).a = CInt(i2(j).Split(":"c)(0))
-                                            AppState.afv(j).aif = i2(j).Split(":"c)(1)
+                                            AppState.aSMiasm(j).a = CInt(i2(j).Split(":"c)(0))
+                                            AppState.aSMiasm(j).aif = i2(j).Split(":"c)(1)
                                             If (i2(j).Split(":"c).GetUpperBound(0) >= 2) Then
-                                                AppState.afv(j).b = i2(j).Split(":"c)(2)
+                                                AppState.aSMiasm(j).b = i2(j).Split(":"c)(2)
                                             End If
                                         Next
 
                                     Case 5
 
-                                        AppState.afy = ns.b.Split("#"c)
+                                        AppState.aSMWord = ns.b.Split("#"c)
 
                                     Case 6
 
-                                        AppState.aga = ns.b.Split("#"c)
+                                        AppState.aSMLink = ns.b.Split("#"c)
 
                                     Case 7
 
                                         Dim i2 As String()
                                         i2 = ns.b.Split("#"c)
 
-                                        ReDim AppState.afw(i2.GetUpperBound(0))
+                                        ReDim AppState.aSRemedy(i2.GetUpperBound(0))
 
                                         For j = 0 To i2.GetUpperBound(0)
-                                            AppState.afw(j).aih = CInt(i2(j).Split(":"c)(0))
-                                            AppState.afw(j).aii = i2(j).Split(":"c)(1)
-                                            AppState.afw(j).b = i2(j).Split(":"c)(2)
-                                            AppState.afw(j).c = i2(j).Split(":"c)(3)
+                                            AppState.aSRemedy(j).aih = CInt(i2(j).Split(":"c)(0))
+                                            AppState.aSRemedy(j).aii = i2(j).Split(":"c)(1)
+                                            AppState.aSRemedy(j).b = i2(j).Split(":"c)(2)
+                                            AppState.aSRemedy(j).c = i2(j).Split(":"c)(3)
                                             If (IsNumeric(i2(j).Split(":"c)(4))) Then
-                                                AppState.afw(j).aij = CInt(i2(j).Split(":"c)(4))
+                                                AppState.aSRemedy(j).aij = CInt(i2(j).Split(":"c)(4))
                                             Else
-                                                AppState.afw(j).aij = -1
+                                                AppState.aSRemedy(j).aij = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(5))) Then
-                                                AppState.afw(j).aik = CInt(i2(j).Split(":"c)(5))
+                                                AppState.aSRemedy(j).aik = CInt(i2(j).Split(":"c)(5))
                                             Else
-                                                AppState.afw(j).aik = -1
+                                                AppState.aSRemedy(j).aik = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(6))) Then
-                                                AppState.afw(j).d = CInt(i2(j).Split(":"c)(6))
+                                                AppState.aSRemedy(j).d = CInt(i2(j).Split(":"c)(6))
                                             Else
-                                                AppState.afw(j).d = -1
+                                                AppState.aSRemedy(j).d = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(7))) Then
-                                                AppState.afw(j).e = CInt(i2(j).Split(":"c)(7))
+                                                AppState.aSRemedy(j).e = CInt(i2(j).Split(":"c)(7))
                                             Else
-                                                AppState.afw(j).e = -1
+                                                AppState.aSRemedy(j).e = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(8))) Then
-                                                AppState.afw(j).f = CInt(i2(j).Split(":"c)(8))
+                                                AppState.aSRemedy(j).f = CInt(i2(j).Split(":"c)(8))
                                             Else
-                                                AppState.afw(j).f = -1
+                                                AppState.aSRemedy(j).f = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(9))) Then
-                                                AppState.afw(j).g = CInt(i2(j).Split(":"c)(9))
+                                                AppState.aSRemedy(j).g = CInt(i2(j).Split(":"c)(9))
                                             Else
-                                                AppState.afw(j).g = -1
+                                                AppState.aSRemedy(j).g = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(10))) Then
-                                                AppState.afw(j).h = CInt(i2(j).Split(":"c)(10))
+                                                AppState.aSRemedy(j).h = CInt(i2(j).Split(":"c)(10))
                                             Else
-                                                AppState.afw(j).h = -1
+                                                AppState.aSRemedy(j).h = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(11))) Then
-                                                AppState.afw(j).i = CInt(i2(j).Split(":"c)(11))
+                                                AppState.aSRemedy(j).i = CInt(i2(j).Split(":"c)(11))
                                             Else
-                                                AppState.afw(j).i = -1
+                                                AppState.aSRemedy(j).i = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(12))) Then
-                                                AppState.afw(j).j = CInt(i2(j).Split(":"c)(12))
+                                                AppState.aSRemedy(j).j = CInt(i2(j).Split(":"c)(12))
                                             Else
-                                                AppState.afw(j).j = -1
+                                                AppState.aSRemedy(j).j = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(13))) Then
-                                                AppState.afw(j).k = CInt(i2(j).Split(":"c)(13))
+                                                AppState.aSRemedy(j).k = CInt(i2(j).Split(":"c)(13))
                                             Else
-                                                AppState.afw(j).k = -1
+                                                AppState.aSRemedy(j).k = -1
                                             End If
-                                            AppState.afw(j).ail = i2(j).Split(":"c)(14)
+                                            AppState.aSRemedy(j).ail = i2(j).Split(":"c)(14)
 
                                             If (i2(j).Split(":"c).GetUpperBound(0) >= 15) Then
-                                                AppState.afw(j).aim = i2(j).Split(":"c)(15)
+                                                AppState.aSRemedy(j).aim = i2(j).Split(":"c)(15)
                                             End If
                                             If (i2(j).Split(":"c).GetUpperBound(0) >= 16) Then
-                                                AppState.afw(j).ain = i2(j).Split(":"c)(16)
+                                                AppState.aSRemedy(j).ain = i2(j).Split(":"c)(16)
                                             End If
 
-                                            If (Not String.IsNullOrEmpty(AppState.afw(j).ain)) Then
-                                                Select Case AppState.afw(j).ain
+                                            If (Not String.IsNullOrEmpty(AppState.aSRemedy(j).ain)) Then
+                                                Select Case AppState.aSRemedy(j).ain
                                                     Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
-                                                        AppState.afw(j).l = 4
+                                                        AppState.aSRemedy(j).l = 4
                                                     Case TextLookup.a("ᒯ"), TextLookup.a("ᒯᓛᓎᓚᓞᓎᓗᓝ")
-                                                        AppState.afw(j).l = 3
+                                                        AppState.aSRemedy(j).l = 3
                                                     Case TextLookup.a("ᒲ"), TextLookup.a("ᒲᓗᓏᓛᓎᓚᓞᓎᓗᓝ")
-                                                        AppState.afw(j).l = 2
+                                                        AppState.aSRemedy(j).l = 2
                                                     Case TextLookup.a("ᒼ"), TextLookup.a("ᒼᓖᓊᓕᓕ")
-                                                        AppState.afw(j).l = 1
+                                                        AppState.aSRemedy(j).l = 1
                                                     Case TextLookup.a("ᒽ"), TextLookup.a("ᒽᓒᓗᓢ")
-                                                        AppState.afw(j).l = 1
+                                                        AppState.aSRemedy(j).l = 1
                                                     Case Else
-                                                        AppState.afw(j).l = 1
+                                                        AppState.aSRemedy(j).l = 1
                                                 End Select
                                             End If
 
@@ -470,16 +470,16 @@ Partial Public Class MainForm4
 
 #Region " Set Up Type Indexes "
 
-                ' The type index is built parallel to afu, so it has one entry per afu record, in
-                ' afu's current order.
-                ReDim AppState.afm(AppState.afu.GetUpperBound(0))
+                ' The type index is built parallel to aSFamily, so it has one entry per aSFamily record, in
+                ' aSFamily's current order.
+                ReDim AppState.afm(AppState.aSFamily.GetUpperBound(0))
 
-                For j = 0 To AppState.afu.GetUpperBound(0)
-                    AppState.afm(j).aip = AppState.afu(j).aib(0)
+                For j = 0 To AppState.aSFamily.GetUpperBound(0)
+                    AppState.afm(j).aip = AppState.aSFamily(j).aib(0)
                     AppState.afm(j).air = New ArrayList()
                     ' The code letter is compared in lower case. Each of four letters selects one
                     ' of the AppState weights, and any other code gets weight 1.0.
-                    Select Case AppState.afu(j).aic.ToLower()
+                    Select Case AppState.aSFamily(j).aic.ToLower()
                         Case TextLookup.a("ᓙ")
                             AppState.afm(j).aiq = AppState.agj
                         Case TextLookup.a("ᓊ")
@@ -493,77 +493,77 @@ Partial Public Class MainForm4
                     End Select
                 Next
 
-                ' afn entries all get weight 1.0 and an empty list, with one entry per afv record.
-                ReDim AppState.afn(AppState.afv.GetUpperBound(0))
-                For i = 0 To AppState.afv.GetUpperBound(0)
-                    AppState.afn(i).aip = AppState.afv(i).aif
+                ' afn entries all get weight 1.0 and an empty list, with one entry per aSMiasm record.
+                ReDim AppState.afn(AppState.aSMiasm.GetUpperBound(0))
+                For i = 0 To AppState.aSMiasm.GetUpperBound(0)
+                    AppState.afn(i).aip = AppState.aSMiasm(i).aif
                     AppState.afn(i).air = New ArrayList()
                     AppState.afn(i).aiq = 1.0F
                 Next
 
-                Array.Sort(AppState.afu, New Comparers.RecordItemComparer())
-                Array.Sort(AppState.afv, New Comparers.PairEntryComparer())
-                ' afm and afn were filled in the load order of afu and afv. After these sorts,
-                ' afm(j) and afn(i) no longer line up by index with afu(j) and afv(i).
-                Array.Sort(AppState.afw, New Comparers.ItemRecordComparer())
-                ' Sorting afz here puts equal leading keys next to each other, which the counting
+                Array.Sort(AppState.aSFamily, New Comparers.RecordItemComparer())
+                Array.Sort(AppState.aSMiasm, New Comparers.PairEntryComparer())
+                ' afm and afn were filled in the load order of aSFamily and aSMiasm. After these sorts,
+                ' afm(j) and afn(i) no longer line up by index with aSFamily(j) and aSMiasm(i).
+                Array.Sort(AppState.aSRemedy, New Comparers.ItemRecordComparer())
+                ' Sorting aSLink here puts equal leading keys next to each other, which the counting
                 ' loop below depends on.
-                Array.Sort(AppState.afz)
+                Array.Sort(AppState.aSLink)
 
                 Dim m2 As Integer
 
                 LastPerson = -1
 
-                For j = 0 To AppState.afz.GetUpperBound(0)
+                For j = 0 To AppState.aSLink.GetUpperBound(0)
                     ' Keys must be numeric. An empty entry has no key, so CDbl throws and the
                     ' outer handler reports it.
-                    If (LastPerson <> CDbl(AppState.afz(j).Split(":"c)(0))) Then
+                    If (LastPerson <> CDbl(AppState.aSLink(j).Split(":"c)(0))) Then
 
                         ' A group's count is stored when the key changes. LastPerson starts at -1,
                         ' so the first change has nothing to store.
                         If (LastPerson > -1) Then
-                            ' Only the first afu record with a matching aia gets the count.
+                            ' Only the first aSFamily record with a matching aia gets the count.
                             ' Records with no entries keep their earlier aie.
-                            For m2 = 0 To AppState.afu.GetUpperBound(0)
-                                If (AppState.afu(m2).aia = LastPerson) Then
-                                    AppState.afu(m2).aie = PersonCount
+                            For m2 = 0 To AppState.aSFamily.GetUpperBound(0)
+                                If (AppState.aSFamily(m2).aia = LastPerson) Then
+                                    AppState.aSFamily(m2).aie = PersonCount
                                     Exit For
                                 End If
                             Next
                         End If
 
-                        LastPerson = CInt(AppState.afz(j).Split(":"c)(0))
+                        LastPerson = CInt(AppState.aSLink(j).Split(":"c)(0))
                         PersonCount = 1
                     Else
                         PersonCount += 1
                     End If
                 Next
                 ' Stores the count for the last group, which no key change follows.
-                For m2 = 0 To AppState.afu.GetUpperBound(0)
-                    If (AppState.afu(m2).aia = LastPerson) Then
-                        AppState.afu(m2).aie = PersonCount
+                For m2 = 0 To AppState.aSFamily.GetUpperBound(0)
+                    If (AppState.aSFamily(m2).aia = LastPerson) Then
+                        AppState.aSFamily(m2).aie = PersonCount
                         Exit For
                     End If
                 Next
 
                 LastPerson = -1
-                ' Reset before counting aga, so the afz totals do not carry over.
+                ' Reset before counting aSMLink, so the aSLink totals do not carry over.
                 PersonCount = 0
-                ' Sorting aga here puts equal leading keys next to each other, which the counting
+                ' Sorting aSMLink here puts equal leading keys next to each other, which the counting
                 ' loop below depends on.
-                Array.Sort(AppState.aga)
-                For j = 0 To AppState.aga.GetUpperBound(0)
-                    If (LastPerson <> CDbl(AppState.aga(j).Split(":"c)(0))) Then
+                Array.Sort(AppState.aSMLink)
+                For j = 0 To AppState.aSMLink.GetUpperBound(0)
+                    If (LastPerson <> CDbl(AppState.aSMLink(j).Split(":"c)(0))) Then
                         If (LastPerson > -1) Then
-                            For m2 = 0 To AppState.afv.GetUpperBound(0)
-                                If (AppState.afv(m2).a = LastPerson) Then
-                                    AppState.afv(m2).aig = PersonCount
+                            For m2 = 0 To AppState.aSMiasm.GetUpperBound(0)
+                                If (AppState.aSMiasm(m2).a = LastPerson) Then
+                                    AppState.aSMiasm(m2).aig = PersonCount
                                     Exit For
                                 End If
                             Next
                         End If
 
-                        LastPerson = CInt(AppState.aga(j).Split(":"c)(0))
+                        LastPerson = CInt(AppState.aSMLink(j).Split(":"c)(0))
                         PersonCount = 1
                     Else
 
@@ -571,10 +571,10 @@ Partial Public Class MainForm4
                     End If
 
                 Next
-                ' Stores the count for the last aga group.
-                For m2 = 0 To AppState.afv.GetUpperBound(0)
-                    If (AppState.afv(m2).a = LastPerson) Then
-                        AppState.afv(m2).aig = PersonCount
+                ' Stores the count for the last aSMLink group.
+                For m2 = 0 To AppState.aSMiasm.GetUpperBound(0)
+                    If (AppState.aSMiasm(m2).a = LastPerson) Then
+                        AppState.aSMiasm(m2).aig = PersonCount
                         Exit For
                     End If
                 Next
@@ -585,8 +585,8 @@ Partial Public Class MainForm4
                 Dim nt As New Comparers.LineComparer
                 ' The LineComparer order is applied only after both counting passes, so the counts
                 ' come from the earlier ordering.
-                Array.Sort(AppState.afz, nt)
-                Array.Sort(AppState.aga, nt)
+                Array.Sort(AppState.aSLink, nt)
+                Array.Sort(AppState.aSMLink, nt)
 
 #End Region
 

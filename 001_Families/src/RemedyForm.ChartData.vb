@@ -94,15 +94,15 @@ Partial Public Class RemedyForm
 
         Dim BinarySearchResult As Integer 'Stores result from binary search method 
         ' Sets ais = ahb / aie from the matching vocabulary record, for example 100 / 4 = 25. A
-        ' missing record, or an aie of zero or less, gives 1. Array.BinarySearch needs afu sorted
+        ' missing record, or an aie of zero or less, gives 1. Array.BinarySearch needs aSFamily sorted
         ' in CodeComparer order, or records that exist read as missing.
         For IntLoop = 0 To FourthGroup.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.afu, FourthGroup(IntLoop).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FourthGroup(IntLoop).aip, tempsa)
             'If Extract Found 
             If BinarySearchResult > -1 Then
-                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    FourthGroup(IntLoop).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    FourthGroup(IntLoop).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
                 Else
                     FourthGroup(IntLoop).ais = 1
                 End If
@@ -111,10 +111,10 @@ Partial Public Class RemedyForm
             End If
         Next
         For tempint2 = 0 To GroupThreeItems.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.afu, GroupThreeItems(tempint2).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupThreeItems(tempint2).aip, tempsa)
             If BinarySearchResult > -1 Then
-                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    GroupThreeItems(tempint2).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    GroupThreeItems(tempint2).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
                 Else
                     GroupThreeItems(tempint2).ais = 1
                 End If
@@ -123,10 +123,10 @@ Partial Public Class RemedyForm
             End If
         Next
         For sinkint = 0 To GroupTwoItems.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.afu, GroupTwoItems(sinkint).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupTwoItems(sinkint).aip, tempsa)
             If BinarySearchResult > -1 Then
-                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    GroupTwoItems(sinkint).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    GroupTwoItems(sinkint).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
                 Else
                     GroupTwoItems(sinkint).ais = 1
                 End If
@@ -135,10 +135,10 @@ Partial Public Class RemedyForm
             End If
         Next
         For co = 0 To FirstGroup.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.afu, FirstGroup(co).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FirstGroup(co).aip, tempsa)
             If BinarySearchResult > -1 Then
-                If AppState.afu(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    FirstGroup(co).ais = AppState.ahb / AppState.afu(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
+                    FirstGroup(co).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
                 Else
                     FirstGroup(co).ais = 1
                 End If
@@ -213,7 +213,7 @@ Partial Public Class RemedyForm
             For IntLoop = 0 To AppState.afm.GetUpperBound(0)
 
                 'We find the remedy in the vocabulary
-                BinarySearchResult = Array.BinarySearch(AppState.afu, AppState.afm(IntLoop).aip, Func)
+                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.afm(IntLoop).aip, Func)
 
                 If BinarySearchResult > -1 Then 'If remedy was found make changes 
 
@@ -223,7 +223,7 @@ Partial Public Class RemedyForm
                     If NumericUpDown6.Value = 0 Then
                         GodKnowsWhyVariableName = True
                     Else
-                        TempString = AppState.afu(BinarySearchResult).aic.ToLower
+                        TempString = AppState.aSFamily(BinarySearchResult).aic.ToLower
                         ' If record falls within one of the categories as below, add it to the total
 
                         If TempString = CStr("f") Then
@@ -244,16 +244,16 @@ Partial Public Class RemedyForm
 
 
                     If GodKnowsWhyVariableName Then
-                        tempsinglelong4 += AppState.afu(BinarySearchResult).aie
-                        zvc = AppState.afu(BinarySearchResult).aic.ToLower
+                        tempsinglelong4 += AppState.aSFamily(BinarySearchResult).aie
+                        zvc = AppState.aSFamily(BinarySearchResult).aic.ToLower
                         If zvc = CStr("f") Then
-                            tempsinglelong5 += AppState.afu(BinarySearchResult).aie
+                            tempsinglelong5 += AppState.aSFamily(BinarySearchResult).aie
                         ElseIf zvc = CStr("w") Then
-                            tempsinglelong3 += AppState.afu(BinarySearchResult).aie
+                            tempsinglelong3 += AppState.aSFamily(BinarySearchResult).aie
                         ElseIf zvc = CStr("k") Then
-                            TempStoreInt2 += AppState.afu(BinarySearchResult).aie
+                            TempStoreInt2 += AppState.aSFamily(BinarySearchResult).aie
                         ElseIf zvc = CStr("i") Then
-                            tempoutgotint += AppState.afu(BinarySearchResult).aie
+                            tempoutgotint += AppState.aSFamily(BinarySearchResult).aie
                         End If
                     End If
                 End If
@@ -262,7 +262,7 @@ Partial Public Class RemedyForm
 
             ' Turns the total into a per-record level, then divides it by NumericUpDown10. For
             ' example, a total of 600 over an upper bound of 99, with 10, gives about 0.606.
-            tempsinglelong4 /= AppState.afu.GetUpperBound(0)
+            tempsinglelong4 /= AppState.aSFamily.GetUpperBound(0)
             tempsinglelong4 /= CSng(NumericUpDown10.Value)
 
             ' The same counters are reused below as write positions into the group arrays, so they
@@ -368,13 +368,13 @@ Partial Public Class RemedyForm
 
         For IntLoop = 0 To AppState.afm.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.afu, AppState.afm(IntLoop).aip, Func)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.afm(IntLoop).aip, Func)
 
             'If Extract Found 
             If BinarySearchResult > -1 Then
 
                 'Select Case Type of Extract
-                Select Case AppState.afu(BinarySearchResult).aic.ToUpper
+                Select Case AppState.aSFamily(BinarySearchResult).aic.ToUpper
 
                     Case CStr("K")
 
@@ -408,16 +408,16 @@ Partial Public Class RemedyForm
                 ' counter having been incremented in the same pass. Records with aie of zero or
                 ' less add nothing.
                 If CheckBox9.Checked Then
-                    If AppState.afu(BinarySearchResult).aie > 0 Then
-                        Select Case AppState.afu(BinarySearchResult).aic.ToLower
+                    If AppState.aSFamily(BinarySearchResult).aie > 0 Then
+                        Select Case AppState.aSFamily(BinarySearchResult).aic.ToLower
                             Case CStr("f")
-                                FirstGroup(sinkint2).aiq += CSng(AppState.afu(BinarySearchResult).aie / tempsinglelong5)
+                                FirstGroup(sinkint2).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / tempsinglelong5)
                             Case CStr("w")
-                                GroupTwoItems(VocabRemedyFrameCounter).aiq += CSng(AppState.afu(BinarySearchResult).aie / tempsinglelong3)
+                                GroupTwoItems(VocabRemedyFrameCounter).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / tempsinglelong3)
                             Case CStr("k")
-                                GroupThreeItems(COunterInteger4).aiq += CSng(AppState.afu(BinarySearchResult).aie / TempStoreInt2)
+                                GroupThreeItems(COunterInteger4).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / TempStoreInt2)
                             Case CStr("i")
-                                FourthGroup(sinkint).aiq += CSng(AppState.afu(BinarySearchResult).aie / tempoutgotint)
+                                FourthGroup(sinkint).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / tempoutgotint)
                         End Select
                     End If
                 End If

@@ -71,16 +71,16 @@ Friend Class RepertoryForm
         lstRemedy.BackColor = System.Drawing.ColorTranslator.FromOle(RGB(255, 235, 235))
         lstRemedy.ForeColor = _fontPreferences.FontColor
         ' The states are taken in reverse of EntryComparer order. Every Array.BinarySearch below
-        ' requires afv to be sorted for NameComparer and afu for CodeComparer; an unsorted array
+        ' requires aSMiasm to be sorted for NameComparer and aSFamily for CodeComparer; an unsorted array
         ' can report a present entry as missing.
         Array.Sort(AppState.afn, New Comparers.EntryComparer)
         Array.Reverse(AppState.afn)
         stateComparer = New Comparers.NameComparer
         For index = 0 To AppState.afn.GetUpperBound(0) 'start with the state
-            ' Entries without air are skipped. A state is listed only if it also exists in afv.
+            ' Entries without air are skipped. A state is listed only if it also exists in aSMiasm.
             If Not IsNothing(AppState.afn(index).air) Then 'make sure the key is filled in
                 'this state entry
-                found = Array.BinarySearch(AppState.afv, AppState.afn(index).aip, stateComparer)
+                found = Array.BinarySearch(AppState.aSMiasm, AppState.afn(index).aip, stateComparer)
                 If found > -1 Then
                     lstState.Items.Add(AppState.afn(index).aip)
                 End If
@@ -90,10 +90,10 @@ Friend Class RepertoryForm
         familyComparer = New Comparers.CodeComparer
         For index = 0 To AppState.afm.GetUpperBound(0)
             If Not IsNothing(AppState.afm(index).air) Then 'make sure the key is filled in
-                found = Array.BinarySearch(AppState.afu, AppState.afm(index).aip, familyComparer)
+                found = Array.BinarySearch(AppState.aSFamily, AppState.afm(index).aip, familyComparer)
                 If found > -1 Then
-                    ' A family is listed only when its afu entry exists and its aid flag is set.
-                    If AppState.afu(found).aid Then
+                    ' A family is listed only when its aSFamily entry exists and its aid flag is set.
+                    If AppState.aSFamily(found).aid Then
                         lstfamily.Items.Add(AppState.afm(index).aip)
                     End If
                 End If
@@ -193,9 +193,9 @@ Friend Class RepertoryForm
                 'state and remedy.
                 Dim familyComparer As New Comparers.CodeComparer
                 Dim found As Integer
-                found = Array.BinarySearch(AppState.afu, lstfamily.SelectedItem, familyComparer)
+                found = Array.BinarySearch(AppState.aSFamily, lstfamily.SelectedItem, familyComparer)
                 If found > -1 Then
-                    _familyId = AppState.afu(found).aia
+                    _familyId = AppState.aSFamily(found).aia
                 End If
             End If
             If lstState.SelectedIndex > -1 Then
@@ -203,9 +203,9 @@ Friend Class RepertoryForm
                 'state and remedy.
                 Dim stateComparer As New Comparers.NameComparer
                 Dim found As Integer
-                found = Array.BinarySearch(AppState.afv, lstState.SelectedItem, stateComparer)
+                found = Array.BinarySearch(AppState.aSMiasm, lstState.SelectedItem, stateComparer)
                 If found > -1 Then
-                    _stateId = AppState.afv(found).a
+                    _stateId = AppState.aSMiasm(found).a
                 End If
             End If
         Catch ex As Exception
@@ -228,19 +228,19 @@ Friend Class RepertoryForm
             familyName = sender.Items(itemIndex)
             _selectedFamily = familyName
             familyComparer = New Comparers.CodeComparer
-            found = Array.BinarySearch(AppState.afu, familyName, familyComparer)
+            found = Array.BinarySearch(AppState.aSFamily, familyName, familyComparer)
             ListBox1.Items.Clear()
             If found > -1 Then
                 ' A non-empty b overrides the per-language text in aib.
-                If AppState.afu(found).b.Length > 0 Then
-                    _familyText = AppState.afu(found).b
+                If AppState.aSFamily(found).b.Length > 0 Then
+                    _familyText = AppState.aSFamily(found).b
                 Else
-                    _familyText = AppState.afu(found).aib(_languageIndex - 1)
+                    _familyText = AppState.aSFamily(found).aib(_languageIndex - 1)
                 End If
-                For remedyIndex = 0 To AppState.afw.GetUpperBound(0)
+                For remedyIndex = 0 To AppState.aSRemedy.GetUpperBound(0)
                     'find a match
-                    If AppState.afw(remedyIndex).aik = AppState.afu(found).aia Or AppState.afw(remedyIndex).d = AppState.afu(found).aia Or AppState.afw(remedyIndex).e = AppState.afu(found).aia Or AppState.afw(remedyIndex).f = AppState.afu(found).aia Or AppState.afw(remedyIndex).g = AppState.afu(found).aia Or AppState.afw(remedyIndex).h = AppState.afu(found).aia Or AppState.afw(remedyIndex).i = AppState.afu(found).aia Or AppState.afw(remedyIndex).j = AppState.afu(found).aia Or AppState.afw(remedyIndex).k = AppState.afu(found).aia Then
-                        ListBox1.Items.Add(AppState.afw(remedyIndex).aii)
+                    If AppState.aSRemedy(remedyIndex).aik = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).d = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).e = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).f = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).g = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).h = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).i = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).j = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).k = AppState.aSFamily(found).aia Then
+                        ListBox1.Items.Add(AppState.aSRemedy(remedyIndex).aii)
                     End If
                 Next
             End If
@@ -268,14 +268,14 @@ Friend Class RepertoryForm
             remedyName = sender.Items(itemIndex)
             remedyComparer = New Comparers.PrintLayout
             ' lstRemedy shows names passed through CapitalizeWord. An entry is found only if
-            ' PrintLayout matches those names against afw, and afw is sorted for that comparer.
-            found = Array.BinarySearch(AppState.afw, remedyName, remedyComparer)
+            ' PrintLayout matches those names against aSRemedy, and aSRemedy is sorted for that comparer.
+            found = Array.BinarySearch(AppState.aSRemedy, remedyName, remedyComparer)
             If found > -1 Then
                 ' Prefers ail as the detail text and falls back to b when ail is empty.
-                If AppState.afw(found).ail.Length > 0 Then
-                    _remedyText = AppState.afw(found).aii & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.afw(found).ail
+                If AppState.aSRemedy(found).ail.Length > 0 Then
+                    _remedyText = AppState.aSRemedy(found).aii & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.aSRemedy(found).ail
                 Else
-                    _remedyText = AppState.afw(found).aii & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.afw(found).b
+                    _remedyText = AppState.aSRemedy(found).aii & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.aSRemedy(found).b
                 End If
             End If
 
@@ -302,9 +302,9 @@ Friend Class RepertoryForm
                 'state and remedy.
                 Dim familyComparer As New Comparers.CodeComparer
                 Dim found As Integer
-                found = Array.BinarySearch(AppState.afu, lstfamily.SelectedItem, familyComparer)
+                found = Array.BinarySearch(AppState.aSFamily, lstfamily.SelectedItem, familyComparer)
                 If found > -1 Then
-                    _familyId = AppState.afu(found).aia
+                    _familyId = AppState.aSFamily(found).aia
                 End If
             End If
             If lstState.SelectedIndex > -1 Then
@@ -312,9 +312,9 @@ Friend Class RepertoryForm
                 'state and remedy.
                 Dim stateComparer As New Comparers.NameComparer
                 Dim found As Integer
-                found = Array.BinarySearch(AppState.afv, lstState.SelectedItem, stateComparer)
+                found = Array.BinarySearch(AppState.aSMiasm, lstState.SelectedItem, stateComparer)
                 If found > -1 Then
-                    _stateId = AppState.afv(found).a
+                    _stateId = AppState.aSMiasm(found).a
                 End If
             End If
         Catch ex As Exception
@@ -336,18 +336,18 @@ Friend Class RepertoryForm
             stateName = sender.Items(itemIndex)
             _selectedState = stateName
             stateComparer = New Comparers.NameComparer
-            found = Array.BinarySearch(AppState.afv, stateName, stateComparer)
+            found = Array.BinarySearch(AppState.aSMiasm, stateName, stateComparer)
             ListBox2.Items.Clear()
             If found > -1 Then
-                If AppState.afv(found).b.Length > 0 Then
-                    _stateText = AppState.afv(found).b
+                If AppState.aSMiasm(found).b.Length > 0 Then
+                    _stateText = AppState.aSMiasm(found).b
                 Else
-                    _stateText = AppState.afv(found).aif
+                    _stateText = AppState.aSMiasm(found).aif
                 End If
-                For remedyIndex = 0 To AppState.afw.GetUpperBound(0)
+                For remedyIndex = 0 To AppState.aSRemedy.GetUpperBound(0)
                     'find a match
-                    If AppState.afw(remedyIndex).aij = AppState.afv(found).a Then
-                        ListBox2.Items.Add(AppState.afw(remedyIndex).aii)
+                    If AppState.aSRemedy(remedyIndex).aij = AppState.aSMiasm(found).a Then
+                        ListBox2.Items.Add(AppState.aSRemedy(remedyIndex).aii)
                     End If
 
                 Next
@@ -399,9 +399,9 @@ Friend Class RepertoryForm
                 ' neither selection resolved and nothing is listed. With ids of zero or more, any
                 ' sum of -1 or above means at least one of them is set.
                 If (_stateId + _familyId) >= -1 Then
-                    For index = 0 To AppState.afw.GetUpperBound(0) 'Look in the table for a match
+                    For index = 0 To AppState.aSRemedy.GetUpperBound(0) 'Look in the table for a match
                         If MatchesSelection(index) Then 'if match between a list of remedys to family/state
-                            remedyName = CapitalizeWord(AppState.afw(index).aii) 'process the remedy name
+                            remedyName = CapitalizeWord(AppState.aSRemedy(index).aii) 'process the remedy name
                             lstRemedy.Items.Add(remedyName) 'add it to the list
                         End If
                     Next
@@ -939,12 +939,12 @@ Friend Class RepertoryForm
     ''' </summary>
     Private Function MatchesSelection(ByVal index As Integer) As Boolean
         If _familyId = -1 Then
-            Return AppState.afw(index).aij = _stateId
+            Return AppState.aSRemedy(index).aij = _stateId
         Else
             If _stateId = -1 Then
-                Return AppState.afw(index).aik = _familyId Or AppState.afw(index).d = _familyId Or AppState.afw(index).e = _familyId Or AppState.afw(index).f = _familyId Or AppState.afw(index).g = _familyId Or AppState.afw(index).h = _familyId Or AppState.afw(index).i = _familyId Or AppState.afw(index).j = _familyId Or AppState.afw(index).k = _familyId
+                Return AppState.aSRemedy(index).aik = _familyId Or AppState.aSRemedy(index).d = _familyId Or AppState.aSRemedy(index).e = _familyId Or AppState.aSRemedy(index).f = _familyId Or AppState.aSRemedy(index).g = _familyId Or AppState.aSRemedy(index).h = _familyId Or AppState.aSRemedy(index).i = _familyId Or AppState.aSRemedy(index).j = _familyId Or AppState.aSRemedy(index).k = _familyId
             Else
-                Return AppState.afw(index).aij = _stateId And (AppState.afw(index).aik = _familyId Or AppState.afw(index).d = _familyId Or AppState.afw(index).e = _familyId Or AppState.afw(index).f = _familyId Or AppState.afw(index).g = _familyId Or AppState.afw(index).h = _familyId Or AppState.afw(index).i = _familyId Or AppState.afw(index).j = _familyId Or AppState.afw(index).k = _familyId)
+                Return AppState.aSRemedy(index).aij = _stateId And (AppState.aSRemedy(index).aik = _familyId Or AppState.aSRemedy(index).d = _familyId Or AppState.aSRemedy(index).e = _familyId Or AppState.aSRemedy(index).f = _familyId Or AppState.aSRemedy(index).g = _familyId Or AppState.aSRemedy(index).h = _familyId Or AppState.aSRemedy(index).i = _familyId Or AppState.aSRemedy(index).j = _familyId Or AppState.aSRemedy(index).k = _familyId)
             End If
         End If
     End Function
