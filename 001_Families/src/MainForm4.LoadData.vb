@@ -96,16 +96,16 @@ Partial Public Class MainForm4
 
                                     ' Called on each element before any of its fields are written.
                                     AppState.aSFamily(k).a()
-                                    AppState.aSFamily(k).aia = CInt(myEntity(j).Split(":"c)(0))
-                                    AppState.aSFamily(k).aib(0) = myEntity(j).Split(":"c)(1)
-                                    AppState.aSFamily(k).aib(1) = myEntity(j).Split(":"c)(2)
-                                    AppState.aSFamily(k).aib(2) = myEntity(j).Split(":"c)(3)
-                                    AppState.aSFamily(k).aic = myEntity(j).Split(":"c)(4)
+                                    AppState.aSFamily(k).FamilyID = CInt(myEntity(j).Split(":"c)(0))
+                                    AppState.aSFamily(k).FamilyName(0) = myEntity(j).Split(":"c)(1)
+                                    AppState.aSFamily(k).FamilyName(1) = myEntity(j).Split(":"c)(2)
+                                    AppState.aSFamily(k).FamilyName(2) = myEntity(j).Split(":"c)(3)
+                                    AppState.aSFamily(k).Kingdom = myEntity(j).Split(":"c)(4)
                                     ' Field 5 is compared case-insensitively.
                                     If (String.Compare(myEntity(j).Split(":"c)(5), TextLookup.a("ᓢ"), True) = 0) Then
-                                        AppState.aSFamily(k).aid = True
+                                        AppState.aSFamily(k).Sankarans = True
                                     Else
-                                        AppState.aSFamily(k).aid = False
+                                        AppState.aSFamily(k).Sankarans = False
                                     End If
                                     AppState.aSFamily(k).b = myEntity(j).Split(":"c)(6)
 
@@ -137,7 +137,7 @@ Partial Public Class MainForm4
                                 ReDim AppState.aSMiasm(i2.GetUpperBound(0))
                                 For j = 0 To i2.GetUpperBound(0)
                                     AppState.aSMiasm(j).a = CInt(i2(j).Split(":"c)(0))
-                                    AppState.aSMiasm(j).aif = i2(j).Split(":"c)(1)
+                                    AppState.aSMiasm(j).MiasmName = i2(j).Split(":"c)(1)
                                     ' The third field is optional. b is left untouched when a
                                     ' record has only two fields.
                                     If (i2(j).Split(":"c).GetUpperBound(0) >= 2) Then
@@ -163,8 +163,8 @@ Partial Public Class MainForm4
                                 ' Fields 0 to 14 are required. Fields 15 and 16 are read only when
                                 ' present.
                                 For j = 0 To i2.GetUpperBound(0)
-                                    AppState.aSRemedy(j).aih = CInt(i2(j).Split(":"c)(0))
-                                    AppState.aSRemedy(j).aii = i2(j).Split(":"c)(1)
+                                    AppState.aSRemedy(j).RemedyID = CInt(i2(j).Split(":"c)(0))
+                                    AppState.aSRemedy(j).Abbrev = i2(j).Split(":"c)(1)
                                     AppState.aSRemedy(j).b = i2(j).Split(":"c)(2)
                                     AppState.aSRemedy(j).c = i2(j).Split(":"c)(3)
                                     ' Numeric fields 4 to 13 that are not numeric get -1 as a
@@ -173,14 +173,14 @@ Partial Public Class MainForm4
                                     ' outside the Integer range throws OverflowException and
                                     ' switches to the alternate parser.
                                     If (IsNumeric(i2(j).Split(":"c)(4))) Then
-                                        AppState.aSRemedy(j).aij = CInt(i2(j).Split(":"c)(4))
+                                        AppState.aSRemedy(j).Statetype = CInt(i2(j).Split(":"c)(4))
                                     Else
-                                        AppState.aSRemedy(j).aij = -1
+                                        AppState.aSRemedy(j).Statetype = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(5))) Then
-                                        AppState.aSRemedy(j).aik = CInt(i2(j).Split(":"c)(5))
+                                        AppState.aSRemedy(j).FamilyTheme = CInt(i2(j).Split(":"c)(5))
                                     Else
-                                        AppState.aSRemedy(j).aik = -1
+                                        AppState.aSRemedy(j).FamilyTheme = -1
                                     End If
                                     If (IsNumeric(i2(j).Split(":"c)(6))) Then
                                         AppState.aSRemedy(j).d = CInt(i2(j).Split(":"c)(6))
@@ -222,20 +222,20 @@ Partial Public Class MainForm4
                                     Else
                                         AppState.aSRemedy(j).k = -1
                                     End If
-                                    AppState.aSRemedy(j).ail = i2(j).Split(":"c)(14)
+                                    AppState.aSRemedy(j).Sensation = i2(j).Split(":"c)(14)
 
                                     If (i2(j).Split(":"c).GetUpperBound(0) >= 15) Then
-                                        AppState.aSRemedy(j).aim = i2(j).Split(":"c)(15)
+                                        AppState.aSRemedy(j).German_Sensation = i2(j).Split(":"c)(15)
                                     End If
                                     If (i2(j).Split(":"c).GetUpperBound(0) >= 16) Then
-                                        AppState.aSRemedy(j).ain = i2(j).Split(":"c)(16)
+                                        AppState.aSRemedy(j).sSize = i2(j).Split(":"c)(16)
                                     End If
 
                                     ' Each code has a short and a long form that give the same
                                     ' weight l: 4, 3, 2 or 1. Unknown codes also get 1. l is not
-                                    ' set when ain is empty.
-                                    If (Not String.IsNullOrEmpty(AppState.aSRemedy(j).ain)) Then
-                                        Select Case AppState.aSRemedy(j).ain
+                                    ' set when sSize is empty.
+                                    If (Not String.IsNullOrEmpty(AppState.aSRemedy(j).sSize)) Then
+                                        Select Case AppState.aSRemedy(j).sSize
                                             Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
                                                 AppState.aSRemedy(j).l = 4
                                             Case TextLookup.a("ᒯ"), TextLookup.a("ᒯᓛᓎᓚᓞᓎᓗᓝ")
@@ -308,15 +308,15 @@ Partial Public Class MainForm4
                                             k += 1
 
                                             AppState.aSFamily(k).a()
-                                            AppState.aSFamily(k).aia = CInt(myEntity(j).Split(":"c)(0))
-                                            AppState.aSFamily(k).aib(0) = myEntity(j).Split(":"c)(1)
-                                            AppState.aSFamily(k).aib(1) = myEntity(j).Split(":"c)(2)
-                                            AppState.aSFamily(k).aib(2) = myEntity(j).Split(":"c)(3)
-                                            AppState.aSFamily(k).aic = myEntity(j).Split(":"c)(4)
+                                            AppState.aSFamily(k).FamilyID = CInt(myEntity(j).Split(":"c)(0))
+                                            AppState.aSFamily(k).FamilyName(0) = myEntity(j).Split(":"c)(1)
+                                            AppState.aSFamily(k).FamilyName(1) = myEntity(j).Split(":"c)(2)
+                                            AppState.aSFamily(k).FamilyName(2) = myEntity(j).Split(":"c)(3)
+                                            AppState.aSFamily(k).Kingdom = myEntity(j).Split(":"c)(4)
                                             If (String.Compare(myEntity(j).Split(":"c)(5), TextLookup.a("ᓢ"), True) = 0) Then
-                                                AppState.aSFamily(k).aid = True
+                                                AppState.aSFamily(k).Sankarans = True
                                             Else
-                                                AppState.aSFamily(k).aid = False
+                                                AppState.aSFamily(k).Sankarans = False
                                             End If
                                             AppState.aSFamily(k).b = myEntity(j).Split(":"c)(6)
 
@@ -346,7 +346,7 @@ Partial Public Class MainForm4
                                         ReDim AppState.aSMiasm(i2.GetUpperBound(0))
                                         For j = 0 To i2.GetUpperBound(0)
                                             AppState.aSMiasm(j).a = CInt(i2(j).Split(":"c)(0))
-                                            AppState.aSMiasm(j).aif = i2(j).Split(":"c)(1)
+                                            AppState.aSMiasm(j).MiasmName = i2(j).Split(":"c)(1)
                                             If (i2(j).Split(":"c).GetUpperBound(0) >= 2) Then
                                                 AppState.aSMiasm(j).b = i2(j).Split(":"c)(2)
                                             End If
@@ -368,19 +368,19 @@ Partial Public Class MainForm4
                                         ReDim AppState.aSRemedy(i2.GetUpperBound(0))
 
                                         For j = 0 To i2.GetUpperBound(0)
-                                            AppState.aSRemedy(j).aih = CInt(i2(j).Split(":"c)(0))
-                                            AppState.aSRemedy(j).aii = i2(j).Split(":"c)(1)
+                                            AppState.aSRemedy(j).RemedyID = CInt(i2(j).Split(":"c)(0))
+                                            AppState.aSRemedy(j).Abbrev = i2(j).Split(":"c)(1)
                                             AppState.aSRemedy(j).b = i2(j).Split(":"c)(2)
                                             AppState.aSRemedy(j).c = i2(j).Split(":"c)(3)
                                             If (IsNumeric(i2(j).Split(":"c)(4))) Then
-                                                AppState.aSRemedy(j).aij = CInt(i2(j).Split(":"c)(4))
+                                                AppState.aSRemedy(j).Statetype = CInt(i2(j).Split(":"c)(4))
                                             Else
-                                                AppState.aSRemedy(j).aij = -1
+                                                AppState.aSRemedy(j).Statetype = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(5))) Then
-                                                AppState.aSRemedy(j).aik = CInt(i2(j).Split(":"c)(5))
+                                                AppState.aSRemedy(j).FamilyTheme = CInt(i2(j).Split(":"c)(5))
                                             Else
-                                                AppState.aSRemedy(j).aik = -1
+                                                AppState.aSRemedy(j).FamilyTheme = -1
                                             End If
                                             If (IsNumeric(i2(j).Split(":"c)(6))) Then
                                                 AppState.aSRemedy(j).d = CInt(i2(j).Split(":"c)(6))
@@ -422,17 +422,17 @@ Partial Public Class MainForm4
                                             Else
                                                 AppState.aSRemedy(j).k = -1
                                             End If
-                                            AppState.aSRemedy(j).ail = i2(j).Split(":"c)(14)
+                                            AppState.aSRemedy(j).Sensation = i2(j).Split(":"c)(14)
 
                                             If (i2(j).Split(":"c).GetUpperBound(0) >= 15) Then
-                                                AppState.aSRemedy(j).aim = i2(j).Split(":"c)(15)
+                                                AppState.aSRemedy(j).German_Sensation = i2(j).Split(":"c)(15)
                                             End If
                                             If (i2(j).Split(":"c).GetUpperBound(0) >= 16) Then
-                                                AppState.aSRemedy(j).ain = i2(j).Split(":"c)(16)
+                                                AppState.aSRemedy(j).sSize = i2(j).Split(":"c)(16)
                                             End If
 
-                                            If (Not String.IsNullOrEmpty(AppState.aSRemedy(j).ain)) Then
-                                                Select Case AppState.aSRemedy(j).ain
+                                            If (Not String.IsNullOrEmpty(AppState.aSRemedy(j).sSize)) Then
+                                                Select Case AppState.aSRemedy(j).sSize
                                                     Case TextLookup.a("ᒹ"), TextLookup.a("ᒹᓘᓕᓢᓌᓛᓎᓜᓝ")
                                                         AppState.aSRemedy(j).l = 4
                                                     Case TextLookup.a("ᒯ"), TextLookup.a("ᒯᓛᓎᓚᓞᓎᓗᓝ")
@@ -475,11 +475,11 @@ Partial Public Class MainForm4
                 ReDim AppState.afm(AppState.aSFamily.GetUpperBound(0))
 
                 For j = 0 To AppState.aSFamily.GetUpperBound(0)
-                    AppState.afm(j).aip = AppState.aSFamily(j).aib(0)
+                    AppState.afm(j).aip = AppState.aSFamily(j).FamilyName(0)
                     AppState.afm(j).air = New ArrayList()
                     ' The code letter is compared in lower case. Each of four letters selects one
                     ' of the AppState weights, and any other code gets weight 1.0.
-                    Select Case AppState.aSFamily(j).aic.ToLower()
+                    Select Case AppState.aSFamily(j).Kingdom.ToLower()
                         Case TextLookup.a("ᓙ")
                             AppState.afm(j).aiq = AppState.agj
                         Case TextLookup.a("ᓊ")
@@ -496,7 +496,7 @@ Partial Public Class MainForm4
                 ' afn entries all get weight 1.0 and an empty list, with one entry per aSMiasm record.
                 ReDim AppState.afn(AppState.aSMiasm.GetUpperBound(0))
                 For i = 0 To AppState.aSMiasm.GetUpperBound(0)
-                    AppState.afn(i).aip = AppState.aSMiasm(i).aif
+                    AppState.afn(i).aip = AppState.aSMiasm(i).MiasmName
                     AppState.afn(i).air = New ArrayList()
                     AppState.afn(i).aiq = 1.0F
                 Next
@@ -522,11 +522,11 @@ Partial Public Class MainForm4
                         ' A group's count is stored when the key changes. LastPerson starts at -1,
                         ' so the first change has nothing to store.
                         If (LastPerson > -1) Then
-                            ' Only the first aSFamily record with a matching aia gets the count.
-                            ' Records with no entries keep their earlier aie.
+                            ' Only the first aSFamily record with a matching FamilyID gets the count.
+                            ' Records with no entries keep their earlier nWordCount.
                             For m2 = 0 To AppState.aSFamily.GetUpperBound(0)
-                                If (AppState.aSFamily(m2).aia = LastPerson) Then
-                                    AppState.aSFamily(m2).aie = PersonCount
+                                If (AppState.aSFamily(m2).FamilyID = LastPerson) Then
+                                    AppState.aSFamily(m2).nWordCount = PersonCount
                                     Exit For
                                 End If
                             Next
@@ -540,8 +540,8 @@ Partial Public Class MainForm4
                 Next
                 ' Stores the count for the last group, which no key change follows.
                 For m2 = 0 To AppState.aSFamily.GetUpperBound(0)
-                    If (AppState.aSFamily(m2).aia = LastPerson) Then
-                        AppState.aSFamily(m2).aie = PersonCount
+                    If (AppState.aSFamily(m2).FamilyID = LastPerson) Then
+                        AppState.aSFamily(m2).nWordCount = PersonCount
                         Exit For
                     End If
                 Next
@@ -557,7 +557,7 @@ Partial Public Class MainForm4
                         If (LastPerson > -1) Then
                             For m2 = 0 To AppState.aSMiasm.GetUpperBound(0)
                                 If (AppState.aSMiasm(m2).a = LastPerson) Then
-                                    AppState.aSMiasm(m2).aig = PersonCount
+                                    AppState.aSMiasm(m2).nWordCount = PersonCount
                                     Exit For
                                 End If
                             Next
@@ -574,7 +574,7 @@ Partial Public Class MainForm4
                 ' Stores the count for the last aSMLink group.
                 For m2 = 0 To AppState.aSMiasm.GetUpperBound(0)
                     If (AppState.aSMiasm(m2).a = LastPerson) Then
-                        AppState.aSMiasm(m2).aig = PersonCount
+                        AppState.aSMiasm(m2).nWordCount = PersonCount
                         Exit For
                     End If
                 Next

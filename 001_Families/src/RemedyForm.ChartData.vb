@@ -93,16 +93,16 @@ Partial Public Class RemedyForm
         'link frequencies to extracts
 
         Dim BinarySearchResult As Integer 'Stores result from binary search method 
-        ' Sets ais = ahb / aie from the matching vocabulary record, for example 100 / 4 = 25. A
-        ' missing record, or an aie of zero or less, gives 1. Array.BinarySearch needs aSFamily sorted
+        ' Sets ais = ahb / nWordCount from the matching vocabulary record, for example 100 / 4 = 25. A
+        ' missing record, or an nWordCount of zero or less, gives 1. Array.BinarySearch needs aSFamily sorted
         ' in CodeComparer order, or records that exist read as missing.
         For IntLoop = 0 To FourthGroup.GetUpperBound(0)
             'Locates Extracts by name in remedy file
             BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FourthGroup(IntLoop).aip, tempsa)
             'If Extract Found 
             If BinarySearchResult > -1 Then
-                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    FourthGroup(IntLoop).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
+                    FourthGroup(IntLoop).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
                 Else
                     FourthGroup(IntLoop).ais = 1
                 End If
@@ -113,8 +113,8 @@ Partial Public Class RemedyForm
         For tempint2 = 0 To GroupThreeItems.GetUpperBound(0)
             BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupThreeItems(tempint2).aip, tempsa)
             If BinarySearchResult > -1 Then
-                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    GroupThreeItems(tempint2).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
+                    GroupThreeItems(tempint2).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
                 Else
                     GroupThreeItems(tempint2).ais = 1
                 End If
@@ -125,8 +125,8 @@ Partial Public Class RemedyForm
         For sinkint = 0 To GroupTwoItems.GetUpperBound(0)
             BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupTwoItems(sinkint).aip, tempsa)
             If BinarySearchResult > -1 Then
-                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    GroupTwoItems(sinkint).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
+                    GroupTwoItems(sinkint).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
                 Else
                     GroupTwoItems(sinkint).ais = 1
                 End If
@@ -137,8 +137,8 @@ Partial Public Class RemedyForm
         For co = 0 To FirstGroup.GetUpperBound(0)
             BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FirstGroup(co).aip, tempsa)
             If BinarySearchResult > -1 Then
-                If AppState.aSFamily(BinarySearchResult).aie > 0 Then 'Avoid div/0
-                    FirstGroup(co).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).aie
+                If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
+                    FirstGroup(co).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
                 Else
                     FirstGroup(co).ais = 1
                 End If
@@ -223,7 +223,7 @@ Partial Public Class RemedyForm
                     If NumericUpDown6.Value = 0 Then
                         GodKnowsWhyVariableName = True
                     Else
-                        TempString = AppState.aSFamily(BinarySearchResult).aic.ToLower
+                        TempString = AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                         ' If record falls within one of the categories as below, add it to the total
 
                         If TempString = CStr("f") Then
@@ -244,16 +244,16 @@ Partial Public Class RemedyForm
 
 
                     If GodKnowsWhyVariableName Then
-                        tempsinglelong4 += AppState.aSFamily(BinarySearchResult).aie
-                        zvc = AppState.aSFamily(BinarySearchResult).aic.ToLower
+                        tempsinglelong4 += AppState.aSFamily(BinarySearchResult).nWordCount
+                        zvc = AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                         If zvc = CStr("f") Then
-                            tempsinglelong5 += AppState.aSFamily(BinarySearchResult).aie
+                            tempsinglelong5 += AppState.aSFamily(BinarySearchResult).nWordCount
                         ElseIf zvc = CStr("w") Then
-                            tempsinglelong3 += AppState.aSFamily(BinarySearchResult).aie
+                            tempsinglelong3 += AppState.aSFamily(BinarySearchResult).nWordCount
                         ElseIf zvc = CStr("k") Then
-                            TempStoreInt2 += AppState.aSFamily(BinarySearchResult).aie
+                            TempStoreInt2 += AppState.aSFamily(BinarySearchResult).nWordCount
                         ElseIf zvc = CStr("i") Then
-                            tempoutgotint += AppState.aSFamily(BinarySearchResult).aie
+                            tempoutgotint += AppState.aSFamily(BinarySearchResult).nWordCount
                         End If
                     End If
                 End If
@@ -374,7 +374,7 @@ Partial Public Class RemedyForm
             If BinarySearchResult > -1 Then
 
                 'Select Case Type of Extract
-                Select Case AppState.aSFamily(BinarySearchResult).aic.ToUpper
+                Select Case AppState.aSFamily(BinarySearchResult).Kingdom.ToUpper
 
                     Case CStr("K")
 
@@ -405,19 +405,19 @@ Partial Public Class RemedyForm
 
                 End Select
                 ' The weight goes to the element just stored above, so this relies on the group
-                ' counter having been incremented in the same pass. Records with aie of zero or
+                ' counter having been incremented in the same pass. Records with nWordCount of zero or
                 ' less add nothing.
                 If CheckBox9.Checked Then
-                    If AppState.aSFamily(BinarySearchResult).aie > 0 Then
-                        Select Case AppState.aSFamily(BinarySearchResult).aic.ToLower
+                    If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then
+                        Select Case AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                             Case CStr("f")
-                                FirstGroup(sinkint2).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / tempsinglelong5)
+                                FirstGroup(sinkint2).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong5)
                             Case CStr("w")
-                                GroupTwoItems(VocabRemedyFrameCounter).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / tempsinglelong3)
+                                GroupTwoItems(VocabRemedyFrameCounter).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong3)
                             Case CStr("k")
-                                GroupThreeItems(COunterInteger4).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / TempStoreInt2)
+                                GroupThreeItems(COunterInteger4).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / TempStoreInt2)
                             Case CStr("i")
-                                FourthGroup(sinkint).aiq += CSng(AppState.aSFamily(BinarySearchResult).aie / tempoutgotint)
+                                FourthGroup(sinkint).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempoutgotint)
                         End Select
                     End If
                 End If

@@ -92,8 +92,8 @@ Friend Class RepertoryForm
             If Not IsNothing(AppState.afm(index).air) Then 'make sure the key is filled in
                 found = Array.BinarySearch(AppState.aSFamily, AppState.afm(index).aip, familyComparer)
                 If found > -1 Then
-                    ' A family is listed only when its aSFamily entry exists and its aid flag is set.
-                    If AppState.aSFamily(found).aid Then
+                    ' A family is listed only when its aSFamily entry exists and its Sankarans flag is set.
+                    If AppState.aSFamily(found).Sankarans Then
                         lstfamily.Items.Add(AppState.afm(index).aip)
                     End If
                 End If
@@ -195,7 +195,7 @@ Friend Class RepertoryForm
                 Dim found As Integer
                 found = Array.BinarySearch(AppState.aSFamily, lstfamily.SelectedItem, familyComparer)
                 If found > -1 Then
-                    _familyId = AppState.aSFamily(found).aia
+                    _familyId = AppState.aSFamily(found).FamilyID
                 End If
             End If
             If lstState.SelectedIndex > -1 Then
@@ -231,16 +231,16 @@ Friend Class RepertoryForm
             found = Array.BinarySearch(AppState.aSFamily, familyName, familyComparer)
             ListBox1.Items.Clear()
             If found > -1 Then
-                ' A non-empty b overrides the per-language text in aib.
+                ' A non-empty b overrides the per-language text in FamilyName.
                 If AppState.aSFamily(found).b.Length > 0 Then
                     _familyText = AppState.aSFamily(found).b
                 Else
-                    _familyText = AppState.aSFamily(found).aib(_languageIndex - 1)
+                    _familyText = AppState.aSFamily(found).FamilyName(_languageIndex - 1)
                 End If
                 For remedyIndex = 0 To AppState.aSRemedy.GetUpperBound(0)
                     'find a match
-                    If AppState.aSRemedy(remedyIndex).aik = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).d = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).e = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).f = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).g = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).h = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).i = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).j = AppState.aSFamily(found).aia Or AppState.aSRemedy(remedyIndex).k = AppState.aSFamily(found).aia Then
-                        ListBox1.Items.Add(AppState.aSRemedy(remedyIndex).aii)
+                    If AppState.aSRemedy(remedyIndex).FamilyTheme = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).d = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).e = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).f = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).g = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).h = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).i = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).j = AppState.aSFamily(found).FamilyID Or AppState.aSRemedy(remedyIndex).k = AppState.aSFamily(found).FamilyID Then
+                        ListBox1.Items.Add(AppState.aSRemedy(remedyIndex).Abbrev)
                     End If
                 Next
             End If
@@ -271,11 +271,11 @@ Friend Class RepertoryForm
             ' PrintLayout matches those names against aSRemedy, and aSRemedy is sorted for that comparer.
             found = Array.BinarySearch(AppState.aSRemedy, remedyName, remedyComparer)
             If found > -1 Then
-                ' Prefers ail as the detail text and falls back to b when ail is empty.
-                If AppState.aSRemedy(found).ail.Length > 0 Then
-                    _remedyText = AppState.aSRemedy(found).aii & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.aSRemedy(found).ail
+                ' Prefers Sensation as the detail text and falls back to b when Sensation is empty.
+                If AppState.aSRemedy(found).Sensation.Length > 0 Then
+                    _remedyText = AppState.aSRemedy(found).Abbrev & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.aSRemedy(found).Sensation
                 Else
-                    _remedyText = AppState.aSRemedy(found).aii & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.aSRemedy(found).b
+                    _remedyText = AppState.aSRemedy(found).Abbrev & "ᒉ" & TranslateText("ᒿᓒᓝᓊᓕᒉᒼᓎᓗᓜᓊᓝᓒᓘᓗ") & "ᑶᑳᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᒖᒉᑶᑳ" & AppState.aSRemedy(found).b
                 End If
             End If
 
@@ -304,7 +304,7 @@ Friend Class RepertoryForm
                 Dim found As Integer
                 found = Array.BinarySearch(AppState.aSFamily, lstfamily.SelectedItem, familyComparer)
                 If found > -1 Then
-                    _familyId = AppState.aSFamily(found).aia
+                    _familyId = AppState.aSFamily(found).FamilyID
                 End If
             End If
             If lstState.SelectedIndex > -1 Then
@@ -342,12 +342,12 @@ Friend Class RepertoryForm
                 If AppState.aSMiasm(found).b.Length > 0 Then
                     _stateText = AppState.aSMiasm(found).b
                 Else
-                    _stateText = AppState.aSMiasm(found).aif
+                    _stateText = AppState.aSMiasm(found).MiasmName
                 End If
                 For remedyIndex = 0 To AppState.aSRemedy.GetUpperBound(0)
                     'find a match
-                    If AppState.aSRemedy(remedyIndex).aij = AppState.aSMiasm(found).a Then
-                        ListBox2.Items.Add(AppState.aSRemedy(remedyIndex).aii)
+                    If AppState.aSRemedy(remedyIndex).Statetype = AppState.aSMiasm(found).a Then
+                        ListBox2.Items.Add(AppState.aSRemedy(remedyIndex).Abbrev)
                     End If
 
                 Next
@@ -401,7 +401,7 @@ Friend Class RepertoryForm
                 If (_stateId + _familyId) >= -1 Then
                     For index = 0 To AppState.aSRemedy.GetUpperBound(0) 'Look in the table for a match
                         If MatchesSelection(index) Then 'if match between a list of remedys to family/state
-                            remedyName = CapitalizeWord(AppState.aSRemedy(index).aii) 'process the remedy name
+                            remedyName = CapitalizeWord(AppState.aSRemedy(index).Abbrev) 'process the remedy name
                             lstRemedy.Items.Add(remedyName) 'add it to the list
                         End If
                     Next
@@ -933,18 +933,18 @@ Friend Class RepertoryForm
 
     ''' <summary>
     ''' Decides whether remedy row index fits the current selection. With no family, only the state
-    ''' column aij is tested. With no state, the family id may sit in any of the nine family columns
-    ''' (aik, d to k). With both, the state must match and so must one of those nine columns. Both
+    ''' column Statetype is tested. With no state, the family id may sit in any of the nine family columns
+    ''' (FamilyTheme, d to k). With both, the state must match and so must one of those nine columns. Both
     ''' at -1 is kept out by the check in tmrAnim_Tick.
     ''' </summary>
     Private Function MatchesSelection(ByVal index As Integer) As Boolean
         If _familyId = -1 Then
-            Return AppState.aSRemedy(index).aij = _stateId
+            Return AppState.aSRemedy(index).Statetype = _stateId
         Else
             If _stateId = -1 Then
-                Return AppState.aSRemedy(index).aik = _familyId Or AppState.aSRemedy(index).d = _familyId Or AppState.aSRemedy(index).e = _familyId Or AppState.aSRemedy(index).f = _familyId Or AppState.aSRemedy(index).g = _familyId Or AppState.aSRemedy(index).h = _familyId Or AppState.aSRemedy(index).i = _familyId Or AppState.aSRemedy(index).j = _familyId Or AppState.aSRemedy(index).k = _familyId
+                Return AppState.aSRemedy(index).FamilyTheme = _familyId Or AppState.aSRemedy(index).d = _familyId Or AppState.aSRemedy(index).e = _familyId Or AppState.aSRemedy(index).f = _familyId Or AppState.aSRemedy(index).g = _familyId Or AppState.aSRemedy(index).h = _familyId Or AppState.aSRemedy(index).i = _familyId Or AppState.aSRemedy(index).j = _familyId Or AppState.aSRemedy(index).k = _familyId
             Else
-                Return AppState.aSRemedy(index).aij = _stateId And (AppState.aSRemedy(index).aik = _familyId Or AppState.aSRemedy(index).d = _familyId Or AppState.aSRemedy(index).e = _familyId Or AppState.aSRemedy(index).f = _familyId Or AppState.aSRemedy(index).g = _familyId Or AppState.aSRemedy(index).h = _familyId Or AppState.aSRemedy(index).i = _familyId Or AppState.aSRemedy(index).j = _familyId Or AppState.aSRemedy(index).k = _familyId)
+                Return AppState.aSRemedy(index).Statetype = _stateId And (AppState.aSRemedy(index).FamilyTheme = _familyId Or AppState.aSRemedy(index).d = _familyId Or AppState.aSRemedy(index).e = _familyId Or AppState.aSRemedy(index).f = _familyId Or AppState.aSRemedy(index).g = _familyId Or AppState.aSRemedy(index).h = _familyId Or AppState.aSRemedy(index).i = _familyId Or AppState.aSRemedy(index).j = _familyId Or AppState.aSRemedy(index).k = _familyId)
             End If
         End If
     End Function
