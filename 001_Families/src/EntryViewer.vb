@@ -47,11 +47,11 @@ Public Class EntryViewer
         End If
         Dim Definitions As New StringBuilder
         'Here we get all the alternative definitions which we checked before
-        For _sectionIndex = 0 To AppState.afm.GetUpperBound(0)
-            ' Only the first afm item matching the key with a non-null text is used, because both
+        For _sectionIndex = 0 To AppState.aSFamilyResults.GetUpperBound(0)
+            ' Only the first aSFamilyResults item matching the key with a non-null text is used, because both
             ' branches below leave the loop.
-            If AppState.afm(_sectionIndex).aip = _currentKey AndAlso Not IsNothing(AppState.afm(_sectionIndex).c) Then
-                Definition = AppState.afm(_sectionIndex).c
+            If AppState.aSFamilyResults(_sectionIndex).aip = _currentKey AndAlso Not IsNothing(AppState.aSFamilyResults(_sectionIndex).c) Then
+                Definition = AppState.aSFamilyResults(_sectionIndex).c
                 If Definitions.ToString.IndexOf(Definition) <> -1 Then Exit For
                 If Definitions.Length > 0 Then Definitions.Append(TextLookup.a("ᒕᒉ"))
                 Definitions.Append(Definition)

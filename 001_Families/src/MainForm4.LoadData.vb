@@ -472,39 +472,39 @@ Partial Public Class MainForm4
 
                 ' The type index is built parallel to aSFamily, so it has one entry per aSFamily record, in
                 ' aSFamily's current order.
-                ReDim AppState.afm(AppState.aSFamily.GetUpperBound(0))
+                ReDim AppState.aSFamilyResults(AppState.aSFamily.GetUpperBound(0))
 
                 For j = 0 To AppState.aSFamily.GetUpperBound(0)
-                    AppState.afm(j).aip = AppState.aSFamily(j).FamilyName(0)
-                    AppState.afm(j).air = New ArrayList()
+                    AppState.aSFamilyResults(j).aip = AppState.aSFamily(j).FamilyName(0)
+                    AppState.aSFamilyResults(j).air = New ArrayList()
                     ' The code letter is compared in lower case. Each of four letters selects one
                     ' of the AppState weights, and any other code gets weight 1.0.
                     Select Case AppState.aSFamily(j).Kingdom.ToLower()
                         Case TextLookup.a("ᓙ")
-                            AppState.afm(j).aiq = AppState.agj
+                            AppState.aSFamilyResults(j).aiq = AppState.agj
                         Case TextLookup.a("ᓊ")
-                            AppState.afm(j).aiq = AppState.agl
+                            AppState.aSFamilyResults(j).aiq = AppState.agl
                         Case TextLookup.a("ᓖ")
-                            AppState.afm(j).aiq = AppState.agk
+                            AppState.aSFamilyResults(j).aiq = AppState.agk
                         Case TextLookup.a("ᓘ")
-                            AppState.afm(j).aiq = AppState.agm
+                            AppState.aSFamilyResults(j).aiq = AppState.agm
                         Case Else
-                            AppState.afm(j).aiq = 1.0F
+                            AppState.aSFamilyResults(j).aiq = 1.0F
                     End Select
                 Next
 
-                ' afn entries all get weight 1.0 and an empty list, with one entry per aSMiasm record.
-                ReDim AppState.afn(AppState.aSMiasm.GetUpperBound(0))
+                ' aSMiasmResults entries all get weight 1.0 and an empty list, with one entry per aSMiasm record.
+                ReDim AppState.aSMiasmResults(AppState.aSMiasm.GetUpperBound(0))
                 For i = 0 To AppState.aSMiasm.GetUpperBound(0)
-                    AppState.afn(i).aip = AppState.aSMiasm(i).MiasmName
-                    AppState.afn(i).air = New ArrayList()
-                    AppState.afn(i).aiq = 1.0F
+                    AppState.aSMiasmResults(i).aip = AppState.aSMiasm(i).MiasmName
+                    AppState.aSMiasmResults(i).air = New ArrayList()
+                    AppState.aSMiasmResults(i).aiq = 1.0F
                 Next
 
                 Array.Sort(AppState.aSFamily, New Comparers.RecordItemComparer())
                 Array.Sort(AppState.aSMiasm, New Comparers.PairEntryComparer())
-                ' afm and afn were filled in the load order of aSFamily and aSMiasm. After these sorts,
-                ' afm(j) and afn(i) no longer line up by index with aSFamily(j) and aSMiasm(i).
+                ' aSFamilyResults and aSMiasmResults were filled in the load order of aSFamily and aSMiasm. After these sorts,
+                ' aSFamilyResults(j) and aSMiasmResults(i) no longer line up by index with aSFamily(j) and aSMiasm(i).
                 Array.Sort(AppState.aSRemedy, New Comparers.ItemRecordComparer())
                 ' Sorting aSLink here puts equal leading keys next to each other, which the counting
                 ' loop below depends on.

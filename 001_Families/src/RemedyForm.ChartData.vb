@@ -37,7 +37,7 @@ Partial Public Class RemedyForm
             Chart1.Series.Clear()
 
             'Create Chart Series
-            ChartRenderer.BuildColumnChart(Chart1, AppState.afm, GroupThreeItems, GroupTwoItems, FirstGroup, UseWeighting)
+            ChartRenderer.BuildColumnChart(Chart1, AppState.aSFamilyResults, GroupThreeItems, GroupTwoItems, FirstGroup, UseWeighting)
 
             Chart1.Refresh()
 
@@ -150,7 +150,7 @@ Partial Public Class RemedyForm
         WindowState = FormWindowState.Maximized
 
         'Make Chart
-        ChartRenderer.BuildColumnChart(Chart1, AppState.afm, GroupThreeItems, GroupTwoItems, FirstGroup, UseWeighting)
+        ChartRenderer.BuildColumnChart(Chart1, AppState.aSFamilyResults, GroupThreeItems, GroupTwoItems, FirstGroup, UseWeighting)
         Chart1.Refresh()
 
         'Add Patient ID if it exists
@@ -196,10 +196,10 @@ Partial Public Class RemedyForm
 
         ' Each group is sized for every record, because any one type may hold all of them. The
         ' trims below shrink them afterwards.
-        ReDim GroupThreeItems(AppState.afm.GetUpperBound(0))
-        ReDim GroupTwoItems(AppState.afm.GetUpperBound(0))
-        ReDim FourthGroup(AppState.afm.GetUpperBound(0))
-        ReDim FirstGroup(AppState.afm.GetUpperBound(0))
+        ReDim GroupThreeItems(AppState.aSFamilyResults.GetUpperBound(0))
+        ReDim GroupTwoItems(AppState.aSFamilyResults.GetUpperBound(0))
+        ReDim FourthGroup(AppState.aSFamilyResults.GetUpperBound(0))
+        ReDim FirstGroup(AppState.aSFamilyResults.GetUpperBound(0))
 
         Dim TempString As String
 
@@ -210,16 +210,16 @@ Partial Public Class RemedyForm
 
         If CheckBox9.Checked Then
 
-            For IntLoop = 0 To AppState.afm.GetUpperBound(0)
+            For IntLoop = 0 To AppState.aSFamilyResults.GetUpperBound(0)
 
                 'We find the remedy in the vocabulary
-                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.afm(IntLoop).aip, Func)
+                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).aip, Func)
 
                 If BinarySearchResult > -1 Then 'If remedy was found make changes 
 
                     ' When NumericUpDown6 is 0, every found record counts. Otherwise each type's
                     ' own counter is compared with it, so only the earliest records of that type
-                    ' in afm order are summed.
+                    ' in aSFamilyResults order are summed.
                     If NumericUpDown6.Value = 0 Then
                         GodKnowsWhyVariableName = True
                     Else
@@ -276,14 +276,14 @@ Partial Public Class RemedyForm
             tempsinglelong3 /= tempsinglelong4
             TempStoreInt2 /= tempsinglelong4
 
-            ' With CheckBox1 checked, the sums are also divided by the afm record count when
+            ' With CheckBox1 checked, the sums are also divided by the aSFamilyResults record count when
             ' NumericUpDown6 is 0, or by NumericUpDown6 otherwise.
             If CheckBox1.Checked = True Then
                 If NumericUpDown6.Value = 0 Then
-                    tempsinglelong5 /= AppState.afm.GetLength(0)
-                    tempsinglelong3 /= AppState.afm.GetLength(0)
-                    TempStoreInt2 /= AppState.afm.GetLength(0)
-                    tempoutgotint /= AppState.afm.GetLength(0)
+                    tempsinglelong5 /= AppState.aSFamilyResults.GetLength(0)
+                    tempsinglelong3 /= AppState.aSFamilyResults.GetLength(0)
+                    TempStoreInt2 /= AppState.aSFamilyResults.GetLength(0)
+                    tempoutgotint /= AppState.aSFamilyResults.GetLength(0)
                 Else
                     tempsinglelong5 /= CSng(NumericUpDown6.Value)
                     tempsinglelong3 /= CSng(NumericUpDown6.Value)
@@ -295,16 +295,16 @@ Partial Public Class RemedyForm
         End If
 
         'Frequencies calculated
-        For IntLoop = 0 To AppState.agu.GetUpperBound(0)
+        For IntLoop = 0 To AppState.alKingdom.GetUpperBound(0)
 
-            TempString = AppState.agu(IntLoop).aip
+            TempString = AppState.alKingdom(IntLoop).aip
 
             If TempString = CStr("Instant") Then
-                tempsinglelong2 = AppState.agu(IntLoop).aiq
+                tempsinglelong2 = AppState.alKingdom(IntLoop).aiq
             ElseIf TempString = CStr("Common") Then
-                tempsingle2 = AppState.agu(IntLoop).aiq
+                tempsingle2 = AppState.alKingdom(IntLoop).aiq
             ElseIf TempString = CStr("Constant") Then
-                sinksingle = AppState.agu(IntLoop).aiq
+                sinksingle = AppState.alKingdom(IntLoop).aiq
             End If
         Next
 
@@ -366,9 +366,9 @@ Partial Public Class RemedyForm
             tempoutgotint = CSng(tempoutgotint * (10.0 / Tempstoreint3))
         End If
 
-        For IntLoop = 0 To AppState.afm.GetUpperBound(0)
+        For IntLoop = 0 To AppState.aSFamilyResults.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.afm(IntLoop).aip, Func)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).aip, Func)
 
             'If Extract Found 
             If BinarySearchResult > -1 Then
@@ -378,30 +378,30 @@ Partial Public Class RemedyForm
 
                     Case CStr("K")
 
-                        GodKnowsWhyVariableName2 += AppState.afm(IntLoop).air.Count
+                        GodKnowsWhyVariableName2 += AppState.aSFamilyResults(IntLoop).air.Count
 
                         COunterInteger4 += 1
-                        GroupThreeItems(COunterInteger4) = AppState.afm(IntLoop)
+                        GroupThreeItems(COunterInteger4) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("W")
 
-                        tempint7 += AppState.afm(IntLoop).air.Count
+                        tempint7 += AppState.aSFamilyResults(IntLoop).air.Count
 
                         VocabRemedyFrameCounter += 1
-                        GroupTwoItems(VocabRemedyFrameCounter) = AppState.afm(IntLoop)
+                        GroupTwoItems(VocabRemedyFrameCounter) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("I")
 
-                        tempint5 += AppState.afm(IntLoop).air.Count
+                        tempint5 += AppState.aSFamilyResults(IntLoop).air.Count
 
                         sinkint += 1
-                        FourthGroup(sinkint) = AppState.afm(IntLoop)
+                        FourthGroup(sinkint) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("F")
-                        tempint4 += AppState.afm(IntLoop).air.Count
+                        tempint4 += AppState.aSFamilyResults(IntLoop).air.Count
 
                         sinkint2 += 1
-                        FirstGroup(sinkint2) = AppState.afm(IntLoop)
+                        FirstGroup(sinkint2) = AppState.aSFamilyResults(IntLoop)
 
                 End Select
                 ' The weight goes to the element just stored above, so this relies on the group
@@ -442,7 +442,7 @@ Partial Public Class RemedyForm
         End If
         ReDim Preserve FirstGroup(sinkint2)
 
-        ' Groups are only sorted when the weighting sums were built. Otherwise they stay in afm
+        ' Groups are only sorted when the weighting sums were built. Otherwise they stay in aSFamilyResults
         ' order. AppState.age picks which comparer is used for all four.
         If CheckBox9.Checked Then
 

@@ -15,19 +15,19 @@ Partial Public Class RemedyForm
             ' An empty InfoLines(1) still splits into one element, so the caption then says "There
             ' were 1".
             caption = "There were " & InfoLines(1).Split(",").GetLength(0)
-            If Not IsNothing(AppState.afm) Then
+            If Not IsNothing(AppState.aSFamilyResults) Then
                 ' Only modes 1 to 4 set count. For any other mode, count stays 0 before weighting.
                 Select Case DisplayMode
                     Case 4
-                        count = AppState.afm(SelectedIndex).air.Count * AppState.agu(2).aiq
+                        count = AppState.aSFamilyResults(SelectedIndex).air.Count * AppState.alKingdom(2).aiq
                     Case 3
-                        count = AppState.afm(SelectedIndex).air.Count * AppState.agu(1).aiq
+                        count = AppState.aSFamilyResults(SelectedIndex).air.Count * AppState.alKingdom(1).aiq
                     Case 2
-                        count = AppState.afm(SelectedIndex).air.Count * AppState.agu(0).aiq
+                        count = AppState.aSFamilyResults(SelectedIndex).air.Count * AppState.alKingdom(0).aiq
                     Case 1
-                        count = AppState.afm(SelectedIndex).air.Count
+                        count = AppState.aSFamilyResults(SelectedIndex).air.Count
                 End Select
-                If UseWeighting = True Then count = count * AppState.afm(SelectedIndex).ais
+                If UseWeighting = True Then count = count * AppState.aSFamilyResults(SelectedIndex).ais
                 caption = caption & " " & count & " people:"
             Else
                 caption = caption & " people:"
@@ -72,19 +72,19 @@ Partial Public Class RemedyForm
         AppState.afl.Refresh()
         detailForm = New MainForm2
         AppState.afl.Hide()
-        detailForm._groups = AppState.afm
+        detailForm._groups = AppState.aSFamilyResults
         detailForm._category = "Risk"
         For Each firstItem In FirstGroup
-            If firstItem.aip = AppState.afm(hit.PointIndex).aip Then detailForm._category = "likeDR" : Exit For
+            If firstItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "likeDR" : Exit For
         Next
         If detailForm._category = "Risk" Then
             For Each secondItem In GroupTwoItems
-                If secondItem.aip = AppState.afm(hit.PointIndex).aip Then detailForm._category = "ccANDskip" : Exit For
+                If secondItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "ccANDskip" : Exit For
             Next
         End If
         If detailForm._category = "Risk" Then
             For Each thirdItem In GroupThreeItems
-                If thirdItem.aip = AppState.afm(hit.PointIndex).aip Then detailForm._category = "allNearbyDR" : Exit For
+                If thirdItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "allNearbyDR" : Exit For
             Next
         End If
         ' The groups are checked in order, and the first match wins. Each later loop runs only
@@ -92,12 +92,12 @@ Partial Public Class RemedyForm
         ' a later group.
         If detailForm._category = "Risk" Then
             For Each fourthItem In FourthGroup
-                If fourthItem.aip = AppState.afm(hit.PointIndex).aip Then detailForm._category = "PCRangeFound" : Exit For
+                If fourthItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "PCRangeFound" : Exit For
             Next
         End If
 
-        ' hit.PointIndex is used directly as an index into afm.
-        detailForm._selectedCode = AppState.afm(hit.PointIndex).aip
+        ' hit.PointIndex is used directly as an index into aSFamilyResults.
+        detailForm._selectedCode = AppState.aSFamilyResults(hit.PointIndex).aip
         detailForm._groupIndex = hit.PointIndex
         detailForm.ShowDialog()
         detailForm.Dispose()

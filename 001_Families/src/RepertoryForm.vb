@@ -73,28 +73,28 @@ Friend Class RepertoryForm
         ' The states are taken in reverse of EntryComparer order. Every Array.BinarySearch below
         ' requires aSMiasm to be sorted for NameComparer and aSFamily for CodeComparer; an unsorted array
         ' can report a present entry as missing.
-        Array.Sort(AppState.afn, New Comparers.EntryComparer)
-        Array.Reverse(AppState.afn)
+        Array.Sort(AppState.aSMiasmResults, New Comparers.EntryComparer)
+        Array.Reverse(AppState.aSMiasmResults)
         stateComparer = New Comparers.NameComparer
-        For index = 0 To AppState.afn.GetUpperBound(0) 'start with the state
+        For index = 0 To AppState.aSMiasmResults.GetUpperBound(0) 'start with the state
             ' Entries without air are skipped. A state is listed only if it also exists in aSMiasm.
-            If Not IsNothing(AppState.afn(index).air) Then 'make sure the key is filled in
+            If Not IsNothing(AppState.aSMiasmResults(index).air) Then 'make sure the key is filled in
                 'this state entry
-                found = Array.BinarySearch(AppState.aSMiasm, AppState.afn(index).aip, stateComparer)
+                found = Array.BinarySearch(AppState.aSMiasm, AppState.aSMiasmResults(index).aip, stateComparer)
                 If found > -1 Then
-                    lstState.Items.Add(AppState.afn(index).aip)
+                    lstState.Items.Add(AppState.aSMiasmResults(index).aip)
                 End If
             End If
         Next index
         'lets add the families
         familyComparer = New Comparers.CodeComparer
-        For index = 0 To AppState.afm.GetUpperBound(0)
-            If Not IsNothing(AppState.afm(index).air) Then 'make sure the key is filled in
-                found = Array.BinarySearch(AppState.aSFamily, AppState.afm(index).aip, familyComparer)
+        For index = 0 To AppState.aSFamilyResults.GetUpperBound(0)
+            If Not IsNothing(AppState.aSFamilyResults(index).air) Then 'make sure the key is filled in
+                found = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(index).aip, familyComparer)
                 If found > -1 Then
                     ' A family is listed only when its aSFamily entry exists and its Sankarans flag is set.
                     If AppState.aSFamily(found).Sankarans Then
-                        lstfamily.Items.Add(AppState.afm(index).aip)
+                        lstfamily.Items.Add(AppState.aSFamilyResults(index).aip)
                     End If
                 End If
             End If
