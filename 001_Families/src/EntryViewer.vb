@@ -50,7 +50,7 @@ Public Class EntryViewer
         For _sectionIndex = 0 To AppState.aSFamilyResults.GetUpperBound(0)
             ' Only the first aSFamilyResults item matching the key with a non-null text is used, because both
             ' branches below leave the loop.
-            If AppState.aSFamilyResults(_sectionIndex).aip = _currentKey AndAlso Not IsNothing(AppState.aSFamilyResults(_sectionIndex).c) Then
+            If AppState.aSFamilyResults(_sectionIndex).Word = _currentKey AndAlso Not IsNothing(AppState.aSFamilyResults(_sectionIndex).c) Then
                 Definition = AppState.aSFamilyResults(_sectionIndex).c
                 If Definitions.ToString.IndexOf(Definition) <> -1 Then Exit For
                 If Definitions.Length > 0 Then Definitions.Append(TextLookup.a("ᒕᒉ"))
@@ -61,8 +61,8 @@ Public Class EntryViewer
         ' A definition that already appears anywhere in the text, even inside a longer one, is
         ' skipped.
         For _sectionIndex = 0 To _sections.GetUpperBound(0)
-            For j = 0 To _sections(_sectionIndex).air.Count - 1
-                Def = CType(_sections(_sectionIndex).air(j), AppState.Record)
+            For j = 0 To _sections(_sectionIndex).aLinkWord.Count - 1
+                Def = CType(_sections(_sectionIndex).aLinkWord(j), AppState.Record)
                 Definition = Def.a
                 If Definitions.ToString.IndexOf(Definition) = -1 Then
                     If Definitions.Length > 0 Then Definitions.Append(TextLookup.a("ᒕᒉ"))

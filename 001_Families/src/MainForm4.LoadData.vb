@@ -475,30 +475,30 @@ Partial Public Class MainForm4
                 ReDim AppState.aSFamilyResults(AppState.aSFamily.GetUpperBound(0))
 
                 For j = 0 To AppState.aSFamily.GetUpperBound(0)
-                    AppState.aSFamilyResults(j).aip = AppState.aSFamily(j).FamilyName(0)
-                    AppState.aSFamilyResults(j).air = New ArrayList()
+                    AppState.aSFamilyResults(j).Word = AppState.aSFamily(j).FamilyName(0)
+                    AppState.aSFamilyResults(j).aLinkWord = New ArrayList()
                     ' The code letter is compared in lower case. Each of four letters selects one
                     ' of the AppState weights, and any other code gets weight 1.0.
                     Select Case AppState.aSFamily(j).Kingdom.ToLower()
                         Case TextLookup.a("ᓙ")
-                            AppState.aSFamilyResults(j).aiq = AppState.agj
+                            AppState.aSFamilyResults(j).nFactor = AppState.agj
                         Case TextLookup.a("ᓊ")
-                            AppState.aSFamilyResults(j).aiq = AppState.agl
+                            AppState.aSFamilyResults(j).nFactor = AppState.agl
                         Case TextLookup.a("ᓖ")
-                            AppState.aSFamilyResults(j).aiq = AppState.agk
+                            AppState.aSFamilyResults(j).nFactor = AppState.agk
                         Case TextLookup.a("ᓘ")
-                            AppState.aSFamilyResults(j).aiq = AppState.agm
+                            AppState.aSFamilyResults(j).nFactor = AppState.agm
                         Case Else
-                            AppState.aSFamilyResults(j).aiq = 1.0F
+                            AppState.aSFamilyResults(j).nFactor = 1.0F
                     End Select
                 Next
 
                 ' aSMiasmResults entries all get weight 1.0 and an empty list, with one entry per aSMiasm record.
                 ReDim AppState.aSMiasmResults(AppState.aSMiasm.GetUpperBound(0))
                 For i = 0 To AppState.aSMiasm.GetUpperBound(0)
-                    AppState.aSMiasmResults(i).aip = AppState.aSMiasm(i).MiasmName
-                    AppState.aSMiasmResults(i).air = New ArrayList()
-                    AppState.aSMiasmResults(i).aiq = 1.0F
+                    AppState.aSMiasmResults(i).Word = AppState.aSMiasm(i).MiasmName
+                    AppState.aSMiasmResults(i).aLinkWord = New ArrayList()
+                    AppState.aSMiasmResults(i).nFactor = 1.0F
                 Next
 
                 Array.Sort(AppState.aSFamily, New Comparers.RecordItemComparer())

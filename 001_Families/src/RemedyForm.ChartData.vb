@@ -98,7 +98,7 @@ Partial Public Class RemedyForm
         ' in CodeComparer order, or records that exist read as missing.
         For IntLoop = 0 To FourthGroup.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FourthGroup(IntLoop).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FourthGroup(IntLoop).Word, tempsa)
             'If Extract Found 
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
@@ -111,7 +111,7 @@ Partial Public Class RemedyForm
             End If
         Next
         For tempint2 = 0 To GroupThreeItems.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupThreeItems(tempint2).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupThreeItems(tempint2).Word, tempsa)
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
                     GroupThreeItems(tempint2).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
@@ -123,7 +123,7 @@ Partial Public Class RemedyForm
             End If
         Next
         For sinkint = 0 To GroupTwoItems.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupTwoItems(sinkint).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupTwoItems(sinkint).Word, tempsa)
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
                     GroupTwoItems(sinkint).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
@@ -135,7 +135,7 @@ Partial Public Class RemedyForm
             End If
         Next
         For co = 0 To FirstGroup.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FirstGroup(co).aip, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FirstGroup(co).Word, tempsa)
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
                     FirstGroup(co).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
@@ -213,7 +213,7 @@ Partial Public Class RemedyForm
             For IntLoop = 0 To AppState.aSFamilyResults.GetUpperBound(0)
 
                 'We find the remedy in the vocabulary
-                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).aip, Func)
+                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).Word, Func)
 
                 If BinarySearchResult > -1 Then 'If remedy was found make changes 
 
@@ -297,14 +297,14 @@ Partial Public Class RemedyForm
         'Frequencies calculated
         For IntLoop = 0 To AppState.alKingdom.GetUpperBound(0)
 
-            TempString = AppState.alKingdom(IntLoop).aip
+            TempString = AppState.alKingdom(IntLoop).Word
 
             If TempString = CStr("Instant") Then
-                tempsinglelong2 = AppState.alKingdom(IntLoop).aiq
+                tempsinglelong2 = AppState.alKingdom(IntLoop).nFactor
             ElseIf TempString = CStr("Common") Then
-                tempsingle2 = AppState.alKingdom(IntLoop).aiq
+                tempsingle2 = AppState.alKingdom(IntLoop).nFactor
             ElseIf TempString = CStr("Constant") Then
-                sinksingle = AppState.alKingdom(IntLoop).aiq
+                sinksingle = AppState.alKingdom(IntLoop).nFactor
             End If
         Next
 
@@ -368,7 +368,7 @@ Partial Public Class RemedyForm
 
         For IntLoop = 0 To AppState.aSFamilyResults.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).aip, Func)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).Word, Func)
 
             'If Extract Found 
             If BinarySearchResult > -1 Then
@@ -378,27 +378,27 @@ Partial Public Class RemedyForm
 
                     Case CStr("K")
 
-                        GodKnowsWhyVariableName2 += AppState.aSFamilyResults(IntLoop).air.Count
+                        GodKnowsWhyVariableName2 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
                         COunterInteger4 += 1
                         GroupThreeItems(COunterInteger4) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("W")
 
-                        tempint7 += AppState.aSFamilyResults(IntLoop).air.Count
+                        tempint7 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
                         VocabRemedyFrameCounter += 1
                         GroupTwoItems(VocabRemedyFrameCounter) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("I")
 
-                        tempint5 += AppState.aSFamilyResults(IntLoop).air.Count
+                        tempint5 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
                         sinkint += 1
                         FourthGroup(sinkint) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("F")
-                        tempint4 += AppState.aSFamilyResults(IntLoop).air.Count
+                        tempint4 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
                         sinkint2 += 1
                         FirstGroup(sinkint2) = AppState.aSFamilyResults(IntLoop)
@@ -411,13 +411,13 @@ Partial Public Class RemedyForm
                     If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then
                         Select Case AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                             Case CStr("f")
-                                FirstGroup(sinkint2).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong5)
+                                FirstGroup(sinkint2).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong5)
                             Case CStr("w")
-                                GroupTwoItems(VocabRemedyFrameCounter).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong3)
+                                GroupTwoItems(VocabRemedyFrameCounter).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong3)
                             Case CStr("k")
-                                GroupThreeItems(COunterInteger4).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / TempStoreInt2)
+                                GroupThreeItems(COunterInteger4).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / TempStoreInt2)
                             Case CStr("i")
-                                FourthGroup(sinkint).aiq += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempoutgotint)
+                                FourthGroup(sinkint).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempoutgotint)
                         End Select
                     End If
                 End If

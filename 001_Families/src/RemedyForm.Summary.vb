@@ -19,13 +19,13 @@ Partial Public Class RemedyForm
                 ' Only modes 1 to 4 set count. For any other mode, count stays 0 before weighting.
                 Select Case DisplayMode
                     Case 4
-                        count = AppState.aSFamilyResults(SelectedIndex).air.Count * AppState.alKingdom(2).aiq
+                        count = AppState.aSFamilyResults(SelectedIndex).aLinkWord.Count * AppState.alKingdom(2).nFactor
                     Case 3
-                        count = AppState.aSFamilyResults(SelectedIndex).air.Count * AppState.alKingdom(1).aiq
+                        count = AppState.aSFamilyResults(SelectedIndex).aLinkWord.Count * AppState.alKingdom(1).nFactor
                     Case 2
-                        count = AppState.aSFamilyResults(SelectedIndex).air.Count * AppState.alKingdom(0).aiq
+                        count = AppState.aSFamilyResults(SelectedIndex).aLinkWord.Count * AppState.alKingdom(0).nFactor
                     Case 1
-                        count = AppState.aSFamilyResults(SelectedIndex).air.Count
+                        count = AppState.aSFamilyResults(SelectedIndex).aLinkWord.Count
                 End Select
                 If UseWeighting = True Then count = count * AppState.aSFamilyResults(SelectedIndex).ais
                 caption = caption & " " & count & " people:"
@@ -75,16 +75,16 @@ Partial Public Class RemedyForm
         detailForm._groups = AppState.aSFamilyResults
         detailForm._category = "Risk"
         For Each firstItem In FirstGroup
-            If firstItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "likeDR" : Exit For
+            If firstItem.Word = AppState.aSFamilyResults(hit.PointIndex).Word Then detailForm._category = "likeDR" : Exit For
         Next
         If detailForm._category = "Risk" Then
             For Each secondItem In GroupTwoItems
-                If secondItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "ccANDskip" : Exit For
+                If secondItem.Word = AppState.aSFamilyResults(hit.PointIndex).Word Then detailForm._category = "ccANDskip" : Exit For
             Next
         End If
         If detailForm._category = "Risk" Then
             For Each thirdItem In GroupThreeItems
-                If thirdItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "allNearbyDR" : Exit For
+                If thirdItem.Word = AppState.aSFamilyResults(hit.PointIndex).Word Then detailForm._category = "allNearbyDR" : Exit For
             Next
         End If
         ' The groups are checked in order, and the first match wins. Each later loop runs only
@@ -92,12 +92,12 @@ Partial Public Class RemedyForm
         ' a later group.
         If detailForm._category = "Risk" Then
             For Each fourthItem In FourthGroup
-                If fourthItem.aip = AppState.aSFamilyResults(hit.PointIndex).aip Then detailForm._category = "PCRangeFound" : Exit For
+                If fourthItem.Word = AppState.aSFamilyResults(hit.PointIndex).Word Then detailForm._category = "PCRangeFound" : Exit For
             Next
         End If
 
         ' hit.PointIndex is used directly as an index into aSFamilyResults.
-        detailForm._selectedCode = AppState.aSFamilyResults(hit.PointIndex).aip
+        detailForm._selectedCode = AppState.aSFamilyResults(hit.PointIndex).Word
         detailForm._groupIndex = hit.PointIndex
         detailForm.ShowDialog()
         detailForm.Dispose()

@@ -77,24 +77,24 @@ Friend Class RepertoryForm
         Array.Reverse(AppState.aSMiasmResults)
         stateComparer = New Comparers.NameComparer
         For index = 0 To AppState.aSMiasmResults.GetUpperBound(0) 'start with the state
-            ' Entries without air are skipped. A state is listed only if it also exists in aSMiasm.
-            If Not IsNothing(AppState.aSMiasmResults(index).air) Then 'make sure the key is filled in
+            ' Entries without aLinkWord are skipped. A state is listed only if it also exists in aSMiasm.
+            If Not IsNothing(AppState.aSMiasmResults(index).aLinkWord) Then 'make sure the key is filled in
                 'this state entry
-                found = Array.BinarySearch(AppState.aSMiasm, AppState.aSMiasmResults(index).aip, stateComparer)
+                found = Array.BinarySearch(AppState.aSMiasm, AppState.aSMiasmResults(index).Word, stateComparer)
                 If found > -1 Then
-                    lstState.Items.Add(AppState.aSMiasmResults(index).aip)
+                    lstState.Items.Add(AppState.aSMiasmResults(index).Word)
                 End If
             End If
         Next index
         'lets add the families
         familyComparer = New Comparers.CodeComparer
         For index = 0 To AppState.aSFamilyResults.GetUpperBound(0)
-            If Not IsNothing(AppState.aSFamilyResults(index).air) Then 'make sure the key is filled in
-                found = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(index).aip, familyComparer)
+            If Not IsNothing(AppState.aSFamilyResults(index).aLinkWord) Then 'make sure the key is filled in
+                found = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(index).Word, familyComparer)
                 If found > -1 Then
                     ' A family is listed only when its aSFamily entry exists and its Sankarans flag is set.
                     If AppState.aSFamily(found).Sankarans Then
-                        lstfamily.Items.Add(AppState.aSFamilyResults(index).aip)
+                        lstfamily.Items.Add(AppState.aSFamilyResults(index).Word)
                     End If
                 End If
             End If

@@ -12,25 +12,25 @@ Friend Class ScoreThenKeyComparer
     Implements IComparer
 
     ''' <summary>
-    ''' Both arguments must be AppState.ChartItem, or the cast throws. An item whose air is Nothing
+    ''' Both arguments must be AppState.ChartItem, or the cast throws. An item whose aLinkWord is Nothing
     ''' counts as having 0 entries.
     ''' </summary>
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
         Dim countX As Single
-        If Not IsNothing(CType(x, AppState.ChartItem).air) Then
-            countX = CType(x, AppState.ChartItem).air.Count
+        If Not IsNothing(CType(x, AppState.ChartItem).aLinkWord) Then
+            countX = CType(x, AppState.ChartItem).aLinkWord.Count
         Else
             countX = 0
         End If
         Dim countY As Single
-        If Not IsNothing(CType(y, AppState.ChartItem).air) Then
-            countY = CType(y, AppState.ChartItem).air.Count
+        If Not IsNothing(CType(y, AppState.ChartItem).aLinkWord) Then
+            countY = CType(y, AppState.ChartItem).aLinkWord.Count
         Else
             countY = 0
         End If
         Dim weightX, weightY As Single
-        weightX = CType(x, AppState.ChartItem).aiq
-        weightY = CType(y, AppState.ChartItem).aiq
+        weightX = CType(x, AppState.ChartItem).nFactor
+        weightY = CType(y, AppState.ChartItem).nFactor
         ' Subtracting the CompareTo result from 0 sorts larger values first. For example, weight
         ' 0.5 with 4 entries (2.0) comes before weight 3 with no entries (0).
         If weightX * countX <> weightY * countY Then
@@ -42,8 +42,8 @@ Friend Class ScoreThenKeyComparer
         If weightX <> weightY Then
             Return 0 - weightX.CompareTo(weightY)
         End If
-        ' When every score ties, items are ordered ascending by aip.
-        Return CType(x, AppState.ChartItem).aip.CompareTo(CType(y, AppState.ChartItem).aip)
+        ' When every score ties, items are ordered ascending by Word.
+        Return CType(x, AppState.ChartItem).Word.CompareTo(CType(y, AppState.ChartItem).Word)
     End Function
 End Class
 
@@ -61,8 +61,8 @@ Friend Class RankThenKeyComparer
         rankX = CType(x, AppState.ChartItem).a()
         rankY = CType(y, AppState.ChartItem).a()
         Dim weightX, weightY As Single
-        weightX = CType(x, AppState.ChartItem).aiq
-        weightY = CType(y, AppState.ChartItem).aiq
+        weightX = CType(x, AppState.ChartItem).nFactor
+        weightY = CType(y, AppState.ChartItem).nFactor
         ' For example, weight 1.5 at rank 4 (6.0) comes before weight 2 at rank 2 (4.0).
         If weightX * rankX <> weightY * rankY Then
             Return 0 - (weightX * rankX).CompareTo(weightY * rankY)
@@ -70,11 +70,11 @@ Friend Class RankThenKeyComparer
         If rankX <> rankY Then
             Return 0 - rankX.CompareTo(rankY)
         End If
-        ' This comparer reads air.Count directly, so air must not be Nothing on either item.
-        If CType(x, AppState.ChartItem).air.Count <> CType(y, AppState.ChartItem).air.Count Then
-            Return 0 - CInt(CType(x, AppState.ChartItem).air.Count).CompareTo(CType(y, AppState.ChartItem).air.Count)
+        ' This comparer reads aLinkWord.Count directly, so aLinkWord must not be Nothing on either item.
+        If CType(x, AppState.ChartItem).aLinkWord.Count <> CType(y, AppState.ChartItem).aLinkWord.Count Then
+            Return 0 - CInt(CType(x, AppState.ChartItem).aLinkWord.Count).CompareTo(CType(y, AppState.ChartItem).aLinkWord.Count)
         Else
-            Return CType(x, AppState.ChartItem).aip.CompareTo(CType(y, AppState.ChartItem).aip)
+            Return CType(x, AppState.ChartItem).Word.CompareTo(CType(y, AppState.ChartItem).Word)
         End If
     End Function
 End Class
