@@ -65,20 +65,20 @@ Partial Public Class RemedyForm
         KeyPreview = True
 
         'Reads settings
-        NumericUpDown1.Value = AppState.ayw("Settings", "Inst", 1)
+        NumericUpDown1.Value = AppState.GetDefaultSng("Settings", "Inst", 1)
         ' Setting Value outside a control's Minimum..Maximum throws ArgumentOutOfRangeException,
         ' which would end the load here.
-        NumericUpDown2.Value = AppState.ayw("Settings", "Cons", 1)
-        NumericUpDown3.Value = AppState.ayw("Settings", "Comm", 1)
-        NumericUpDown4.Value = AppState.ayw("Settings", "Patients", 1)
-        NumericUpDown5.Value = AppState.ayw("Settings", "Symptoms", 1)
-        NumericUpDown6.Value = AppState.ayw("Settings", "Store", 0)
+        NumericUpDown2.Value = AppState.GetDefaultSng("Settings", "Cons", 1)
+        NumericUpDown3.Value = AppState.GetDefaultSng("Settings", "Comm", 1)
+        NumericUpDown4.Value = AppState.GetDefaultSng("Settings", "Patients", 1)
+        NumericUpDown5.Value = AppState.GetDefaultSng("Settings", "Symptoms", 1)
+        NumericUpDown6.Value = AppState.GetDefaultSng("Settings", "Store", 0)
 
-        NumericUpDown9.Value = AppState.ayw("Settings", "Instants", 4)
-        NumericUpDown8.Value = AppState.ayw("Settings", "Constants", 2)
-        NumericUpDown7.Value = AppState.ayw("Settings", "Common", 5)
+        NumericUpDown9.Value = AppState.GetDefaultSng("Settings", "Instants", 4)
+        NumericUpDown8.Value = AppState.GetDefaultSng("Settings", "Constants", 2)
+        NumericUpDown7.Value = AppState.GetDefaultSng("Settings", "Common", 5)
 
-        NumericUpDown10.Value = AppState.ayw("Settings", "FlowerPrices", 10)
+        NumericUpDown10.Value = AppState.GetDefaultSng("Settings", "FlowerPrices", 10)
 
         CheckBox1.Checked = AppState.a("Settings", "Sort Store", False)
 
@@ -443,10 +443,10 @@ Partial Public Class RemedyForm
         ReDim Preserve FirstGroup(sinkint2)
 
         ' Groups are only sorted when the weighting sums were built. Otherwise they stay in aSFamilyResults
-        ' order. AppState.age picks which comparer is used for all four.
+        ' order. AppState.bTotalCount picks which comparer is used for all four.
         If CheckBox9.Checked Then
 
-            If AppState.age Then
+            If AppState.bTotalCount Then
 
                 Dim TempStorage2 As New RankThenKeyComparer
                 Array.Sort(FourthGroup, TempStorage2)
@@ -467,36 +467,36 @@ Partial Public Class RemedyForm
         End If
 
         'These variables store default values for pop up window to work out frequencies
-        _axisScaleX = AppState.ayw("Settings", "Instants", 1)
-        _axisScaleY = AppState.ayw("Settings", "Constants", 1)
-        _axisScaleZ = AppState.ayw("Settings", "Common", 1)
+        _axisScaleX = AppState.GetDefaultSng("Settings", "Instants", 1)
+        _axisScaleY = AppState.GetDefaultSng("Settings", "Constants", 1)
+        _axisScaleZ = AppState.GetDefaultSng("Settings", "Common", 1)
 
         'Sets up organ with greatest frequency
-        If AppState.agw = 0 Then 'Organ with Greatest Number of Remedies
+        If AppState.nKingdomModifier = 0 Then 'Organ with Greatest Number of Remedies
 
-            ' An agw of 0 is replaced with the type whose frequency is strictly largest: 1 for
-            ' Instant, 2 for Constant, 3 for Common. A tie leaves it at 0. An agw that is already
-            ' set maps to _activeAxis as agw - 1.
+            ' An nKingdomModifier of 0 is replaced with the type whose frequency is strictly largest: 1 for
+            ' Instant, 2 for Constant, 3 for Common. A tie leaves it at 0. An nKingdomModifier that is already
+            ' set maps to _activeAxis as nKingdomModifier - 1.
             If tempsinglelong2 > sinksingle And tempsinglelong2 > tempsingle2 Then
-                AppState.agw = 1
+                AppState.nKingdomModifier = 1
                 _activeAxis = -1
             ElseIf sinksingle > tempsinglelong2 And sinksingle > tempsingle2 Then
-                AppState.agw = 2
+                AppState.nKingdomModifier = 2
                 _activeAxis = -1
             ElseIf tempsingle2 > sinksingle And tempsingle2 > tempsinglelong2 Then
-                AppState.agw = 3
+                AppState.nKingdomModifier = 3
                 _activeAxis = -1
             Else
-                AppState.agw = 0
+                AppState.nKingdomModifier = 0
                 _activeAxis = -1
             End If
 
             'Synchronise Organ Pop Up Menu with main graph
-        ElseIf AppState.agw = 1 Then
+        ElseIf AppState.nKingdomModifier = 1 Then
             _activeAxis = 0
-        ElseIf AppState.agw = 2 Then
+        ElseIf AppState.nKingdomModifier = 2 Then
             _activeAxis = 1
-        ElseIf AppState.agw = 3 Then
+        ElseIf AppState.nKingdomModifier = 3 Then
             _activeAxis = 2
         Else
             _activeAxis = -1
