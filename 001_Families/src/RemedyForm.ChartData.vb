@@ -192,7 +192,7 @@ Partial Public Class RemedyForm
 
         Dim VocabRemedyFrameCounter As Integer = -1
         Dim COunterInteger4 As Integer = -1
-        Dim zvc As String
+        Dim kingdomCode As String
 
         ' Each group is sized for every record, because any one type may hold all of them. The
         ' trims below shrink them afterwards.
@@ -245,14 +245,14 @@ Partial Public Class RemedyForm
 
                     If GodKnowsWhyVariableName Then
                         tempsinglelong4 += AppState.aSFamily(BinarySearchResult).nWordCount
-                        zvc = AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
-                        If zvc = CStr("f") Then
+                        kingdomCode = AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
+                        If kingdomCode = CStr("f") Then
                             tempsinglelong5 += AppState.aSFamily(BinarySearchResult).nWordCount
-                        ElseIf zvc = CStr("w") Then
+                        ElseIf kingdomCode = CStr("w") Then
                             tempsinglelong3 += AppState.aSFamily(BinarySearchResult).nWordCount
-                        ElseIf zvc = CStr("k") Then
+                        ElseIf kingdomCode = CStr("k") Then
                             TempStoreInt2 += AppState.aSFamily(BinarySearchResult).nWordCount
-                        ElseIf zvc = CStr("i") Then
+                        ElseIf kingdomCode = CStr("i") Then
                             tempoutgotint += AppState.aSFamily(BinarySearchResult).nWordCount
                         End If
                     End If
