@@ -106,7 +106,7 @@ Public Class DocumentManager
             Dim openDialog As New OpenFileDialog()
             openDialog.Filter = TextLookup.a("ᓀᓘᓛᓍᒉᒭᓘᓌᓞᓖᓎᓗᓝᓥᒓᒗᓍᓘᓌᓥᒻᒽᒯᒉᒭᓘᓌᓞᓖᓎᓗᓝᓥᒓᒗᓛᓝᓏᓥᒽᓎᓡᓝᒉᓏᓒᓕᓎᓥᒓᒗᓝᓡᓝ")
             openDialog.FilterIndex = 1
-            openDialog.InitialDirectory = AppState.afo
+            openDialog.InitialDirectory = AppState.sAppPath
             If openDialog.ShowDialog() = Windows.Forms.DialogResult.OK And openDialog.FileName.Length > 0 Then
                 ' FilterIndex is 1-based and picks the stream type; any index other than 1 to 3
                 ' loads nothing.
@@ -146,10 +146,10 @@ Public Class DocumentManager
             Me._cssFileName = loadSettings.CssFileName
             Me._cssSaveMode = CType(0, TXTextControl.CssSaveMode)
             ' display the name of the loaded file
-            AppState.agb = Path.GetFileNameWithoutExtension(Me._filePath)
-            _textControl.Parent.Text = TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒣᒉ") & AppState.agb
+            AppState.sFilename = Path.GetFileNameWithoutExtension(Me._filePath)
+            _textControl.Parent.Text = TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒣᒉ") & AppState.sFilename
         Else
-            AppState.agb = TextLookup.a("")
+            AppState.sFilename = TextLookup.a("")
             _textControl.Parent.Text = TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜ")
         End If
     End Sub
@@ -167,7 +167,7 @@ Public Class DocumentManager
         Dim saveDialog As New SaveFileDialog()
         saveDialog.Filter = TextLookup.a("ᓀᓘᓛᓍᒉᒭᓘᓌᓞᓖᓎᓗᓝᓥᒓᒗᓍᓘᓌᓥᒻᒽᒯᒉᒭᓘᓌᓞᓖᓎᓗᓝᓥᒓᒗᓛᓝᓏᓥᒽᓎᓡᓝᒉᓏᓒᓕᓎᓥᒓᒗᓝᓡᓝ")
         saveDialog.FilterIndex = 1
-        saveDialog.InitialDirectory = AppState.afo
+        saveDialog.InitialDirectory = AppState.sAppPath
         If saveDialog.ShowDialog() = Windows.Forms.DialogResult.OK And saveDialog.FileName.Length > 0 Then
             Select Case saveDialog.FilterIndex
                 Case 1

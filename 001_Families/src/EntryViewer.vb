@@ -111,8 +111,8 @@ Public Class EntryViewer
         End If
         VScrollBar1.Value = 0
         ' The browser only navigates when the entry's HTML file exists. Otherwise it stays blank.
-        If IO.File.Exists(AppState.afo + TextLookup.a("ᒯᓊᓖᓜᒭᓊᓝᓊᓅ") + _currentKey + TextLookup.a("ᒗᓑᓝᓖ")) Then
-            WebBrowser1.Navigate(New Uri(AppState.afo + TextLookup.a("ᒯᓊᓖᓜᒭᓊᓝᓊᓅ") + _currentKey + TextLookup.a("ᒗᓑᓝᓖ")))
+        If IO.File.Exists(AppState.sAppPath + TextLookup.a("ᒯᓊᓖᓜᒭᓊᓝᓊᓅ") + _currentKey + TextLookup.a("ᒗᓑᓝᓖ")) Then
+            WebBrowser1.Navigate(New Uri(AppState.sAppPath + TextLookup.a("ᒯᓊᓖᓜᒭᓊᓝᓊᓅ") + _currentKey + TextLookup.a("ᒗᓑᓝᓖ")))
         End If
         ' This leaves a 32 pixel margin left, right and at the top, with the bottom reaching the
         ' working area's bottom edge.

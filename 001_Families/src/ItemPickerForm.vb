@@ -47,7 +47,7 @@ Public Class ItemPickerForm
             e.Graphics.DrawString("You have selected" & AppState.ahg.Count, sender.Font, New SolidBrush(AppState.ahz), area, format)
         End If
 
-        e.Graphics.DrawImage(AppState.ago.ImageList3.Images(0), New Rectangle(New Point(0, 0), New Size(32, 32)))
+        e.Graphics.DrawImage(AppState.fm.ImageList3.Images(0), New Rectangle(New Point(0, 0), New Size(32, 32)))
 
         e.Graphics.SmoothingMode = oldMode
 

@@ -32,7 +32,7 @@ Partial Public Class MainForm4
 
 #Region " Load Data "
 
-                If (Not System.IO.File.Exists(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"))) Then
+                If (Not System.IO.File.Exists(AppState.sAppPath & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"))) Then
                     MsgBox(TextLookup.a("ᒾᓗᓊᓋᓕᓎᒉᓝᓘᒉᓕᓘᓊᓍᒉᓎᓜᓜᓎᓗᓝᓒᓊᓕᒉᓏᓒᓕᓎᓜ"))
                     End
                 End If
@@ -45,9 +45,9 @@ Partial Public Class MainForm4
                     ' starts at 1 to match the Case labels below. Sections past 7 are read but
                     ' match no Case. Any exception in any section leaves this loop and falls
                     ' through to the alternate-layout parser.
-                    Do While AppState.a(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), i, 0, 0)
+                    Do While AppState.a(AppState.sAppPath & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), i, 0, 0)
 
-                        sr = New System.IO.FileStream(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
+                        sr = New System.IO.FileStream(AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
                         br = New System.IO.BinaryReader(sr, System.Text.Encoding.Default)
 
                         ' Length is in bytes. With a multi-byte Encoding.Default code page,
@@ -61,9 +61,9 @@ Partial Public Class MainForm4
 
                         ' If the second extraction returns False, ns.b is set from TextLookup
                         ' instead of from the file.
-                        If AppState.a(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), i, 0, 1) Then
+                        If AppState.a(AppState.sAppPath & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), i, 0, 1) Then
 
-                            sr = New System.IO.FileStream(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
+                            sr = New System.IO.FileStream(AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
                             br = New System.IO.BinaryReader(sr, System.Text.Encoding.Default)
 
                             ns.b = New String(br.ReadChars(CInt(br.BaseStream.Length())))
@@ -265,9 +265,9 @@ Partial Public Class MainForm4
 
                         ' The arguments -1, -1, -1 ask AppState.a for the alternate extract. It is
                         ' written to the same output path as the section extracts.
-                        AppState.a(AppState.afo & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), -1, -1, -1)
+                        AppState.a(AppState.sAppPath & TextLookup.a("ᒯᓊᓖᓒᓕᓒᓎᓜᒗᓎᓗᓌ"), AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), -1, -1, -1)
 
-                        sr = New System.IO.FileStream(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
+                        sr = New System.IO.FileStream(AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"), System.IO.FileMode.Open)
                         br = New System.IO.BinaryReader(sr, System.Text.Encoding.Default)
 
                         Dim parts As String()
@@ -602,7 +602,7 @@ Partial Public Class MainForm4
 
             ' This runs whether loading succeeded or failed, so the extract never outlives this
             ' method. File.Delete does nothing if the file is absent.
-            System.IO.File.Delete(AppState.afo & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"))
+            System.IO.File.Delete(AppState.sAppPath & TextLookup.a("ᒸᓞᓝᓙᓞᓝᒗᓍᓎᓌ"))
 
         End Try
 

@@ -154,8 +154,8 @@ Partial Public Class RemedyForm
         Chart1.Refresh()
 
         'Add Patient ID if it exists
-        If AppState.agb.Length > 0 Then
-            Text = "Meridians - " & AppState.agb
+        If AppState.sFilename.Length > 0 Then
+            Text = "Meridians - " & AppState.sFilename
         Else
             Text = "Meridians"
         End If
@@ -513,7 +513,7 @@ Partial Public Class RemedyForm
     Private Sub HideFormWhenChecked(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         ' sender is read late-bound, which needs Option Strict Off.
         If sender.Visible Then
-            AppState.afl.Hide()
+            AppState.fb.Hide()
         End If
     End Sub
 

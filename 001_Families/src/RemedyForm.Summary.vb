@@ -67,11 +67,11 @@ Partial Public Class RemedyForm
         Dim detailForm As MainForm2, hit As HitTestResult, firstItem, secondItem, thirdItem, fourthItem As AppState.ChartItem
         hit = sender.HitTest(e.X, e.Y)
         If hit.ChartElementType <> ChartElementType.DataPoint Then Exit Sub
-        ' afl is shown only while MainForm2 is being constructed.
-        AppState.afl.Show()
-        AppState.afl.Refresh()
+        ' fb is shown only while MainForm2 is being constructed.
+        AppState.fb.Show()
+        AppState.fb.Refresh()
         detailForm = New MainForm2
-        AppState.afl.Hide()
+        AppState.fb.Hide()
         detailForm._groups = AppState.aSFamilyResults
         detailForm._category = "Risk"
         For Each firstItem In FirstGroup

@@ -121,7 +121,7 @@ Friend Class RepertoryForm
             MsgBox(ex.Message)
         End Try
 
-        If Not AppState.agb.Length = 0 Then Me.Text = "ᒯᓊᓖᓒᓕᓒᓎᓜᒉᒖᒉᒼᓊᓗᓔᓊᓛᓊᓗᒉᒼᓢᓜᓝᓎᓖᒣᒉ" & AppState.agb Else Me.Text = "ᒯᓊᓖᓒᓕᓒᓎᓜᒉᒖᒉᒼᓊᓗᓔᓊᓛᓊᓗᒉᒼᓢᓜᓝᓎᓖ"
+        If Not AppState.sFilename.Length = 0 Then Me.Text = "ᒯᓊᓖᓒᓕᓒᓎᓜᒉᒖᒉᒼᓊᓗᓔᓊᓛᓊᓗᒉᒼᓢᓜᓝᓎᓖᒣᒉ" & AppState.sFilename Else Me.Text = "ᒯᓊᓖᓒᓕᓒᓎᓜᒉᒖᒉᒼᓊᓗᓔᓊᓛᓊᓗᒉᒼᓢᓜᓝᓎᓖ"
         ' The match ignores case, and only the first matching state is selected.
         If _initialState.Length > 0 Then
             lstState.SelectedItems.Clear()
@@ -555,17 +555,17 @@ Friend Class RepertoryForm
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒚ" 'font
                 TogglePreferencesPanel()
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒛ"
-                OpenDocument(AppState.afo & "ᒼᓊᓗᓔᓒᓗᓜᓒᒗᓎᓗᓌ")
+                OpenDocument(AppState.sAppPath & "ᒼᓊᓗᓔᓒᓗᓜᓒᒗᓎᓗᓌ")
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒜ"
-                OpenDocument(AppState.afo & "ᒼᓊᓗᓔᓜᓎᓗᓜᒗᓎᓗᓌ")
+                OpenDocument(AppState.sAppPath & "ᒼᓊᓗᓔᓜᓎᓗᓜᒗᓎᓗᓌ")
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒝ"
-                OpenDocument(AppState.afo & "ᒼᓊᓗᓔᓜᓌᓑᓎᒗᓎᓗᓌ")
+                OpenDocument(AppState.sAppPath & "ᒼᓊᓗᓔᓜᓌᓑᓎᒗᓎᓗᓌ")
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒞ" 'print
                 PrintForm()
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒟ" 'copy
                 CopyToClipboard()
             Case "ᒫᓞᓝᓝᓘᓗᒲᓝᓎᓖᒠ"
-                OpenDocument(AppState.afo & "ᒼᓊᓗᓔᓌᓑᓊᓛᒗᓎᓗᓌ")
+                OpenDocument(AppState.sAppPath & "ᒼᓊᓗᓔᓌᓑᓊᓛᒗᓎᓗᓌ")
         End Select
     End Sub
 
@@ -599,7 +599,7 @@ Friend Class RepertoryForm
         Dim textBrush As New SolidBrush(Color.Black)
         printFont = New Font("ᒽᓊᓑᓘᓖᓊ", 9)
         ' The title is centred between the left and right margins.
-        If AppState.agb.Length > 0 Then e.Graphics.DrawString(AppState.agb, printFont, textBrush, marginLeft + ((marginRight - marginLeft) - e.Graphics.MeasureString(AppState.agb, printFont).Width) / 2, marginTop - (printFont.Height * lineOffset))
+        If AppState.sFilename.Length > 0 Then e.Graphics.DrawString(AppState.sFilename, printFont, textBrush, marginLeft + ((marginRight - marginLeft) - e.Graphics.MeasureString(AppState.sFilename, printFont).Width) / 2, marginTop - (printFont.Height * lineOffset))
         ' The image starts one font height below the top margin, leaving the line for the title.
         e.Graphics.DrawImage(_formBitmap, marginLeft, marginTop + printFont.Height, imageWidth, imageHeight)
 
@@ -924,8 +924,8 @@ Friend Class RepertoryForm
             itemName = sender.SelectedItems(0)
             ' The selected item's text becomes part of the file name. Nothing happens when that
             ' file is absent.
-            If System.IO.File.Exists(AppState.afo & "ᒹᓊᓐᓎᓜᓅ" & itemName & "ᒗᓑᓝᓖ") Then
-                Process.Start(AppState.afo & "ᒹᓊᓐᓎᓜᓅ" & itemName & "ᒗᓑᓝᓖ")
+            If System.IO.File.Exists(AppState.sAppPath & "ᒹᓊᓐᓎᓜᓅ" & itemName & "ᒗᓑᓝᓖ") Then
+                Process.Start(AppState.sAppPath & "ᒹᓊᓐᓎᓜᓅ" & itemName & "ᒗᓑᓝᓖ")
             End If
         End If
 
@@ -1001,8 +1001,8 @@ Friend Class RepertoryForm
     End Sub
 
     Private Sub RepertoryForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
-        ' Whenever this form becomes visible, AppState.afl is hidden.
-        If sender.Visible Then AppState.afl.Hide()
+        ' Whenever this form becomes visible, AppState.fb is hidden.
+        If sender.Visible Then AppState.fb.Hide()
     End Sub
 
     ''' <summary>
