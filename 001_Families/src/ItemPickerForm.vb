@@ -35,16 +35,16 @@ Public Class ItemPickerForm
         "Actually you scroll past many words as it is faster but those words probably need to go to a word help tag " & _
         "As that number does not change once a word is selected, it is usefull to let the user know what their specific " & _
         "selection is. It is the name of the shortcut and the expression.  "
-        e.Graphics.DrawString(helpText, sender.Font, New SolidBrush(AppState.ahz), New RectangleF(Panel2.Right, Panel2.Top, area.Width - Panel2.Right, area.Bottom))
+        e.Graphics.DrawString(helpText, sender.Font, New SolidBrush(AppState.TextColour), New RectangleF(Panel2.Right, Panel2.Top, area.Width - Panel2.Right, area.Bottom))
 
 
         Dim format As New StringFormat
         format.Alignment = StringAlignment.Far
         format.LineAlignment = StringAlignment.Near
 
-        If AppState.ahg.Count > 0 Then
+        If AppState.SelectedTiles.Count > 0 Then
             ' Far alignment puts the count in the top right corner.
-            e.Graphics.DrawString("You have selected" & AppState.ahg.Count, sender.Font, New SolidBrush(AppState.ahz), area, format)
+            e.Graphics.DrawString("You have selected" & AppState.SelectedTiles.Count, sender.Font, New SolidBrush(AppState.TextColour), area, format)
         End If
 
         e.Graphics.DrawImage(AppState.fm.ImageList3.Images(0), New Rectangle(New Point(0, 0), New Size(32, 32)))
@@ -71,16 +71,16 @@ Public Class ItemPickerForm
         key = column.ToString & "|" & row.ToString
         ' Clicking a marked tile removes its key and clicking an unmarked one adds it, so a key is
         ' never stored twice.
-        For index As Integer = 0 To AppState.ahg.Count - 1
-            If AppState.ahg(index) = key Then
-                AppState.ahg.RemoveAt(index)
+        For index As Integer = 0 To AppState.SelectedTiles.Count - 1
+            If AppState.SelectedTiles(index) = key Then
+                AppState.SelectedTiles.RemoveAt(index)
                 sender.Refresh()
                 ' The header repaints too because it shows the selection count.
                 Panel1.Refresh()
                 Exit Sub
             End If
         Next
-        AppState.ahg.Add(key)
+        AppState.SelectedTiles.Add(key)
         sender.Refresh()
         Panel1.Refresh()
     End Sub
@@ -99,16 +99,16 @@ Public Class ItemPickerForm
                 ' Each of these checks stops drawing as soon as the keys run out, which leaves a
                 ' short last row partly empty.
                 If itemIndex > lineKeys.Count - 1 Then Exit Sub
-                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(0, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.ahg.Contains("0|" & row.ToString))
+                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(0, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.SelectedTiles.Contains("0|" & row.ToString))
                 itemIndex += 1
                 If itemIndex > lineKeys.Count - 1 Then Exit Sub
-                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(cellWidth, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.ahg.Contains("1|" & row.ToString))
+                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(cellWidth, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.SelectedTiles.Contains("1|" & row.ToString))
                 itemIndex += 1
                 If itemIndex > lineKeys.Count - 1 Then Exit Sub
-                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(cellWidth * 2, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.ahg.Contains("2|" & row.ToString))
+                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(cellWidth * 2, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.SelectedTiles.Contains("2|" & row.ToString))
                 itemIndex += 1
                 If itemIndex > lineKeys.Count - 1 Then Exit Sub
-                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(cellWidth * 3, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.ahg.Contains("3|" & row.ToString))
+                DrawCell(sender, e, lineKeys(itemIndex), New Rectangle(cellWidth * 3, (row - VScrollBar1.Value) * cellHeight, cellWidth, cellHeight), AppState.SelectedTiles.Contains("3|" & row.ToString))
                 itemIndex += 1
                 If itemIndex > lineKeys.Count - 1 Then Exit Sub
                 ' Rows below the bottom of the panel are not drawn.
@@ -259,17 +259,17 @@ Public Class ItemPickerForm
         Dim format As New StringFormat
         format.Alignment = StringAlignment.Center
         format.LineAlignment = StringAlignment.Center
-        e.Graphics.DrawString("Up", sender.Font, New SolidBrush(AppState.ahz), area, format)
+        e.Graphics.DrawString("Up", sender.Font, New SolidBrush(AppState.TextColour), area, format)
         arrowPath = New Drawing2D.GraphicsPath
         Try
             arrowPath.AddLine(New Point(area.Width / 2 - 40, area.Height / 2), New Point(area.Width / 2 - 35, area.Height / 2 - 5))
             arrowPath.AddLine(New Point(area.Width / 2 - 35, area.Height / 2 - 5), New Point(area.Width / 2 - 28, area.Height / 2 - 1))
-            e.Graphics.DrawPath(New Pen(AppState.ahz, 3), arrowPath)
+            e.Graphics.DrawPath(New Pen(AppState.TextColour, 3), arrowPath)
 
             arrowPath = New Drawing2D.GraphicsPath
             arrowPath.AddLine(New Point(area.Width / 2 + 30, area.Height / 2), New Point(area.Width / 2 + 35, area.Height / 2 - 5))
             arrowPath.AddLine(New Point(area.Width / 2 + 35, area.Height / 2 - 5), New Point(area.Width / 2 + 42, area.Height / 2 - 1))
-            e.Graphics.DrawPath(New Pen(AppState.ahz, 3), arrowPath)
+            e.Graphics.DrawPath(New Pen(AppState.TextColour, 3), arrowPath)
         Catch ex As Exception
         End Try
 
@@ -289,17 +289,17 @@ Public Class ItemPickerForm
         Dim format As New StringFormat
         format.Alignment = StringAlignment.Center
         format.LineAlignment = StringAlignment.Center
-        e.Graphics.DrawString("Down", sender.Font, New SolidBrush(AppState.ahz), area, format)
+        e.Graphics.DrawString("Down", sender.Font, New SolidBrush(AppState.TextColour), area, format)
         arrowPath = New Drawing2D.GraphicsPath
         Try
             arrowPath.AddLine(New Point(area.Width / 2 - 40, area.Height / 2), New Point(area.Width / 2 - 35, area.Height / 2 + 5))
             arrowPath.AddLine(New Point(area.Width / 2 - 35, area.Height / 2 + 5), New Point(area.Width / 2 - 28, area.Height / 2 - 1))
-            e.Graphics.DrawPath(New Pen(AppState.ahz, 3), arrowPath)
+            e.Graphics.DrawPath(New Pen(AppState.TextColour, 3), arrowPath)
 
             arrowPath = New Drawing2D.GraphicsPath
             arrowPath.AddLine(New Point(area.Width / 2 + 30, area.Height / 2), New Point(area.Width / 2 + 35, area.Height / 2 + 5))
             arrowPath.AddLine(New Point(area.Width / 2 + 35, area.Height / 2 + 5), New Point(area.Width / 2 + 42, area.Height / 2 - 1))
-            e.Graphics.DrawPath(New Pen(AppState.ahz, 3), arrowPath)
+            e.Graphics.DrawPath(New Pen(AppState.TextColour, 3), arrowPath)
         Catch ex As Exception
         End Try
     End Sub
@@ -359,17 +359,17 @@ Public Class ItemPickerForm
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
 
         'create a collection for showing the selected lines for this project
-        AppState.ahk = New ArrayList
+        AppState.SelectedLines = New ArrayList
         Dim entry As String
         Dim index As Integer
         Dim builder As System.Text.StringBuilder
-        If AppState.ahg.Count > 0 Then
+        If AppState.SelectedTiles.Count > 0 Then
             builder = New System.Text.StringBuilder
-            For Each entry In AppState.ahg
+            For Each entry In AppState.SelectedTiles
                 ' This undoes the "column|row" key with four tiles per row; for example "2|5" maps
                 ' to lineKeys(22).
                 index = CInt(entry.Split("|")(0)) + 4 * CInt(entry.Split("|")(1))
-                If index < lineKeys.Count Then AppState.ahk.Add(lineKeys(index) & "")
+                If index < lineKeys.Count Then AppState.SelectedLines.Add(lineKeys(index) & "")
             Next
         End If
 
