@@ -87,8 +87,8 @@ Partial Public Class RemedyForm
         ' group arrays.
         ArrangeChartData()
 
-        Dim IntLoop, co, tempint2, sinkint As Integer
-        Dim tempsa As New Comparers.CodeComparer
+        Dim IntLoop, co, iThree, iTwo As Integer
+        Dim nameComparer As New Comparers.CodeComparer
 
         'link frequencies to extracts
 
@@ -98,7 +98,7 @@ Partial Public Class RemedyForm
         ' in CodeComparer order, or records that exist read as missing.
         For IntLoop = 0 To FourthGroup.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FourthGroup(IntLoop).Word, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FourthGroup(IntLoop).Word, nameComparer)
             'If Extract Found 
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
@@ -110,32 +110,32 @@ Partial Public Class RemedyForm
                 FourthGroup(IntLoop).ais = 1
             End If
         Next
-        For tempint2 = 0 To GroupThreeItems.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupThreeItems(tempint2).Word, tempsa)
+        For iThree = 0 To GroupThreeItems.GetUpperBound(0)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupThreeItems(iThree).Word, nameComparer)
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
-                    GroupThreeItems(tempint2).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
+                    GroupThreeItems(iThree).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
                 Else
-                    GroupThreeItems(tempint2).ais = 1
+                    GroupThreeItems(iThree).ais = 1
                 End If
             Else
-                GroupThreeItems(tempint2).ais = 1
+                GroupThreeItems(iThree).ais = 1
             End If
         Next
-        For sinkint = 0 To GroupTwoItems.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupTwoItems(sinkint).Word, tempsa)
+        For iTwo = 0 To GroupTwoItems.GetUpperBound(0)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, GroupTwoItems(iTwo).Word, nameComparer)
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
-                    GroupTwoItems(sinkint).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
+                    GroupTwoItems(iTwo).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
                 Else
-                    GroupTwoItems(sinkint).ais = 1
+                    GroupTwoItems(iTwo).ais = 1
                 End If
             Else
-                GroupTwoItems(sinkint).ais = 1
+                GroupTwoItems(iTwo).ais = 1
             End If
         Next
         For co = 0 To FirstGroup.GetUpperBound(0)
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FirstGroup(co).Word, tempsa)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, FirstGroup(co).Word, nameComparer)
             If BinarySearchResult > -1 Then
                 If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then 'Avoid div/0
                     FirstGroup(co).ais = AppState.ahb / AppState.aSFamily(BinarySearchResult).nWordCount
@@ -171,27 +171,27 @@ Partial Public Class RemedyForm
 
     Private Sub ArrangeChartData()
         Dim IntLoop As Integer
-        Dim sinkint, sinkint2, BinarySearchResult As Integer
-        Dim sinksingle, tempsingle2 As Single
-        Dim tempint4 As Integer
-        Dim tempoutgotint As Single
-        Dim TempStoreInt1, Tempstoreint3 As Integer
-        Dim TempStoreInt2 As Single
-        Dim tempsinglelong2, tempsinglelong3, tempsinglelong4 As Single
-        Dim tempsinglelong5 As Single
-        Dim tempint5, TotalFrequency, tempint7 As Integer
+        Dim nFourthCount, nFirstCount, BinarySearchResult As Integer
+        Dim fConstantFactor, fCommonFactor As Single
+        Dim nFirstLinks As Integer
+        Dim fFourthWords As Single
+        Dim nScale, nFourthScale As Integer
+        Dim fThirdWords As Single
+        Dim fInstantFactor, fSecondWords, fAllWords As Single
+        Dim fFirstWords As Single
+        Dim nFourthLinks, TotalFrequency, nSecondLinks As Integer
 
         TotalFrequency = CInt(AppState.agq + AppState.agr + AppState.ags)
         If TotalFrequency = 0 Then
             TotalFrequency = 1
         End If
 
-        sinkint = -1
-        sinkint2 = -1
+        nFourthCount = -1
+        nFirstCount = -1
         IntLoop = -1
 
-        Dim VocabRemedyFrameCounter As Integer = -1
-        Dim COunterInteger4 As Integer = -1
+        Dim nSecondCount As Integer = -1
+        Dim nThirdCount As Integer = -1
         Dim kingdomCode As String
 
         ' Each group is sized for every record, because any one type may hold all of them. The
@@ -203,17 +203,17 @@ Partial Public Class RemedyForm
 
         Dim TempString As String
 
-        Dim Func As New Comparers.CodeComparer
+        Dim nameComparer As New Comparers.CodeComparer
 
-        Dim GodKnowsWhyVariableName As Boolean
-        Dim GodKnowsWhyVariableName2 As Integer
+        Dim bInclude As Boolean
+        Dim nThirdLinks As Integer
 
         If CheckBox9.Checked Then
 
             For IntLoop = 0 To AppState.aSFamilyResults.GetUpperBound(0)
 
                 'We find the remedy in the vocabulary
-                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).Word, Func)
+                BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).Word, nameComparer)
 
                 If BinarySearchResult > -1 Then 'If remedy was found make changes 
 
@@ -221,39 +221,39 @@ Partial Public Class RemedyForm
                     ' own counter is compared with it, so only the earliest records of that type
                     ' in aSFamilyResults order are summed.
                     If NumericUpDown6.Value = 0 Then
-                        GodKnowsWhyVariableName = True
+                        bInclude = True
                     Else
                         TempString = AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                         ' If record falls within one of the categories as below, add it to the total
 
                         If TempString = CStr("f") Then
-                            sinkint2 += 1
-                            GodKnowsWhyVariableName = sinkint2 < NumericUpDown6.Value
+                            nFirstCount += 1
+                            bInclude = nFirstCount < NumericUpDown6.Value
                         ElseIf TempString = CStr("w") Then
-                            VocabRemedyFrameCounter += 1
-                            GodKnowsWhyVariableName = VocabRemedyFrameCounter < NumericUpDown6.Value
+                            nSecondCount += 1
+                            bInclude = nSecondCount < NumericUpDown6.Value
                         ElseIf TempString = CStr("k") Then
-                            COunterInteger4 += 1
-                            GodKnowsWhyVariableName = COunterInteger4 < NumericUpDown6.Value
+                            nThirdCount += 1
+                            bInclude = nThirdCount < NumericUpDown6.Value
                         ElseIf TempString = CStr("i") Then
-                            sinkint += 1
-                            GodKnowsWhyVariableName = sinkint < NumericUpDown6.Value
+                            nFourthCount += 1
+                            bInclude = nFourthCount < NumericUpDown6.Value
                         End If
 
                     End If
 
 
-                    If GodKnowsWhyVariableName Then
-                        tempsinglelong4 += AppState.aSFamily(BinarySearchResult).nWordCount
+                    If bInclude Then
+                        fAllWords += AppState.aSFamily(BinarySearchResult).nWordCount
                         kingdomCode = AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                         If kingdomCode = CStr("f") Then
-                            tempsinglelong5 += AppState.aSFamily(BinarySearchResult).nWordCount
+                            fFirstWords += AppState.aSFamily(BinarySearchResult).nWordCount
                         ElseIf kingdomCode = CStr("w") Then
-                            tempsinglelong3 += AppState.aSFamily(BinarySearchResult).nWordCount
+                            fSecondWords += AppState.aSFamily(BinarySearchResult).nWordCount
                         ElseIf kingdomCode = CStr("k") Then
-                            TempStoreInt2 += AppState.aSFamily(BinarySearchResult).nWordCount
+                            fThirdWords += AppState.aSFamily(BinarySearchResult).nWordCount
                         ElseIf kingdomCode = CStr("i") Then
-                            tempoutgotint += AppState.aSFamily(BinarySearchResult).nWordCount
+                            fFourthWords += AppState.aSFamily(BinarySearchResult).nWordCount
                         End If
                     End If
                 End If
@@ -262,33 +262,33 @@ Partial Public Class RemedyForm
 
             ' Turns the total into a per-record level, then divides it by NumericUpDown10. For
             ' example, a total of 600 over an upper bound of 99, with 10, gives about 0.606.
-            tempsinglelong4 /= AppState.aSFamily.GetUpperBound(0)
-            tempsinglelong4 /= CSng(NumericUpDown10.Value)
+            fAllWords /= AppState.aSFamily.GetUpperBound(0)
+            fAllWords /= CSng(NumericUpDown10.Value)
 
             ' The same counters are reused below as write positions into the group arrays, so they
             ' must go back to -1 before the grouping pass.
-            VocabRemedyFrameCounter = -1
-            sinkint2 = -1
-            sinkint = -1
-            COunterInteger4 = -1
+            nSecondCount = -1
+            nFirstCount = -1
+            nFourthCount = -1
+            nThirdCount = -1
 
-            tempsinglelong5 /= tempsinglelong4
-            tempsinglelong3 /= tempsinglelong4
-            TempStoreInt2 /= tempsinglelong4
+            fFirstWords /= fAllWords
+            fSecondWords /= fAllWords
+            fThirdWords /= fAllWords
 
             ' With CheckBox1 checked, the sums are also divided by the aSFamilyResults record count when
             ' NumericUpDown6 is 0, or by NumericUpDown6 otherwise.
             If CheckBox1.Checked = True Then
                 If NumericUpDown6.Value = 0 Then
-                    tempsinglelong5 /= AppState.aSFamilyResults.GetLength(0)
-                    tempsinglelong3 /= AppState.aSFamilyResults.GetLength(0)
-                    TempStoreInt2 /= AppState.aSFamilyResults.GetLength(0)
-                    tempoutgotint /= AppState.aSFamilyResults.GetLength(0)
+                    fFirstWords /= AppState.aSFamilyResults.GetLength(0)
+                    fSecondWords /= AppState.aSFamilyResults.GetLength(0)
+                    fThirdWords /= AppState.aSFamilyResults.GetLength(0)
+                    fFourthWords /= AppState.aSFamilyResults.GetLength(0)
                 Else
-                    tempsinglelong5 /= CSng(NumericUpDown6.Value)
-                    tempsinglelong3 /= CSng(NumericUpDown6.Value)
-                    TempStoreInt2 /= CSng(NumericUpDown6.Value)
-                    tempoutgotint /= CSng(NumericUpDown6.Value)
+                    fFirstWords /= CSng(NumericUpDown6.Value)
+                    fSecondWords /= CSng(NumericUpDown6.Value)
+                    fThirdWords /= CSng(NumericUpDown6.Value)
+                    fFourthWords /= CSng(NumericUpDown6.Value)
                 End If
             End If
 
@@ -300,75 +300,75 @@ Partial Public Class RemedyForm
             TempString = AppState.alKingdom(IntLoop).Word
 
             If TempString = CStr("Instant") Then
-                tempsinglelong2 = AppState.alKingdom(IntLoop).nFactor
+                fInstantFactor = AppState.alKingdom(IntLoop).nFactor
             ElseIf TempString = CStr("Common") Then
-                tempsingle2 = AppState.alKingdom(IntLoop).nFactor
+                fCommonFactor = AppState.alKingdom(IntLoop).nFactor
             ElseIf TempString = CStr("Constant") Then
-                sinksingle = AppState.alKingdom(IntLoop).nFactor
+                fConstantFactor = AppState.alKingdom(IntLoop).nFactor
             End If
         Next
 
         ' A type whose frequency is zero or not listed gets a factor of 0.
-        If tempsinglelong2 > 0 Then
-            tempsinglelong5 /= tempsinglelong2
+        If fInstantFactor > 0 Then
+            fFirstWords /= fInstantFactor
         Else
-            tempsinglelong5 = 0
+            fFirstWords = 0
         End If
 
-        If sinksingle > 0 Then
-            tempsinglelong3 /= sinksingle
+        If fConstantFactor > 0 Then
+            fSecondWords /= fConstantFactor
         Else
-            tempsinglelong3 = 0
+            fSecondWords = 0
         End If
 
-        If tempsingle2 > 0 Then
-            TempStoreInt2 /= tempsingle2
+        If fCommonFactor > 0 Then
+            fThirdWords /= fCommonFactor
         Else
-            TempStoreInt2 = 0
+            fThirdWords = 0
         End If
 
         If CheckBox9.Checked Then
 
-            TempStoreInt1 = 1
+            nScale = 1
 
             ' Finds one shared power of ten that lifts every positive factor to at least 1, so the
             ' ratios between groups are kept. For example, factors 0.004 and 0.3 give 1000, making
             ' them 4 and 300. The > 0 test keeps a zero factor from looping forever.
-            Do While (tempsinglelong5 * TempStoreInt1) < 1 And tempsinglelong5 > 0
-                TempStoreInt1 *= 10
+            Do While (fFirstWords * nScale) < 1 And fFirstWords > 0
+                nScale *= 10
             Loop
-            Do While (TempStoreInt2 * TempStoreInt1) < 1 And TempStoreInt2 > 0
-                TempStoreInt1 *= 10
+            Do While (fThirdWords * nScale) < 1 And fThirdWords > 0
+                nScale *= 10
             Loop
-            Do While (tempsinglelong3 * TempStoreInt1) < 1 And tempsinglelong3 > 0
-                TempStoreInt1 *= 10
+            Do While (fSecondWords * nScale) < 1 And fSecondWords > 0
+                nScale *= 10
             Loop
 
-            TempStoreInt2 *= TempStoreInt1
-            tempsinglelong3 *= TempStoreInt1
-            tempsinglelong5 *= TempStoreInt1
+            fThirdWords *= nScale
+            fSecondWords *= nScale
+            fFirstWords *= nScale
 
         End If
 
-        Tempstoreint3 = 1
+        nFourthScale = 1
 
-        Do While (tempsinglelong5 * Tempstoreint3) < tempoutgotint And tempsinglelong5 > 0
-            Tempstoreint3 *= 10
+        Do While (fFirstWords * nFourthScale) < fFourthWords And fFirstWords > 0
+            nFourthScale *= 10
         Loop
-        Do While (TempStoreInt2 * Tempstoreint3) < tempoutgotint And TempStoreInt2 > 0
-            Tempstoreint3 *= 10
+        Do While (fThirdWords * nFourthScale) < fFourthWords And fThirdWords > 0
+            nFourthScale *= 10
         Loop
-        Do While (tempsinglelong3 * Tempstoreint3) < tempoutgotint And tempsinglelong3 > 0
-            Tempstoreint3 *= 10
+        Do While (fSecondWords * nFourthScale) < fFourthWords And fSecondWords > 0
+            nFourthScale *= 10
         Loop
 
-        If Tempstoreint3 > 0 Then
-            tempoutgotint = CSng(tempoutgotint * (10.0 / Tempstoreint3))
+        If nFourthScale > 0 Then
+            fFourthWords = CSng(fFourthWords * (10.0 / nFourthScale))
         End If
 
         For IntLoop = 0 To AppState.aSFamilyResults.GetUpperBound(0)
             'Locates Extracts by name in remedy file
-            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).Word, Func)
+            BinarySearchResult = Array.BinarySearch(AppState.aSFamily, AppState.aSFamilyResults(IntLoop).Word, nameComparer)
 
             'If Extract Found 
             If BinarySearchResult > -1 Then
@@ -378,30 +378,30 @@ Partial Public Class RemedyForm
 
                     Case CStr("K")
 
-                        GodKnowsWhyVariableName2 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
+                        nThirdLinks += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
-                        COunterInteger4 += 1
-                        GroupThreeItems(COunterInteger4) = AppState.aSFamilyResults(IntLoop)
+                        nThirdCount += 1
+                        GroupThreeItems(nThirdCount) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("W")
 
-                        tempint7 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
+                        nSecondLinks += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
-                        VocabRemedyFrameCounter += 1
-                        GroupTwoItems(VocabRemedyFrameCounter) = AppState.aSFamilyResults(IntLoop)
+                        nSecondCount += 1
+                        GroupTwoItems(nSecondCount) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("I")
 
-                        tempint5 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
+                        nFourthLinks += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
-                        sinkint += 1
-                        FourthGroup(sinkint) = AppState.aSFamilyResults(IntLoop)
+                        nFourthCount += 1
+                        FourthGroup(nFourthCount) = AppState.aSFamilyResults(IntLoop)
 
                     Case CStr("F")
-                        tempint4 += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
+                        nFirstLinks += AppState.aSFamilyResults(IntLoop).aLinkWord.Count
 
-                        sinkint2 += 1
-                        FirstGroup(sinkint2) = AppState.aSFamilyResults(IntLoop)
+                        nFirstCount += 1
+                        FirstGroup(nFirstCount) = AppState.aSFamilyResults(IntLoop)
 
                 End Select
                 ' The weight goes to the element just stored above, so this relies on the group
@@ -411,13 +411,13 @@ Partial Public Class RemedyForm
                     If AppState.aSFamily(BinarySearchResult).nWordCount > 0 Then
                         Select Case AppState.aSFamily(BinarySearchResult).Kingdom.ToLower
                             Case CStr("f")
-                                FirstGroup(sinkint2).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong5)
+                                FirstGroup(nFirstCount).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / fFirstWords)
                             Case CStr("w")
-                                GroupTwoItems(VocabRemedyFrameCounter).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempsinglelong3)
+                                GroupTwoItems(nSecondCount).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / fSecondWords)
                             Case CStr("k")
-                                GroupThreeItems(COunterInteger4).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / TempStoreInt2)
+                                GroupThreeItems(nThirdCount).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / fThirdWords)
                             Case CStr("i")
-                                FourthGroup(sinkint).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / tempoutgotint)
+                                FourthGroup(nFourthCount).nFactor += CSng(AppState.aSFamily(BinarySearchResult).nWordCount / fFourthWords)
                         End Select
                     End If
                 End If
@@ -425,22 +425,22 @@ Partial Public Class RemedyForm
         Next
         ' An empty group is trimmed to one default element rather than zero length, so
         ' GetUpperBound(0) is never -1 in later loops.
-        If COunterInteger4 = -1 Then
-            COunterInteger4 = 0
+        If nThirdCount = -1 Then
+            nThirdCount = 0
         End If
-        ReDim Preserve GroupThreeItems(COunterInteger4)
-        If VocabRemedyFrameCounter = -1 Then
-            VocabRemedyFrameCounter = 0
+        ReDim Preserve GroupThreeItems(nThirdCount)
+        If nSecondCount = -1 Then
+            nSecondCount = 0
         End If
-        ReDim Preserve GroupTwoItems(VocabRemedyFrameCounter)
-        If sinkint = -1 Then
-            sinkint = 0
+        ReDim Preserve GroupTwoItems(nSecondCount)
+        If nFourthCount = -1 Then
+            nFourthCount = 0
         End If
-        ReDim Preserve FourthGroup(sinkint)
-        If sinkint2 = -1 Then
-            sinkint2 = 0
+        ReDim Preserve FourthGroup(nFourthCount)
+        If nFirstCount = -1 Then
+            nFirstCount = 0
         End If
-        ReDim Preserve FirstGroup(sinkint2)
+        ReDim Preserve FirstGroup(nFirstCount)
 
         ' Groups are only sorted when the weighting sums were built. Otherwise they stay in aSFamilyResults
         ' order. AppState.bTotalCount picks which comparer is used for all four.
@@ -448,11 +448,11 @@ Partial Public Class RemedyForm
 
             If AppState.bTotalCount Then
 
-                Dim TempStorage2 As New RankThenKeyComparer
-                Array.Sort(FourthGroup, TempStorage2)
-                Array.Sort(GroupTwoItems, TempStorage2)
-                Array.Sort(GroupThreeItems, TempStorage2)
-                Array.Sort(FirstGroup, TempStorage2)
+                Dim rankComparer As New RankThenKeyComparer
+                Array.Sort(FourthGroup, rankComparer)
+                Array.Sort(GroupTwoItems, rankComparer)
+                Array.Sort(GroupThreeItems, rankComparer)
+                Array.Sort(FirstGroup, rankComparer)
 
             Else
 
@@ -477,13 +477,13 @@ Partial Public Class RemedyForm
             ' An nKingdomModifier of 0 is replaced with the type whose frequency is strictly largest: 1 for
             ' Instant, 2 for Constant, 3 for Common. A tie leaves it at 0. An nKingdomModifier that is already
             ' set maps to _activeAxis as nKingdomModifier - 1.
-            If tempsinglelong2 > sinksingle And tempsinglelong2 > tempsingle2 Then
+            If fInstantFactor > fConstantFactor And fInstantFactor > fCommonFactor Then
                 AppState.nKingdomModifier = 1
                 _activeAxis = -1
-            ElseIf sinksingle > tempsinglelong2 And sinksingle > tempsingle2 Then
+            ElseIf fConstantFactor > fInstantFactor And fConstantFactor > fCommonFactor Then
                 AppState.nKingdomModifier = 2
                 _activeAxis = -1
-            ElseIf tempsingle2 > sinksingle And tempsingle2 > tempsinglelong2 Then
+            ElseIf fCommonFactor > fConstantFactor And fCommonFactor > fInstantFactor Then
                 AppState.nKingdomModifier = 3
                 _activeAxis = -1
             Else
