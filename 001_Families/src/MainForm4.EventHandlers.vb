@@ -17,7 +17,7 @@ Partial Public Class MainForm4
     Private _buttonBar2 As TXTextControl.ButtonBar
     Private _session As DocumentManager
 
-    Private Sub ConfirmDiscardChanges(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextControl1.DocumentLinkClicked, TextControl1.DragEnter, TextBox1.KeyPress
+    Private Sub ConfirmDiscardChanges(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFile_Open.Click
 
         If _hasUnsavedChanges Then
             ' The default button is No (Button2), so pressing Enter discards the changes without
@@ -34,14 +34,14 @@ Partial Public Class MainForm4
         _pendingItems = New ArrayList
     End Sub
 
-    Private Sub ResetModified(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextControl1.KeyDown, TextControl1.DragDrop, ListBox1.MouseMove, ListBox2.MouseMove
+    Private Sub ResetModified(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFile_SaveAs.Click
         _hasUnsavedChanges = False
         _session.SaveDocumentAs()
 
     End Sub
 
 
-    Private Sub AppPaths(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.KeyDown
+    Private Sub AppPaths(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
         TextControl1.Paste()
 
     End Sub
@@ -247,7 +247,7 @@ Partial Public Class MainForm4
         Dim commandLine As String = Command().ToString()
         ' The command line is expected to start with a 3-character switch, compared without regard
         ' to case. Everything after the switch is treated as the file path.
-        If commandLine.Length > 0 AndAlso String.Compare(commandLine.Substring(0, 3), TextLookup.GetString("ᒘᓏᒣ"), True) = 0 AndAlso File.Exists(commandLine.Substring(3)) Then
+        If commandLine.Length >= 3 AndAlso String.Compare(commandLine.Substring(0, 3), TextLookup.GetString("ᒘᓏᒣ"), True) = 0 AndAlso File.Exists(commandLine.Substring(3)) Then
             Dim extension As String = Path.GetExtension(commandLine.Substring(3))
             If extension = TextLookup.GetString("ᒗᓝᓡᓝ") Then
                 TextControl1.Load(commandLine.Substring(3), TXTextControl.StreamType.InternalFormat)

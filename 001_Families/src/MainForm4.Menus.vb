@@ -113,11 +113,11 @@ Partial Public Class MainForm4
 
  ''' <summary>
  ''' The zoom is picked by the caption of the clicked item, so changing a caption breaks the match.
- ''' The sender must be a Control. Text that matches no Case leaves the zoom unchanged.
+ ''' The sender must be a MenuItem. Text that matches no Case leaves the zoom unchanged.
  ''' </summary>
  Private Sub SetZoomFromMenu(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuView_Zoom_25.Click, mnuView_Zoom_50.Click, mnuView_Zoom_75.Click, mnuView_Zoom_100.Click, mnuView_Zoom_150.Click, mnuView_Zoom_200.Click, mnuView_Zoom_175.Click, mnuView_Zoom_125.Click
   '//set the zoom factor
-  Select Case DirectCast(sender, Control).Text
+  Select Case DirectCast(sender, MenuItem).Text
    Case TextLookup.a("ᒛᒞᒎ")
     TextControl1.ZoomFactor = 25
    Case TextLookup.a("ᒞᒙᒎ")

@@ -571,10 +571,9 @@ Partial Public Class RemedyForm2
         End If
         _allItems.Sort(orderSort)
         ' Each leading-remedy row is 50 pixels high, with one row kept back. Example: Height 300
-        ' gives 300 \ 50 - 1 = 5 rows, and 40 items give 40 \ 5 + 5 = 13. A height of 50 to 99
-        ' makes the divisor 0, and integer division by zero throws here, outside the Try. So the
-        ' panel must be at least 100 high.
-        vscLRems.Maximum = _allItems.Count \ (pnlLeadingRems.Height \ 50 - 1) + 5
+        ' gives 300 \ 50 - 1 = 5 rows, and 40 items give 40 \ 5 + 5 = 13. A panel under 100 high
+        ' is taken as one row.
+        vscLRems.Maximum = _allItems.Count \ Math.Max(1, pnlLeadingRems.Height \ 50 - 1) + 5
         LoadRemedyPanels()
         slashProc.Kill()
         Me.Cursor = Cursors.Default

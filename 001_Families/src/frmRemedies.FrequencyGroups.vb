@@ -183,7 +183,7 @@ Partial Public Class frmRemedies
             If aRemList.Count > 0 Then
                 ' Example: a 400 px panel gives 400 \ 50 - 1 = 7 rows, so 70 remedies give 70 \ 7 + 5
                 ' = 15.
-                vscLRems.Maximum = aRemList.Count \ (Me.pnlLeadingRems.Height \ 50 - 1) + 5
+                vscLRems.Maximum = aRemList.Count \ Math.Max(1, Me.pnlLeadingRems.Height \ 50 - 1) + 5
             Else
                 vscLRems.Maximum = 0
             End If
@@ -287,7 +287,7 @@ Partial Public Class frmRemedies
             vscRare.Maximum = nRare
         End If
         If aRemList.Count > 0 Then
-            vscLRems.Maximum = aRemList.Count \ (Me.pnlLeadingRems.Height \ 50 - 1) + 5
+            vscLRems.Maximum = aRemList.Count \ Math.Max(1, Me.pnlLeadingRems.Height \ 50 - 1) + 5
         Else
             vscLRems.Maximum = 0
         End If

@@ -490,8 +490,8 @@ Partial Public Class frmRemedies
             End If
             aRemList.Sort(LVSor2)
             ' Rows are taken as 50 px with one held back. A 400 px panel shows 7, so 70 remedies give
-            ' 70 \ 7 + 5 = 15. Below 100 px the integer division by zero throws.
-            vscLRems.Maximum = aRemList.Count \ (pnlLeadingRems.Height \ 50 - 1) + 5
+            ' 70 \ 7 + 5 = 15. Below 100 px one row is taken.
+            vscLRems.Maximum = aRemList.Count \ Math.Max(1, pnlLeadingRems.Height \ 50 - 1) + 5
             LoadFLPs()
         Finally
             sp.Kill()

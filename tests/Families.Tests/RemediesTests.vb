@@ -57,6 +57,10 @@ Public Class RemediesTests
             Assert.Equal({"Bell.", "Stram.", "Tarent.", "Col-r.", "Arn.", "Lach.", "Calen.", "Caps.", "Ferr.", "Naja", "Nat-m.", "Psor.", "Tub."}, Names(frm, "aRemList"))
             frm.CheckBox6.Checked = True
             Assert.Equal({"Bell.", "Caps.", "Col-r.", "Stram.", "Arn.", "Calen.", "Tarent.", "Lach.", "Naja", "Nat-m.", "Ferr.", "Psor.", "Tub."}, Names(frm, "aRemList"))
+            ' A window so low that the ranking's panel holds less than two 50 px rows.
+            frm.Height -= frm.pnlLeadingRems.Height - 75
+            frm.CheckBox6.Checked = False
+            Assert.Equal("Bell.", Names(frm, "aRemList")(0))
         End Using
     End Sub
 
