@@ -201,12 +201,12 @@ namespace Nevron.Editors
 
         private System.ComponentModel.Container components = null;
         /// <summary>
-        /// The manager argument is not used here, so the inner size control keeps the default
-        /// measurement system manager.
+        /// The inner size control takes the manager argument for its width and height editors.
         /// </summary>
         public NSizeEditor(NMeasurementSystemManager measurementSystemManager)
         {
             this.InitializeComponent();
+            this.nSizeEditorUC1.SetMeasurementSystemManager(measurementSystemManager);
             // Escape triggers CloseButton, which sets the result to Cancel.
             this.CancelButton = this.CloseButton;
         }

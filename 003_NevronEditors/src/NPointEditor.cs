@@ -13,13 +13,13 @@ namespace Nevron.Editors
         #region Constructors
 
         /// <summary>
-        /// The manager argument is not passed to the inner point editor, which keeps the default
-        /// manager from its parameterless constructor.
+        /// The manager argument is passed to the inner point editor for its X and Y editors.
         /// </summary>
         public NPointEditor(NMeasurementSystemManager measurementSystemManager)
         {
             // This call is required by the Windows.Forms Designer.
             InitializeComponent();
+            m_PointEditor.InitMeasurementSystem(measurementSystemManager);
 
             //set cancel button to the close button
             this.CancelButton = this.CloseButton;

@@ -122,7 +122,7 @@ namespace Nevron.Editors
         /// <summary>
         /// X and Y must share one manager so both coordinates use the same unit definitions.
         /// </summary>
-        private void InitMeasurementSystem(NMeasurementSystemManager measurementSystemManager)
+        internal void InitMeasurementSystem(NMeasurementSystemManager measurementSystemManager)
         {
             m_tbX.m_MeasurementSystemManager = measurementSystemManager;
             m_tbY.m_MeasurementSystemManager = measurementSystemManager;

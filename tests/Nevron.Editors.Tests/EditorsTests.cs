@@ -212,6 +212,23 @@ namespace Nevron.Editors.Tests
 		}
 
 		[Fact]
+		public void SizeAndPointDialogsShowTheUnitsOfTheirManager()
+		{
+			NMeasurementSystemManager manager = new NMeasurementSystemManager();
+			manager.MeasurementSystems.Insert(0, new NMeasurementSystem("Print", new NMeasurementUnit[] { new NMeasurementUnit("pt", NGraphicsUnit.Point) }));
+			NLength length = new NLength(3, NGraphicsUnit.Point);
+			using (NSizeEditor sizeEditor = new NSizeEditor(manager))
+			using (NPointEditor pointEditor = new NPointEditor(manager))
+			{
+				sizeEditor.NSize = new NSize(length, length);
+				pointEditor.Point = new NPoint(length, length);
+
+				Control[] buttons = sizeEditor.Controls.Find("MeasurementUnitButton", true).Concat(pointEditor.Controls.Find("MeasurementUnitButton", true)).ToArray();
+				Assert.Equal(new string[] { "pt", "pt", "pt", "pt" }, buttons.Select(b => b.Text));
+			}
+		}
+
+		[Fact]
 		public void BackgroundEditorWritesTheTabsBackIntoTheStyle()
 		{
 			using (NBackgroundStyleEditorUC editor = new NBackgroundStyleEditorUC())
