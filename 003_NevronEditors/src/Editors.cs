@@ -770,10 +770,9 @@ namespace Nevron.Editors
             {
                 return;
             }
-            // Only objects that supply their own user control write back through it. When an
-            // explicit user control was shown for a plain object, UpdateObject is not called, so
-            // any edits held in that control are not written back.
-            if ((this.m_Object as INUserControlProvider != null) && this.m_bAllowUserControl)
+            // The user control that was shown, the object's own or the explicit one, writes the
+            // edits back.
+            if ((this.m_Object as INUserControlProvider != null || this.m_ExplicitUserControl != null) && this.m_bAllowUserControl)
             {
                 this.m_UserControl.UpdateObject(ref this.m_Object);
             }

@@ -608,6 +608,28 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
+		// A control that sets the blur size it holds into the edited filter.
+		class BlurSizeControl : NUserControlBase
+		{
+			public override void UpdateObject(ref object obj)
+			{
+				((NBlurImageFilter)obj).Size = new NLength(5, NGraphicsUnit.Pixel);
+			}
+		}
+
+		[Fact]
+		public void ObjectFormWritesTheExplicitControlsEditsBack()
+		{
+			using (NObjectForm form = new NObjectForm(true, new BlurSizeControl()))
+			{
+				form.m_ObjectIn = new NBlurImageFilter();
+				form.UpdateFromInObject();
+				form.UpdateOutObject();
+
+				Assert.Equal(new NLength(5, NGraphicsUnit.Pixel), Assert.IsType<NBlurImageFilter>(form.m_ObjectOut).Size);
+			}
+		}
+
 		[Fact]
 		public void ObjectFormReturnsAnEditedClone()
 		{
