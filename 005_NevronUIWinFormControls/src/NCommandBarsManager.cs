@@ -1024,9 +1024,9 @@ namespace Nevron.UI.WinForm.Controls
 			Palette.Copy(palette);
 			this.m_Palette.SuspendEvents = false;
 
-			// When a host is set, the method returns at this point, and the dock and
-			// floating-toolbar loops below run only when there is no host.
-			if(this.m_ParentControl != null)
+			// Without a host the docks and floating toolbars are not shown, so the method returns
+			// at this point; the loops below run only when a host is set.
+			if(this.m_ParentControl == null)
                 return;
 
 			int count = this.m_arrDocks.Count;
@@ -1083,7 +1083,10 @@ namespace Nevron.UI.WinForm.Controls
                 // The new palette takes over the current inheritance setting, so assigning a
                 // palette does not reset PaletteInheritance.
                 value.m_Inheritance = this.m_Palette.m_Inheritance;                
+                this.m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
                 this.m_Palette = value;				
+                this.m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
+                this.ApplyPaletteToChildren();
                 this.Refresh();
             }
         }

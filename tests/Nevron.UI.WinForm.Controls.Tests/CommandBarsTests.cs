@@ -86,6 +86,26 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void PaletteReachesTheDocksAndTheFloatingToolbars()
+		{
+			m_Format.Dock = DockStyle.None;
+			NUIPalette palette = new NUIPalette();
+			palette.Scheme = ColorScheme.LunaOlive;
+
+			m_Manager.ApplyPalette(palette);
+
+			Assert.Equal(ColorScheme.LunaOlive, Top.Palette.Scheme);
+			Assert.Equal(ColorScheme.LunaOlive, m_Format.Palette.Scheme);
+
+			// an assigned palette is applied at once and its later edits follow
+			palette.Scheme = ColorScheme.LunaSilver;
+			m_Manager.Palette = palette;
+			Assert.Equal(ColorScheme.LunaSilver, Top.Palette.Scheme);
+			palette.Scheme = ColorScheme.Energy;
+			Assert.Equal(ColorScheme.Energy, Top.Palette.Scheme);
+		}
+
+		[Fact]
 		public void MenuRowTakesNoToolbar()
 		{
 			// asking for the menu's row switches the two rows instead of sharing one
