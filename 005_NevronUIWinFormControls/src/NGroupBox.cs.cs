@@ -229,9 +229,11 @@ namespace Nevron.UI.WinForm.Controls
 				// assigning a palette never changes how higher level changes apply.
 				value.m_Inheritance = m_Palette.m_Inheritance; // inherit PaletteInheriance value
 
+				m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
 				m_Palette = value;
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
 
-                Invalidate(true);
+                ApplyPalette(null);
 			}
 		}
 

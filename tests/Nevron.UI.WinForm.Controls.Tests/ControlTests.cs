@@ -289,6 +289,24 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void GroupBoxAppliesAnAssignedPaletteAndFollowsItsEdits()
+		{
+			using (NGroupBox group = new NGroupBox())
+			{
+				NButton button = new NButton();
+				group.Controls.Add(button);
+				NUIPalette palette = new NUIPalette();
+				palette.Scheme = ColorScheme.LunaOlive;
+
+				group.Palette = palette;
+				Assert.Equal(ColorScheme.LunaOlive, button.Palette.Scheme);
+
+				palette.Scheme = ColorScheme.LunaSilver;
+				Assert.Equal(ColorScheme.LunaSilver, button.Palette.Scheme);
+			}
+		}
+
+		[Fact]
 		public void WaitingBarMovesItsBlockWhileWaiting()
 		{
 			using (Form form = new Form())
