@@ -298,6 +298,31 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void AnimatedExpandOfTheBandAboveTheExpandedOneEnds()
+		{
+			NPanelBar bar = PanelBar(3);
+			NBand lower = (NBand)bar.Controls[1];
+			NBand upper = (NBand)bar.Controls[0];
+			lower.State = BandState.Expanded;
+			// the bar's layout would put every step's heights back
+			bar.SuspendLayout();
+
+			MethodInfo animate = typeof(NBand).GetMethod("PerformExpandAnimation", BindingFlags.NonPublic | BindingFlags.Instance);
+			System.Threading.Thread thread = new System.Threading.Thread(delegate() { animate.Invoke(upper, null); });
+			thread.IsBackground = true;
+			thread.Start();
+
+			// the bands' new bounds arrive through this thread's messages
+			DateTime end = DateTime.Now.AddSeconds(5);
+			while (thread.IsAlive && DateTime.Now < end)
+				Application.DoEvents();
+
+			Assert.False(thread.IsAlive, "the animation never ends");
+			Assert.Equal(BandState.Expanded, upper.State);
+			Assert.Equal(BandState.Collapsed, lower.State);
+		}
+
+		[Fact]
 		public void BandExpandingCanBeCancelled()
 		{
 			NPanelBar bar = PanelBar(3);
