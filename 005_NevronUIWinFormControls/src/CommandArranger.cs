@@ -659,13 +659,14 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				if(rc <= rows)
+				if(rc <= rows || m_RowCount == 1)
 				{
 					m_Parent.SetSize();
 					return true;
 				}
 	
-				// Decreases the target until few enough rows result, bounded the same way.
+				// Decreases the target, down to one row, until few enough rows result, bounded the
+				// same way.
 				do
 				{
 					m_RowCount--;
@@ -673,11 +674,11 @@ namespace Nevron.UI.WinForm.Controls
 					m_RowLayout.Arrange();
 
 					sz = GetWrappingSize();
-					ArrangeHorizontalWrapping(sz.Width);
+					ArrangeHorizontalWrapping(sz.Width + 2);
 
 					iterCount++;
 
-				}while(m_RowLayout.m_Rows.Count > rows && iterCount <= limit);
+				}while(m_RowLayout.m_Rows.Count > rows && m_RowCount > 1 && iterCount <= limit);
 
 				m_Parent.SetSize();
 				return true;

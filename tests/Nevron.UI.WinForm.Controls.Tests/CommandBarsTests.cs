@@ -139,6 +139,19 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void WrappedToolbarAskedForOneRowKeepsOneRowCount()
+		{
+			// docked, so with its gripper, and wrapped one command to a row
+			m_Standard.CommandLayout = CommandLayout.HorizontalWrapping;
+			BindingFlags flags = BindingFlags.NonPublic | BindingFlags.Instance;
+			object arranger = typeof(NCommandParent).GetField("m_Layout", flags).GetValue(m_Standard);
+			arranger.GetType().GetMethod("ArrangeHorizontalWrapping", flags).Invoke(arranger, new object[] { 0 });
+
+			Assert.True((bool)arranger.GetType().GetMethod("SetRowCount", flags).Invoke(arranger, new object[] { 1 }));
+			Assert.Equal(1, arranger.GetType().GetField("m_RowCount", flags).GetValue(arranger));
+		}
+
+		[Fact]
 		public void LayoutSavesAndRestores()
 		{
 			m_Format.RowIndex = 1;
