@@ -64,15 +64,18 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		public override object GetControlObject()
 		{
+			// The picker cannot show an empty date, so an empty cell left unchanged stays empty.
+			if(m_OldObject == DBNull.Value && !m_bObjectChanged)
+				return DBNull.Value;
 			return ((DateTimePicker)m_Control).Value;
 		}
 		/// <summary>
-		/// The value must be a boxed DateTime; the cast throws for DBNull, a double or any other
-		/// type.
+		/// A boxed DateTime is shown; DBNull or any other value leaves the picker as it is.
 		/// </summary>
 		public override void SetControlObject(object obj)
 		{
-			((DateTimePicker)m_Control).Value = ((DateTime)obj);
+			if(obj is DateTime)
+				((DateTimePicker)m_Control).Value = ((DateTime)obj);
 		}
 
 		#region Value Handling
@@ -92,13 +95,13 @@ namespace Nevron.UI.WinForm.Controls
 			base.SetColumnValueAtRow(source, rowNum, dt.ToOADate());
 		}
 		/// <summary>
-		/// Reads back the stored value. A null becomes DBNull, and a DateTime is returned
+		/// Reads back the stored value. A null or DBNull becomes DBNull, and a DateTime is returned
 		/// unchanged. A number is treated as an OLE date, e.g. 1.5 becomes 31 Dec 1899 12:00.
 		/// </summary>
 		protected override object GetColumnValueAtRow(CurrencyManager source, int rowNum)
 		{
 			object obj = base.GetColumnValueAtRow(source, rowNum);
-			if(obj == null)
+			if(obj == null || obj == DBNull.Value)
 				return DBNull.Value;
 
 			if(obj is DateTime)
