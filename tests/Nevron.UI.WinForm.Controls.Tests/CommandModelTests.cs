@@ -107,6 +107,11 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			Assert.False(toolbarSave.Enabled);
 			Assert.False(context.Execute());
 			Assert.Equal(1, executed);
+
+			// no context unbinds the command
+			menuSave.Context = null;
+			Assert.Null(menuSave.Context);
+			Assert.Same(toolbarSave, Assert.Single(context.GetCommands()));
 		}
 
 		[Fact]
