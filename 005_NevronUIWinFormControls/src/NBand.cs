@@ -284,10 +284,10 @@ namespace Nevron.UI.WinForm.Controls
 			int lIndexOfExp = Parent.Controls.IndexOf(lBand);
 			int lIndexOfColl = Parent.Controls.IndexOf(this);
 
-			// Step size per frame is 5 pixels times one more than the index distance between the
-			// two, so it is never zero. With the expanded band at index 0 and the clicked one at
-			// index 3 that is 5 * (|0 - 3| + 1) = 20 pixels.
-			int lDiff = 5 * (Math.Abs(lIndexOfExp - lIndexOfColl) + 1);
+			// Step size per frame is 5 pixels times |exp - coll - 1|, at least once. With the
+			// expanded band at index 0 and the clicked one at index 3 that is 5 * |0 - 3 - 1| = 20
+			// pixels; the band just above the expanded one steps 5 pixels.
+			int lDiff = 5 * Math.Max(1, Math.Abs(lIndexOfExp - lIndexOfColl - 1));
 
 			while(lBand.Height > lBand.m_CaptionHeight + 1)
 			{

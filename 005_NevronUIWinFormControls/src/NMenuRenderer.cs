@@ -113,7 +113,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (pWnd.m_MenuOptions.m_BackgroundImageInfo.img != null)
 				DrawParentBackgroundImage (g, pWnd);
 
-			// A zero width means the menu has no column break (see UpdateColumnWidth), so only the
+			// A zero width means the menu keeps no image space (see UpdateColumnWidth), so only the
 			// plain color and the background image are painted.
 			if (m_iColumnWidth == 0 || pWnd.m_MenuOptions.m_ColOnLeft == false)
 				return;
@@ -438,7 +438,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (pWnd.m_MenuOptions.m_ImageAndCheck)
 				m_iColumnWidth = m_iColumnWidth * 2;
 	
-			// Without a column break there is no need for a special column.
+			// Without image space there is no need for a special column.
 			if (!pWnd.m_MenuOptions.m_ImageSpace)
 				m_iColumnWidth = 0;
 		}
