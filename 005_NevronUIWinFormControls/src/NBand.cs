@@ -266,7 +266,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			System.Threading.Thread.Sleep(0);
 			
-			System.Threading.ThreadStart lThreadStart = new System.Threading.ThreadStart(PerformExpandAnimation);
+			// The steps change the bands' bounds, so they run on the bar's thread.
+			System.Threading.ThreadStart lThreadStart = new System.Threading.ThreadStart(delegate { Invoke(new MethodInvoker(PerformExpandAnimation)); });
 			
 			System.Threading.Thread thread = new System.Threading.Thread(lThreadStart);
 
@@ -280,6 +281,8 @@ namespace Nevron.UI.WinForm.Controls
 			// final sizes are reached.
 			ContainerPanel.AutoScroll = false;
 			lBand.ContainerPanel.AutoScroll = false;
+			// The bar's layout would put each step's heights back, so it waits for the new states.
+			Parent.SuspendLayout();
 
 			int lIndexOfExp = Parent.Controls.IndexOf(lBand);
 			int lIndexOfColl = Parent.Controls.IndexOf(this);
@@ -330,6 +333,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			m_State = BandState.Expanded;
 			lBand.m_State = BandState.Collapsed;
+			Parent.ResumeLayout();
 			this.m_CaptionButton.Refresh();
 			lBand.m_CaptionButton.Refresh();
 			
@@ -409,10 +413,10 @@ namespace Nevron.UI.WinForm.Controls
 						NPanelBar lPanelBar = Parent as NPanelBar;
 						if(lPanelBar.m_Bands.Count < 2)
 							return; 
-						//skip common border and content border
+						// The next band is expanded; for the last band, the one before it.
 						int lIndex = lPanelBar.m_Bands.IndexOf(this);
 						lIndex++;
-						if(lIndex == lPanelBar.m_Bands.Count - 1)
+						if(lIndex == lPanelBar.m_Bands.Count)
 							lIndex -= 2;
 						
 						lPanelBar.m_Bands[lIndex].Expand();

@@ -304,8 +304,6 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			NBand lower = (NBand)bar.Controls[1];
 			NBand upper = (NBand)bar.Controls[0];
 			lower.State = BandState.Expanded;
-			// the bar's layout would put every step's heights back
-			bar.SuspendLayout();
 
 			MethodInfo animate = typeof(NBand).GetMethod("PerformExpandAnimation", BindingFlags.NonPublic | BindingFlags.Instance);
 			System.Threading.Thread thread = new System.Threading.Thread(delegate() { animate.Invoke(upper, null); });
@@ -334,6 +332,47 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 			bar.Bands[2].State = BandState.Expanded;
 			Assert.Same(bar.Bands[2], bar.GetExpandedBand());
+		}
+
+		[Fact]
+		public void CollapsingABandExpandsTheNextOrForTheLastThePrevious()
+		{
+			NPanelBar bar = PanelBar(3);
+			bar.Bands[2].State = BandState.Expanded;
+			bar.Bands[2].State = BandState.Collapsed;
+			Assert.Same(bar.Bands[1], bar.GetExpandedBand());
+
+			bar.Bands[1].State = BandState.Collapsed;
+			Assert.Same(bar.Bands[2], bar.GetExpandedBand());
+
+			bar = PanelBar(2);
+			bar.Bands[0].State = BandState.Collapsed;
+			Assert.Same(bar.Bands[1], bar.GetExpandedBand());
+		}
+
+		[Fact]
+		public void AnimatedExpandRunsOnTheBarsThreadAndEnds()
+		{
+			using (Form form = new Form())
+			{
+				NPanelBar bar = PanelBar(3);
+				form.Controls.Add(bar);
+				form.Show();
+				NBand clicked = bar.Bands[2];
+				int uiThread = System.Threading.Thread.CurrentThread.ManagedThreadId;
+				bool offThread = false;
+				clicked.SizeChanged += delegate { offThread |= System.Threading.Thread.CurrentThread.ManagedThreadId != uiThread; };
+
+				typeof(NBand).GetMethod("AnimateExpand", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(clicked, null);
+				DateTime end = DateTime.Now.AddSeconds(5);
+				while (clicked.State != BandState.Expanded && DateTime.Now < end)
+					Application.DoEvents();
+
+				Assert.Equal(BandState.Expanded, clicked.State);
+				Assert.False(offThread);
+				Assert.Equal(BandState.Collapsed, bar.Bands[0].State);
+				Assert.Equal(bar.Bands[1].Bottom, clicked.Top);
+			}
 		}
 
 		[Fact]
