@@ -108,6 +108,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_iTextOrigin = 6;
 			m_Style = GroupBoxStyle.LineAtTop;
 			m_bTransparentBackground = false;
+			m_iImageIndex = -1;
 
 			// Passing null keeps the palette just created and only refreshes the text color and
 			// child controls.

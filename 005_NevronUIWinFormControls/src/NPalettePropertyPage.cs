@@ -76,6 +76,7 @@ namespace Nevron.UI.WinForm.Controls
 		public override void SetDefaults()
 		{
 			m_Palette.Reset();
+			FillColorListBox();
 			InitializeFromPalette();
 			SetPaletteHelper(m_Palette);
 		}
@@ -101,6 +102,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The reload is wrapped in the counter so that setting the controls from the loaded
 			// palette does not write values back into it.
 			m_iSupressUpdateCount++;
+			FillColorListBox();
 			InitializeFromPalette();
 			SetPaletteHelper(m_Palette);
 			m_iSupressUpdateCount--;

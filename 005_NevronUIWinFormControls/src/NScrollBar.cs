@@ -782,15 +782,14 @@ namespace Nevron.UI.WinForm.Controls
 
 					this.m_Minimum = value;
 				}
-				if(value < this.m_Value)
+				this.m_Maximum = value;
+				if(value - this.m_LargeChange < this.m_Value)
 				{
 
-					// Unlike Minimum, this goes through the Value setter, so ValueChanged can be
-					// raised before the new Maximum is stored, and the clamp still uses the old
-					// Maximum.
-					this.Value = value;
+					// Unlike Minimum, this goes through the Value setter, so ValueChanged is
+					// raised and the value is clamped to the new Maximum minus LargeChange.
+					this.Value = value - this.m_LargeChange;
 				}
-				this.m_Maximum = value;
 		
 				//Update the scrollbar
 				this.RefreshMe();

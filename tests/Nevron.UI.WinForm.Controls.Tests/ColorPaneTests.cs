@@ -278,6 +278,12 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 			Assert.Equal(Color.FromArgb(12, 34, 56).ToArgb(), palette.Highlight.ToArgb());
 			Assert.Equal("Highlight", entries.Items[entries.SelectedIndex].ToString());
+
+			// after a reset the list offers the default colour again
+			page.SetDefaults();
+			entries.SelectedIndex = index;
+			Assert.Equal(palette.Highlight.ToArgb(), picker.Color.ToArgb());
+			Assert.NotEqual(Color.FromArgb(12, 34, 56).ToArgb(), picker.Color.ToArgb());
 		}
 
 		readonly Form m_Form;

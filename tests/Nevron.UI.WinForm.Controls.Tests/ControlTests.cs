@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.Reflection;
 using System.Windows.Forms;
 using Nevron.UI.WinForm.Controls;
 using Xunit;
@@ -250,6 +251,10 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 			bar.Click(5, 8);
 			Assert.Equal(89, bar.Value);
+
+			// a lower Maximum clamps the value to the new Maximum - LargeChange
+			bar.Maximum = 50;
+			Assert.Equal(40, bar.Value);
 		}
 
 		[Fact]
@@ -303,6 +308,22 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 				palette.Scheme = ColorScheme.LunaSilver;
 				Assert.Equal(ColorScheme.LunaSilver, button.Palette.Scheme);
+			}
+		}
+
+		[Fact]
+		public void GroupBoxShowsAnImageOnlyForASetIndex()
+		{
+			using (NGroupBox group = new NGroupBox())
+			using (ImageList images = new ImageList())
+			{
+				images.Images.Add(new Bitmap(16, 16));
+				group.ImageList = images;
+				MethodInfo imageRect = typeof(NGroupBox).GetMethod("GetImageRect", BindingFlags.NonPublic | BindingFlags.Instance);
+				Assert.Equal(Rectangle.Empty, imageRect.Invoke(group, null));
+
+				group.ImageIndex = 0;
+				Assert.NotEqual(Rectangle.Empty, imageRect.Invoke(group, null));
 			}
 		}
 
