@@ -1495,14 +1495,14 @@ namespace Nevron.Chart.Functions
 				}
 			}
 
-			// With no negative flow the ratio is undefined. An all-flat window returns 100, while
-			// any positive flow alone returns null.
+			// With no negative flow the ratio is undefined. Positive flow alone returns 100, while
+			// an all-flat window returns null.
 			if (negativeFlow == 0)
 			{
 				if (positiveFlow == 0)
-					return 100d;
-				else
 					return DBNull.Value;
+				else
+					return 100d;
 			}
 
 			double ratio = positiveFlow/negativeFlow;

@@ -1946,15 +1946,16 @@ namespace Nevron.Chart.Functions
 		{
 			// Get the values.
 			object priorStatisticDataXis = this.GetChild(0).GetAt(index);
-			// The exponent is read at index 0 only, so it acts as a constant. A missing exponent
-			// is not checked before the cast.
-			double exponent = (double)GetChild(1).GetAt(0);
+			// The exponent is read at index 0 only, so it acts as a constant.
+			object exponentValue = GetChild(1).GetAt(0);
 
-			// Return if the value is missing.
-			if (priorStatisticDataXis == DBNull.Value)
+			// Return if the value or the exponent is missing.
+			if (priorStatisticDataXis == DBNull.Value || exponentValue == DBNull.Value)
 			{
 				return DBNull.Value;
 			}
+
+			double exponent = (double)exponentValue;
 
 			double expIn = (double)priorStatisticDataXis;
 

@@ -152,6 +152,7 @@ namespace Nevron.Chart.Functions.Tests
 		[InlineData("STOCHASTIC(c;h;l;3)", new double[] { N, N, 100 * 2 / 4.0, 100 * 4 / 5.0, 100 * 2 / 5.0, 100 * 4 / 5.0 })]
 		[InlineData("WILLIAMSR(c;h;l;3)", new double[] { N, N, -100 * 2 / 4.0, -100 * 1 / 5.0, -100 * 3 / 5.0, -100 * 1 / 5.0 })]
 		[InlineData("CCI(c;h;l;3)", new double[] { N, N, (1 / 3.0) / (0.015 * 2 / 3), (13 / 9.0) / (0.015 * 26 / 27), (1 / 9.0) / (0.015 * 22 / 27), 1 / (0.015 * 2 / 3) })]
+		[InlineData("MFI(h;l;c;v;1)", new double[] { N, 100, 0, 100, 0, 100 })]	// one rise or fall per window
 		[InlineData("RSI(x;y;2)", new double[] { N, 100 - 100 / (1 + 2 / 1.0), 100 - 100 / (1 + 4 / 1.0), 100 - 100 / (1 + 4 / 3.0) })]
 		// statistics
 		[InlineData("AVERAGE(c)", new double[] { 74 / 6.0 })]
@@ -161,6 +162,7 @@ namespace Nevron.Chart.Functions.Tests
 		[InlineData("SUM(v;3)", new double[] { 450, 950 })]
 		[InlineData("MIN(l;2)", new double[] { 9, 10, 11 })]
 		[InlineData("MAX(h;3)", new double[] { 13, 16 })]
+		[InlineData("POW(c;DIV(1;0))", new double[] { N, N, N, N, N, N })]
 		[InlineData("POW(STDDEV(x);2)", new double[] { (2.25 + 0.25 + 0.25 + 2.25) / 3 })]
 		[InlineData("ADD(STDDEV(z);1)", new double[] { 1 })]
 		[InlineData("COVARIANCE(x;y;2)", new double[] { -0.25, -0.25 })]
