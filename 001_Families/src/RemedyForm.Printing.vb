@@ -460,11 +460,11 @@ Partial Public Class RemedyForm
             AppState.SetINIValue("ImageFont", BaseFont)
 
         Catch Excep As Exception
-
+            MsgBox(Excep.Message, MsgBoxStyle.Exclamation)
         Finally
 
             ' The picture is refreshed in Finally so it repaints even when an exception was
-            ' swallowed above.
+            ' reported above.
             PicRemedies.Refresh()
             If Not IsNothing(MyfontDialog) Then MyfontDialog.Dispose()
 

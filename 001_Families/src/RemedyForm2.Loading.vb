@@ -542,6 +542,7 @@ Partial Public Class RemedyForm2
             Next
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
         ' The final display order comes from OrderComparer, which replaces the score order used

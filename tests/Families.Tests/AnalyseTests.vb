@@ -196,6 +196,7 @@ Public Class AnalyseTests
         Dim asSeen As New List(Of String)
         Dim aMiasmBars() As String = Nothing
         Dim aMiasmButtons() As String = Nothing
+        Dim closeImage As Image = Nothing
         Using frm As Form1 = NewCase(CASE_TEXT)
             Dim fLast As Form = Nothing
             Using closer As New Timer With {.Interval = 50}
@@ -210,6 +211,7 @@ Public Class AnalyseTests
                                                 Dim fMiasms As frmMiasms = CType(f, frmMiasms)
                                                 aMiasmBars = fMiasms.Chart1.Series(0).Points.Select(Function(p, i) Labels(fMiasms.Chart1)(i) & " " & p.YValues(0)).ToArray
                                                 aMiasmButtons = Enumerable.Range(1, 10).Select(Function(n) fMiasms.Controls.Find("RadioButton" & n, True)(0).Text).ToArray
+                                                closeImage = fMiasms.LoadResource()
                                                 fMiasms.Button2.PerformClick()
                                             Else
                                                 CType(f, frmKingdomDisplay).Button2.PerformClick()
@@ -220,6 +222,8 @@ Public Class AnalyseTests
             End Using
         End Using
         Assert.Equal({"frmKingdomDisplay", "frmMiasms", "frmKingdomDisplay"}, asSeen)
+        ' the panel's close box is drawn beside this image
+        Assert.NotNull(closeImage)
         Assert.Equal({"Acute 2", "Cancer 0", "Leprosy 1", "Malaria 0", "Psoric 0", "Ringworm 0", "Sycotic 1", "Syphilitic 0", "Tubercular 0", "Typhoid 1"}, aMiasmBars)
         ' Each of the ten radio buttons stands for one miasm.
         Assert.Equal(aMiasmBars.Select(Function(s) s.Split(" "c)(0)), aMiasmButtons)
